@@ -1,0 +1,7 @@
+''' <summary>
+''' This declaration adds no members of its own.
+''' </summary>
+Public Class NewForm
+
+
+End Class

@@ -1,0 +1,3 @@
+Public Class T2200_Code
+
+End Class

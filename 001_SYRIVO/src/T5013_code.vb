@@ -1,0 +1,5 @@
+''' <summary>
+''' Declares the type only and has no members or behaviour.
+''' </summary>
+Public Class T5013_Code
+End Class

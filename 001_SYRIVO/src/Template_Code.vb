@@ -1,0 +1,5 @@
+''' <summary>
+''' Declares only the type, with no members.
+''' </summary>
+Public Class Template_Code
+End Class

@@ -1,0 +1,62 @@
+Partial Class PrintFormsDialog
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+    Friend WithEvents CompanySelection1 As PT_Common.CompanySelection
+    Friend WithEvents ctlGroupBoxCopies As System.Windows.Forms.GroupBox
+    Friend WithEvents chkCopy1 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCopy3 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCopy2 As System.Windows.Forms.CheckBox
+    Friend WithEvents ctlGroupBoxOptions As System.Windows.Forms.GroupBox
+    Friend WithEvents ctlGroupBoxSlips As System.Windows.Forms.GroupBox
+    Friend WithEvents btnClearSlips As System.Windows.Forms.Button
+    Friend WithEvents lstSelectedSlips As System.Windows.Forms.ListBox
+    Friend WithEvents lblSlipsSelected As System.Windows.Forms.Label
+    Public WithEvents ctlAllSlips As System.Windows.Forms.CheckedListBox
+    Friend WithEvents cboGroupReturns As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents lblProgress As System.Windows.Forms.Label
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents chkPrintDate As System.Windows.Forms.CheckBox
+    Friend WithEvents ctlDateToPrint As System.Windows.Forms.DateTimePicker
+    Friend WithEvents ButtonsPanel As System.Windows.Forms.Panel
+    Friend WithEvents ctlGroupPDFOptions As System.Windows.Forms.GroupBox
+    Friend WithEvents chkPDFsInClientFolders As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSavePDFs As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPromptOutputFolder As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSeparatePDFs As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents lblPaperSource As System.Windows.Forms.Label
+    Friend WithEvents lblPrinter As System.Windows.Forms.Label
+    Friend WithEvents lblPaperType As System.Windows.Forms.Label
+    Friend WithEvents PaperType As System.Windows.Forms.ComboBox
+    Friend WithEvents PaperSource As System.Windows.Forms.ComboBox
+    Friend WithEvents Printer As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents btnPrint As System.Windows.Forms.Button
+    Friend WithEvents btnRefreshData As System.Windows.Forms.Button
+    Friend WithEvents btnGotoOutputFolder As System.Windows.Forms.Button
+    Friend WithEvents btnPreview As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents btnAdjustMargins As System.Windows.Forms.Button
+    Friend WithEvents AdjustMarginsBox As System.Windows.Forms.GroupBox
+    Friend WithEvents lblVertical As System.Windows.Forms.Label
+    Friend WithEvents AdjustY As System.Windows.Forms.DomainUpDown
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents AdjustX As System.Windows.Forms.DomainUpDown
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnAdjustClose As System.Windows.Forms.Button
+    Friend WithEvents lblSlipFilter As System.Windows.Forms.Label
+    Public WithEvents cboSlipFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents chkPrintInactive As System.Windows.Forms.CheckBox
+    Friend WithEvents lblSlipsOrderBy As System.Windows.Forms.Label
+    Friend WithEvents cboSlipsOrderBy As System.Windows.Forms.ComboBox
+    Friend WithEvents btnAdvanced As System.Windows.Forms.Button
+    Friend WithEvents chkPrintTestPattern As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFrenchVersion As System.Windows.Forms.CheckBox
+    Friend WithEvents chkNameAddressPreprinted As System.Windows.Forms.CheckBox
+    Friend WithEvents btnRecipientPdfOptions As System.Windows.Forms.Button
+
+End Class

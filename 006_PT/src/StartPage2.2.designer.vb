@@ -1,0 +1,54 @@
+Partial Class StartPage2
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+    Friend WithEvents HelpProvider1 As HelpProvider
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents cmdNoFocus As Button
+    Friend WithEvents FlowLayoutPanelRight As FlowLayoutPanel
+    Friend WithEvents TableLayoutPanel As TableLayoutPanel
+    Friend WithEvents LinkLabelXMLImportCRA As LinkLabel
+    Friend WithEvents LinkLabelXMLImportMRQ As LinkLabel
+    Friend WithEvents LinkLabelXMLDescription As LinkLabel
+    Friend WithEvents FlowLayoutPanelGettingStarted As FlowLayoutPanel
+    Friend WithEvents LinkLabelNewDatabase As LinkLabel
+    Friend WithEvents LinkLabelConfigureDb2 As LinkLabel
+    Friend WithEvents LinkLabelUserSettings As LinkLabel
+    Friend WithEvents LinkLabelAddCompany As LinkLabel
+    Friend WithEvents LinkLabelUserGuide As LinkLabel
+    Friend WithEvents FlowLayoutPanelProgramUpdates As FlowLayoutPanel
+    Friend WithEvents lblProgramUpdateText As Label
+    Friend WithEvents LinkLabelProgramUpdateCheckNow As LinkLabel
+    Friend WithEvents LinkLabelProgramUpdateViewNotes As LinkLabel
+    Friend WithEvents LinkLabelProgramUpdateGotoDownloads As LinkLabel
+    Friend WithEvents FlowLayoutPanelCenter As FlowLayoutPanel
+    Friend WithEvents FlowLayoutPanelCurrentDatabase As FlowLayoutPanel
+    Friend WithEvents FlowLayoutPanelRecentDatabases As FlowLayoutPanel
+    Friend WithEvents LinkLabelDb1 As LinkLabel
+    Friend WithEvents LinkLabelDb2 As LinkLabel
+    Friend WithEvents LinkLabelDb3 As LinkLabel
+    Friend WithEvents LinkLabelDb4 As LinkLabel
+    Friend WithEvents LinkLabelDb5 As LinkLabel
+    Friend WithEvents FlowLayoutPanelDatabaseActivities As FlowLayoutPanel
+    Friend WithEvents LinkLabelNewDatabase2 As LinkLabel
+    Friend WithEvents LinkLabelConvertDatabase As LinkLabel
+    Friend WithEvents LinkLabelEnterData As LinkLabel
+    Friend WithEvents LinkLabelFileReturn As LinkLabel
+    Friend WithEvents lblRecentDb As Label
+    Friend WithEvents lblDbActivities As Label
+    Friend WithEvents LinkLabelCSVDescription As LinkLabel
+    Friend WithEvents LinkLabelCSVImport As LinkLabel
+    Friend WithEvents lblVersion As Label
+    Friend WithEvents LinkLabelConfigureDb As LinkLabel
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents TableLayoutPanelExcel As TableLayoutPanel
+    Friend WithEvents FlowLayoutPanelImportExcel As FlowLayoutPanel
+    Friend WithEvents LinkLabelExcelDescription As LinkLabel
+    Friend WithEvents LinkLabelOpenExcelTemplate As LinkLabel
+    Friend WithEvents LinkLabelExcelImport As LinkLabel
+    Friend WithEvents TableLayoutPanelCSV As TableLayoutPanel
+    Friend WithEvents FlowLayoutPanelImportCSV As FlowLayoutPanel
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents TableLayoutPanelXML As TableLayoutPanel
+    Friend WithEvents FlowLayoutPanelImportXML As FlowLayoutPanel
+    Friend WithEvents PictureBox3 As PictureBox
+End Class
