@@ -100,21 +100,21 @@ Module Startup
                 If AllSystemFilesHere() Then
                     If DefaultFileName = "" Then
                         ' No document, so T4N.exe starts with no arguments.
-                        System.Diagnostics.Process.Start(LocalT4ApplicationDirectory & "\T4N.exe")
+                        System.Diagnostics.Process.Start((LocalT4ApplicationDirectory & "\T4N.exe").Replace("\", System.IO.Path.DirectorySeparatorChar))
                     Else
                         ' if we were passed the name of a T4 document to open, pass that off to the T4N.exe now for loading upon startup
-                        System.Diagnostics.Process.Start(LocalT4ApplicationDirectory & "\T4N.exe", Chr(34) & DefaultFileName & Chr(34))
+                        System.Diagnostics.Process.Start((LocalT4ApplicationDirectory & "\T4N.exe").Replace("\", System.IO.Path.DirectorySeparatorChar), Chr(34) & DefaultFileName & Chr(34))
                     End If
                 Else
                     msg = "Unable to start " & UserInterface.InformalAppName & " on local workstation. Please try to start the program again to correct the problem."
                     msgFR = UserInterface.InformalAppName & " ne peut être démarré sur ce poste de travail. Essayez de redémarrer le programme et le système tentera de corriger le problème."
                     MsgBox(msg & vbCrLf & vbCrLf & msgFR)
-                    ' Deleting the local SysVersion.ini leaves verNetworkVersion at "LOCAL" on the
+                    ' Deleting the local sysversion.ini leaves verNetworkVersion at "LOCAL" on the
                     ' next run, so a full "FIRST" copy happens without a prompt. The read-only
                     ' attribute is cleared first because File.Delete throws on a read-only file.
-                    If System.IO.File.Exists(LocalT4ApplicationDirectory & "\SysVersion.ini") Then
-                        System.IO.File.SetAttributes(LocalT4ApplicationDirectory & "\SysVersion.ini", IO.FileAttributes.Normal)
-                        System.IO.File.Delete(LocalT4ApplicationDirectory & "\SysVersion.ini")
+                    If System.IO.File.Exists(LocalT4ApplicationDirectory & "\sysversion.ini") Then
+                        System.IO.File.SetAttributes(LocalT4ApplicationDirectory & "\sysversion.ini", IO.FileAttributes.Normal)
+                        System.IO.File.Delete(LocalT4ApplicationDirectory & "\sysversion.ini")
                     End If
                 End If
             Else
@@ -136,10 +136,10 @@ Module Startup
                         Exit Sub
                     End If
                     If DefaultFileName = "" Then
-                        System.Diagnostics.Process.Start(LocalT4ApplicationDirectory & "\T4N.exe")
+                        System.Diagnostics.Process.Start((LocalT4ApplicationDirectory & "\T4N.exe").Replace("\", System.IO.Path.DirectorySeparatorChar))
                     Else
                         ' if we were passed the name of a T4 document to open, pass that off to the T4N.exe now for loading upon startup
-                        System.Diagnostics.Process.Start(LocalT4ApplicationDirectory & "\T4N.exe", Chr(34) & DefaultFileName & Chr(34))
+                        System.Diagnostics.Process.Start((LocalT4ApplicationDirectory & "\T4N.exe").Replace("\", System.IO.Path.DirectorySeparatorChar), Chr(34) & DefaultFileName & Chr(34))
                     End If
                 Else
                     ' This case means there is no reachable network copy and no local T4N.exe, so

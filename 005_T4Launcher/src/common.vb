@@ -37,11 +37,11 @@ Public Class common
             ' files.
             Dim dir As String
             For Each dir In System.IO.Directory.GetDirectories(sourceDir)
-                ' Splitting on "\" assumes Windows paths. GetDirectories returns names without a
-                ' trailing separator, so "C:\src\data" yields "data".
-                Dim j As Integer = dir.LastIndexOf("\")
+                ' GetDirectories returns names without a trailing separator, so "C:\src\data"
+                ' yields "data".
+                Dim j As Integer = dir.LastIndexOf(System.IO.Path.DirectorySeparatorChar)
                 ' Get the subdirectory portion of dir by extracting everything
-                ' after the final "\" character in the dir string.
+                ' after the final separator in the dir string.
                 Dim subdir As String = _
                     dir.Substring(j + 1, dir.Length - (j + 1))
                 ' Create the destination subdirectory if it doesn't already exist.
@@ -56,7 +56,7 @@ Public Class common
         Dim file As String
         Dim i As Integer
         For Each file In System.IO.Directory.GetFiles(sourceDir)
-            i = file.LastIndexOf("\")
+            i = file.LastIndexOf(System.IO.Path.DirectorySeparatorChar)
             ' The abort flag is checked only per file. Once it is set, the remaining files are
             ' skipped, but subdirectories are still created and walked.
             If Not Variables.abort Then
