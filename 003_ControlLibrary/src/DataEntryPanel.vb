@@ -805,13 +805,13 @@ Public Class DataEntryPanel
         ' Only "U" and "L" change casing. Any other value leaves the box's default.
         If NewLine.CharacterCasing = "U" Then
 
-            txt.CharacterCasing = CharacterCasing.Upper
+            txt.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
 
         End If
 
         If NewLine.CharacterCasing = "L" Then
 
-            txt.CharacterCasing = CharacterCasing.Lower
+            txt.CharacterCasing = System.Windows.Forms.CharacterCasing.Lower
 
         End If
 
@@ -1381,7 +1381,7 @@ Public Class DataEntryPanel
 
         txt.Multiline = True
         txt.ReadOnly = True
-        txt.ScrollBars = ScrollBars.Both
+        txt.ScrollBars = System.Windows.Forms.ScrollBars.Both
 
         txt_helper_DYN(txt, newLine, i, newLine.L3)
         txt.Height = newLine.DynamicBoxHeight
@@ -1410,7 +1410,7 @@ Public Class DataEntryPanel
         txt.SelectionListName = newLine.SelectionListName
         txt.Multiline = True
         txt.ReadOnly = True
-        txt.ScrollBars = ScrollBars.Vertical
+        txt.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         txt.Text = newLine.TitleLabel
         txt.AutoSize = False
 
@@ -2242,6 +2242,7 @@ Public Class DataEntryPanel
 
         End If
 
+        AddHandler titletab.thebutton.PreviewKeyDown, AddressOf KeyHandler
         RegisterControl(titletab, "TABBUTTON", newline)
         Me.Controls.Add(titletab)
 
