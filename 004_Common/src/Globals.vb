@@ -50,11 +50,106 @@ Public Class Globals
         DateFieldMMDD = 107
         DollarsOnly = 108
         DollarsOnly_AllowNegative = 109
+        ' Names the screens, labels and data-entry classes use; FormatMaster formats each.
+        _DATEY = 200
+        _INTEGER = 201
+        _MONEY = 202
+        Alpha17 = 203
+        Box = 204
+        BT_ALPHA = 205
+        BT_CALCULATED = 206
+        BT_CHECKEDBOX = 207
+        BT_DATE = 208
+        bt_dateEnglish = 209
+        BT_DATETEXT = 210
+        BT_DOLLAR = 211
+        BT_DYNAMICCHECKBOX = 212
+        BT_FOREIGNADDRESS = 213
+        BT_GENDER = 214
+        bt_INTEGER = 215
+        BT_NUMERIC = 216
+        BT_PROVINCE = 217
+        BT_SSN = 218
+        BT_TAXYEAR = 219
+        Character = 220
+        Clear = 221
+        ctdate = 222
+        ctdate2 = 223
+        ctrender = 224
+        [Currency] = 225
+        CurrencyBox = 226
+        [Date] = 227
+        DateBox = 228
+        Dated = 229
+        DateDecrement = 230
+        DateEFT = 231
+        DateEntry = 232
+        DateIncrement = 233
+        [DECIMAL] = 234
+        Digits = 235
+        Dollar = 236
+        eDate = 237
+        Elm_Number = 238
+        Elm_RichTextString = 239
+        Elm_State = 240
+        Elm_String = 241
+        hh_sep_mm_sep_ss_AMPM = 242
+        hidden = 243
+        [integer] = 244
+        integerEntryBox = 245
+        LongInteger2 = 246
+        MixedCharsAndDigits = 247
+        mm_dd_cc_yy = 248
+        moneyEntryBox = 249
+        moneyEntryCombo = 250
+        moneyEntryComboKeyed = 251
+        monthEntryComboInt = 252
+        monthEntryComboIntKeyed = 253
+        monthEntryComboKeyed = 254
+        mthOnlyBox = 255
+        mthOnlySdx = 256
+        mthOnlySdx2 = 257
+        mthOnlySdxIntKeyed = 258
+        NonNegativePercent = 259
+        Numeric_Text_box = 260
+        phoneno = 261
+        PosOrNegInteger = 262
+        ShortDate = 263
+        StringMDY = 264
+        Text2 = 265
+        textKeyed = 266
+        textRW = 267
+        txt2Qty = 268
+        txtDateBox = 269
+        tYear_m_yyyy = 270
+        unDefinedNumber = 271
+        unDefinedText = 272
+        Uneditable_text = 273
+        UnformattedDate = 274
+        year4 = 275
     End Enum
 
     Public Enum ConnectionAction
         DefaultAction = 0   ' Vs this, it will open and close the connection per the follow code
         LeaveConnectionOpen = 1
+        ' The names callers pass: each is one of the two above.
+        None = 0
+        AdoDefault = 0
+        [Nothing] = 0
+        Immediate = 0
+        KeepSilent = 0
+        CloseConnection = 0
+        CloseAfterExec = 0
+        ActionNew_Close = 0
+        OpenExecuteClose = 0
+        DontOpenCloseConnection = 0
+        Open = 1
+        OpenConnection = 1
+        OpenAndLeaveOpen = 1
+        LeaveOpen = 1
+        LoadExisting = 1
+        MainConnection = 1
+        ManageSQLConnection = 1
     End Enum
 
     Public Enum SyncTypes
@@ -62,6 +157,18 @@ Public Class Globals
         _replaceMeAllFields = 2
         _replaceOthersIdentifierOnly = 10
         _replaceOthersAllFields = 12
+        SyncOneField = 1
+        SyncAll = 2
+        SyncIdentifier = 10
+        SyncSelected = 12
+    End Enum
+
+    ''' <summary>
+    ''' A page number with a meaning of its own in RemoteClass.OpenFormRequest: the form is asked
+    ''' to offer its slip sort order (a summary's sort option).
+    ''' </summary>
+    Public Enum Navigation
+        SortSlipsRequested = -2
     End Enum
 
     Public Const XEFSPACER As Integer = 0

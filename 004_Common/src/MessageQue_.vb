@@ -90,7 +90,7 @@ Public NotInheritable Class RemoteClass
     Public Shared Sub ShowFolderDialog(ByRef ReturnPath As String, ByVal Title As String, ByVal Startpath As String, ByVal rootFolder As System.Environment.SpecialFolder, ByRef resultOK As Boolean)
         RaiseEvent ShowFolderDialogEventHandler(ReturnPath, Title, Startpath, rootFolder, resultOK)
     End Sub
-    Public Shared Sub OpenFormRequest(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
+    Public Shared Sub OpenFormRequest(ByVal formName As String, Optional ByVal pageNumber As Integer = 1, Optional ByVal id As Double = -1)
         RaiseEvent OpenFormRequestEventHandler(formName, pageNumber, id)
     End Sub
     Public Shared Sub PrintThisForm(ByVal formToPrint As Object)

@@ -27,15 +27,15 @@ Public Class OurTimer
     Public Function ElapsedTime() As Double
         ' Ticks are 100 ns, so dividing by 10000 gives ms and Int truncates: 25,000,000 ticks is
         ' 2500 ms.
-        m_allTime += (Int((Now.Ticks - Me.BeginTime) / 10000)) 'nbr of miliseconds
-        Dim r As Double = (Int((Now.Ticks - Me.BeginTime) / 10000))
+        m_allTime += (Int((Ticks() - Me.BeginTime) / 10000)) 'nbr of miliseconds
+        Dim r As Double = (Int((Ticks() - Me.BeginTime) / 10000))
         Me.StartTimer()
         Return r
     End Function
 
     Public Function ElapsedTimeAsString() As String
-        m_allTime += (Int((Now.Ticks - Me.BeginTime) / 10000)) 'nbr of miliseconds
-        Dim dummy As String = (Int((Now.Ticks - Me.BeginTime) / 10000)) & " ms"
+        m_allTime += (Int((Ticks() - Me.BeginTime) / 10000)) 'nbr of miliseconds
+        Dim dummy As String = (Int((Ticks() - Me.BeginTime) / 10000)) & " ms"
         Me.StartTimer()
         Return dummy
     End Function
@@ -47,5 +47,20 @@ Public Class OurTimer
 
     Public Sub StartTimer()
         Me.BeginTime = Now.Ticks
+        Me.StoppedAt = 0
     End Sub
+
+    ''' <summary>
+    ''' Holds the clock: the next lap read reports the time up to this call, and that read starts
+    ''' the clock again.
+    ''' </summary>
+    Public Sub StopTimer()
+        Me.StoppedAt = Now.Ticks
+    End Sub
+
+    Private StoppedAt As Double
+
+    Private Function Ticks() As Double
+        Return If(Me.StoppedAt <> 0, Me.StoppedAt, Now.Ticks)
+    End Function
 End Class

@@ -6,12 +6,12 @@
 ''' </summary>
 Public NotInheritable Class RatesConstants
 
-    Public Const IsInitialProduction As Boolean = False
+    Public Shared IsInitialProduction As Boolean = False
     ''' <summary>
-    ''' IsInitialProduction and IsPreProduction are compile-time constants, while the OLD flags
-    ''' further down are Shared and can change at run time.
+    ''' IsInitialProduction and IsPreProduction, like the years and extensions below, are Shared so
+    ''' that the program's start (PT SetupClass.SetupApp) can set them.
     ''' </summary>
-    Public Const IsPreProduction As Boolean = True
+    Public Shared IsPreProduction As Boolean = True
     Public Const SuppressT3Processing As Boolean = False
     Public Const InitialProductionBlurb As String = "PLEASE READ THE FOLLOWING NOTICE:" & vbCrLf & vbCrLf & _
         "This Initial Production release of GarneDex eForms is complete with the exception of the following:  " & vbCrLf & _
@@ -80,17 +80,17 @@ Public NotInheritable Class RatesConstants
     Public Const RL15FacAuthNumber = "012"
     Public Const RL16FacAuthNumber = "012"
     Public Const RL25FacAuthNumber = "010"
-    Public Const DBExt = "T12N" ' avt8999 text before was written as "N1 & "T12N"" this compiles down just to "NT12N" making it impossible to find the file extension in code.
+    Public Shared DBExt As String = "T12N" ' avt8999 text before was written as "N1 & "T12N"" this compiles down just to "NT12N" making it impossible to find the file extension in code.
     ''' <summary>
     ''' DBExt and DBExtLastYear differ only by their year digits, as do the VB6 pair, so both pairs
     ''' need updating together with ThisYear and LastYear.
     ''' </summary>
-    Public Const DBExtLastYear = "T11N"
-    Public Const DBExtVB6 = "T09" 'Used v-noun code in VB6
-    Public Const DBExtLastYearVB6 = "T08"
-    Public Const YearBeforeLastYear = "2010"
-    Public Const LastYear = "2011"
-    Public Const ThisYear = "2012"
+    Public Shared DBExtLastYear As String = "T11N"
+    Public Shared DBExtVB6 As String = "T09" 'Used v-noun code in VB6
+    Public Shared DBExtLastYearVB6 As String = "T08"
+    Public Shared YearBeforeLastYear As String = "2010"
+    Public Shared LastYear As String = "2011"
+    Public Shared ThisYear As String = "2012"
     ' Pre-prod forms related
     Public Const RCNumber As String = "RC-07-444"
     ' These rates must be set by the calling program from the data in R40

@@ -1,5 +1,5 @@
 Imports Common
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.ComponentModel
 Imports System.Threading
 Namespace DT
@@ -192,7 +192,7 @@ Public Class DataAccess
 
             Try
                 If Me.IsConnectionOpen = False Then OpenConnection()
-                Dim cmd As New System.Data.OleDb.OleDbCommand(sqlUpdate, Me.Cnx)
+                Dim cmd As New OleDb.OleDbCommand(sqlUpdate, Me.Cnx)
 
                 recordsAffected = cmd.ExecuteNonQuery()
                 cmd.Dispose()
@@ -340,10 +340,10 @@ Public Class DataAccess
     Public Function TableExists(ByVal tableNameToCheck As String) As Boolean
         dlu()
         Dim tableFound As Boolean = False
-        Dim oleDB As New System.Data.OleDb.OleDbConnection
+        Dim oleDB As New OleDb.OleDbConnection
         oleDB = Me.Cnx
         Me.OpenConnection()
-        Dim schemaGuid As Guid = System.Data.OleDb.OleDbSchemaGuid.Tables
+        Dim schemaGuid As Guid = OleDbSchemaGuid.Tables
         Dim schemaTable As DataTable = Nothing
 
         Dim strCheck As String = ""
@@ -1293,9 +1293,9 @@ marker1:
                 Dim oDataTable As DataTable
                 Dim oDataRow As DataRow
                 Dim strSQL As String = "SELECT * FROM " & tableName & " where 1=0;"
-                Dim oDb As System.Data.OleDb.OleDbConnection = Me.Cnx
+                Dim oDb As OleDb.OleDbConnection = Me.Cnx
                 'Use a DataAdapter to fill via a SQL statement
-                Dim oAdapter As New System.Data.OleDb.OleDbDataAdapter(strSQL, oDb)
+                Dim oAdapter As New OleDb.OleDbDataAdapter(strSQL, oDb)
                 oAdapter.Fill(dSet, tableName)
                 oDataTable = dSet.Tables(tableName)
 
@@ -1349,7 +1349,7 @@ marker1:
 
                 If Me.DbType = DatabaseType.Access Then
                     'Now do a DataAdapter Update to write the new row to database
-                    Dim oCmdBuilder As New System.Data.OleDb.OleDbCommandBuilder(oAdapter)
+                    Dim oCmdBuilder As New OleDb.OleDbCommandBuilder(oAdapter)
                     oCmdBuilder.QuotePrefix = "["
                     oCmdBuilder.QuoteSuffix = "]"
                     ' MSAccess autonumber column - the new identity value is read back
@@ -1456,9 +1456,61 @@ marker1:
         [Sql]
     End Enum
 
+    ''' <summary>
+    ''' Automatic closes the connection after each command, which also commits Jet's writes; Manual
+    ''' leaves it open until CloseConnection. Callers name the two kinds in many ways: each name
+    ''' below is one of them.
+    ''' </summary>
     Enum ConnectionStateType
         Automatic
         Manual
+        Alternate = Automatic
+        AnyTransactionShouldCommit = Automatic
+        auto = Automatic
+        Close = Automatic
+        Closed = Automatic
+        ClosedConnection = Automatic
+        Commitment = Automatic
+        dbCrud = Automatic
+        [Default] = Automatic
+        Direct = Automatic
+        ForcedClosed = Automatic
+        Local = Automatic
+        NewConnection = Automatic
+        None = Automatic
+        Normal = Automatic
+        NormalConnection = Automatic
+        NoTransaction = Automatic
+        OnDemand = Automatic
+        Sql = Automatic
+        Table = Automatic
+        TaxSlip = Automatic
+        Temporary = Automatic
+        Transient = Automatic
+        Consolidated = Manual
+        cstExclusive = Manual
+        cstOpen = Manual
+        ForceOpen = Manual
+        HighLevelOpen = Manual
+        KeepOpen = Manual
+        LongDuration = Manual
+        LongLived = Manual
+        NewDedicatedUnMolested = Manual
+        Open = Manual
+        opened = Manual
+        OpenOnly = Manual
+        Persistent = Manual
+        PersistentTypeCreateOnCalled = Manual
+        PrimaryDatabase = Manual
+        PRIME = Manual
+        R13CreationLock = Manual
+        ServerSide = Manual
+        ShareableConnection = Manual
+        TaxslipUseExisting = Manual
+        UseExistingConnection = Manual
+        WithoutTimeOut = Manual
+        ZaltanoConnectionTaxSlip = Manual
+        ZaltanoConnectionTaxslipNoCommit = Manual
     End Enum
 
 #Region "DR Connection Properties"

@@ -3,7 +3,7 @@ Imports Common.CommonSpace
 Imports Common.DatePlus
 Imports Common.dm
 
-Imports FENLAVIA.Tables
+Imports DT.Tables
 
 Namespace FENLAVIA
 ''' <summary>
