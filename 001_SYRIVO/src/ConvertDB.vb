@@ -1,7 +1,8 @@
 Imports DT
+Imports DT.Tables
 Imports Common
 Imports Common.Globals
-Imports System.Data.OleDb
+Imports OleDb
 Imports DT.DataAccessInterface
 
 Public Class ConvertDB
@@ -336,7 +337,7 @@ Public Class ConvertDB
             Dim DS As New DataSet
             DTMainP.CreateDataSet(DS, tableName, "SELECT distinct companynumber from R3")
             For i As Integer = 0 To DS.Tables(0).Rows.Count - 1
-                BTObjects.TotalSlipsToSummary("R3", DS.Tables(0).Rows(i).Item("companynumber"))
+                BTObjects.TotalSlipsToSummary("R3", DS.Tables(0).Rows(i).Item("companynumber"), "A")
             Next
         End If
 
@@ -731,7 +732,7 @@ Public Class ConvertDB
                 ' rows.
                 DTMainP.CreateDataSet(DSR3, "R3", "SELECT distinct companynumber from R3")
                 For i As Integer = 0 To DSR3.Tables(0).Rows.Count - 1
-                    BTObjects.TotalSlipsToSummary("R3", DSR3.Tables(0).Rows(i).Item("companynumber"))
+                    BTObjects.TotalSlipsToSummary("R3", DSR3.Tables(0).Rows(i).Item("companynumber"), "A")
                 Next
                 CloseAllConnections()
             End If
@@ -1153,7 +1154,7 @@ CleanUp:
     ''' <param name="CityProv"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Function GetCityProv(ByVal sType As String, ByVal CityProv) As String
+    Function GetCityProv(ByVal sType As String, ByVal CityProv As Object) As String
         Dim Prov As String = ""
         Dim City As String
         Dim Temp As String = IfNull(CityProv, "").ToString.Trim

@@ -10,6 +10,19 @@ Public Class Ftp
     Private m_UserName As String = "uploaduser"
     Private m_ResultText As String = ""
 
+    ''' <summary>
+    ''' The system settings may name the server instead ([Support] Ftp Site, Ftp User, Ftp
+    ''' Password); the address must end with "/".
+    ''' </summary>
+    Public Sub New()
+        Dim site As String = Common.Globals2.GetSystemSettingsIniSetting("Support", "Ftp Site")
+        If site <> "" Then
+            m_FtpSite = site
+            m_UserName = Common.Globals2.GetSystemSettingsIniSetting("Support", "Ftp User")
+            m_Password = Common.Globals2.GetSystemSettingsIniSetting("Support", "Ftp Password")
+        End If
+    End Sub
+
     Private Property FtpSite() As String
         Get
             Return m_FtpSite
@@ -289,4 +302,35 @@ TryFTPAgain:
             Common.RemoteClass.ShowErrorMessage(ex, "")
         End Try
     End Function
+End Class
+
+''' <summary>
+''' Encrypts a file with a password before it is sent (Ftp.SendErrorLog): AES-256 in CBC mode, the
+''' key derived from the password with PBKDF2 (SHA-1, 10000 rounds). The target file holds the
+''' 16-byte salt, the 16-byte IV, then the cipher text.
+''' </summary>
+Public Class synchronous
+    Public Property Password As String = ""
+    Public Property SourceFileName As String = ""
+    Public Property TargetFileName As String = ""
+
+    Public Sub EncryptFile()
+        Dim salt(15) As Byte
+        Using rng As New System.Security.Cryptography.RNGCryptoServiceProvider
+            rng.GetBytes(salt)
+        End Using
+        Using kdf As New System.Security.Cryptography.Rfc2898DeriveBytes(Password, salt, 10000),
+              aes As System.Security.Cryptography.Aes = System.Security.Cryptography.Aes.Create()
+            aes.Key = kdf.GetBytes(32)
+            aes.GenerateIV()
+            Using source As FileStream = File.Open(SourceFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite),
+                  target As FileStream = File.Create(TargetFileName)
+                target.Write(salt, 0, salt.Length)
+                target.Write(aes.IV, 0, aes.IV.Length)
+                Using crypto As New System.Security.Cryptography.CryptoStream(target, aes.CreateEncryptor(), System.Security.Cryptography.CryptoStreamMode.Write)
+                    source.CopyTo(crypto)
+                End Using
+            End Using
+        End Using
+    End Sub
 End Class

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Xml
 
 Imports DT.DataAccess
-Imports BT.BatchDataFile
+Imports SYRIVO.BatchDataFile
 Imports DT.Tables
 Imports Common
 Imports Common.CommonSpace
@@ -518,6 +518,170 @@ Partial Public Class ImportXml
         readerx.Close()
         Return value
     End Function
+
+    ''' <summary>
+    ''' Return type and tables of a CRA slip or summary section: "T4Slip" and "T4Summary" give
+    ''' "T4", "T4Sum"; "" when the name is none of them.
+    ''' </summary>
+    Private Shared Function CraReturnType(ByVal sectionName As String) As String
+        Select Case sectionName
+            Case "T4Slip", "T4Summary" : Return "T4"
+            Case "T4ASlip", "T4ASummary" : Return "T4A"
+            Case "T4A_NRSlip", "T4A_NRSummary" : Return "T4ANR"
+            Case "NR4Slip", "NR4Summary" : Return "NR4"
+            Case "T4RIFSlip", "T4RIFSummary" : Return "T4RIF"
+            Case "T4RSPSlip", "T4RSPSummary" : Return "T4RSP"
+            Case "T5Slip", "T5Summary" : Return "T5"
+            Case "T1204Slip", "T1204Summary" : Return "T1204"
+            Case "T5007Slip", "T5007Summary" : Return "T5007"
+            Case "T5008Slip", "T5008Summary" : Return "T5008"
+            Case "T5018Slip", "T5018Summary" : Return "T5018"
+            Case "TFSA_SLP", "TFSA_SUMM" : Return "TFSA"
+            Case "RRSP_CNTRB_SLP", "RRSP_CNTRB_SUMM" : Return "RRSP"
+            Case "T3Slip", "T3Summary" : Return "T3"
+            Case Else : Return ""
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The company the current return goes into. Importing into the current company uses it.
+    ''' Otherwise a company is made, named name1; a name already used by another company is made
+    ''' unique with " (1)", " (2)" ... and remembered in RemappedCompanyNames, so the summary's own
+    ''' name is replaced the same way. Within one import, returns of one issuer share the company
+    ''' made for the first, unless ImportIntoSeparateCompanies is set.
+    ''' </summary>
+    Private Sub SetReturnCompany(ByVal name1 As String)
+        If Not NewCompany Then
+            CompanyNumber = BTObjects.objCurrentCompany.CompanyNumber
+            CurrentReturn.CompanyName = IfNull(BTObjects.objCurrentCompany._Name1, "")
+        Else
+            If CompaniesImported Is Nothing Then CompaniesImported = New ArrayList
+            Dim key As String = name1.Trim.ToUpper
+            Dim found As Integer = If(ImportIntoSeparateCompanies Or key = "", -1, CompaniesImported.IndexOf(key))
+            If found >= 0 Then
+                CompanyNumber = CStr(CompaniesImported(found + 1))
+            Else
+                Dim uniqueName As String = name1.Trim
+                Dim suffix As Integer = 0
+                While uniqueName <> "" AndAlso IfNull(DT.DataAccessInterface.DCount("*", "Company", "Name1='" & FixChars(uniqueName) & "'", "MAIN"), 0) > 0
+                    suffix += 1
+                    uniqueName = name1.Trim & " (" & suffix.ToString & ")"
+                End While
+                If uniqueName <> name1.Trim Then
+                    Dim remap As New RemappedCompany
+                    remap.MappedFrom = name1.Trim
+                    remap.MappedTo = uniqueName
+                    RemappedCompanyNames.Add(remap)
+                End If
+                Dim comp As New Company(True, False)
+                comp.BeforeAdd()
+                comp._Name1 = uniqueName
+                comp.NewSlipDirect(DT.DataAccessInterface.DTMain)
+                comp.UpdateRow_Commit()
+                ' As Import.SetupTargetCompany does: the checks are off only while AfterAdd runs.
+                CompanyFlags.CheckT5013GBTable = False
+                CompanyFlags.CheckFieldsCode = False
+                CompanyFlags.InitSummaryDefaults = False
+                comp.AfterAdd()
+                CompanyFlags.CheckT5013GBTable = True
+                CompanyFlags.CheckFieldsCode = True
+                CompanyFlags.InitSummaryDefaults = True
+                CompanyNumber = comp.CompanyNumber
+                CompaniesImported.Add(key)
+                CompaniesImported.Add(CompanyNumber)
+                name1 = uniqueName
+            End If
+            CurrentReturn.CompanyName = name1.Trim
+        End If
+        CurrentReturn.CompanyNumber = CompanyNumber
+    End Sub
+
+    ''' <summary>Starts a slip row: its company first, then whatever the text handlers add.</summary>
+    Private Sub StartSlipRow()
+        SqlColumnsSlip = ""
+        SqlValuesSlip = ""
+        BuildSql("CompanyNumber", CompanyNumber)
+        OtherIndex = 1
+    End Sub
+
+    ''' <summary>
+    ''' Handles one opening tag in the CRA layout: T619 starts the transmitter, Return a new
+    ''' return, a slip or summary section sets Section, SlipType and DataTable and, at the first
+    ''' one of a return, the company (its name read ahead from the summary); each slip record
+    ''' starts a row and each summary its update lists. Upper-case group tags become SectionLabel.
+    ''' </summary>
+    Private Sub ElementStartCRA(ByVal elementName As String)
+        TagName = elementName
+        AfterElementEnd = False
+        Dim returnType As String = CraReturnType(elementName)
+        If elementName = "T619" Then
+            Section = "Transmitter"
+            SqlUser = ""
+        ElseIf elementName = "Return" Then
+            Section = "Return"
+            CurrentReturn = New ImportedRtn("", "", "", 0)
+            ReadaheadValue = ""
+        ElseIf returnType <> "" Then
+            Section = elementName
+            SlipType = returnType
+            CurrentReturn.SlipType = returnType
+            Dim isSummary As Boolean = elementName.EndsWith("Summary") Or elementName.EndsWith("SUMM")
+            If CurrentReturn.CompanyNumber = "" Then
+                SetReturnCompany(If(isSummary, "", Readahead("l1_nm")))
+            End If
+            If isSummary Then
+                DataTable = returnType & "Sum"
+                SqlSummary = ""
+                SqlCompany = ""
+                SqlTrust = ""
+            Else
+                DataTable = returnType
+                StartSlipRow()
+            End If
+        ElseIf elementName = "disp_record" Or elementName = "TFSA_TRANS" Or elementName = "ident_record" Or elementName = "TFSA_IDENT" Then
+            If Not MLXMLTransaction Then StartSlipRow()
+        ElseIf elementName.ToUpper = elementName AndAlso elementName.ToLower <> elementName Then
+            SectionLabel = elementName
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Handles one opening tag in the MRQ layout: P starts the preparer, GroupeNN the return of
+    ''' relevé NN and its company, R, A and D a slip row (original, amended, cancelled), T the
+    ''' summary. Beneficiaire, SecondTitulaire, Informatique and Comptabilite set SectionLabel;
+    ''' Personne, RaisonSociale, Fiducie and Declarant set SubSectionLabel.
+    ''' </summary>
+    Private Sub ElementStartMRQ(ByVal elementName As String)
+        TagName = elementName
+        AfterElementEnd = False
+        If elementName = "P" Then
+            Section = "Preparateur"
+            SqlUser = ""
+        ElseIf elementName.StartsWith("Groupe") AndAlso IsNumeric(elementName.Substring(6)) Then
+            Section = elementName
+            SlipType = "R" & CInt(elementName.Substring(6)).ToString
+            CurrentReturn = New ImportedRtn("", "", SlipType, 0)
+            MRQBusinessID = ""
+            SetReturnCompany("")
+            DataTable = SlipType
+        ElseIf elementName = "R" Or elementName = "A" Or elementName = "D" Then
+            Section = elementName
+            DataTable = SlipType
+            SectionLabel = ""
+            SubSectionLabel = ""
+            StartSlipRow()
+        ElseIf elementName = "T" Then
+            Section = "T"
+            DataTable = SlipType & "Sum"
+            SqlSummary = ""
+            SqlCompany = ""
+            SqlTrust = ""
+        ElseIf elementName = "Beneficiaire" Or elementName = "SecondTitulaire" Or elementName = "SecondBeneficiaire" Or elementName = "Informatique" Or elementName = "Comptabilite" Then
+            SectionLabel = elementName
+        ElseIf elementName = "Personne" Or elementName = "RaisonSociale" Or elementName = "Fiducie" Or elementName = "Declarant" Then
+            SubSectionLabel = elementName
+        End If
+    End Sub
 
     Private CurrentReadLine As Integer = 0
     ''' <summary>

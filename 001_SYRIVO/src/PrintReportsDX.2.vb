@@ -144,10 +144,10 @@ Partial Public Class PrintReportsDX
                 'Totals: these values come from the DataRow values.
 
                 With DetailXRLabel
-                    .Name = !FieldName
+                    .Name = dataRowCurr!FieldName
                     .Font = Font
                     .WordWrap = False
-                    .DataBindings.Add("Text", Report.DataSource, !FieldName, displayFormatString)
+                    .DataBindings.Add("Text", Report.DataSource, dataRowCurr!FieldName, displayFormatString)
                     .Size = New Size(fieldWidthInChars, LineHeight)
                     .Location = New Point(XCoordinate, 0)
                     .TextAlignment = XrLabelAlignment
@@ -338,10 +338,10 @@ Partial Public Class PrintReportsDX
                 'Totals: these values come from the DataRow values.
 
                 With DetailXRLabel
-                    .Name = !FieldName
+                    .Name = dataRowCurr!FieldName
                     .Font = Font
                     .WordWrap = False
-                    .DataBindings.Add("Text", Report.DataSource, !FieldName, displayFormatString)
+                    .DataBindings.Add("Text", Report.DataSource, dataRowCurr!FieldName, displayFormatString)
                     .Size = New Size(fieldWidthInChars, LineHeight)
                     .Location = New Point(XCoordinate, 0)
                     .TextAlignment = XrLabelAlignment

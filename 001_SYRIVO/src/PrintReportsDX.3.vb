@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports DevExpress.XtraPrinting
 Imports DevExpress.XtraPrintingLinks
 Imports DevExpress.XtraReports.UI
-Imports BT.TypeSpecs
-Imports BT.TypeSpecs.FieldSpec
+Imports SYRIVO.TypeSpecs
+Imports SYRIVO.TypeSpecs.FieldSpec
 Imports Common
 
 Partial Public Class PrintReportsDX

@@ -19,7 +19,7 @@ Imports Common.ServerDayClass
 Imports Common.StoredProcedures
 Imports Common.Construction
 Imports DT
-Imports BT.ProgressForm
+Imports SYRIVO.ProgressForm
 #End Region
 
 Partial Public Class PrintReportsDX

@@ -1,8 +1,8 @@
 Imports SYRIVO.My.Excel8
 
-Imports BT.Common.Globals
-Imports BT.Common.RatesConstants
-Imports BT.Common
+Imports SYRIVO.Common.Globals
+Imports SYRIVO.Common.RatesConstants
+Imports SYRIVO.Common
 
 Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraPrinting

@@ -6,6 +6,7 @@ imports SYRIVO.my.Excel8.Interop
 Imports Microsoft.VisualBasic
 Imports System.XML
 Imports Common
+Imports Globals = Common.Globals
 
 
 Partial Public Class XmlFiling

@@ -311,9 +311,9 @@ Partial Public Class XmlFiling
             If orderYmd Then
                 If hasYear Then AddLine(englishField, formName, dbField, True, tagYear, "N", 4, Year(CDate(slipRow(dbField))), "")
                 AddLine(englishField, formName, dbField, True, tagMonth, "N", 2, Month(CDate(slipRow(dbField))), "")
-                AddLine(englishField, formName, dbField, True, tagDay, "N", 2, Day(CDate(slipRow(dbField))), "")
+                AddLine(englishField, formName, dbField, True, tagDay, "N", 2, DateAndTime.Day(CDate(slipRow(dbField))), "")
             Else
-                AddLine(englishField, formName, dbField, True, tagDay, "N", 2, Day(CDate(slipRow(dbField))), "")
+                AddLine(englishField, formName, dbField, True, tagDay, "N", 2, DateAndTime.Day(CDate(slipRow(dbField))), "")
                 AddLine(englishField, formName, dbField, True, tagMonth, "N", 2, Month(CDate(slipRow(dbField))), "")
                 If hasYear Then AddLine(englishField, formName, dbField, True, tagYear, "N", 4, Year(CDate(slipRow(dbField))), "")
             End If

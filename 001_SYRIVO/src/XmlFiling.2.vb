@@ -1,4 +1,4 @@
-Imports BT.ReturnDataSet
+Imports SYRIVO.ReturnDataSet
 Imports DevExpress.Utils
 Imports System.Data.SqlClient
 Imports Common

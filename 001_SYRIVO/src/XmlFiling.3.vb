@@ -14,23 +14,9 @@ Partial Public Class XmlFiling
 
 #Region " Public Fields "
 
-    ''' <summary>
-    ''' Raw SQL condition placed after Where in every company query and followed by And in the
-    ''' report queries.
-    ''' </summary>
-    Public Property CompanyFilter As String
 
 
-    ''' <summary>
-    ''' MagDataType can be:
-    '''   "C" = Cancelled
-    '''   "A" = Amended
-    '''   "O", "" = Original
-    ''' </summary>
-    ''' <remarks></remarks>
-    Public Property MagDataType As String
 
-    Public Property ReturnTypesSelected As String
 
     'Error from the XML parsing.
     'Array to hold parsing errors.
@@ -42,7 +28,6 @@ Partial Public Class XmlFiling
 
 #Region " Public Properties "
 
-    Public Property Aborted As Boolean
 
 #End Region 'Public Properties
 

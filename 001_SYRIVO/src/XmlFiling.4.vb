@@ -86,6 +86,66 @@ Partial Public Class XmlFiling
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Fills ED400Temp with the current user's transmittal row, the one MakePdfSimple prints on the
+    ''' ED400 form: the transmitter fields of the user's settings (the Mag* columns), the names of
+    ''' the companies included, the number of companies and of slips in the transmission, and the
+    ''' XML file's name. The table is made when the data file lacks it; the user's earlier row is
+    ''' replaced.
+    ''' </summary>
+    Private Sub PrintRLTransmittalPopulatePrintTable()
+        If CurrentUser Is Nothing Then CurrentUser = CreateCurrentUserDS()
+        If CompanyIncluded Is Nothing Then CompanyIncluded = CreateCompanyDS()
+        Dim values As New List(Of KeyValuePair(Of String, Object))
+        values.Add(New KeyValuePair(Of String, Object)("Username", UserName))
+        Dim userTable As DataTable = CurrentUser.Tables("USERSETTINGS")
+        For Each col As DataColumn In userTable.Columns
+            If col.ColumnName.StartsWith("Mag", StringComparison.OrdinalIgnoreCase) Then
+                values.Add(New KeyValuePair(Of String, Object)(col.ColumnName, IfNull(userTable.Rows(0)(col), "").ToString))
+            End If
+        Next
+        Dim names As New List(Of String)
+        For Each companyRow As DataRow In CompanyIncluded.Tables("Company").Rows
+            names.Add(IfNull(companyRow("Name1"), "").ToString)
+        Next
+        values.Add(New KeyValuePair(Of String, Object)("CompanyNames", String.Join(", ", names.ToArray)))
+        values.Add(New KeyValuePair(Of String, Object)("Companies", names.Count))
+        values.Add(New KeyValuePair(Of String, Object)("Slips", TotalSlipsInXmit))
+        values.Add(New KeyValuePair(Of String, Object)("XmlFileName", IfNull(MMUserFileName, "")))
+
+        DataAccessInterface.CreateTaxslipConnection(DataAccess.ConnectionStateType.Open)
+        Dim dtMain As DataAccess = DataAccessInterface.DTMain
+        If Not dtMain.TableExists("ED400Temp") Then
+            Dim columns As New List(Of String)
+            For Each kv As KeyValuePair(Of String, Object) In values
+                columns.Add("[" & kv.Key & "] " & If(TypeOf kv.Value Is String, "text(255)", "integer"))
+            Next
+            dtMain.ExecuteSQL("Create Table ED400Temp (" & String.Join(", ", columns.ToArray) & ")")
+        End If
+        dtMain.OpenConnection()
+        Using cmd As IDbCommand = dtMain.DbConnection.CreateCommand()
+            cmd.CommandText = "Delete From ED400Temp Where Username = ?"
+            AddParameter(cmd, UserName)
+            cmd.ExecuteNonQuery()
+        End Using
+        Using cmd As IDbCommand = dtMain.DbConnection.CreateCommand()
+            Dim columnList As New List(Of String), marks As New List(Of String)
+            For Each kv As KeyValuePair(Of String, Object) In values
+                columnList.Add("[" & kv.Key & "]")
+                marks.Add("?")
+                AddParameter(cmd, kv.Value)
+            Next
+            cmd.CommandText = "Insert Into ED400Temp (" & String.Join(", ", columnList.ToArray) & ") Values (" & String.Join(", ", marks.ToArray) & ")"
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Shared Sub AddParameter(ByVal cmd As IDbCommand, ByVal value As Object)
+        Dim p As IDbDataParameter = cmd.CreateParameter()
+        p.Value = value
+        cmd.Parameters.Add(p)
+    End Sub
+
 #End Region
 
 #End Region

@@ -1,20 +1,14 @@
 Imports DevExpress.XtraEditors.Controls
-Imports BT.TYSIconsSmall
-Imports BT.TYSGridControl
-Imports BT.TYSMenus
-Imports BT.TYSImageList
-Imports BT.TYSNoteType
+Imports SYRIVO.TYSIconsSmall
+Imports SYRIVO.TYSGridControl
+Imports SYRIVO.TYSMenus
+Imports SYRIVO.TYSImageList
+Imports SYRIVO.TYSNoteType
 Imports System.IO
-Imports BT.TYSTabs
-Imports BT.TYSCalendar
+Imports SYRIVO.TYSTabs
+Imports SYRIVO.TYSCalendar
 Imports Common
 Partial Public Class XmlFiling
-    Private CurrentUser As DataSet
-    Private CompanyIncluded As DataSet
-    Dim ReturnTypeList() As String
-    Public IsRLMagMedia As Boolean
-    Public IsRLSubmissionMode As Boolean
-    Private CompaniesProcessed As Integer
 
 
 #Region "MMScanCompaniesForXml function"

@@ -48,7 +48,7 @@ Partial Public Class XmlFiling
 
         sCleanMessage = badDataLine
         ds = New DataSet
-        CreateDataSet(ds, "TranslateError", "Select * from TranslateError where sectionStartLine <= " & lineNumber.ToString & " and sectionEndLine >= " & lineNumber.ToString)
+        DataAccessInterface.DTMainP.CreateDataSet(ds, "TranslateError", "Select * from TranslateError where sectionStartLine <= " & lineNumber.ToString & " and sectionEndLine >= " & lineNumber.ToString)
 
         ' Section details are filled only when exactly one section spans the line. With zero or
         ' several rows, sSectionType stays empty, Case Else runs, no flag is set and the

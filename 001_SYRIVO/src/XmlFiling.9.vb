@@ -386,4 +386,15 @@ JustCleanupTempFiles:
 
 #End Region
 
+    ''' <summary>
+    ''' Moves the stored submission reference number ("Electronic Filing", "Submission Ref.
+    ''' Identification") on by one and returns the new number, which the T619 record's
+    ''' sbmt_ref_id and the next file name take.
+    ''' </summary>
+    Private Function IncrRefID() As String
+        Dim refID As Long = CLng(Val(IfZLS(GetSystemSettingsIniSetting("Electronic Filing", "Submission Ref. Identification"), "1"))) + 1
+        SaveSystemSettingsIniSetting("Electronic Filing", "Submission Ref. Identification", refID.ToString)
+        Return refID.ToString
+    End Function
+
 End Class
