@@ -261,14 +261,14 @@ Public NotInheritable Class Adjustments
             Application.DoEvents()
         End If
 
-        Dim T4SlipDataEntry As New DT.T4Slip(True)
+        Dim T4SlipDataEntry As New T4Slip(True)
         T4SlipDataEntry.CompanyNumber = companyNumber
         T4SlipDataEntry.HoldConnectionOpen_ON()
         T4SlipDataEntry.RefreshMasterDataSet(True)
         T4SlipDataEntry.RefreshCompanyObject(T4SlipDataEntry.CompanyNumber, False)
         T4SlipDataEntry.HoldConnectionOpen_OFF()
 
-        Dim R1SlipDataEntry As New DT.R1Slip(True)
+        Dim R1SlipDataEntry As New R1Slip(True)
         R1SlipDataEntry.CompanyNumber = companyNumber
         R1SlipDataEntry.HoldConnectionOpen_ON()
         R1SlipDataEntry.RefreshMasterDataSet(True)
@@ -281,7 +281,7 @@ Public NotInheritable Class Adjustments
         End If
 
         ' All slips are marked inactive before the pass.
-        DT.T4Slip.SetIsActiveForAllSlips(T4SlipDataEntry.CompanyNumber, False, "")
+        T4Slip.SetIsActiveForAllSlips(T4SlipDataEntry.CompanyNumber, False, "")
         slipCount = 1
 
         For Each slipRow As DataRow In T4SlipDataEntry.MasterDataSet.Tables(0).Rows
@@ -324,14 +324,14 @@ Public NotInheritable Class Adjustments
             Application.DoEvents()
         End If
 
-        Dim R1Summary As New DT.R1Summary(True, False)
+        Dim R1Summary As New R1Summary(True, False)
         R1Summary.HoldConnectionOpen_ON()
         R1Summary.CompanyNumber = companyNumber
         R1Summary.RefreshMasterDataSet(False)
         R1Summary.MoveFirst(False)
         R1Summary.HoldConnectionOpen_OFF()
 
-        Dim T4Summary As New DT.T4Summary(True, False)
+        Dim T4Summary As New T4Summary(True, False)
         T4Summary.HoldConnectionOpen_ON()
         T4Summary.CompanyNumber = companyNumber
         T4Summary.RefreshMasterDataSet(False)

@@ -4,7 +4,7 @@ Imports Common.Numbers
 Imports Common.Forms
 Imports Common.DateAndTime
 Imports Common.Globals
-Imports BT.AppGlobals
+Imports SYRIVO.AppGlobals
 Imports DT.DataAccessInterface
 Imports Common.Printing
 Imports DevExpress.XtraReports.UI

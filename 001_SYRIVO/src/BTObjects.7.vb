@@ -1,4 +1,4 @@
-Imports BT.ReportFunctions
+Imports SYRIVO.ReportFunctions
 Imports O2S.Components.PDF4NET
 Imports O2S.Components.PDF4NET.PDFFile
 Imports O2S.Components.PDF4NET.Graphics

@@ -1,6 +1,6 @@
 #Region "Imports"
 
-Imports BT.BTObjects
+Imports SYRIVO.BTObjects
 Imports System.Data.SqlClient
 Imports System.text.RegularExpressions
 Imports System.Drawing.Printing

@@ -1,5 +1,5 @@
 Imports Common.Globals
-Imports FENLAVIA.DataAccessInterface
+Imports DT.DataAccessInterface
 
 Partial Public Class BTObjects
 

@@ -510,21 +510,21 @@ Partial Public Class BTObjects
 
         Select Case sTableName.ToUpper
             Case "USERSETTINGS"
-                dt = New DataAccess(UserSettingsDir & "UserSettings.mdb")
+                dt = New DataAccess(UserSettingsDir & "UserSettings.mdb", DataAccess.DatabaseType.Access)
                 dt.ConnectionType = DataAccess.ConnectionStateType.cstExclusive
                 dt.OpenConnection()
             Case "DEFORMS", "DEPANELS", "DEELEMENTS", "DEEDIT"
-                dt = New DataAccess(MetadataDir & "metadatad.mdb")
+                dt = New DataAccess(MetadataDir & "metadatad.mdb", DataAccess.DatabaseType.Access)
                 dt.ConnectionType = DataAccess.ConnectionStateType.cstExclusive
                 dt.OpenConnection()
             Case "REPORTINFO", "XMLMESSAGEINDEX"
-                dt = New DataAccess(MetadataDir & "metadatar.mdb")
+                dt = New DataAccess(MetadataDir & "metadatar.mdb", DataAccess.DatabaseType.Access)
                 dt.ConnectionType = DataAccess.ConnectionStateType.cstExclusive
                 dt.OpenConnection()
 
             ' Any table not listed above is read from T4.T07N in the data folder.
             Case Else
-                dt = New DataAccess(MyDataDir & "T4.T07N")
+                dt = New DataAccess(MyDataDir & "T4.T07N", DataAccess.DatabaseType.Access)
                 dt.ConnectionType = DataAccess.ConnectionStateType.cstExclusive
                 dt.OpenConnection()
         End Select

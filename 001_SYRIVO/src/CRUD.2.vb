@@ -4,38 +4,19 @@ Imports Common.CommonSpace
 Partial Public Class Crud
 
 #Region " Parts of the form"
-    Public PrimaryOverRideGroups As ArrayList
 
-    Public PageNumber As Integer
-    Public FormCaresAboutCompanyNumber As Boolean
 
-    Public PickListListBox As ListBox
-    Public StatusNote
-    Public VBForm
-    Public HelperNote
-    Public DataEntryScreensPointer
 
 #End Region
-    Public PotentialCancelAdd As Boolean
-    Public OrigValues
-    Public RevertValues
 
     Public Enum EditMode
         View
         edit
         Add
     End Enum
-    Public CurrentEditMode As EditMode
 
 
 #Region " Properties "
-    Public MasterDataSet As DataSet
-    Public CompanyObject As Company
-    Public TableName As String
-    Public RegisteredControlList2 As ArrayList
-    Public RegisteredControlList As ArrayList
-    Public ToBeDisplayed As Boolean
-    Public ProgrammersMode As Boolean
 
     Public Sub DeleteIncompleteSlip()
 

@@ -6,8 +6,8 @@ Imports DT.DataAccessInterface
 Imports DT.DataAccessInterface.DTMain
 Imports Common.ProgrammersModeVariables
 
-Imports BT.PrintingFunctions
-Imports BT.CRAExchangeFileFunctions
+Imports SYRIVO.PrintingFunctions
+Imports SYRIVO.CRAExchangeFileFunctions
 Partial Public Class Company
     Inherits Company_Fields
     ''' <summary>
@@ -47,7 +47,7 @@ Partial Public Class Company
             Dim CurrentSlipTable As String = SlipTables(pi)
             ' A name in SlipTables whose table is missing from the current database is skipped,
             ' and it leaves Result unchanged.
-            If DoesTableExist(CurrentSlipTable, CurrentDatabasePath) Then
+            If DoesTableExist(CurrentSlipTable, DTMain.CurrentDatabasePath) Then
                 ' Each name in SlipTables needs a matching Case here. A name with no Case falls to
                 ' Case Else and its definitions are never checked.
                 Select Case CurrentSlipTable

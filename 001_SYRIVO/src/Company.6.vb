@@ -14,7 +14,7 @@ Partial Public Class Company
 
         ' When this returns False, the method ends before the connection type is touched, so there
         ' is nothing to restore.
-        If CheckAllFieldsCode(True) = False Then
+        If CompanyFlags.CheckFieldsCode AndAlso CheckAllFieldsCode(True) = False Then
             Exit Sub
         End If
 
@@ -87,7 +87,7 @@ Partial Public Class Company
                                 ' When InitSummaryDefaults is False, only the company number and
                                 ' the year are set before the insert. The user profile is not read
                                 ' at all.
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' Every slip type takes its contact name and phone from the
                                     ' user's T4 contact fields. One profile entry fills all forms.
                                     nr4Summary._CertPosn = objUser._CertPosn
@@ -118,7 +118,7 @@ Partial Public Class Company
                                 Dim rrspSummary As New RRSPSummary(True, True)
                                 rrspSummary.DTCrudx = dtToUse  '2014! was missing
                                 rrspSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     rrspSummary._ContactFirst = objUser._T4ContactFirst
                                     rrspSummary._ContactLast = objUser._T4ContactLast
                                     rrspSummary._ContactPhone = objUser._T4ContactPhone
@@ -139,7 +139,7 @@ Partial Public Class Company
                                 Dim t3Summary As New T3Summary(True, True)
                                 t3Summary.DTCrudx = dtToUse
                                 t3Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t3Summary._CertPosn = objUser._CertPosn
                                     t3Summary._ContactFirst = objUser._T4ContactFirst
                                     t3Summary._ContactLast = objUser._T4ContactLast
@@ -176,7 +176,7 @@ Partial Public Class Company
                                 t4Summary.DTCrudx = dtToUse  '2014! was missing
                                 t4Summary.CompanyNumber = companyNumber
 
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' T4 is one of the types that copies the certifier name as
                                     ' well as the position. NR4, T3, T4A-NR and T4A-RCA copy only
                                     ' the position.
@@ -204,7 +204,7 @@ Partial Public Class Company
                                 Dim t4aSummary As New T4ASummary(True, True)
                                 t4aSummary.DTCrudx = dtToUse  '2014! was missing
                                 t4aSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4aSummary._CertName = objUser._CertName
                                     t4aSummary._CertPosn = objUser._CertPosn
                                     t4aSummary._ContactFirst = objUser._T4ContactFirst
@@ -227,7 +227,7 @@ Partial Public Class Company
                                 Dim t4aNRSummary As New T4ANRSummary(True, True)
                                 t4aNRSummary.DTCrudx = dtToUse  '2014! was missing
                                 t4aNRSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4aNRSummary._CertPosn = objUser._CertPosn
                                     t4aNRSummary._ContactFirst = objUser._T4ContactFirst
                                     t4aNRSummary._ContactLast = objUser._T4ContactLast
@@ -249,7 +249,7 @@ Partial Public Class Company
                                 Dim t4aRCASummary As New T4ARCASummary(True, True)
                                 t4aRCASummary.DTCrudx = dtToUse  '2014! was missing
                                 t4aRCASummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4aRCASummary._CertPosn = objUser._CertPosn
                                     t4aRCASummary._ContactFirst = objUser._T4ContactFirst
                                     t4aRCASummary._ContactLast = objUser._T4ContactLast
@@ -271,7 +271,7 @@ Partial Public Class Company
                                 Dim t4PSSummary As New T4PSSummary(True, True)
                                 t4PSSummary.DTCrudx = dtToUse  '2014! was missing
                                 t4PSSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4PSSummary._CertName = objUser._CertName
                                     t4PSSummary._CertPosn = objUser._CertPosn
                                     t4PSSummary._ContactFirst = objUser._T4ContactFirst
@@ -294,7 +294,7 @@ Partial Public Class Company
                                 Dim t4rifSummary As New T4RIFSummary(True, True)
                                 t4rifSummary.DTCrudx = dtToUse  '2014! was missing
                                 t4rifSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4rifSummary._CertName = objUser._CertName
                                     t4rifSummary._CertPosn = objUser._CertPosn
                                     t4rifSummary._ContactFirst = objUser._T4ContactFirst
@@ -317,7 +317,7 @@ Partial Public Class Company
                                 Dim t4rspSummary As New T4RSPSummary(True, True)
                                 t4rspSummary.DTCrudx = dtToUse  '2014! was missing
                                 t4rspSummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t4rspSummary._CertName = objUser._CertName
                                     t4rspSummary._CertPosn = objUser._CertPosn
                                     t4rspSummary._ContactFirst = objUser._T4ContactFirst
@@ -340,7 +340,7 @@ Partial Public Class Company
                                 Dim t5Summary As New T5Summary(True, True)
                                 t5Summary.DTCrudx = dtToUse
                                 t5Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t5Summary._T5CertName = objUser._CertName
                                     t5Summary._T5CertPosn = objUser._CertPosn
                                     t5Summary._ContactFirst = objUser._T4ContactFirst
@@ -365,7 +365,7 @@ Partial Public Class Company
                                 Dim t1204Summary As New T1204Summary(True, True)
                                 t1204Summary.DTCrudx = dtToUse  '2014! was missing
                                 t1204Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t1204Summary._CertName = objUser._CertName
                                     t1204Summary._CertPosn = objUser._CertPosn
                                     t1204Summary._ContactFirst = objUser._T4ContactFirst
@@ -388,7 +388,7 @@ Partial Public Class Company
                                 Dim t2200Summary As New T2200Summary(True, True)
                                 t2200Summary.DTCrudx = dtToUse
                                 t2200Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' This branch copies no user fields even when InitSummaryDefaults
                                 ' is True. Only the company number and the year are set.
@@ -406,7 +406,7 @@ Partial Public Class Company
                                 Dim t2202ASummary As New T2202ASummary(True, True)
                                 t2202ASummary.DTCrudx = dtToUse
                                 t2202ASummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' As with T2200, only the company number and the year are set,
                                 ' whatever InitSummaryDefaults holds.
@@ -424,7 +424,7 @@ Partial Public Class Company
                                 Dim t5007Summary As New T5007Summary(True, True)
                                 t5007Summary.DTCrudx = dtToUse
                                 t5007Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t5007Summary._CertName = objUser._CertName
                                     t5007Summary._CertPosn = objUser._CertPosn
                                     t5007Summary._ContactFirst = objUser._T4ContactFirst
@@ -447,7 +447,7 @@ Partial Public Class Company
                                 Dim t5008Summary As New T5008Summary(True, True)
                                 t5008Summary.DTCrudx = dtToUse
                                 t5008Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t5008Summary._CertName = objUser._CertName
                                     t5008Summary._CertPosn = objUser._CertPosn
                                     t5008Summary._ContactFirst = objUser._T4ContactFirst
@@ -475,7 +475,7 @@ Partial Public Class Company
                                 Dim t5013Summary As New T5013Summary(True, True)
                                 t5013Summary.DTCrudx = dtToUse
                                 t5013Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t5013Summary._CertName = objUser._CertName
                                     t5013Summary._CertPosn = objUser._CertPosn
                                     t5013Summary._ContactPhone = objUser._T4ContactPhone
@@ -519,7 +519,7 @@ Partial Public Class Company
                                 Dim t5018Summary As New T5018Summary(True, True)
                                 t5018Summary.DTCrudx = dtToUse
                                 t5018Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     t5018Summary._CertName = objUser._CertName
                                     t5018Summary._CertPosn = objUser._CertPosn
                                     t5018Summary._ContactFirst = objUser._T4ContactFirst
@@ -542,7 +542,7 @@ Partial Public Class Company
                                 Dim tFSASummary As New TFSASummary(True, True)
                                 tFSASummary.DTCrudx = dtToUse
                                 tFSASummary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     tFSASummary._ContactFirst = objUser._T4ContactFirst
                                     tFSASummary._ContactLast = objUser._T4ContactLast
                                     tFSASummary._ContactPhone = objUser._T4ContactPhone
@@ -564,7 +564,7 @@ Partial Public Class Company
                                 Dim r1Summary As New R1Summary(True, True)
                                 r1Summary.DTCrudx = dtToUse  '2014! was missing
                                 r1Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' R1 copies only the phone and area code into its certifier
                                     ' fields. It also marks the company exempt by default when
                                     ' defaults are enabled.
@@ -587,7 +587,7 @@ Partial Public Class Company
                                 Dim r2Summary As New R2Summary(True, True)
                                 r2Summary.DTCrudx = dtToUse  '2014! was missing
                                 r2Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' R2 copies the user's position into _CertTitle. No contact
                                     ' name or extension is copied.
                                     r2Summary._CertPhone = objUser._T4ContactPhone
@@ -608,7 +608,7 @@ Partial Public Class Company
                                 Dim r3Summary As New R3Summary(True, True)
                                 r3Summary.DTCrudx = dtToUse  '2014! was missing
                                 r3Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' R3 keeps certifier and year fields under R3-prefixed names.
                                     ' A change to the user-to-summary mapping has to follow those
                                     ' names.
@@ -631,7 +631,7 @@ Partial Public Class Company
                                 Dim r8Summary As New R8Summary(True, True)
                                 r8Summary.DTCrudx = dtToUse  '2014! was missing
                                 r8Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     r8Summary._CertPhone = objUser._T4ContactPhone
                                     r8Summary._CertPhoneAreaCode = objUser._T4ContactPhoneAreaCode
                                     r8Summary._CertPhoneExt = objUser._T4ContactPhoneExt
@@ -651,7 +651,7 @@ Partial Public Class Company
                                 Dim r11Summary As New R11Summary(True, True)
                                 r11Summary.DTCrudx = dtToUse
                                 r11Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' Only the company number and the year are set, whatever
                                 ' InitSummaryDefaults holds.
@@ -669,7 +669,7 @@ Partial Public Class Company
                                 Dim r15Summary As New R15Summary(True, True)
                                 r15Summary.DTCrudx = dtToUse
                                 r15Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' This branch does not assign a year, and it copies no user fields
                                 ' even when defaults are enabled.
@@ -689,7 +689,7 @@ Partial Public Class Company
                                 Dim r16Summary As New R16Summary(True, True)
                                 r16Summary.DTCrudx = dtToUse
                                 r16Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' Only the company number and the year are set, whatever
                                 ' InitSummaryDefaults holds.
@@ -710,7 +710,7 @@ Partial Public Class Company
                                 Dim r17Summary As New R17Summary(True, True)
                                 r17Summary.DTCrudx = dtToUse
                                 r17Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                 End If
                                 ' Only the company number and the year are set, whatever
                                 ' InitSummaryDefaults holds.
@@ -728,7 +728,7 @@ Partial Public Class Company
                                 Dim r18Summary As New R18Summary(True, True)
                                 r18Summary.DTCrudx = dtToUse
                                 r18Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     r18Summary._ContactFirst = objUser._T4ContactFirst
                                     r18Summary._ContactLast = objUser._T4ContactLast
                                     r18Summary._ContactPhone = objUser._T4ContactPhone
@@ -754,7 +754,7 @@ Partial Public Class Company
                                 Dim r25Summary As New R25Summary(True, True)
                                 r25Summary.DTCrudx = dtToUse
                                 r25Summary.CompanyNumber = companyNumber
-                                If InitSummaryDefaults = True Then
+                                If CompanyFlags.InitSummaryDefaults = True Then
                                     ' R25 copies phone, area code, extension and position into
                                     ' certifier fields. No contact name is copied.
                                     r25Summary._CertPhone = objUser._T4ContactPhone

@@ -1,15 +1,9 @@
 Partial Public Class Crud
-    Inherits DT.CRUD
     Implements IDisposable
 
 #Region " Public Properties & Data Types "
 
 #Region " Properties "
-
-    Public Shadows Enum EditMode
-        Add
-        Edit
-    End Enum
 
     Public Enum TrustType
         Testamentary
@@ -31,6 +25,15 @@ Partial Public Class Crud
     End Structure
 
 #End Region
+
+    ''' <summary>
+    ''' IDisposable: hides the data-entry object from recalculation, then releases its lists and
+    ''' form references (DisposeMe). Classes that write their own Dispose do the same.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Suspended = True
+        DisposeMe()
+    End Sub
 
 #Region "Events"
     Public Delegate Sub RequestedAfterAddEventEventHandler()

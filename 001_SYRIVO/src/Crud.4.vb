@@ -331,9 +331,9 @@ Partial Public Class Crud
                 ' These empty arms stop the refresh of an R1 slip unless the T4 province is QC.
                 ' They also stop the refresh of an R3 slip unless the T5 needs one. Select Case
                 ' True takes the first arm that matches.
-                Case thisObj.tablename = "T4" And de.GetType().ToString().ToUpper = "BT.R1Slip".ToUpper AndAlso Not thisObj._provemp = "QC"
+                Case thisObj.tablename = "T4" And de.GetType().ToString().ToUpper = "SYRIVO.R1Slip".ToUpper AndAlso Not thisObj._provemp = "QC"
 
-                Case thisObj.tablename = "T5" And de.GetType().ToString().ToUpper = "BT.R3Slip".ToUpper AndAlso Not thisObj._needr3
+                Case thisObj.tablename = "T5" And de.GetType().ToString().ToUpper = "SYRIVO.R3Slip".ToUpper AndAlso Not thisObj._needr3
 
                 Case de.tobedisplayed
 

@@ -310,7 +310,7 @@ Partial Public Class Crud
     ''' Keeps the original value if it is in the list, else the revert value if that is, else
     ''' defaultValue. A Nothing value at any step yields defaultValue.
     ''' </summary>
-    Public Function FixInvalid(ByVal fieldName As String, ByVal selectionListName As String, ByVal defaultValue) As Object
+    Public Function FixInvalid(ByVal fieldName As String, ByVal selectionListName As String, ByVal defaultValue As Object) As Object
 
         If OrigValues Is Nothing Or RevertValues Is Nothing Then Return defaultValue
         If GetOrigValue(fieldName, OrigValues) Is Nothing Then Return defaultValue

@@ -63,8 +63,8 @@ Public Class DEElements
       DT.DataAccessInterface.CreateMetadataDConnection(ProgrammersModeVariables.FormInFocusForMetaDataD, DT.DataAccess.ConnectionStateType.Open)
       DTCrudx = DT.DataAccessInterface.DTMetadataD
       InitFields()
-      AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-      AddHandler RequestedAfterAdd, AddressOf AfterAdd
+      AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+      AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
     End If
 
     myDebugLine("NewDECLASS", "NEW " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))

@@ -276,8 +276,8 @@ Public Class Import
         Dim FS As FileStream
         Dim SW As StreamWriter = Nothing
         Dim MyDS As DataSet = Nothing
-        Dim DA As System.Data.OleDb.OleDbDataAdapter = Nothing
-        Dim ExcelConnection As System.Data.OleDb.OleDbConnection
+        Dim DA As OleDb.OleDbDataAdapter = Nothing
+        Dim ExcelConnection As OleDb.OleDbConnection
         Try
 
             FS = New FileStream(txtFileName, FileMode.Create, FileAccess.Write)
@@ -285,11 +285,11 @@ Public Class Import
 
 
             If Not excelFileName.ToUpper.EndsWith(".CSV") Then
-                ExcelConnection = New System.Data.OleDb.OleDbConnection( _
+                ExcelConnection = New OleDb.OleDbConnection( _
              "Provider=Microsoft.Jet.OLEDB.4.0;" & _
              "Data Source=" & excelFileName & ";" & _
              "Extended Properties=""Excel 8.0;HDR=NO;IMEX=1;""")
-                DA = New System.Data.OleDb.OleDbDataAdapter( _
+                DA = New OleDb.OleDbDataAdapter( _
              "Select * from [" & sheetName & "$]", ExcelConnection)
                 MyDS = New DataSet("ExcelFile")
             Else
@@ -319,16 +319,16 @@ Public Class Import
                 SW2.Close()
                 SW2.Dispose()
                 SW2 = Nothing
-                ExcelConnection = New System.Data.OleDb.OleDbConnection( _
+                ExcelConnection = New OleDb.OleDbConnection( _
                  "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                  "Data Source=" & Path.GetDirectoryName(excelFileName) & ";" & _
                  "Extended Properties=""text;HDR=YES;""")
 
                 If IsImportFromExcel Then
-                    DA = New System.Data.OleDb.OleDbDataAdapter( _
+                    DA = New OleDb.OleDbDataAdapter( _
                                     "Select * from [" & sheetName & ".CSV]", ExcelConnection)
                 Else
-                    DA = New System.Data.OleDb.OleDbDataAdapter( _
+                    DA = New OleDb.OleDbDataAdapter( _
                                     "Select * from [" & sheetName & "]", ExcelConnection)
                 End If
 

@@ -66,7 +66,7 @@ Public Class OURSPARE003Summary
             AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
         End If
         'WriteStackTraceHere --> Turn it on in Common.myDebugLine
-        Common.myDebugLine("NewDECLASS", "NEW " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
+        Common.ProgrammersModeVariables.myDebugLine("NewDECLASS", "NEW " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
     End Sub
     ''' <summary>
     ''' Binds the record to the globally current company.
@@ -179,10 +179,10 @@ Public Class OURSPARE003Summary
         ' A suspended record or company control logs and returns before validation, display or
         ' saving.
         If CompanyNumberControl.Suspended Or Suspended Then
-            Common.myDebugLine("DoCalcsThis_SUSPENDED", "Suspend DoCalculationsOnThisDataEntryForm " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
+            Common.ProgrammersModeVariables.myDebugLine("DoCalcsThis_SUSPENDED", "Suspend DoCalculationsOnThisDataEntryForm " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
             Exit Sub
         Else
-            Common.myDebugLine("DoCalcsThis", "Enter DoCalculationsOnThisDataEntryForm " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
+            Common.ProgrammersModeVariables.myDebugLine("DoCalcsThis", "Enter DoCalculationsOnThisDataEntryForm " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
         End If
 
         If AutoAddAtEof Then
@@ -209,7 +209,7 @@ Public Class OURSPARE003Summary
 
         Me.UpdateRow(Me)
 
-        Common.myDebugLine("DoCalcsThis", "Exit DoCalculationsOnThisDataEntryForm " + TableName + " ( " + _mystopwatch.ElapsedTimeAsString + ")")
+        Common.ProgrammersModeVariables.myDebugLine("DoCalcsThis", "Exit DoCalculationsOnThisDataEntryForm " + TableName + " ( " + _mystopwatch.ElapsedTimeAsString + ")")
 
     End Sub
     Public Sub UpdateDependentData(ByVal declass As Object, ByVal e As Common.Globals3.ActionType)
@@ -219,10 +219,10 @@ Public Class OURSPARE003Summary
         _mystopwatch.RestartTimer()
 
         If CompanyNumberControl.Suspended Or Suspended Then
-            Common.myDebugLine("UpDepend_SUSPENDED", "Suspend UpdateDependentData " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
+            Common.ProgrammersModeVariables.myDebugLine("UpDepend_SUSPENDED", "Suspend UpdateDependentData " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
             Exit Sub
         Else
-            Common.myDebugLine("UpDepend", "Enter UpdateDependentData " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
+            Common.ProgrammersModeVariables.myDebugLine("UpDepend", "Enter UpdateDependentData " + TableName + " " + IIf(ToBeDisplayed, "Visible", "Hidden"))
         End If
 
         ' Declass = the class of the DE calling this fn. You can also access the calling DE's backingstore and OrigValues values.
@@ -255,7 +255,7 @@ Public Class OURSPARE003Summary
         ' Writes the row even when the recalculation above returned early because of
         ' IgnoreLoseFocus or a missing company.
         Me.UpdateRow(Me)
-        Common.myDebugLine("UpDepend", "Exit UpdateDependentData " + TableName + " ( " + _mystopwatch.ElapsedTimeAsString + ")")
+        Common.ProgrammersModeVariables.myDebugLine("UpDepend", "Exit UpdateDependentData " + TableName + " ( " + _mystopwatch.ElapsedTimeAsString + ")")
 
     End Sub
     Public Sub Activated(ByVal declass As Object)

@@ -1,7 +1,7 @@
 Option Explicit On
 
-Imports SYRIVO.Common.Globals3
-Imports SYRIVO.Common
+Imports Common.Globals3
+Imports Common
 Imports DT.DataAccessInterface
 Imports O2S.Components.PDF4NET
 
@@ -84,18 +84,18 @@ Public Class OURSPARE004Summary
     Return "X"
 
   End Function
-  Public Function CalculationMappings(ByVal fieldName As Object) As SYRIVO.Common.Globals2.CalculationMappings
+  Public Function CalculationMappings(ByVal fieldName As Object) As Common.Globals2.CalculationMappings
 
     ' Names are compared in upper case, so matching ignores case; a name that is not PAYMENTS or
     ' SLIPS maps to _INTERNAL_.
     fieldName = fieldName.ToString.ToUpper
     If fieldName = "PAYMENTS" Then
-      Return New SYRIVO.Common.Globals2.CalculationMappings("Ourspare004", "payments", "")
+      Return New Common.Globals2.CalculationMappings("Ourspare004", "payments", "")
     ElseIf fieldName = "SLIPS" Then
       ' The slip count only counts slips whose isactive flag is set.
-      Return New SYRIVO.Common.Globals2.CalculationMappings("Ourspare004", "_SLIPCOUNT_", "isactive")
+      Return New Common.Globals2.CalculationMappings("Ourspare004", "_SLIPCOUNT_", "isactive")
     Else
-      Return New SYRIVO.Common.Globals2.CalculationMappings("Ourspare004", "_INTERNAL_", "")
+      Return New Common.Globals2.CalculationMappings("Ourspare004", "_INTERNAL_", "")
     End If
 
   End Function

@@ -3,7 +3,7 @@ Imports CRUD.Crud
 Imports Common.Globals
 Imports Common.Validation
 Imports Common.Utilities
-Imports Common.Lists
+Imports SYRIVO.Lists
 Imports Common.Ui
 Imports Common.RatesConstants
 Imports Common

@@ -1,11 +1,11 @@
-Imports SYRIVO.Common
-Imports SYRIVO.Common.ProgrammersModeVariables
-Imports SYRIVO.Common.Globals2
-Imports SYRIVO.Common.SELECTOptions
-Imports SYRIVO.Common.Globals3
-Imports SYRIVO.Common.Globals
-Imports SYRIVO.Common.RatesConstants
-Imports SYRIVO.Common.RemoteClass
+Imports Common
+Imports Common.ProgrammersModeVariables
+Imports Common.Globals2
+Imports Common.SELECTOptions
+Imports Common.Globals3
+Imports Common.Globals
+Imports Common.RatesConstants
+Imports Common.RemoteClass
 Imports DT
 
 ''' <summary>

@@ -59,8 +59,8 @@ Public Class OURSPARE010Slip
             DT.DataAccessInterface.CreateTaxslipConnectionP()
             DTCrudx = DT.DataAccessInterface.DTMainP
             InitFields()
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
         End If
 
         Common.ProgrammersModeVariables.myDebugLine("NewDECLASS", "NEW " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))

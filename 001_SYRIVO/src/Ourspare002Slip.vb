@@ -75,8 +75,8 @@ Public Class OURSPARE002Slip
             InitFields()
             ' These handlers are wired only for displayed slips, so a direct instance never gets
             ' the InitFieldsDef defaults when a record is added.
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
         End If
 
         myDebugLine("NewDECLASS", ("NEW " & Me.TableName & " ") + IIf(ToBeDisplayed, "Visible", "Hidden"))

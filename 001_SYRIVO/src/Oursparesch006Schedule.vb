@@ -1,13 +1,13 @@
 Imports SYRIVO.DT.DataAccess
 Imports SYRIVO.DT.DataAccessInterface
-Imports SYRIVO.Common
-Imports SYRIVO.Common.RemoteClass
-Imports SYRIVO.Common.RatesConstants
-Imports SYRIVO.Common.Globals
-Imports SYRIVO.Common.CompanyNumberControl
-Imports SYRIVO.Common.Globals2
-Imports SYRIVO.Common.Globals3
-Imports SYRIVO.Common.ProgrammersModeVariables
+Imports Common
+Imports Common.RemoteClass
+Imports Common.RatesConstants
+Imports Common.Globals
+Imports Common.CompanyNumberControl
+Imports Common.Globals2
+Imports Common.Globals3
+Imports Common.ProgrammersModeVariables
 Imports DevExpress.XtraReports.UI
 Imports Common.InstantReports
 Public Class OURSPARESCH006SCHEDULE

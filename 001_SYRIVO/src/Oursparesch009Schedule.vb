@@ -1,4 +1,4 @@
-Imports BT.OURSPARESCH009_Schedule_Fields
+Imports SYRIVO.OURSPARESCH009_Schedule_Fields
 Imports DT
 Imports Common
 Imports System.Windows.Forms.ToolStripItem

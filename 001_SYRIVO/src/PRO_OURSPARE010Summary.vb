@@ -74,8 +74,8 @@ Public Class OURSPARE010Summary
       DT.DataAccessInterface.CreateTaxslipConnectionP("")
       DTCRUDX = DT.DataAccessInterface.DTMAINP
 
-      AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-      AddHandler RequestedAfterAdd, AddressOf AfterAdd
+      AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+      AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
     End If
 
     myDebugLine("NewDECLASS", "NEW " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))

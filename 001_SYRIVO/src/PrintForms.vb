@@ -734,7 +734,7 @@ Public Class PrintForms
         Dim columns As String = ""
         Dim slipnumbers As String
         Dim sql As String
-        Dim columnList As String = "$_ID, Name1ToPrint, SlipStatus, IsActive".Replace("$", MainTable)
+        Dim columnList As String = "$_ID, Name1ToPrint, SlipStatus, IsActive, OkToEmailSlip".Replace("$", MainTable)
         slipnumbers = ""
         columns = columnList & slipnumbers
         sql = "Select " & columns & " From " & MainTable _

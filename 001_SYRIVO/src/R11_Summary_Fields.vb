@@ -2,7 +2,7 @@
 ''' Plain storage for one R11SUM row; CompanyNumber is the key and R11SUM_ID the identity field.
 ''' </summary>
 Public Class R11_Summary_Fields
-    Inherits Common.Crud
+    Inherits Crud
 
 
 #Region "Fields"

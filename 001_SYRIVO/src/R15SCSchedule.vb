@@ -68,7 +68,7 @@ Public Class R15SCSchedule : Inherits R15SC_Schedule_Fields
 
     Public Sub Setup()
 
-        CompanyNumber = CurrentCompanyNumber()
+        CompanyNumber = CurrentCompanyNumber
 
     End Sub
 
@@ -182,7 +182,7 @@ Public Class R15SCSchedule : Inherits R15SC_Schedule_Fields
     Public Sub InitFieldsDef()
 
         'some fields must be set to defaults
-        CompanyNumber = CurrentCompanyNumber()
+        CompanyNumber = CurrentCompanyNumber
 
         If SS.Enabled = True Then
         End If

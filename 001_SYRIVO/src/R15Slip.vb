@@ -42,8 +42,8 @@ Public Class R15Slip
             DTCrudx = DT.DataAccessInterface.DTMainP
             InitFields()
             ' The add handlers are attached only in grid use.
-            AddHandler Me.RequestedBeforeAdd, AddressOf Me.BeforeAdd
-            AddHandler Me.RequestedAfterAdd, AddressOf Me.AfterAdd
+            AddHandler Me.RequestedBeforeAddEvent, AddressOf Me.BeforeAdd
+            AddHandler Me.RequestedAfterAddEvent, AddressOf Me.AfterAdd
         End If
 
         Common.ProgrammersModeVariables.myDebugLine("NewDECLASS", "NEW " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))
@@ -670,7 +670,7 @@ Public Class R15Slip
         ' Only the summary class triggers the forced allocation. Any other sender just causes a
         ' recalculation and resave.
         Dim whichForm As String = declass.GetType.ToString.ToUpper
-        If whichForm = "BT.R15SUMMARY".ToUpper Then
+        If whichForm = "SYRIVO.R15SUMMARY".ToUpper Then
             UpdadeDependStackCount_1 += 1
             Dim sumObj As R15Summary = declass
             ' This event is being fired from the associated Summary form

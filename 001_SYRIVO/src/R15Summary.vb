@@ -890,11 +890,11 @@ Public Class R15Summary
 		' Sum values to the slip
 		'----------------------------------------------------------------------------------
 
-		If classname = "BT.R15SBSchedule".ToUpper Then
+		If classname = "SYRIVO.R15SBSchedule".ToUpper Then
 			TotalReturnSchB(CompanyNumber, deClass)
-		ElseIf classname = "BT.R15SCSchedule".ToUpper Then
+		ElseIf classname = "SYRIVO.R15SCSchedule".ToUpper Then
 			TotalReturnSchC(CompanyNumber, deClass)
-		ElseIf classname = "BT.R15SLIP".ToUpper Then
+		ElseIf classname = "SYRIVO.R15SLIP".ToUpper Then
 			' A second call arriving while one is already running resets the counter to 0 and
 			' returns at once. This keeps a nested update from applying the same slip change
 			' twice.

@@ -1,4 +1,4 @@
-Imports BT.ConstantsX, SYRIVO.TXT.TXTX
+Imports SYRIVO.ConstantsX, SYRIVO.TXT.TXTX
 Imports Common, Common.Globals, Common.Globals3, Common.ProgrammersModeVariables
 Public Class R16RETSCHEDULE
     Inherits R16RET_Schedule_Fields
@@ -51,7 +51,7 @@ Public Class R16RETSCHEDULE
         '____PURPOSE: Anything needed for the Class Initialization.
 
         '________Set any Default Values that should be done when the Record is created
-        CompanyNumber = CurrentCompanyNumber()
+        CompanyNumber = CurrentCompanyNumber
     End Sub
     Public Shadows Sub Setup2(ByVal deDriver As Object, ByVal str As String)
         '____Do the special setup after create that the passed in object requires.
@@ -247,7 +247,7 @@ Public Class R16RETSCHEDULE
         '____we can access them at this level.
     End Sub
     Public Sub InitFieldsDef()
-        CompanyNumber = CurrentCompanyNumber()
+        CompanyNumber = CurrentCompanyNumber
 
         If SS.Enabled Then
 
@@ -435,7 +435,7 @@ Public Class R16RETSCHEDULE
         ' The match is on the uppercased full type name. Any other sender skips the copy but still
         ' reaches UpdateRow below.
         Select Case declass.GetType.ToString.ToUpper
-            Case "BT.TRUSTSETUPSCHEDULE".ToUpper
+            Case "SYRIVO.TRUSTSETUPSCHEDULE".ToUpper
                 Dim trustSetup As TRUSTSETUPSCHEDULE = DirectCast(declass, TRUSTSETUPSCHEDULE)
                 ' Each field is copied only when the user has not overridden it. The running flag
                 ' is passed into each call and replaced by the call's result.

@@ -1,4 +1,4 @@
-Imports BT.TextFile
+Imports SYRIVO.TextFile
 Imports DT
 Imports Common
 Public Class R16Summary

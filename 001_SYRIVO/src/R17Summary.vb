@@ -192,7 +192,7 @@ Public Class R17Summary
         Catch ex As Exception
             RemoteClass.ShowErrorMessage(ex, "R17Summary.TotalSummary")
         Finally
-            RemoteClass.ShowPleaseWaitForm()
+            RemoteClass.ShowPleaseWaitForm("", "", True)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
         ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary End" & TableName & " ( " & myTimer.ElapsedTimeAsString & ")")

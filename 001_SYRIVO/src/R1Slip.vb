@@ -212,7 +212,7 @@ Public Class R1Slip
     ' CompanyNumber ''.
     arrayCompanyNumbers = Split(selectedCompanyNumbers, ",")
     DT.DataAccessInterface.CreateTaxslipConnectionP("")
-    For Each companyNumber In arrayCompanyNumbers
+    For Each companyNumber As String In arrayCompanyNumbers
       Dim companyKey = " CompanyNumber='" + Replace(companyNumber, "'", "''") + "'"
       Dim countSUnadjusted As Integer = IfNull(DT.DataAccessInterface.DCount("*", "R1", companyKey + " And Not Adjusted And IsActive", "MAINP"), 0)
       If countSUnadjusted = 0 Then
@@ -235,7 +235,7 @@ Public Class R1Slip
     Dim msg = "" ' identifies which companies are mixed
 
     DT.DataAccessInterface.CreateTaxslipConnectionP("")
-    For Each companyNumber In arrayCompanyNumbers
+    For Each companyNumber As String In arrayCompanyNumbers
       Dim companyKey = " CompanyNumber='" + Replace(companyNumber, "'", "''") + "'"
       Dim countSAdjusted As Integer = IfNull(DT.DataAccessInterface.DCount("*", "R1", companyKey + " And Adjusted And IsActive", "MAINP"), 0)
       Dim countSUnadjusted As Integer = IfNull(DT.DataAccessInterface.DCount("*", "R1", companyKey + " And Not Adjusted And IsActive", "MAINP"), 0)

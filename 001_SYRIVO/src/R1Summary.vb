@@ -10,7 +10,7 @@ Imports Common.ProgrammersModeVariables
 ''' R25 slips change.
 ''' </summary>
 Public Class R1Summary
-    Inherits Global.BT.R1_Summary_Fields
+    Inherits Global.SYRIVO.R1_Summary_Fields
     Event DataChangedEvent(ByVal tableName As String, ByVal e As Common.Globals3.ActionType)
     Event CloseRequestedEvent(ByVal sender As Object)
     Event MaintainPicklistEvent(ByVal mode As String, ByVal slipId As Double, ByVal itemName As String)
@@ -757,16 +757,16 @@ NextR1:
 
         declassString = deClass.GetType.ToString.ToUpper
 
-        If declassString = "BT.R2SLIP" Then
+        If declassString = "SYRIVO.R2SLIP" Then
             dependantR2 = deClass
             ' The summary is kept current without a rescan: add the slip's new tax and subtract
             ' its original value. On Delete the new value counts as 0, so the slip's whole
             ' original tax is removed.
             If Not IsOverridden("_R1TaxR2") Then _R1TaxR2 = _R1TaxR2 + IIf(e = Common.Globals3.ActionType.Delete, 0, dependantR2._Tax) - CDbl(GetOrigValue("_Tax", dependantR2.OrigValues))
-        ElseIf declassString = "BT.R25SLIP" Then
+        ElseIf declassString = "SYRIVO.R25SLIP" Then
             dependantR25 = deClass
             If Not IsOverridden("_R1TaxR25") Then _R1TaxR25 = _R1TaxR25 + IIf(e = Common.Globals3.ActionType.Delete, 0, dependantR25._QuebecTax) - CDbl(GetOrigValue("_QuebecTax", dependantR25.OrigValues))
-        ElseIf declassString = "BT.R1SLIP" Then
+        ElseIf declassString = "SYRIVO.R1SLIP" Then
             r1 = deClass
             beforeNotActive = GetOrigValue("_IsActive", r1.OrigValues)
             afterNotActive = r1._IsActive
@@ -984,9 +984,9 @@ NextR1:
     End Sub
     Public Sub CodeBlock13(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        Dim dtEmployee As Common.Forms.FilingStatusUpdateDialog
+        Dim dtEmployee As FilingStatusUpdateDialog
 
-        dtEmployee = New Common.Forms.FilingStatusUpdateDialog
+        dtEmployee = New FilingStatusUpdateDialog
 
         dtEmployee.Startup(CompanyNumber, "R1")
 

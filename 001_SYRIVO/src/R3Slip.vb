@@ -315,9 +315,9 @@ Public Class R3Slip : Inherits R3_Slip_Fields
 
         'Begin program-based tabstop control
         Dim temp1 As Boolean = False 'per program flow
-        If objUser Is Nothing Then RefreshUserClass()
-        Dim TabStopCodeT5 = objUser._T5TabStops
-        Dim TabStopCodeR3 = objUser._R3TabStops
+        If BTObjects.objUser Is Nothing Then BTObjects.RefreshUserClass()
+        Dim TabStopCodeT5 = BTObjects.objUser._T5TabStops
+        Dim TabStopCodeR3 = BTObjects.objUser._R3TabStops
         'now Given the name of an element, return its tabstop setting
         '  for this table from the User Class
         If TabStopCodeT5.Length < 52 Then
@@ -806,7 +806,7 @@ Public Class R3Slip : Inherits R3_Slip_Fields
             ProgrammersModeVariables.myDebugLine("UpDepend", "Enter UpdateDependentData " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))
             Dim Decollection As Object, E1
             Select Case declass.GetType.ToString.ToUpper
-                Case "BT.T5SLIP".ToUpper
+                Case "SYRIVO.T5SLIP".ToUpper
                     ' Note: Always test for recursion FIRST.
                     If UpdadeDependStackCount_1 >= 1 Then
                         ProgrammersModeVariables.myDebugLine("UpDepend", "Dump UpdateDependentData " & TableName & " ( " & t1.ElapsedTimeAsString() & ")")

@@ -39,7 +39,7 @@ Partial Public Class REPORTINFOSCHEDULE
     If isDirect Then
       ToBeDisplayed = False
       If isDirectPersistent Then
-        DT.DataAccessInterface.CreateMetadataRConnection("T3")
+        DT.DataAccessInterface.CreateMetadataRConnection("T3", DT.DataAccess.ConnectionStateType.Automatic)
         DTCrudx = DT.DataAccessInterface.DTMetadataR
       Else
         DT.DataAccessInterface.CreateTaxslipConnection()
@@ -49,7 +49,7 @@ Partial Public Class REPORTINFOSCHEDULE
       ' Only displayed instances update on a background worker and hook the add events. Direct
       ' instances never run BeforeAdd or AfterAdd through these events.
       UseBackgroundWorkerOnUpdate = True
-      DT.DataAccessInterface.CreateMetadataRConnection("T3")
+      DT.DataAccessInterface.CreateMetadataRConnection("T3", DT.DataAccess.ConnectionStateType.Automatic)
       DTCrudx = DT.DataAccessInterface.DTMetadataR
       AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
       AddHandler RequestedAfterAddEvent, AddressOf AfterAdd

@@ -55,8 +55,8 @@ Public Class RRSPSlip
             '=========================
             'ADD EVENTS below
             '=========================
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
 
 
         End If

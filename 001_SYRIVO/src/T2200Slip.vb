@@ -58,8 +58,8 @@ Public Class T2200Slip
             Me.InitFields()
             ' Add handlers are attached only for the displayed form, so only it applies defaults
             ' before an add and raises Add afterwards.
-            AddHandler RequestedBeforeAdd, AddressOf Me.BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf Me.AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf Me.BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf Me.AfterAdd
 
         End If
 

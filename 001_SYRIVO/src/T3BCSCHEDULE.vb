@@ -313,7 +313,7 @@ Public Class T3BCSCHEDULE
         ' The sender is matched on its full type name in upper case. Any other type changes
         ' nothing here, but UpdateRow below still runs.
         Dim classname As String = declass.GetType().ToString.ToUpper
-        If classname = "BT.T3RETSchedule".ToUpper Then
+        If classname = "SYRIVO.T3RETSchedule".ToUpper Then
             Dim t3r As T3RETSchedule : t3r = declass
             If HasTrustTypeChanged(declass) Then SomeThingWasChangedInUDD = True
             If HasTrustLocationChanged(declass) Then SomeThingWasChangedInUDD = True
@@ -322,7 +322,7 @@ Public Class T3BCSCHEDULE
                 ' schedule. The running flag is passed in and replaced by the call's result.
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, t3r._Line56)
             End If
-        ElseIf classname = "BT.T3S8Schedule".ToUpper Then
+        ElseIf classname = "SYRIVO.T3S8Schedule".ToUpper Then
             Dim t3s08 As T3S8SCHEDULE : t3s08 = declass
             If Not IsOverridden("_Line24S8") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line24S8, t3s08._Line24)
@@ -330,7 +330,7 @@ Public Class T3BCSCHEDULE
             If Not IsOverridden("_Line31S8") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, t3s08._Line31)
             End If
-        ElseIf classname = "BT.T3S11Schedule".ToUpper Then
+        ElseIf classname = "SYRIVO.T3S11Schedule".ToUpper Then
             Dim t3s11 As T3S11SCHEDULE : t3s11 = declass
             If Not IsOverridden("_Line17AS1") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line17AS1, t3s11._Line17A)
@@ -338,7 +338,7 @@ Public Class T3BCSCHEDULE
             If Not IsOverridden("_Line30S11") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, t3s11._Line30)
             End If
-        ElseIf classname = "BT.T3S12Schedule".ToUpper Then
+        ElseIf classname = "SYRIVO.T3S12Schedule".ToUpper Then
             Dim t3s12 As T3S12Schedule : t3s12 = declass
             If Not IsOverridden("_Line20") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line20, t3s12._P6LineJ)

@@ -60,8 +60,8 @@ Public Class T3MJSCHEDULE
             DT.DataAccessInterface.CreateTaxslipConnectionP("")
             DTCrudx = DT.DataAccessInterface.DTMainP
 
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
 
         End If
 

@@ -1,7 +1,7 @@
-Imports SYRIVO.Common
-Imports SYRIVO.Common.Globals2
-Imports SYRIVO.Common.Globals3
-Imports SYRIVO.Common.Globals4
+Imports Common
+Imports Common.Globals2
+Imports Common.Globals3
+Imports Common.Globals4
 Imports DT
 Imports DT.DataAccess
 Imports DT.DataAccessInterface
@@ -57,8 +57,8 @@ Public Class T3NLSCHEDULE
             CreateTaxslipConnectionP("")
             DTCrudx = DTMainP
 
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
         End If
         MyDebugLine("NewDECLASS", "NEW " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))
 

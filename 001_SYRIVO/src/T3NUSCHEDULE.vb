@@ -389,7 +389,7 @@ Public Class T3NUSCHEDULE
         ' The runtime type name is compared in upper case, so the casing of the class name
         ' (T3S12Schedule) does not matter. A type not listed leaves the flag False.
         Select Case declass.GetType.ToString.ToUpper()
-            Case "BT.T3RETSCHEDULE".ToUpper() ' update impacted field
+            Case "SYRIVO.T3RETSCHEDULE".ToUpper() ' update impacted field
                 Dim t3RetClass As SYRIVO.T3RETSCHEDULE = CType(declass, SYRIVO.T3RETSCHEDULE)
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(declass) ' everytime we setting the trust type ( designed to reduce unecssary declass changes
                 ' The two checks are joined with Or, not OrElse, so HasTrustLocationChanged always
@@ -398,15 +398,15 @@ Public Class T3NUSCHEDULE
                 ' An overridden field keeps the user's value, and the linked schedule's amount is
                 ' not copied in.
                 If Not IsOverridden("_Line1") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, t3RetClass._Line56)
-            Case "BT.T3S8SCHEDULE".ToUpper()
+            Case "SYRIVO.T3S8SCHEDULE".ToUpper()
                 Dim t3S8 As SYRIVO.T3S8SCHEDULE = CType(declass, SYRIVO.T3S8SCHEDULE)
                 If Not IsOverridden("_Line24S8") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line24S8, t3S8._Line24)
                 If Not IsOverridden("_Line31S8") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, t3S8._Line31) 'S8
-            Case "BT.T3S11SCHEDULE".ToUpper()
+            Case "SYRIVO.T3S11SCHEDULE".ToUpper()
                 Dim t3S11 As SYRIVO.T3S11SCHEDULE = CType(declass, SYRIVO.T3S11SCHEDULE)
                 If Not IsOverridden("_Line17AS1") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line17AS1, t3S11._Line17A) 'S11
                 If Not IsOverridden("_Line30S11") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, t3S11._Line30) 'S11
-            Case "BT.T3S12SCHEDULE".ToUpper()
+            Case "SYRIVO.T3S12SCHEDULE".ToUpper()
                 Dim t3S12 As SYRIVO.T3S12Schedule = CType(declass, SYRIVO.T3S12Schedule)
                 If Not IsOverridden("_Line20") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line20, t3S12._P6LineK) 'S12
         End Select

@@ -34,7 +34,7 @@ Public Class T3ONMJSCHEDULE
                 DT.DataAccessInterface.CreateTaxslipConnectionP("")
                 DTCrudx = DT.DataAccessInterface.DTMainP
             Else
-                DT.DataAccessInterface.CreateTaxslipConnection(ctDefault)
+                DT.DataAccessInterface.CreateTaxslipConnection(DT.DataAccess.ConnectionStateType.Default)
                 DTCrudx = DT.DataAccessInterface.DTMain
             End If
         Else
@@ -105,7 +105,7 @@ Public Class T3ONMJSCHEDULE
         _Line10 = 0
         ' Testamentary uses the bracket result, which equals the single non-zero column. Inter
         ' vivos uses the flat _Line9. Unknown leaves _Line10 at 0.
-        Dim tt As Common.Crud.TrustType = GetTrustType(getT3ReturnClass())
+        Dim tt As Crud.TrustType = GetTrustType(getT3ReturnClass())
         If tt = TrustType.Testamentary Then
             _Line10 = _Line8c1 + _Line8c2 + _Line8c3
         End If
@@ -258,7 +258,7 @@ Public Class T3ONMJSCHEDULE
         ' The match uses the full type name without regard to case, so a class in another
         ' namespace falls through untouched.
         Select Case declass.GetType.ToString.ToUpper
-            Case "BT.T3MJSCHEDULE".ToUpper
+            Case "SYRIVO.T3MJSCHEDULE".ToUpper
                 Dim mj As T3MJSCHEDULE = declass
                 ' Overridden fields keep the user's value and are never refreshed from the source
                 ' schedule.
@@ -266,7 +266,7 @@ Public Class T3ONMJSCHEDULE
                     'Remember to comment out this next line if you set on change check box to set flag for override
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line21, mj._ONCol5)
                 End If
-            Case "BT.T3RETSCHEDULE".ToUpper
+            Case "SYRIVO.T3RETSCHEDULE".ToUpper
 
                 Dim RET As T3RETSchedule = declass
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(declass)
@@ -277,7 +277,7 @@ Public Class T3ONMJSCHEDULE
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, RET._Line56)
                 End If
 
-            Case "BT.T3S8SCHEDULE".ToUpper
+            Case "SYRIVO.T3S8SCHEDULE".ToUpper
                 Dim s8 As T3S8SCHEDULE = declass
                 If Not IsOverridden("_Line24S8") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line24S8, s8._Line24)
@@ -285,7 +285,7 @@ Public Class T3ONMJSCHEDULE
                 If Not IsOverridden("_Line31S8") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, s8._Line31)
                 End If
-            Case "BT.T3S11SCHEDULE".ToUpper
+            Case "SYRIVO.T3S11SCHEDULE".ToUpper
                 Dim s11 As T3S11SCHEDULE = declass
 
                 If Not IsOverridden("_Line17AS11") Then
@@ -294,7 +294,7 @@ Public Class T3ONMJSCHEDULE
                 If Not IsOverridden("_Line30S11") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, s11._Line30)
                 End If
-            Case "BT.T3S12SCHEDULE".ToUpper
+            Case "SYRIVO.T3S12SCHEDULE".ToUpper
                 Dim s12 As T3S12Schedule = declass
                 If Not IsOverridden("_Line19") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line19, s12._P4LineE)

@@ -167,12 +167,12 @@ Public Class T3S11SCHEDULE
                     _Line8c4 = _Line6c4 + 27256
                 End If
 
-            ' For a qualified trust the whole of _Line1 is copied to _Line1x and taxed flat at
+            ' For an inter vivos trust the whole of _Line1 is copied to _Line1x and taxed flat at
             ' 29% on _Line9. For every other type _Line1x stays 0, so _Line9 comes out 0.
-            Case Is = Crud.TrustType.Qualified
+            Case Is = Crud.TrustType.InterVivos
                 _Line1x = _Line1
 
-            Case Is = Crud.TrustType.Nonqualified
+            Case Is = Crud.TrustType.unknown
                 'nothing here
         End Select
 
@@ -213,10 +213,10 @@ Public Class T3S11SCHEDULE
             Case Is = Crud.TrustType.Testamentary
                 _Line21 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4
 
-            Case Is = Crud.TrustType.Qualified
+            Case Is = Crud.TrustType.InterVivos
                 _Line21 = _Line9
 
-            Case Is = Crud.TrustType.Nonqualified
+            Case Is = Crud.TrustType.unknown
                 _Line21 = 0
 
         End Select
@@ -416,38 +416,38 @@ Public Class T3S11SCHEDULE
         ' an empty case contribute nothing here.
         Select Case declass.GetType.ToString.ToUpper
 
-            Case Is = "BT.T3RETSCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3RETSCHEDULE".ToUpper
                 With DirectCast(declass, T3RETSchedule)
                     If Not Me.IsOverridden("_Line1") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line1, ._Line56)     'sets a flag if there is a change, assigns values
                     If Not Me.IsOverridden("_Line13") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line13, ._Line50)     'sets a flag if there is a change, assigns values
                 End With
 
-            Case Is = "BT.T3S1SCHEDULE".ToUpper
-            Case Is = "BT.T3S1ASCHEDULE".ToUpper
-            Case Is = "BT.T3S2SCHEDULE".ToUpper
-            Case Is = "BT.T3S3SCHEDULE".ToUpper
-            Case Is = "BT.T3S4SCHEDULE".ToUpper
-            Case Is = "BT.T3S5SCHEDULE".ToUpper
-            Case Is = "BT.T3S6SCHEDULE".ToUpper
-            Case Is = "BT.T3S7SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S1SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S1ASCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S2SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S3SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S4SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S5SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S6SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S7SCHEDULE".ToUpper
 
-            Case Is = "BT.T3S8SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S8SCHEDULE".ToUpper
                 With DirectCast(declass, T3S8SCHEDULE)
                     If Not Me.IsOverridden("_Line24") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line24, ._Line24)     'sets a flag if there is a change, assigns values
                     If Not Me.IsOverridden("_Line25") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line25, ._Line31)     'sets a flag if there is a change, assigns values
                 End With
 
-            Case Is = "BT.T3S9SCHEDULE".ToUpper
-            Case Is = "BT.T3S10SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S9SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S10SCHEDULE".ToUpper
 
-            Case Is = "BT.T3S11SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S11SCHEDULE".ToUpper
 
-            Case Is = "BT.T3S12SCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S12SCHEDULE".ToUpper
                 With DirectCast(declass, T3S12Schedule)
                     If Not Me.IsOverridden("_Line30") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line30, ._Line72)     'sets a flag if there is a change, assigns values
                 End With
 
-            Case Is = "BT.T3S12aSCHEDULE".ToUpper
+            Case Is = "SYRIVO.T3S12aSCHEDULE".ToUpper
         End Select
 
         ' Recalculation runs only when an incoming value actually changed, but the row is

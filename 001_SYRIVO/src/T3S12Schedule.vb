@@ -542,8 +542,8 @@ Public Class T3S12Schedule
                 myControl.Focus()
             ElseIf declassName = "COMPANY" Then
 
-                Dim temp As New Common.Company(True)
-                temp = CType(Me.GetAssociatedDeClass(declassName), Common.Company)
+                Dim temp As New Company(True)
+                temp = CType(Me.GetAssociatedDeClass(declassName), Company)
                 Dim myControl As Control = temp.GControl(fieldName)
                 myControl.Focus()
             End If

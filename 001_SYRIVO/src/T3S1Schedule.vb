@@ -1408,7 +1408,7 @@ Public Class T3S1Schedule
         If Loading Then Exit Sub
         Dim dgv As DataGridView = CType(sender, DataGridView)
         Dim sectionCode As String = dgv.Tag
-        If Not Common.Confirm(String.Format(RatesConstants.TextDeleteCurrentRowFromSection, sectionCode), RatesConstants.TextDeleteCurrentRow) Then
+        If Not Common.Globals.Confirm(String.Format(RatesConstants.TextDeleteCurrentRowFromSection, sectionCode), RatesConstants.TextDeleteCurrentRow) Then
             e.Cancel = True
             Exit Sub
         End If
@@ -1426,7 +1426,7 @@ Public Class T3S1Schedule
 
         ' The blank add-row has no database row, so there is nothing to delete.
         If dgv.CurrentRow.Index = dgv.NewRowIndex Then Exit Sub
-        If Not Common.Confirm(String.Format(RatesConstants.TextDeleteCurrentRowFromSection, sectionCode), RatesConstants.TextDeleteCurrentRow) Then Exit Sub
+        If Not Common.Globals.Confirm(String.Format(RatesConstants.TextDeleteCurrentRowFromSection, sectionCode), RatesConstants.TextDeleteCurrentRow) Then Exit Sub
 
         Dim sql As String = "delete from T3S1GB where companynumber = '" & Replace(CompanyNumber, "'", "''") & "' and sectioncode = '" & dgv.CurrentRow.Cells("SectionCode").Value.ToString() & "' and linenumber = " & dgv.CurrentRow.Cells("LineNumber").Value.ToString()
         DTCrudx.ExecuteSQL(sql, False)

@@ -322,34 +322,34 @@ Public Class T3S6SCHEDULE
         'declass is the declass calling this routine
         Dim declassName As String
         ' The type name is upper-cased, and each Case label is upper-cased as well, so the match
-        ' ignores case; "T3S12aSCHEDULE" matches "BT.T3S12ASCHEDULE".
+        ' ignores case; "T3S12aSCHEDULE" matches "SYRIVO.T3S12ASCHEDULE".
         declassName = declass.GetType.ToString.ToUpper
         Select Case declassName
 
-            Case "BT.T3RETSCHEDULE".ToUpper
+            Case "SYRIVO.T3RETSCHEDULE".ToUpper
 
             ' This list includes T3S6SCHEDULE itself, so a call raised by this class does no work
             ' beyond the final UpdateRow.
-            Case "BT.T3S1SCHEDULE".ToUpper, _
-                 "BT.T3S1ASCHEDULE".ToUpper, _
-                 "BT.T3S2SCHEDULE".ToUpper, _
-                 "BT.T3S3SCHEDULE".ToUpper, _
-                 "BT.T3S4SCHEDULE".ToUpper, _
-                 "BT.T3S5SCHEDULE".ToUpper, _
-                 "BT.T3S6SCHEDULE".ToUpper, _
-                 "BT.T3S7SCHEDULE".ToUpper, _
-                 "BT.T3S8SCHEDULE".ToUpper, _
-                 "BT.T3S9SCHEDULE".ToUpper, _
-                 "BT.T3S10SCHEDULE".ToUpper, _
-                 "BT.T3S11SCHEDULE".ToUpper
+            Case "SYRIVO.T3S1SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S1ASCHEDULE".ToUpper, _
+                 "SYRIVO.T3S2SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S3SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S4SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S5SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S6SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S7SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S8SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S9SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S10SCHEDULE".ToUpper, _
+                 "SYRIVO.T3S11SCHEDULE".ToUpper
 
-            Case "BT.T3S12SCHEDULE".ToUpper
+            Case "SYRIVO.T3S12SCHEDULE".ToUpper
                 Dim dec As SYRIVO.T3S12Schedule
                 ' Routing by type name guarantees declass is a T3S12Schedule here, so this CType
                 ' cannot fail.
                 dec = CType(declass, SYRIVO.T3S12Schedule)
 
-            Case "BT.T3S12aSCHEDULE".ToUpper
+            Case "SYRIVO.T3S12aSCHEDULE".ToUpper
 
         End Select
 

@@ -1,21 +1,21 @@
 Imports Common
 Imports Common.Utility
 Imports system.Diagnostics
-Imports BT.AUDTSLIPS
-Imports BT.T3S1SCHEDULE
-Imports BT.T3S2SCHEDULE
-Imports BT.T3S3SCHEDULE
-Imports BT.T3S4SCHEDULE
-Imports BT.T3S5SCHEDULE
-Imports BT.T3S6SCHEDULE
-Imports BT.T3S7SCHEDULE
-Imports BT.T3S8SCHEDULE
-Imports BT.T3S9SCHEDULE
-Imports BT.T3S10SCHEDULE
-Imports BT.T3S11SCHEDULE
-Imports BT.T3S12SCHEDULE
-Imports BT.T3S12aSCHEDULE
-Imports BT.T3RETSCHEDULE
+Imports SYRIVO.AUDTSLIPS
+Imports SYRIVO.T3S1SCHEDULE
+Imports SYRIVO.T3S2SCHEDULE
+Imports SYRIVO.T3S3SCHEDULE
+Imports SYRIVO.T3S4SCHEDULE
+Imports SYRIVO.T3S5SCHEDULE
+Imports SYRIVO.T3S6SCHEDULE
+Imports SYRIVO.T3S7SCHEDULE
+Imports SYRIVO.T3S8SCHEDULE
+Imports SYRIVO.T3S9SCHEDULE
+Imports SYRIVO.T3S10SCHEDULE
+Imports SYRIVO.T3S11SCHEDULE
+Imports SYRIVO.T3S12SCHEDULE
+Imports SYRIVO.T3S12aSCHEDULE
+Imports SYRIVO.T3RETSCHEDULE
 
 Public Class T3S9SCHEDULE
     Inherits T3S9_Schedule_Fields
@@ -232,25 +232,25 @@ Public Class T3S9SCHEDULE
         ' Matching is on the full type name in upper case, so renaming a class or its namespace
         ' makes it fall through every branch and change nothing.
         Dim str As String = declass.GetType.ToString.ToUpper()
-        If str = "BT.T3RETSCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S1SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S1ASCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S2SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S3SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S4SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S5SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S6SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S7SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S8SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S9SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S10SCHEDULE".ToUpper Then
+        If str = "SYRIVO.T3RETSCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S1SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S1ASCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S2SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S3SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S4SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S5SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S6SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S7SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S8SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S9SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S10SCHEDULE".ToUpper Then
             Dim var As T3S10SCHEDULE = declass
             If Not IsOverridden("_Line938c4") Then
                 Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, _Line938c4, var._Line14)
             End If
-        ElseIf str = "BT.T3S11SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S12SCHEDULE".ToUpper Then
-        ElseIf str = "BT.T3S12aSCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S11SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S12SCHEDULE".ToUpper Then
+        ElseIf str = "SYRIVO.T3S12aSCHEDULE".ToUpper Then
         End If
         ' The form is recalculated only when PerformChangeInUDD reports a change; the row is still
         ' written below either way.

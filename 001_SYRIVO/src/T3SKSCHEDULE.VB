@@ -1,11 +1,11 @@
-Imports BT.Crud
+Imports SYRIVO.Crud
 Imports Microsoft.VisualBasic
 Imports System
 Imports System.Math
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports Common.Globals
-Imports BT.Crud.TrustType
+Imports SYRIVO.Crud.TrustType
 Imports Common
 Imports Common.Globals2
 Imports Common.Globals3
@@ -328,7 +328,7 @@ Public Class T3SKSCHEDULE
 
         Select Case declass.GetType.ToString.ToUpper
 
-            Case "BT.T3RETSCHEDULE".ToUpper
+            Case "SYRIVO.T3RETSCHEDULE".ToUpper
                 Dim t3Driver As T3RETSchedule
                 t3Driver = declass
 
@@ -339,7 +339,7 @@ Public Class T3SKSCHEDULE
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, t3Driver._Line56)
                 End If
 
-            Case "BT.T3S8SCHEDULE".ToUpper
+            Case "SYRIVO.T3S8SCHEDULE".ToUpper
                 Dim t3Driver As T3S8SCHEDULE
                 t3Driver = declass
                 'page 8 line 24
@@ -350,7 +350,7 @@ Public Class T3SKSCHEDULE
                 If Not IsOverridden("_Line31S8") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, t3Driver._Line31)
                 End If
-            Case "BT.T3S11SCHEDULE".ToUpper
+            Case "SYRIVO.T3S11SCHEDULE".ToUpper
                 Dim t3Driver As T3S11SCHEDULE
                 t3Driver = declass
 
@@ -363,7 +363,7 @@ Public Class T3SKSCHEDULE
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, t3Driver._Line30)
                 End If
 
-            Case "BT.T3S12SCHEDULE".ToUpper
+            Case "SYRIVO.T3S12SCHEDULE".ToUpper
                 Dim t3Driver As T3S12Schedule
                 t3Driver = declass
 

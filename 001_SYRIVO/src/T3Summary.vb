@@ -6,8 +6,8 @@ Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraReports
 Imports System.Linq
 Imports System.Collections.Generic
-Imports BT.T3Form
-Imports BT.T3_Summary_Fields
+Imports SYRIVO.T3Form
+Imports SYRIVO.T3_Summary_Fields
 ''' <summary>
 ''' Summary record for one company's T3 slips. It holds one total per box, a DIST copy of each
 ''' total, and the slip counts, and it keeps them in step with slip changes.
@@ -840,10 +840,10 @@ FinishedSettingByPercentAndEqually:
         Me.SomeThingWasChangedInUDD = False
 
         Dim s As String = declass.GetType.ToString.ToUpper
-        If s = "BT.T3RETSchedule".ToUpper Then
+        If s = "SYRIVO.T3RETSchedule".ToUpper Then
             RetCrud = DirectCast(declass, T3RETSchedule)
             If ToBeDisplayed Then SomeThingWasChangedInUDD = PopulateReadOnlyFields(SomeThingWasChangedInUDD, RetCrud, False)
-        ElseIf s = "BT.T3SLIP".ToUpper Then
+        ElseIf s = "SYRIVO.T3SLIP".ToUpper Then
             Dim Crud2 As T3Slip
             Dim OrigIsActive As Boolean, slip As String
             Crud2 = DirectCast(declass, T3Slip)
@@ -1348,5 +1348,14 @@ FinishedSettingByPercentAndEqually:
 
     End Sub
 
+
+    ''' <summary>
+    ''' The kinds of slip change that UpdateDependentData tells apart, by their ActionType values.
+    ''' </summary>
+    Public Enum UpdateType
+        DEUPDATED = Common.Globals3.ActionType.Update
+        DEADDED = Common.Globals3.ActionType.Add
+        DEDELETED = Common.Globals3.ActionType.Delete
+    End Enum
 
 End Class

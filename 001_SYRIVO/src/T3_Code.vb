@@ -650,7 +650,7 @@ DONE:
             If ret._FromDate <> #1/1/1900# Then
                 fromOK = False
                 xmlFilingObj.AddLine("", "", "", True, "TR_TX_SDT", "", 0, "xxxxx", "")
-                xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "dy", "N", 2, Day(ret._FromDate), "")
+                xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "dy", "N", 2, DateAndTime.Day(ret._FromDate), "")
                 xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "mo", "N", 2, Month(ret._FromDate), "")
                 xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "yr", "N", 4, Year(ret._FromDate), "")
                 xmlFilingObj.AddLine("", "", "", True, "/TR_TX_SDT", "", 0, "xxxxx", "")
@@ -660,7 +660,7 @@ DONE:
             If ret._ToDate <> #1/1/1900# Then
                 toOK = False
                 xmlFilingObj.AddLine("", "", "", True, "TR_TX_NDT", "", 0, "xxxxx", "")
-                xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_dy", "N", 2, Day(ret._ToDate), "")
+                xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_dy", "N", 2, DateAndTime.Day(ret._ToDate), "")
                 xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_mo", "N", 2, Month(ret._ToDate), "")
                 xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_yr", "N", 4, Year(ret._ToDate), "")
                 xmlFilingObj.AddLine("", "", "", True, "/TR_TX_NDT", "", 0, "xxxxx", "")
@@ -792,7 +792,7 @@ DONE:
             If ret._FromDate <> #1/1/1900# Then
                 fromOK = False
                 xmlFilingObj.AddLine("", "", "", True, "TR_TX_SDT", "", 0, "xxxxx", "")
-                xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "dy", "N", 2, Day(ret._FromDate), "")
+                xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "dy", "N", 2, DateAndTime.Day(ret._FromDate), "")
                 xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "mo", "N", 2, Month(ret._FromDate), "")
                 xmlFilingObj.AddLine("M305", "T3SUM", "FromDate", True, "yr", "N", 4, Year(ret._FromDate), "")
                 xmlFilingObj.AddLine("", "", "", True, "/TR_TX_SDT", "", 0, "xxxxx", "")
@@ -802,7 +802,7 @@ DONE:
             If ret._ToDate <> #1/1/1900# Then
                 toOK = False
                 xmlFilingObj.AddLine("", "", "", True, "TR_TX_NDT", "", 0, "xxxxx", "")
-                xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_dy", "N", 2, Day(ret._ToDate), "")
+                xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_dy", "N", 2, DateAndTime.Day(ret._ToDate), "")
                 xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_mo", "N", 2, Month(ret._ToDate), "")
                 xmlFilingObj.AddLine("M306", "T3SUM", "ToDate", True, "sec_yr", "N", 4, Year(ret._ToDate), "")
                 xmlFilingObj.AddLine("", "", "", True, "/TR_TX_NDT", "", 0, "xxxxx", "")

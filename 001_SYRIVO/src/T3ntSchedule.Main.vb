@@ -1,8 +1,8 @@
 Imports DT
 Imports SYRIVO.DT
-Imports SYRIVO.Common
-Imports SYRIVO.Common.Globals2
-Imports SYRIVO.Common.Globals3
+Imports Common
+Imports Common.Globals2
+Imports Common.Globals3
 Public Class T3NTSCHEDULE
 
     Inherits T3NT_Schedule_Fields

@@ -226,7 +226,7 @@ Public Class T3ONSchedule
         ' Matches the sender by its runtime type name, ignoring case. Senders of any other type
         ' change nothing here, but the row is still updated.
         Select Case declass.GetType.ToString.ToUpper
-            Case "BT.T3RETSchedule".ToUpper
+            Case "SYRIVO.T3RETSchedule".ToUpper
                 Dim t3ret As T3RETSchedule = DirectCast(declass, T3RETSchedule)
                 Me.SomeThingWasChangedInUDD = Me.HasTrustTypeChanged(DirectCast(declass, T3RETSchedule))
                 ' VB's Or does not short-circuit, so both checks always run.
@@ -234,15 +234,15 @@ Public Class T3ONSchedule
                 ' A figure pulled from another schedule is copied only when the user has not
                 ' overridden this field.
                 If (Not IsOverridden("_Line1")) Then Me.SomeThingWasChangedInUDD = PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line1, t3ret._Line56)
-            Case "BT.T3S8SCHEDULE".ToUpper
+            Case "SYRIVO.T3S8SCHEDULE".ToUpper
                 Dim t3s8 As T3S8SCHEDULE = DirectCast(declass, T3S8SCHEDULE)
                 If (Not IsOverridden("_Line24S8")) Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line24S8, t3s8._Line24)
                 If (Not IsOverridden("_Line31S8")) Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line31S8, t3s8._Line31)
-            Case "BT.T3S11SCHEDULE".ToUpper
+            Case "SYRIVO.T3S11SCHEDULE".ToUpper
                 Dim t3s11 As T3S11SCHEDULE = DirectCast(declass, T3S11SCHEDULE)
                 If (Not IsOverridden("_Line17AS1")) Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line17AS1, t3s11._Line17A)
                 If (Not IsOverridden("_Line30S11")) Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line30S11, t3s11._Line30)
-            Case "BT.T3S12Schedule".ToUpper
+            Case "SYRIVO.T3S12Schedule".ToUpper
                 Dim schA As T3S12Schedule = DirectCast(declass, T3S12Schedule)
                 If (Not IsOverridden("_Line20")) Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line20, schA._P6LineE)
         End Select

@@ -4,7 +4,7 @@ Imports Common.RatesConstants
 Imports Common.Globals
 Imports Common.Globals2
 Imports Common.Messages
-Imports Common.Lists
+Imports SYRIVO.Lists
 Imports Common.RemoteClass
 Imports Common.AddressSnapshot
 Imports Common.Globals3
@@ -75,7 +75,7 @@ Public Class T4ARCASlip
     End Sub
 
     Public Sub Setup()
-        CompanyNumber = Common.CurrentCompanyNumber
+        CompanyNumber = Common.Globals.CurrentCompanyNumber
     End Sub
 
     Public Sub Setup2(deDriver As Object, str As String)

@@ -1,12 +1,12 @@
-Imports SYRIVO.Common
-Imports SYRIVO.Common.AddressEntryClass
+Imports Common
+Imports Common.AddressEntryClass
 Imports Common_D
 Imports System.Runtime.CompilerServices
 Imports System.Reflection
 Imports System.Xml.Serialization
-Imports RatesConstants = SYRIVO.Common.RatesConstants
-Imports Globals = SYRIVO.Common.Globals
-Imports BoxInfo = SYRIVO.Common.Globals.BoxInfo
+Imports RatesConstants = Common.RatesConstants
+Imports Globals = Common.Globals
+Imports BoxInfo = Common.Globals.BoxInfo
 
 ''' <summary>
 ''' Yearly summary row for one company, keyed only by company number.
@@ -62,7 +62,7 @@ Public Class T4ARCASummary
 
     Dim Loading As Boolean
     Public Sub Setup()
-        CompanyNumber = Global.SYRIVO.Common.Globals.CurrentCompanyNumber
+        CompanyNumber = Global.Common.Globals.CurrentCompanyNumber
 
     End Sub
     Public Sub Setup2(ByVal deDriver As Object, ByVal str As String)
@@ -216,7 +216,7 @@ Public Class T4ARCASummary
                 DT.DataAccessInterface.CloseAllConnections(True)
             End If
         Catch ex As Exception
-            Global.SYRIVO.Common.RemoteClass.ShowErrorMessage(ex, "T4ARCASummary.TotalSummary")
+            Global.Common.RemoteClass.ShowErrorMessage(ex, "T4ARCASummary.TotalSummary")
         Finally
             ' Runs even after an error, so the wait form and cursor are always reset. Errors are
             ' shown, not rethrown.
@@ -449,11 +449,11 @@ Public Class T4ARCASummary
         ' count nor the amounts in this method.
         If Not IsOverridden("_Slips") Then
             Select Case e
-                Case Global.SYRIVO.Common.Globals3.ActionType.Deleted
+                Case Global.Common.Globals3.ActionType.Deleted
                     If origActive Then
                         _Slips -= 1
                     End If
-                Case Global.SYRIVO.Common.Globals3.ActionType.Changed
+                Case Global.Common.Globals3.ActionType.Changed
                     If origActive And declass._isactive Then
                         'no change in _ISACTIVE
                     ElseIf Not origActive And declass._isactive Then
@@ -464,39 +464,39 @@ Public Class T4ARCASummary
                         'stays the same
                     End If
 
-                Case Global.SYRIVO.Common.Globals3.ActionType.Added
+                Case Global.Common.Globals3.ActionType.Added
 
 
             End Select
 
         End If
 
-        If e = Global.SYRIVO.Common.Globals3.ActionType.Deleted Or e = Global.SYRIVO.Common.Globals3.ActionType.Changed Then
+        If e = Global.Common.Globals3.ActionType.Deleted Or e = Global.Common.Globals3.ActionType.Changed Then
             If Not IsOverridden("_RefundEmployee") Then
                 ' The total moves by the new amount minus the amount stored before the edit. For a
                 ' delete the new amount counts as 0. Example: a total of 1000 with a slip going
                 ' from 100 to 150 becomes 1050; deleting that slip afterwards takes off its stored
                 ' 150.
-                _RefundEmployee = _RefundEmployee + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._RefundEmployee) - CDbl(GetOrigValue("_RefundEmployee", CType(slip.OrigValues, Collections.ArrayList)))
+                _RefundEmployee = _RefundEmployee + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._RefundEmployee) - CDbl(GetOrigValue("_RefundEmployee", CType(slip.OrigValues, Collections.ArrayList)))
             End If
             If Not IsOverridden("_RefundEmployer") Then
-                _RefundEmployer = _RefundEmployer + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._RefundEmployer) - CDbl(GetOrigValue("_RefundEmployer", CType(slip.OrigValues, Collections.ArrayList)))
+                _RefundEmployer = _RefundEmployer + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._RefundEmployer) - CDbl(GetOrigValue("_RefundEmployer", CType(slip.OrigValues, Collections.ArrayList)))
 
             End If
             If Not IsOverridden("_Distributions") Then
-                _Distributions = _Distributions + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._Distributions) - CDbl(GetOrigValue("_Distributions", CType(slip.OrigValues, Collections.ArrayList)))
+                _Distributions = _Distributions + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._Distributions) - CDbl(GetOrigValue("_Distributions", CType(slip.OrigValues, Collections.ArrayList)))
 
             End If
             If Not IsOverridden("_SellingPrice") Then
-                _SellingPrice = _SellingPrice + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._SellingPrice) - CDbl(GetOrigValue("_SellingPrice", CType(slip.OrigValues, Collections.ArrayList)))
+                _SellingPrice = _SellingPrice + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._SellingPrice) - CDbl(GetOrigValue("_SellingPrice", CType(slip.OrigValues, Collections.ArrayList)))
 
             End If
             If Not IsOverridden("_Other") Then
-                _Other = _Other + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._Other) - CDbl(GetOrigValue("_other", CType(slip.OrigValues, Collections.ArrayList)))
+                _Other = _Other + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._Other) - CDbl(GetOrigValue("_other", CType(slip.OrigValues, Collections.ArrayList)))
 
             End If
             If Not IsOverridden("_IncomeTax") Then
-                _IncomeTax = _IncomeTax + IIf(e = Global.SYRIVO.Common.Globals3.ActionType.Deleted, 0, slip._IncomeTax) - CDbl(GetOrigValue("_IncomeTax", CType(slip.OrigValues, Collections.ArrayList)))
+                _IncomeTax = _IncomeTax + IIf(e = Global.Common.Globals3.ActionType.Deleted, 0, slip._IncomeTax) - CDbl(GetOrigValue("_IncomeTax", CType(slip.OrigValues, Collections.ArrayList)))
 
             End If
 

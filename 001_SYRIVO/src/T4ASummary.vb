@@ -1,8 +1,8 @@
-Imports SYRIVO.Common.Globals
-Imports SYRIVO.Common.Globals2
-Imports SYRIVO.Common.Globals3
-Imports SYRIVO.Common
-Imports SYRIVO.Common.ProgrammersModeVariables
+Imports Common.Globals
+Imports Common.Globals2
+Imports Common.Globals3
+Imports Common
+Imports Common.ProgrammersModeVariables
 
 ''' <summary>
 ''' This is the yearly T4A summary for one company. It holds totals built from the T4A slips, the

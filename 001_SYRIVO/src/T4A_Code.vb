@@ -1,4 +1,4 @@
-Imports SYRIVO.Common.Globals
+Imports Common.Globals
 Public Class T4A_Code
 
     ''' <summary>

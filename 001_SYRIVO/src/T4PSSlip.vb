@@ -56,7 +56,7 @@ Public Class T4PSSlip
         ProgrammersModeVariables.myDebugLine("NewDECLASS", "NEW " & Me.TableName & " " & IIf(Me.ToBeDisplayed, "Visible", "Hidden"))
     End Sub
     Public Sub Setup()
-        Me.CompanyNumber = Common.Globals.CurrentCompanyNumber()
+        Me.CompanyNumber = Common.Globals.CurrentCompanyNumber
     End Sub
     Public Sub Setup2(ByVal deDriver As Object, ByVal str As String)
         If str = "T4PSSUM" Then
@@ -150,7 +150,7 @@ Public Class T4PSSlip
         RemoteClass.PrintThisForm(Me)
     End Sub
     Public Sub InitFieldsDef()
-        Me.CompanyNumber = Common.Globals.CurrentCompanyNumber()
+        Me.CompanyNumber = Common.Globals.CurrentCompanyNumber
         Me._SlipStatus = "O"
         Me._OkToEmailSlip = True
         If SS.Enabled Then

@@ -284,8 +284,8 @@ Public Class T4Slip
         End If
 
         ' QC slips use their own EI rate and annual maximum.
-        Dim eiRate As Decimal = IIf(_ProvEmp = "QC", EIQCRate, EIRate)
-        Dim eiMax As Decimal = IIf(_ProvEmp = "QC", EIQCMax, EIMax)
+        Dim eiRate As Decimal = IIf(_ProvEmp = "QC", EIQCRate, RatesConstants.EIRate)
+        Dim eiMax As Decimal = IIf(_ProvEmp = "QC", EIQCMax, RatesConstants.EIMax)
 
         ' Differences are adjusted only when strictly greater than AdjMin. With AdjMin 1.00, a
         ' 0.75 difference leaves the deduction unchanged, but a value equal to AdjMin is not
@@ -328,7 +328,7 @@ Public Class T4Slip
         _SINMsg = ""
 
         _SINMsg = FormatSin(_SIN) & IIf(IsValidSIN(_SIN), "", EF(2056, " (Invalid SIN)", " (NAS invalide)"))
-        _SINMsg = IfZLS(_SIN, EF(2057, "• Missing SIN", "• NAS manquant"))
+        If _SIN = "" Then _SINMsg = EF(2057, "• Missing SIN", "• NAS manquant")
 
         ' Codes counted as other earnings. The same list appears in CalcOtherEarnings and
         ' CalcNetPayForAllSlips.

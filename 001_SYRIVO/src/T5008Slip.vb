@@ -4,7 +4,7 @@ Option Explicit On
 Imports Common
 Imports Common.RemoteClass
 Imports Common.Globals
-Imports Common.Crud
+Imports SYRIVO.Crud
 Imports Common.ProgrammersModeVariables
 Imports DT
 Imports System.Data.OleDb

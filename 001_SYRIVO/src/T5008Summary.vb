@@ -19,6 +19,9 @@ Public Class T5008Summary
 
 #Region "BackEndTableDefinition"
 
+    ' The slip form names its summary by this constant (T5008Slip).
+    Public Const MyTableName As String = "T5008SUM"
+
     '   IMPORTANT - The TableName Must stay in SYNC with the INI Setting 
     '   Also note that the Audit tables must a identically named  + Z_
     '           (with a Z_AUDIT_TIMESTAMP appended)

@@ -177,7 +177,7 @@ Public Class T5013S10Schedule
     End Function
 
     Public Function CalculationMappings(ByVal fieldName) As Common.Globals2.CalculationMappings
-        Dim CM As New Common.Globals2.CalculationMappings("T5013S10")
+        Dim CM As New Common.Globals2.CalculationMappings("T5013S10", "_INTERNAL_")
         Return CM
     End Function
 
@@ -272,11 +272,11 @@ Public Class T5013S10Schedule
             tSummary = GetAssociatedSummaryObject(tSummary)
 
             'Tab Name 
-            For pageNumber = 1 To 2
+            For pageNumber As Integer = 1 To 2
                 UControlByElmName("CompanyNameH", "text", CompanyObject._Name1, pageNumber)
                 UControlByElmName("Company.Name1", "text", CompanyObject._Name1, pageNumber)
                 UControlByElmName("T5013Sum.PartnershipAccountNumber", "text", CompanyObject._AccountNoRZ_T5013, pageNumber)
-                UControlByElmName("T5013Sum.YearEnd", "text", FormatMaster(tSummary._YearEnd), pageNumber)
+                UControlByElmName("T5013Sum.YearEnd", "text", ValidationAndFormatting.FormatMaster(tSummary._YearEnd), pageNumber)
             Next
         End If
 

@@ -227,7 +227,7 @@ Public Class T5013S19Schedule
         myDebugLine("UpDepend", "Enter UpdateDependentData " & TableName & " " & IIf(ToBeDisplayed, "Visible", "Hidden"))
 
         Dim decltype As String = declass.GetType.ToString.ToUpper
-        If decltype = "BT.T5013SLIP".ToUpper Then
+        If decltype = "SYRIVO.T5013SLIP".ToUpper Then
             Dim T5013Slip As T5013Slip = DirectCast(declass, T5013Slip)
 
         End If

@@ -281,7 +281,7 @@ Public Class T5013S1Schedule
                 UControlByElmName("CompanyNameH", "text", CompanyObject._Name1, N)
                 UControlByElmName("Company.Name1", "text", CompanyObject._Name1, N)
                 UControlByElmName("T5013Sum.PartnershipAccountNumber", "text", CompanyObject._AccountNoRZ_T5013, N)
-                UControlByElmName("T5013Sum.YearEnd", "text", FormatMaster(dItid._YearEnd, Common.Globals.BoxType.DateEFT, "DE"), N)
+                UControlByElmName("T5013Sum.YearEnd", "text", ValidationAndFormatting.FormatMaster(dItid._YearEnd, Common.Globals.BoxType.DateEFT, "DE"), N)
             Next
         End If
 
@@ -318,7 +318,7 @@ Public Class T5013S1Schedule
         ' class or its namespace stops its values being pulled in without any error. Any other
         ' type skips the pulls but still recalculates.
         Select Case declass.GetType.ToString.ToUpper
-            Case "BT.T5013S8Schedule".ToUpper '  Object Signature: AMOUNT(10)_AMOUNT(12)_AMOUNT(11)
+            Case "SYRIVO.T5013S8Schedule".ToUpper '  Object Signature: AMOUNT(10)_AMOUNT(12)_AMOUNT(11)
 
                 form = CType(declass, T5013S8Schedule)
                 ' A field the user has overridden keeps its typed value; only fields that are not
@@ -333,7 +333,7 @@ Public Class T5013S1Schedule
                     _A403 = form._Total12
                 End If
 
-            Case "BT.T5013S10Schedule".ToUpper '  Object Signature: AMOUNT(B_INCOMERECAPTUREINCLUSION)_AMOUNT(B_RESIDUALINCOME)_AMOUNT(A_CECDEDUCTION)
+            Case "SYRIVO.T5013S10Schedule".ToUpper '  Object Signature: AMOUNT(B_INCOMERECAPTUREINCLUSION)_AMOUNT(B_RESIDUALINCOME)_AMOUNT(A_CECDEDUCTION)
 
                 baFormScreen = CType(declass, T5013S10Schedule)
 
@@ -346,14 +346,14 @@ Public Class T5013S1Schedule
                 If Not IsOverridden("_A405") Then
                     _A405 = baFormScreen._A_CECDeduction
                 End If
-            Case "BT.T5013S12Schedule".ToUpper '  Object Signature: AMOUNT(D1)
+            Case "SYRIVO.T5013S12Schedule".ToUpper '  Object Signature: AMOUNT(D1)
 
                 bb = CType(declass, T5013S12Schedule)
 
                 If Not IsOverridden("_A232") Then
                     _A232 = bb._D1
                 End If
-            Case "BT.T5013S125Schedule".ToUpper '  Object Signature: AMOUNT(AMT9999)
+            Case "SYRIVO.T5013S125Schedule".ToUpper '  Object Signature: AMOUNT(AMT9999)
 
                 bc = CType(declass, T5013S125Schedule)
 

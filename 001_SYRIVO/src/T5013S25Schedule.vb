@@ -59,8 +59,8 @@ Public Class T5013S25Schedule
             DTCrudx = DT.DataAccessInterface.DTMainP
             ' These handlers are attached only in the displayed case, so new-record defaults from
             ' BeforeAdd apply only there.
-            AddHandler RequestedBeforeAdd, AddressOf BeforeAdd
-            AddHandler RequestedAfterAdd, AddressOf AfterAdd
+            AddHandler RequestedBeforeAddEvent, AddressOf BeforeAdd
+            AddHandler RequestedAfterAddEvent, AddressOf AfterAdd
 		End If
 		
 

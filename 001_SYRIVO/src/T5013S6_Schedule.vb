@@ -93,7 +93,7 @@ Partial Public Class T5013S6Schedule
                 UControlByElmName("T5013Sum.PartnershipAccountNumber", "text", CompanyObject._AccountNoRZ_T5013, i)
                 ' The year end comes from the associated summary, not the company object, and is
                 ' formatted as a date entry.
-                UControlByElmName("T5013Sum.YearEnd", "text", FormatMaster(SumDeClass._YearEnd, Globals.BoxType.DateEntry, "DE"), i)
+                UControlByElmName("T5013Sum.YearEnd", "text", ValidationAndFormatting.FormatMaster(SumDeClass._YearEnd, Globals.BoxType.DateEntry, "DE"), i)
                 i = i + 1
             Loop Until i > 4 'NumberOfCopiesInPrintJob
         End If

@@ -17,7 +17,7 @@ Imports Common.CalendarRoutines
 Imports Common.EnterRoutines
 Imports Common.NavigationRoutines1
 Imports Common.ConversionRoutines
-Imports Common.Lists
+Imports SYRIVO.Lists
 Imports Common.Globals
 Imports Common.Globals3
 Imports System.Data.SqlClient

@@ -626,7 +626,7 @@ Public Class T5013Summary
     ''' saves them for later Schedule 1 totalling.
     ''' </summary>
     Public Sub TotalReturnS8(ByVal companyNumber As String, Optional deClass As Object = Nothing)
-        Dim tStart As Double = Timer
+        Dim tStart As Double = DateAndTime.Timer
         Dim t As Double
         Dim t1 As Double
         Dim deClassS8 As T5013S8Schedule = Nothing
@@ -638,7 +638,7 @@ Public Class T5013Summary
         Else
             deClassS8 = deClass
         End If
-        t = Timer
+        t = DateAndTime.Timer
 
         Dim deClassS1 As T5013S1Schedule = GetAssociatedDeClass("T5013S1")
         If deClassS1 Is Nothing Then
@@ -647,7 +647,7 @@ Public Class T5013Summary
             deClassS1.RefreshMasterDataSet(False)
             deClassS1.MoveFirst(False)
         End If
-        t1 = Timer
+        t1 = DateAndTime.Timer
         If Not IsOverridden("CCA") And Not IsFlipSideOverridden("_CCA") Then _CCA = deClassS8._Total12
         If Not deClassS1.IsOverridden("A107") Then deClassS1._A107 = deClassS8._Total10
         If Not deClassS1.IsOverridden("A404") Then deClassS1._A404 = deClassS8._Total11

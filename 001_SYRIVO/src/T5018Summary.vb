@@ -106,7 +106,7 @@ Public Sub ZeroTotals()
 
             counter = counter + 1
             ShowCalcStatus(counter, 25)
-            T5018Slip.LoadFromDataReader2(DataReader:=scan1, arrayListOutput:=T5018Slip.OrigValues)
+            T5018Slip.LoadFromDataReader2(scan1, T5018Slip.OrigValues)
 
             If Me._InitRecordMethod.Length <> 0 Then
                '
@@ -159,7 +159,7 @@ Public Sub ZeroTotals()
       Catch ex As Exception
          Common.RemoteClass.ShowErrorMessage(ex, "T5018Summary.TotalSummary")
       Finally
-         Common.RemoteClass.ShowPleaseWaitForm()
+         Common.RemoteClass.ShowPleaseWaitForm("", "", True)
          Cursor.Current = Cursors.Default
       End Try
       Common.ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary End" & Me.TableName & " ( " & timer.ElapsedTimeAsString & ")")
@@ -236,8 +236,8 @@ Public Sub ZeroTotals()
       Me.CheckCompanyObject(True)
 
 
-      If ToBeDisplayed Then UControlByElmName("CompanyNameH", "text", Me.CompanyObject._Name1, instance:=1)
-      If ToBeDisplayed Then UControlByElmName("CompanyNameH", "text", Me.CompanyObject._Name1, instance:=2)
+      If ToBeDisplayed Then UControlByElmName("CompanyNameH", "text", Me.CompanyObject._Name1, 1)
+      If ToBeDisplayed Then UControlByElmName("CompanyNameH", "text", Me.CompanyObject._Name1, 2)
       ' The GST account number fills the company's T5018 account number only while that field is
       ' blank. The change is committed at once so the heading below shows it.
       If Me.CompanyObject._AccountNoRZ_T5018.Trim.Length = 0 And Me._AccountNoGST.Trim.Length > 0 Then
@@ -245,7 +245,7 @@ Public Sub ZeroTotals()
          Me.CompanyObject.UpdateRow_Commit()
          Me.CompanyObject.RefreshDisplay()
       End If
-      If ToBeDisplayed Then UControlByElmName("Company.AccountNoRZ_T5018", "text", Me.CompanyObject._AccountNoRZ_T5018, instance:=1)
+      If ToBeDisplayed Then UControlByElmName("Company.AccountNoRZ_T5018", "text", Me.CompanyObject._AccountNoRZ_T5018, 1)
 
 
       If ToBeDisplayed Then

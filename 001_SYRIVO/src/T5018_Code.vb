@@ -129,7 +129,7 @@ Public Class T5018_Code
         ' date. Example: 31 December gives dy 31, mo 12 and a four-digit yr.
         If (IsDate(summaryRow.Item("periodendDate")) AndAlso summaryRow.Item("PeriodEndDate") <> #1/1/1900#) Then
             xmlFilingObj.AddLine("", "", "", True, "PRD_END_DT", "", 0, "xxxxx", "")
-            xmlFilingObj.AddLine("M361", "T5018SUM", "periodenddate", True, "dy", "N", 2, Day(summaryRow.Item("periodendDate")), "")
+            xmlFilingObj.AddLine("M361", "T5018SUM", "periodenddate", True, "dy", "N", 2, DateAndTime.Day(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("M362", "T5018SUM", "periodenddate", False, "mo", "N", 2, Month(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("M363", "T5018SUM", "periodenddate", False, "yr", "N", 4, Year(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("", "", "", True, "/PRD_END_DT", "", 0, "xxxxx", "")
@@ -201,7 +201,7 @@ Public Class T5018_Code
 
         If (IsDate(summaryRow.Item("periodendDate")) AndAlso summaryRow.Item("PeriodEndDate") <> #1/1/1900#) Then
             xmlFilingObj.AddLine("", "", "", True, "PRD_END_DT", "", 0, "xxxxx", "")
-            xmlFilingObj.AddLine("M361", "T5018SUM", "periodenddate", True, "dy", "N", 2, Day(summaryRow.Item("periodendDate")), "")
+            xmlFilingObj.AddLine("M361", "T5018SUM", "periodenddate", True, "dy", "N", 2, DateAndTime.Day(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("M362", "T5018SUM", "periodenddate", False, "mo", "N", 2, Month(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("M363", "T5018SUM", "periodenddate", False, "yr", "N", 4, Year(summaryRow.Item("periodendDate")), "")
             xmlFilingObj.AddLine("", "", "", True, "/PRD_END_DT", "", 0, "xxxxx", "")

@@ -958,7 +958,7 @@ Public Class T5Slip
     myDebugLine("UpDepend", "Enter UpdateDependentData " & MyBase.TableName & CStr(" " & IIf(MyBase.ToBeDisplayed, "Visible", "Hidden")))
 
     Select Case declass.GetType.ToString.ToUpper
-      Case ("BT.R3SLIP").ToUpper
+      Case ("SYRIVO.R3SLIP").ToUpper
 
         ' Re-entrancy guard: the R3 side calls back into this method when the T5 is updated, so a
         ' second entry on either object leaves at once. These two exits come before the increment,

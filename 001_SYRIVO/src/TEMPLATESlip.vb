@@ -1,4 +1,4 @@
-Imports Common.Lists
+Imports SYRIVO.Lists
 Imports Common.Strings
 Imports Common.Dates
 Imports Common.Validation

@@ -1,4 +1,4 @@
-Imports BT.DT
+Imports SYRIVO.DT
 Imports BB
 Imports BB.PL
 Imports Common

@@ -5,7 +5,7 @@ Imports Common
 ''' tagged with its property name, in a list the caller supplies.
 ''' </summary>
 Public Class TFSA_Slip_Fields
-Inherits Common.Crud
+Inherits Crud
 
     Private m_CompanyNumber As String
     Private m_TFSA_ID As Integer

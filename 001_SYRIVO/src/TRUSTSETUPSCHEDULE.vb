@@ -380,11 +380,11 @@ Public Class TRUSTSETUPSCHEDULE
     ''' Always returns True. The return schedule pushes its data into T through UpdateDependentData.
     ''' </summary>
     Public Shared Function GetTrustSetupT3(R As T3RETSchedule, T As TRUSTSETUPSCHEDULE) As Boolean
-        R.UpdateDependentData(T)
+        R.UpdateDependentData(T, Globals3.ActionType.Update)
         Return True
     End Function
     Public Shared Function GetTrustSetupR16(R As R16RETSCHEDULE, T As TRUSTSETUPSCHEDULE) As Boolean
-        R.UpdateDependentData(T)
+        R.UpdateDependentData(T, Globals3.ActionType.Update)
         Return True
     End Function
 
@@ -726,7 +726,7 @@ Public Class TRUSTSETUPSCHEDULE
 
         ' Only changes from the company record are handled. Any other sender type skips the
         ' copying but still triggers the recalculation and save below.
-        If dec = "BT.COMPANY".ToUpper Then
+        If dec = "SYRIVO.COMPANY".ToUpper Then
             Dim P = CType(declass, SYRIVO.Company)
             ' Fields the user has overridden are left alone. All others follow the company record,
             ' and PerformChangeInUDD records whether anything changed.

@@ -6,7 +6,7 @@ Imports Common.RemoteClass
 Imports Common.ProgrammersModeVariables
 Imports DT
 Imports SYRIVO
-Imports BT.BTObjects
+Imports SYRIVO.BTObjects
 Imports System.IO
 Imports PT_Common
 Imports DT.AccessDatabaseSetup
@@ -55,7 +55,7 @@ Public Class ConfigureDb
 
         Try
             'close all open forms
-            MDIParent.CloseAllForms("B", Me)
+            My.Forms.MDIParent.CloseAllForms("B", Me)
 
             'free all file locks
             FileLocking.UnLockFile()
@@ -69,8 +69,8 @@ Public Class ConfigureDb
             DataAccessInterface.CloseSpareConnection()
 
             ' The company list is cleared here, and the caller must reload it on every path.
-            MDIParent.CompanyList.Items.Clear()
-            MDIParent.SetupMenus("")
+            My.Forms.MDIParent.CompanyList.Items.Clear()
+            My.Forms.MDIParent.SetupMenus("")
 
             Dim bd As New BackupDialog
             bd.FileToBackup = RestoreDatabaseName
@@ -199,7 +199,7 @@ Public Class ConfigureDb
         Company.UnlockCurrentCompany(CurrentCompanyNumber)
 
         'close all open forms
-        MDIParent.CloseAllForms("B", Me)
+        My.Forms.MDIParent.CloseAllForms("B", Me)
 
         DataAccessInterface.CloseAllConnections(False)
         DataAccessInterface.DisposeTaxslipConnection()
@@ -227,16 +227,16 @@ Public Class ConfigureDb
             ' Noerror continues without a message. Any status not listed also continues, showing
             ' "Compact complete". Only the two error statuses stop the repair.
             Select Case iStatus
-                Case CompactDatabaseStatus.Noerror
+                Case CompactDatabaseStatus.noerror
 
-                Case CompactDatabaseStatus.CannotLockExclusive
+                Case CompactDatabaseStatus.noExclusiveAccess
                     RepairStatus = RStatus.CannotLockExclusive
                     MsgBox(EF("The repair cannot be started because some other process is using the data file.", "Impossible d'entreprendre la réparation parce que le fichier de données est en cours de traitement.") & vbNewLine & vbNewLine & EF("Database: ", "Base de données : ") & CurrentDataFile, MsgBoxStyle.Information, "")
                     RemoteClass.ShowStatusMessage(EF("Compact error", "Erreur de la compression"))
                     Application.DoEvents()
                     Exit Function
 
-                Case CompactDatabaseStatus.OtherError
+                Case CompactDatabaseStatus.OtherCompactError
                     'prob compacting
                     RepairStatus = RStatus.OtherError
                     RemoteClass.ShowStatusMessage(EF(711, "Compact error", "Erreur de la compression"))
@@ -544,7 +544,7 @@ Public Class ConfigureDb
                 ' BackupDb cleared the company list and closed every connection, so the list is
                 ' reloaded before leaving. No table has been touched at this point.
                 If Not bRetult Then 'backup failed
-                    MDIParent.LoadCompanyList()
+                    My.Forms.MDIParent.LoadCompanyList()
                     Exit Sub
                 End If
             End If
@@ -724,10 +724,10 @@ Public Class ConfigureDb
             DataAccessInterface.CloseAllConnections(False)
 
             'show correct tabs
-            MDIParent.SetupMenus("")
+            My.Forms.MDIParent.SetupMenus("")
 
             'load companylist 
-            MDIParent.LoadCompanyList()
+            My.Forms.MDIParent.LoadCompanyList()
             '##################################################################################
             '##################################################################################
 

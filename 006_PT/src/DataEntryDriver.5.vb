@@ -1,10 +1,10 @@
 #Region "Imports"
 
-Imports PT.BT
-Imports PT.DT
+Imports SYRIVO
+Imports DT
 Imports ControlLibrary
-Imports PT.Common
-Imports PT.Common.CommonSpace
+Imports Common
+Imports Common.CommonSpace
 
 #End Region
 
@@ -14,7 +14,7 @@ Partial Public Class DataEntryDriver
 
 #Region "Timer and events"
 
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmr.Tick
         Dim tmr As Timer = CType(sender, Timer)
         ' Stopped while the pass runs and restarted at the end, so one tick applies the whole
         ' pending action before the next tick can start.

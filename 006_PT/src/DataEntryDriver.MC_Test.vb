@@ -178,6 +178,7 @@ Partial Public Class DataEntryDriver
         Dim iRC As ArrayList
         Dim iRCElement As ControlInfoElement
         TDEC = GetDEClass(sender)
+        DEClass = TDEC
         iRC = TDEC.registeredcontrollist
 
         For Each iRCElement In TDEC.registeredcontrollist

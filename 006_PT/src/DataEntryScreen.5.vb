@@ -281,7 +281,7 @@ Partial Public Class DataEntryScreen
         Try
             ' Only this slip type, matched on its full type name and ignoring case, returns a
             ' field name. All other types get "".
-            If DEClass.GetType.ToString.ToUpper = "BT.T5013Slip".ToUpper Then
+            If DEClass.GetType.ToString.ToUpper = "SYRIVO.T5013Slip".ToUpper Then
 
                 For Each FindCurrentHolder In DEClass.registeredcontrollist
                     If FindCurrentHolder.Control Is VBForm.ActiveControl Then

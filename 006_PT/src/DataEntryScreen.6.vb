@@ -3,7 +3,6 @@ Imports ControlLibrary
 Partial Public Class DataEntryScreen
 
 
-    Public Property PickListPanel As Panel
 
     Public Sub Navigate_ML(sender As Object, e As EventArgs)
         ' move last

@@ -1,4 +1,4 @@
-Imports BT.BTObjects
+Imports SYRIVO.BTObjects
 Imports Common
 Imports Common.LanguageConstants
 Imports Common.RatesConstants

@@ -65,13 +65,13 @@ Public Class ErrorDialog
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
         ' The error log is sent only if the file exists. Quit also returns Abort so the caller can
         ' tell it apart from OK.
-        If System.IO.File.Exists(ErrorLogPathName) Then MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
+        If System.IO.File.Exists(ErrorLogPathName) Then My.Forms.MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
         DialogResult = Windows.Forms.DialogResult.Abort
         Me.Close()
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If System.IO.File.Exists(ErrorLogPathName) Then MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
+        If System.IO.File.Exists(ErrorLogPathName) Then My.Forms.MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
         Me.Close()
     End Sub
 
@@ -87,7 +87,7 @@ Public Class ErrorDialog
     End Sub
 
     Private Sub btnSendErrorReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendErrorReport.Click
-        MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
+        My.Forms.MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
         ' The button stays enabled only while the log file still exists after sending.
         btnSendErrorReport.Enabled = System.IO.File.Exists(ErrorLogPathName)
     End Sub

@@ -81,7 +81,7 @@ Public Class ErrorDialogQuit
         Try
             If System.IO.File.Exists(ErrorLogPathName) Then
                 lblMessage.Text = EF(975, "Processing Error Log ...", "Traitement du journal des erreurs...")
-                MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
+                My.Forms.MDIParent.HelpMenuSendErrorLog_Click(Nothing, Nothing)
             End If
         Catch ex As Exception
         End Try

@@ -1,5 +1,5 @@
 Imports SYRIVO
-Imports BT.BTObjects
+Imports SYRIVO.BTObjects
 Imports DT
 Imports Common
 Imports Common.Globals
@@ -477,7 +477,7 @@ Public Class GlobalChangeOther
         ' when its table actually changed.
         If NeedRL1Delete Then
             Dim myDeRL1 As R1Slip = Nothing
-            For Each DE As DataEntryDriver.DataEntryScreenInformation In MDIParent.DataEntryScreens.DECollection
+            For Each DE As DataEntryDriver.DataEntryScreenInformation In My.Forms.MDIParent.DataEntryScreens.DECollection
                 If DE.TaxSlipClass.tablename = "R1" Then
                     myDeRL1 = DE.TaxSlipClass
                     Exit For
@@ -487,10 +487,10 @@ Public Class GlobalChangeOther
             If Not myDeRL1 Is Nothing Then
                 If myDeRL1.ToBeDisplayed = True Then
                     Dim frm As Form = DirectCast(myDeRL1.VBForm, Form)
-                    MDIParent.CloseAllForms("1", frm)
+                    My.Forms.MDIParent.CloseAllForms("1", frm)
 
                 Else
-                    MDIParent.CloseAllForms("H", Nothing)
+                    My.Forms.MDIParent.CloseAllForms("H", Nothing)
 
                 End If
             End If

@@ -1,7 +1,7 @@
 Imports Common
 Imports Common.Constants
 Imports Common.Language
-Imports BT.TaxYearMethods
+Imports SYRIVO.TaxYearMethods
 Imports DT.DataTables
 Imports DT.DataEntryFormTables
 

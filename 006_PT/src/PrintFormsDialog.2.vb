@@ -25,8 +25,8 @@ Partial Public Class PrintFormsDialog
 
     Private Sub ConfigureControls()
 
-        lblSlipTag.Visible = IsEnterprise()
-        txtSlipTag.Visible = IsEnterprise()
+        lblSlipTag.Visible = IsEnterprise
+        txtSlipTag.Visible = IsEnterprise
 
         If IsDeveloper() Then
             chkPrintFieldNames.Visible = True
@@ -227,7 +227,7 @@ Partial Public Class PrintFormsDialog
                 AllowRecipients = False
             End If
         End If
-        If IsEnterprise() And AllowRecipients And Not MainTable = "T5013TEMP" Then
+        If IsEnterprise And AllowRecipients And Not MainTable = "T5013TEMP" Then
             chkSeparateRecipientPdfs.Visible = True
             chkSeparateRecipientPdfs.Enabled = True
             btnRecipientPdfOptions.Visible = True

@@ -344,8 +344,8 @@ Partial Public Class PrintFormsDialog
                     NewSlipItem.Slip_ID = IfNull(dr(MainTable & "_ID"), "")
                     NewSlipItem.IsActive = CBool(dr("IsActive"))
                     NewSlipItem.SlipStatus = CStr(dr("SlipStatus"))
-                    NewSlipItem.NoEmailConsent = Not dr("OkToEmailSlip")
-                    NewSlipItem.SlipTag = CStr(dr("SlipTag"))
+                    NewSlipItem.NoEmailConsent = Not CBool(ReaderValue(dr, "OkToEmailSlip", True))
+                    NewSlipItem.SlipTag = CStr(ReaderValue(dr, "SlipTag", ""))
                     ctlAllSlips.Items.Add(NewSlipItem)
                 End While
                 DTMain.CloseDR_(dr)

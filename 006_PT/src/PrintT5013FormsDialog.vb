@@ -1,4 +1,4 @@
-Imports BT.BTObjects
+Imports SYRIVO.BTObjects
 Imports Common
 Imports Common.Globals
 Imports Common.Globals2
@@ -625,7 +625,7 @@ Public Class PrintT5013FormsDialog
                     'For those, the Slip Order may remain blank, which
                     'is what we want.
 
-                    SYRIVO.BTObjects.PopulatePrintTables(FormToPrint.MainTable, CompanyNumber, chkPrintNil.Checked, "", Nothing, "TRUE")
+                    SYRIVO.BTObjects.PopulatePrintTables(FormToPrint.MainTable, CompanyNumber, chkPrintNil.Checked, "", Nothing)
 
                     ' This relies on MyPrintForms.FormName having been set for this form above. If
                     ' the French template is absent, the English one is used without notice.

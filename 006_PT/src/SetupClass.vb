@@ -3,6 +3,16 @@ Imports Common.RatesConstants
 
 Public Class SetupClass
 
+    ''' <summary>
+    ''' Settings of this build that only the start sets: the application family, whether the trust
+    ''' schedules are offered, the production stage and the registry key of the recent-file list.
+    ''' </summary>
+    Public Shared ThisApplication As String
+    Public Shared T3SchedulesAvailable As Boolean
+    Public Shared IsInitialProduction12 As Boolean
+    Public Shared IsFinalProduction As Boolean
+    Public Shared MRUListKey As String
+
     ' ************************************************************
     Public Shared Sub SetupApp()
         ' Years and suffixes move together: ThisYear 2014 pairs with T14N and LastYear 2013 with

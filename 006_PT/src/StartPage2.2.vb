@@ -1,5 +1,5 @@
 Imports Nini.Config
-Imports BT.UsageInformation
+Imports SYRIVO.UsageInformation
 Imports ControlLibrary.Check
 Imports Common.Language
 Imports Common.Constants
@@ -23,12 +23,12 @@ Partial Public Class StartPage2
         CollectUsageInfo(System.Reflection.MethodBase.GetCurrentMethod())
         ' The menu handler is called directly with Nothing for sender and e, so it must not rely
         ' on either.
-        MDIParent.ToolsMenuImportFromExcel_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuImportFromExcel_Click(Nothing, Nothing)
     End Sub
 
     Private Sub LinkLabelCSVImport_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelCSVImport.LinkClicked
         CollectUsageInfo(System.Reflection.MethodBase.GetCurrentMethod())
-        MDIParent.ToolsMenuImportFromCSV_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuImportFromCSV_Click(Nothing, Nothing)
     End Sub
 
     Private Sub LinkLabelXMLDescription_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelXMLDescription.LinkClicked
@@ -60,7 +60,7 @@ Partial Public Class StartPage2
     Private Sub LinkLabelVideos_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabelVideos.LinkClicked
 #Enable Warning IDE0060 ' Remove unused parameter
         CollectUsageInfo(System.Reflection.MethodBase.GetCurrentMethod())
-        MDIParent.HelpMenuVideos_Click(Nothing, Nothing)
+        My.Forms.MDIParent.HelpMenuVideos_Click(Nothing, Nothing)
     End Sub
 
 
@@ -145,7 +145,7 @@ Partial Public Class StartPage2
         ' the MRU loader below makes it visible again.
         InitializeMRUList()
 
-        MDIParent.MruFilesList.LoadMRUListOnStartPage2(Me)
+        My.Forms.MDIParent.MruFilesList.LoadMRUListOnStartPage2(Me)
 
         ' An empty CurrentDataFile selects the off state.
         If CurrentDataFile = "" Then
@@ -166,7 +166,7 @@ Partial Public Class StartPage2
 #Enable Warning IDE0060 ' Remove unused parameter
         ' Keeps the check mark on the View menu's Start Page item in step once this page is
         ' closed.
-        MDIParent.ViewMenuStartPage.Checked = False
+        My.Forms.MDIParent.ViewMenuStartPage.Checked = False
     End Sub
 
 

@@ -35,6 +35,14 @@ Partial Public Class StartPage2
     Friend WithEvents LinkLabelDiagnostics As System.Windows.Forms.LinkLabel
     Friend WithEvents lblSpacer4 As System.Windows.Forms.Label
 
+    Private components As System.ComponentModel.IContainer
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler Me.Load, AddressOf StartPage_Load
+        AddHandler Me.FormClosed, AddressOf StartPage_FormClosed
+    End Sub
+
     Public Event CloseMe As CloseMeEventHandler
     ''' <summary>
     ''' Has the EventHandler signature so it can be attached to a standard event, and passes Me so
@@ -182,7 +190,7 @@ Partial Public Class StartPage2
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
         ' The MDI parent's menu handlers are called with Nothing for sender and e, so they must
         ' not depend on either argument.
-        MDIParent.HelpMenuUserGuide_Click(Nothing, Nothing)
+        My.Forms.MDIParent.HelpMenuUserGuide_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelCommonIssues_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
@@ -190,12 +198,12 @@ Partial Public Class StartPage2
     End Sub
     Private Sub LinkLabelContactInfo_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelTechSupport.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.HelpMenuTechnicalSupportOptions_Click(Nothing, Nothing)
+        My.Forms.MDIParent.HelpMenuTechnicalSupportOptions_Click(Nothing, Nothing)
     End Sub
 
     Private Sub LinkLabelDiagnostics_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelDiagnostics.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.HelpMenuDiagnostics_Click(Nothing, Nothing)
+        My.Forms.MDIParent.HelpMenuDiagnostics_Click(Nothing, Nothing)
     End Sub
 
     Private Sub LinkLabelQuickStart_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
@@ -221,7 +229,7 @@ Partial Public Class StartPage2
         ' Links stay disabled while the new-database command runs, so a second click can't start
         ' another. They come back only after the page state is refreshed.
         FileLinkSetOff()
-        MDIParent.FileMenuNew_Click(Nothing, Nothing)
+        My.Forms.MDIParent.FileMenuNew_Click(Nothing, Nothing)
         ' Re-runs the page's activation logic so the links reflect the database just created
         ' before the file links are turned back on.
         StartPage_Activated(Nothing, Nothing)
@@ -232,14 +240,14 @@ Partial Public Class StartPage2
 #Region "company links"
     Private Sub LinkLabelAddCompany_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelAddCompany.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.CompanyMenuNewCompany_Click(Nothing, Nothing)
+        My.Forms.MDIParent.CompanyMenuNewCompany_Click(Nothing, Nothing)
     End Sub
 #End Region
 
 #Region "setup links"
     Private Sub LinkLabelUserSettings_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelUserSettings.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.SetupMenuUserSettings_Click(Nothing, Nothing)
+        My.Forms.MDIParent.SetupMenuUserSettings_Click(Nothing, Nothing)
     End Sub
 #End Region
 
@@ -290,15 +298,15 @@ Partial Public Class StartPage2
     ''' </summary>
     Private Sub LinkLabelConfigureDb_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelConfigureDb2.LinkClicked, LinkLabelConfigureDb.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.FileMenuConfigureDatabase_Click(Nothing, Nothing)
+        My.Forms.MDIParent.FileMenuConfigureDatabase_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelConvertDatabase_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelConvertDatabase.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.FileMenuConvertLastYearsData_Click(Nothing, Nothing)
+        My.Forms.MDIParent.FileMenuConvertLastYearsData_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelConvertMultipleDatabases_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelConvertMultipleDatabases.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.ToolsMenuConvertLastYearsData_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuConvertLastYearsData_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelCurrentDatabase_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelCurrentDatabase.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
@@ -308,7 +316,7 @@ Partial Public Class StartPage2
     End Sub
     Private Sub LinkLabelFindDatabases_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelFindDatabases.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.ToolsMenuFindDatabase_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuFindDatabase_Click(Nothing, Nothing)
     End Sub
 
 #End Region
@@ -316,15 +324,15 @@ Partial Public Class StartPage2
 #Region "import data links"
     Private Sub LinkLabelOpenExcelTemplate_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelOpenExcelTemplate.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.ToolsMenuImportTemplate_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuImportTemplate_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelXMLImportCRA_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelXMLImportCRA.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.ToolsMenuImportXmlCRA_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuImportXmlCRA_Click(Nothing, Nothing)
     End Sub
     Private Sub LinkLabelXMLImportMRQ_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelXMLImportMRQ.LinkClicked
         UsageInformation.CollectUsageInfo(Reflection.MethodInfo.GetCurrentMethod)
-        MDIParent.ToolsMenuImportXmlMRQ_Click(Nothing, Nothing)
+        My.Forms.MDIParent.ToolsMenuImportXmlMRQ_Click(Nothing, Nothing)
     End Sub
 #End Region
 

@@ -147,8 +147,8 @@ Public Class T1055Grid
                 dgv.CurrentRow.Cells(Type_Col_LineNumber).Value.ToString & ")"
 
             DT.DataAccessInterface.CreateTaxslipConnectionP("")
-            DataAccessInterface.DTMainP().ExecuteSQL(sqlstmt, False)
-            DT.DataAccessInterface.DTMainP().CloseConnection()
+            DataAccessInterface.DTMainP.ExecuteSQL(sqlstmt, False)
+            DT.DataAccessInterface.DTMainP.CloseConnection()
 
             AddingLineToDGV = False
         End If
@@ -236,7 +236,7 @@ Public Class T1055Grid
             Next
             SQLstmt = "Select " & ColList & " from T3S1GB where companynumber='" & Replace(CompanyNumber, "'", "''") & "' and SectionCode ='" & Replace(section, "'", "''") & "' order by linenumber"
             DT.DataAccessInterface.CreateTaxslipConnectionP("")
-            DataAccessInterface.DTMainP().CreateDataSet(ds, "T3S1GB", SQLstmt, ConnectionAction.None)
+            DataAccessInterface.DTMainP.CreateDataSet(ds, "T3S1GB", SQLstmt, ConnectionAction.None)
             tbl = ds.Tables(0)
             ' Any error is swallowed and the grid stays unbound.
             dgv.DataSource = tbl
@@ -406,8 +406,8 @@ Public Class T1055Grid
                 "' and linenumber = " & dgv.CurrentRow.Cells(Type_Col_LineNumber).Value.ToString
 
         DT.DataAccessInterface.CreateTaxslipConnectionP("")
-        DataAccessInterface.DTMainP().ExecuteSQL(sqlstmt, False)
-        DT.DataAccessInterface.DTMainP().CloseConnection()
+        DataAccessInterface.DTMainP.ExecuteSQL(sqlstmt, False)
+        DT.DataAccessInterface.DTMainP.CloseConnection()
     End Sub
 
     ''' <summary>
@@ -434,8 +434,8 @@ Public Class T1055Grid
                 "' and linenumber = " & dgv.CurrentRow.Cells(Type_Col_LineNumber).Value.ToString
 
         DT.DataAccessInterface.CreateTaxslipConnectionP("")
-        DataAccessInterface.DTMainP().ExecuteSQL(sqlstmt, False)
-        DT.DataAccessInterface.DTMainP().CloseConnection()
+        DataAccessInterface.DTMainP.ExecuteSQL(sqlstmt, False)
+        DT.DataAccessInterface.DTMainP.CloseConnection()
         dgv.Rows.RemoveAt(dgv.CurrentCell.RowIndex)
         ResizeGridHeight(dgv)
         dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)

@@ -332,7 +332,7 @@ Public Class T3S1GridB
         Dim dgv As DataGridView = sender
         Dim intColumn As Integer = e.ColumnIndex
 
-        RemoteClass.ShowMessageBox(Common.LanguageConstants.TextInvalidEntry, "")
+        RemoteClass.ShowMessageBox(LanguageConstants.TextInvalidEntry, "")
         ' Cancelling keeps the grid from taking the value it could not parse.
         e.Cancel = True
 
@@ -441,7 +441,7 @@ Public Class T3S1GridB
 
         ' If the user declines, the row stays in both the grid and the database. If confirmed, the
         ' database row is deleted before the grid removes it.
-        If Not Confirm(String.Format(Common.LanguageConstants.TextDeleteCurrentRowFromSection, sectionnaam), Common.LanguageConstants.TextDeleteCurrentRow) Then
+        If Not Confirm(String.Format(LanguageConstants.TextDeleteCurrentRowFromSection, sectionnaam), LanguageConstants.TextDeleteCurrentRow) Then
             e.Cancel = True
             Exit Sub
         End If
@@ -458,7 +458,7 @@ Public Class T3S1GridB
         ' The new-row placeholder has no database row.
         If (dgv.CurrentRow.Index = dgv.NewRowIndex) Then Exit Sub
         Dim sectionnaam As String = dgv.Tag
-        If Not Confirm(String.Format(Common.LanguageConstants.TextDeleteCurrentRowFromSection, sectionnaam), Common.LanguageConstants.TextDeleteCurrentRow) Then
+        If Not Confirm(String.Format(LanguageConstants.TextDeleteCurrentRowFromSection, sectionnaam), LanguageConstants.TextDeleteCurrentRow) Then
             Exit Sub
         End If
 

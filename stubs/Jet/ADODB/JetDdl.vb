@@ -442,19 +442,22 @@ Namespace OleDb
         Private Function IndexList(ByVal conn As OleDbConnection) As List(Of Object())
             Dim names As Dictionary(Of String, String) = TableNames(conn)
             Dim list As New List(Of Object())
-            For Each row As DataRow In Rows(conn, "SELECT name, tbl_name, sql FROM sqlite_master WHERE type='index' AND instr(name,'~')>0").Rows
+            Dim last As String = Nothing
+            Dim cols As List(Of String) = Nothing
+            For Each row As DataRow In Rows(conn, "SELECT m.name AS ix, m.tbl_name, m.sql, i.name AS col FROM sqlite_master m, pragma_index_info(m.name) i WHERE m.type='index' AND instr(m.name,'~')>0 ORDER BY m.name, i.seqno").Rows
                 Dim full As String = CStr(row(0))
                 Dim table As String = Nothing
                 If Not names.TryGetValue(CStr(row(1)), table) Then Continue For
-                Dim rest As String = full.Substring(full.IndexOf("~"c) + 1)
-                Dim pk As Boolean = rest.EndsWith("~pk", StringComparison.Ordinal)
-                If pk Then rest = rest.Substring(0, rest.Length - 3)
-                Dim unique As Boolean = pk OrElse Convert.ToString(row(2)).StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase)
-                Dim cols As New List(Of String)
-                For Each c As DataRow In Rows(conn, "PRAGMA index_info(" & Bracket(full) & ")").Rows
-                    cols.Add(CStr(c("name")))
-                Next
-                list.Add({table, rest, pk, unique, cols})
+                If full <> last Then
+                    last = full
+                    Dim rest As String = full.Substring(full.IndexOf("~"c) + 1)
+                    Dim pk As Boolean = rest.EndsWith("~pk", StringComparison.Ordinal)
+                    If pk Then rest = rest.Substring(0, rest.Length - 3)
+                    Dim unique As Boolean = pk OrElse Convert.ToString(row(2)).StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase)
+                    cols = New List(Of String)
+                    list.Add({table, rest, pk, unique, cols})
+                End If
+                cols.Add(CStr(row(3)))
             Next
             Return list.OrderBy(Function(x) CStr(x(0)), StringComparer.OrdinalIgnoreCase).ThenBy(Function(x) CStr(x(1)), StringComparer.Ordinal).ToList
         End Function

@@ -231,8 +231,8 @@ Namespace OleDb
                                     Continue While
                                 End If
                             End If
-                        ElseIf isCall AndAlso JetFunction.Names.Contains(t.Text.ToLowerInvariant) Then
-                            sb.Append("jet_" & t.Text.ToLowerInvariant)
+                        ElseIf isCall AndAlso JetFunction.Names.Contains(t.Text.ToLowerInvariant.TrimEnd("$"c)) Then
+                            sb.Append("jet_" & t.Text.ToLowerInvariant.TrimEnd("$"c))
                         Else
                             sb.Append(t.Text)
                         End If
@@ -292,6 +292,11 @@ Namespace OleDb
                         Return JetDdl.AlterTable(conn, s)
                     Case "SELECT"
                         If FindTop(toks, "INTO") > 0 Then Return SelectInto(conn, txn, toks, values)
+                    Case "DELETE"
+                        ' Jet's "Delete * From T" and "Delete T.* From T": SQLite names no columns.
+                        Dim fromAt As Integer = FindTop(toks, "FROM")
+                        Dim deleteAt As Integer = toks.IndexOf(s(0))
+                        If fromAt > deleteAt + 1 Then toks.RemoveRange(deleteAt + 1, fromAt - deleteAt - 1) : toks.Insert(deleteAt + 1, New Tok(TokKind.Space, " "))
                     Case "UPDATE"
                         Dim j As Integer = FindTop(toks, "JOIN")
                         If j > 0 AndAlso j < FindTop(toks, "SET") Then Return UpdateJoin(conn, txn, toks, values)

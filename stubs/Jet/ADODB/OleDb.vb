@@ -27,7 +27,6 @@ Namespace OleDb
 
     Public NotInheritable Class OleDbConnection
         Inherits DbConnection
-        Implements ICloneable
 
         Private m_ConnectionString As String = ""
         Private m_State As ConnectionState = ConnectionState.Closed
@@ -97,12 +96,6 @@ Namespace OleDb
             End Get
         End Property
 
-        Public ReadOnly Property Provider As String
-            Get
-                Return GetKey("Provider")
-            End Get
-        End Property
-
         Public Overrides ReadOnly Property Database As String
             Get
                 Return ""
@@ -123,11 +116,18 @@ Namespace OleDb
 
         Public Overrides Sub Open()
             If m_State = ConnectionState.Open Then Throw New InvalidOperationException("The connection is already open.")
+            If JetText.IsFileDriver(Me) Then
+                Db = JetText.Open(Me)
+                m_State = ConnectionState.Open
+                Return
+            End If
             Dim file As String = LocalPath(DataSource)
             If file = "" OrElse Not IO.File.Exists(file) Then
                 Throw New OleDbException("Could not find file '" & DataSource & "'.")
             End If
-            Dim cn As New SqliteConnection("Data Source=" & file & ";Version=3")
+            ' As with Jet, a reader open on one connection does not hold up a write on another
+            ' (write-ahead log); each commit goes on into the file itself.
+            Dim cn As New SqliteConnection("Data Source=" & file & ";Version=3;Journal Mode=Wal")
             Try
                 cn.Open()
                 Using cmd As New SqliteCommand("PRAGMA busy_timeout=10000; SELECT count(*) FROM sqlite_master", cn)
@@ -137,14 +137,9 @@ Namespace OleDb
                 cn.Dispose()
                 Throw New OleDbException("Unrecognized database format '" & DataSource & "'.")
             End Try
-            Try
-                ' As with Jet, a reader open on one connection does not hold up a write on another;
-                ' each commit goes on into the file itself.
-                Using cmd As New SqliteCommand("PRAGMA journal_mode=WAL; PRAGMA wal_autocheckpoint=1", cn)
-                    cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As SqliteException
-            End Try
+            Using cmd As New SqliteCommand("PRAGMA wal_autocheckpoint=1", cn)
+                cmd.ExecuteNonQuery()
+            End Using
             Db = cn
             m_State = ConnectionState.Open
             OnStateChange(New StateChangeEventArgs(ConnectionState.Closed, ConnectionState.Open))
@@ -184,10 +179,6 @@ Namespace OleDb
             Return New OleDbCommand("", Me)
         End Function
 
-        Public Shadows Function CreateCommand() As OleDbCommand
-            Return New OleDbCommand("", Me)
-        End Function
-
         Friend Sub EnsureOpen()
             If m_State <> ConnectionState.Open Then Throw New InvalidOperationException("The connection is not open.")
         End Sub
@@ -216,9 +207,6 @@ Namespace OleDb
             End Select
         End Function
 
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Return New OleDbConnection(m_ConnectionString)
-        End Function
     End Class
 
     Public NotInheritable Class OleDbTransaction
@@ -260,7 +248,6 @@ Namespace OleDb
 
     Public NotInheritable Class OleDbParameter
         Inherits DbParameter
-        Implements ICloneable
 
         Private m_Name As String = ""
         Private m_Value As Object
@@ -339,15 +326,6 @@ Namespace OleDb
             End Set
         End Property
 
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Dim p As New OleDbParameter(m_Name, m_Value)
-            p.m_DbType = m_DbType
-            p.m_Direction = m_Direction
-            p.m_SourceColumn = m_SourceColumn
-            p.m_SourceVersion = m_SourceVersion
-            p.Size = Size
-            Return p
-        End Function
     End Class
 
     Public NotInheritable Class OleDbParameterCollection
@@ -459,7 +437,6 @@ Namespace OleDb
 
     Public NotInheritable Class OleDbCommand
         Inherits DbCommand
-        Implements ICloneable
 
         Private m_Text As String = ""
         Private m_Conn As OleDbConnection
@@ -556,10 +533,6 @@ Namespace OleDb
             Return New OleDbParameter()
         End Function
 
-        Public Shadows Function CreateParameter() As OleDbParameter
-            Return New OleDbParameter()
-        End Function
-
         Private Function Values() As List(Of Object)
             Dim list As New List(Of Object)
             For Each p As OleDbParameter In m_Params
@@ -598,13 +571,6 @@ Namespace OleDb
             Return ExecuteReader(behavior)
         End Function
 
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Dim c As New OleDbCommand(m_Text, m_Conn, m_Txn)
-            For Each p As OleDbParameter In m_Params
-                c.Parameters.Add(CType(p.Clone(), OleDbParameter))
-            Next
-            Return c
-        End Function
     End Class
 
     ''' <summary>Reads SQLite rows and gives each value the CLR type that Jet gives its column.</summary>
@@ -858,24 +824,6 @@ Namespace OleDb
             End Set
         End Property
 
-        Public Shadows Property UpdateCommand As OleDbCommand
-            Get
-                Return CType(MyBase.UpdateCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand As OleDbCommand
-            Get
-                Return CType(MyBase.DeleteCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
-
         Protected Overrides Function CreateRowUpdatedEvent(ByVal dataRow As DataRow, ByVal command As IDbCommand, ByVal statementType As StatementType, ByVal tableMapping As DataTableMapping) As RowUpdatedEventArgs
             Return New OleDbRowUpdatedEventArgs(dataRow, command, statementType, tableMapping)
         End Function
@@ -914,14 +862,6 @@ Namespace OleDb
 
         Public Shadows Function GetInsertCommand() As OleDbCommand
             Return CType(MyBase.GetInsertCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetUpdateCommand() As OleDbCommand
-            Return CType(MyBase.GetUpdateCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetDeleteCommand() As OleDbCommand
-            Return CType(MyBase.GetDeleteCommand(), OleDbCommand)
         End Function
 
         Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal datarow As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)

@@ -1,0 +1,774 @@
+Imports System.IO
+Imports Common
+Imports Common.Globals
+Imports Common.Globals2
+Imports DT
+Imports SYRIVO
+Imports WeifenLuo.WinFormsUI.Docking
+
+''' <summary>
+''' The main window: menus, toolbar and the dock panel that holds the start page, the company list
+''' and every form. Documents are MDI children of this form (DocumentStyle SystemMdi), the company
+''' list is docked at the left. It answers the shared RemoteClass requests for the other parts.
+''' </summary>
+Public Class MDIParent
+
+    ''' <summary>
+    ''' One entry for a company, as the company list and the pick list show it.
+    ''' </summary>
+    Public Class CompanyDefinition
+        Public CompanyName As String
+        Public CompanyNumber As String
+        Public CompanyTag As String
+
+        Public Sub New(ByVal name As Object, ByVal number As Object, ByVal tag As Object)
+            CompanyName = CStr(IfNull(name, ""))
+            CompanyNumber = CStr(IfNull(number, ""))
+            CompanyTag = CStr(IfNull(tag, ""))
+        End Sub
+
+        Public Overrides Function ToString() As String
+            Return CompanyName
+        End Function
+    End Class
+
+    Public DataEntryScreens As New DataEntryDriver
+    Public WithEvents MruFilesList As MruList
+    Private WithEvents StartPage As StartPage2
+    Private WithEvents CompanyPicker As CompanyPickList
+    Private WithEvents ConfigureDbForm As ConfigureDb
+    Private LoadingCompanyList As Boolean
+
+#Region "Start"
+    Private Sub MDIParent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        DataEntryScreensPointer = DataEntryScreens
+        AddHandler RemoteClass.ShowMessageBoxEventHandler, AddressOf RemoteShowMessageBox
+        AddHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf RemoteShowErrorMessage
+        AddHandler RemoteClass.ShowStatusMessageEventHandler, AddressOf RemoteShowStatusMessage
+        AddHandler RemoteClass.ShowPositionMessageEventHandler, AddressOf RemoteShowPositionMessage
+        AddHandler RemoteClass.ShowConfirmBoxEventHandler, AddressOf RemoteShowConfirmBox
+        AddHandler RemoteClass.ShowFolderDialogEventHandler, AddressOf Dialogs.SelectFolderSub
+        AddHandler RemoteClass.OpenFormRequestEventHandler, AddressOf RemoteOpenFormRequest
+        AddHandler RemoteClass.SpecialFunctionEventHandler, AddressOf RemoteSpecialFunction
+
+        If UILanguage = "F" Then RatesConstants.SetTextToFrench() Else RatesConstants.SetTextToEnglish()
+        Me.Text = InformalAppName & " " & RatesConstants.ThisYear
+        ReadT4NetPaths()
+        SetWritableT4NetPaths()
+        UserName = Environment.UserName
+        ' The edition comes from the stored authorization code; without one the program is the Demo.
+        IsValidAuth(GetAuthCode())
+        OpenUserSettings()
+
+        MruFilesList = New MruList(ApplicationNameThisYear, FileMenu, 5)
+        DeveloperMenu.Visible = IsDeveloper()
+        LoadToolBarIcons()
+        LoadFormsMenu()
+    End Sub
+
+    ''' <summary>
+    ''' The tabs are laid out once the window has its size: the start page, the company list and
+    ''' the data file.
+    ''' </summary>
+    Private Sub MDIParent_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ShowStartPage()
+        ShowCompanyPickList()
+
+        ' A data file named on the command line, else the one in use when the program last closed.
+        Dim fileToOpen As String = GetUserIniSetting("Settings", "CurrentDataFile")
+        If My.Application.CommandLineArgs.Count > 0 Then fileToOpen = My.Application.CommandLineArgs(0)
+        If fileToOpen > "" AndAlso File.Exists(fileToOpen) Then
+            OpenDataFile(fileToOpen)
+        Else
+            CurrentDataFile = ""
+            SetupMenus("")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens UserSettings.mdb in the user settings folder, making it and this user's row when
+    ''' missing, and loads the row into objUser.
+    ''' </summary>
+    Private Sub OpenUserSettings()
+        Dim fileName As String = UserSettingsDir & UserSettingsDB
+        If Not File.Exists(fileName) Then
+            AccessDatabaseSetup.CreateNewAccessDB(fileName)
+            Dim setup As New AccessDatabaseSetup
+            setup.Setup(fileName)
+            setup.TableSetup("USERSETTINGS", 1, 1)
+            setup.Dispose()
+        End If
+        Dim user As New UserSettings(True)
+        user.UserName = UserName
+        user.RefreshMasterDataSet()
+        If user.RecordCount = 0 Then
+            user.InitFieldsDef()
+            user.NewSlipDirect(DataAccessInterface.DTUser)
+        End If
+        DataAccessInterface.CloseUserSettingsConnection()
+        BTObjects.RefreshUserClass()
+    End Sub
+
+    Private Sub MDIParent_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        SaveUserIniSetting("Settings", "CurrentDataFile", CurrentDataFile)
+        SaveUserIniSetting("Settings", "CurrentCompany", CurrentCompanyNumber)
+        Try
+            Company.UnlockCurrentCompany(CurrentCompanyNumber)
+            FileLocking.UnLockFile()
+            DataAccessInterface.CloseAllConnections(False)
+        Catch ex As Exception
+        End Try
+    End Sub
+#End Region
+
+#Region "Dock panel"
+    ''' <summary>
+    ''' Shows a tab: documents become MDI children of this form, other dock states go to the panel.
+    ''' </summary>
+    Public Sub ShowContent(ByVal content As DockContent, Optional ByVal state As DockState = DockState.Document)
+        If state = DockState.Document Then
+            content.MdiParent = Me
+            content.Show()
+            FitDocument(content)
+            content.Activate()
+        Else
+            content.Show(DockPanel, state)
+        End If
+        ArrangeDockPanel()
+    End Sub
+
+    ''' <summary>
+    ''' A document fills the MDI client area, as a tab would.
+    ''' </summary>
+    Private Sub FitDocument(ByVal content As Form)
+        For Each ctl As Control In Me.Controls
+            If TypeOf ctl Is MdiClient Then content.Bounds = ctl.ClientRectangle
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The MDI client sits in the panel's document area above the panel, and the auto-hide strip,
+    ''' which this theme does not draw, below the docked windows it would otherwise cover.
+    ''' </summary>
+    Private Sub ArrangeDockPanel()
+        For Each ctl As Control In Me.Controls
+            If TypeOf ctl Is MdiClient Then
+                ctl.BringToFront()
+                PlaceMdiClient(ctl, EventArgs.Empty)
+                RemoveHandler ctl.LocationChanged, AddressOf PlaceMdiClient
+                AddHandler ctl.LocationChanged, AddressOf PlaceMdiClient
+                RemoveHandler ctl.SizeChanged, AddressOf PlaceMdiClient
+                AddHandler ctl.SizeChanged, AddressOf PlaceMdiClient
+            End If
+        Next
+        For Each ctl As Control In DockPanel.Controls
+            If TypeOf ctl Is AutoHideStripBase Then ctl.SendToBack()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the MDI client on the panel's document area. The library places it through screen
+    ''' coordinates, which Mono can give wrong before the window is mapped.
+    ''' </summary>
+    Private Sub PlaceMdiClient(ByVal sender As Object, ByVal e As EventArgs)
+        Dim area As Rectangle = DockPanel.DocumentWindowBounds
+        area.Offset(DockPanel.Location)
+        If CType(sender, Control).Bounds <> area Then CType(sender, Control).Bounds = area
+    End Sub
+
+    Private Sub MDIParent_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
+        If DockPanel Is Nothing Then Exit Sub
+        ArrangeDockPanel()
+        For Each child As Form In Me.MdiChildren
+            FitDocument(child)
+        Next
+    End Sub
+
+    Private Sub DockPanel_ContentRemoved(ByVal sender As Object, ByVal e As DockContentEventArgs) Handles DockPanel.ContentRemoved
+        ArrangeDockPanel()
+    End Sub
+
+    Private Sub Content_CloseMe(ByVal frm As Form)
+        frm.Close()
+    End Sub
+
+    Private Sub Content_CloseAllButThis(ByVal frm As Form)
+        CloseAllForms("B", frm)
+    End Sub
+
+    ''' <summary>
+    ''' Closes tabs. Mode "A" closes every document, "B" every document but frm, "1" only frm, "H"
+    ''' the data-entry classes that have no screen.
+    ''' </summary>
+    Public Sub CloseAllForms(ByVal mode As String, Optional ByVal frm As Form = Nothing)
+        Select Case mode
+            Case "1"
+                If frm IsNot Nothing Then frm.Close()
+            Case "H"
+                For Each de As DataEntryDriver.DataEntryScreenInformation In New ArrayList(DataEntryScreens.DECollection)
+                    If Not de.TaxSlipClass.ToBeDisplayed AndAlso de.DataEntryVBForm IsNot Nothing Then de.DataEntryVBForm.Close()
+                Next
+            Case Else
+                For Each child As Form In Me.MdiChildren
+                    If child IsNot frm AndAlso Not (mode = "B" AndAlso child Is StartPage) Then child.Close()
+                Next
+        End Select
+        ArrangeDockPanel()
+    End Sub
+#End Region
+
+#Region "Start page and company list"
+    Public Sub ShowStartPage()
+        If StartPage Is Nothing OrElse StartPage.IsDisposed Then
+            StartPage = New StartPage2
+            StartPage.Name = "StartPage2"
+            StartPage.TabText = EF("Start Page", "Page de démarrage")
+            StartPage.Text = StartPage.TabText
+        End If
+        ShowContent(StartPage)
+        StartPage.StartPage_Activated(Nothing, Nothing)
+        ViewMenuStartPage.Checked = True
+    End Sub
+
+    Private Sub StartPage_CloseMe(ByVal frm As Form) Handles StartPage.CloseMe
+        Content_CloseMe(frm)
+    End Sub
+
+    Private Sub StartPage_CloseAllButThis(ByVal frm As Form) Handles StartPage.CloseAllButThis
+        Content_CloseAllButThis(frm)
+    End Sub
+
+    Private Sub StartPage_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles StartPage.Activated
+        StartPage.StartPage_Activated(sender, e)
+    End Sub
+
+    Public Sub ShowCompanyPickList()
+        If CompanyPicker Is Nothing OrElse CompanyPicker.IsDisposed Then
+            CompanyPicker = New CompanyPickList
+            CompanyPicker.SetParent(Me)
+            CompanyPicker.TabText = EF("Companies", "Entreprises")
+            CompanyPicker.Text = CompanyPicker.TabText
+            CompanyPicker.Width = 250
+        End If
+        If CurrentDataFile > "" Then ShowContent(CompanyPicker, DockState.DockLeft)
+    End Sub
+
+    Private Sub CompanyPicker_ForceChangetoCurrentCompanyEvent(ByVal companyNumber As String) Handles CompanyPicker.ForceChangetoCurrentCompanyEvent
+        ChangeCurrentCompany(companyNumber)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the toolbar's company list from the data file (five companies in the Lite edition)
+    ''' and selects the current company.
+    ''' </summary>
+    Public Sub LoadCompanyList()
+        LoadingCompanyList = True
+        Try
+            CompanyList.Items.Clear()
+            If CurrentDataFile = "" Then Exit Sub
+            DataAccessInterface.CreateTaxslipConnection()
+            Dim companies As New DataSet
+            DataAccessInterface.DTMain.CreateDataSet(companies, "Company", "Select " & IIf(IsLite, "Top 5 ", "") & "Name1,CompanyNumber,CompanyTag From Company Order By Name1", Globals.ConnectionAction.None)
+            For Each row As DataRow In companies.Tables(0).Rows
+                Dim comp As New CompanyDefinition(row("Name1"), row("CompanyNumber"), row("CompanyTag"))
+                CompanyList.Items.Add(comp)
+                If comp.CompanyNumber = CurrentCompanyNumber Then CompanyList.SelectedItem = comp
+            Next
+        Finally
+            LoadingCompanyList = False
+        End Try
+        If CompanyPicker IsNot Nothing AndAlso Not CompanyPicker.IsDisposed AndAlso CompanyPicker.Visible Then
+            CompanyPicker.Close()
+            CompanyPicker = Nothing
+            ShowCompanyPickList()
+        End If
+    End Sub
+
+    Private Sub CompanyList_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CompanyList.SelectedIndexChanged
+        If LoadingCompanyList OrElse CompanyList.SelectedItem Is Nothing Then Exit Sub
+        ChangeCurrentCompany(CType(CompanyList.SelectedItem, CompanyDefinition).CompanyNumber)
+    End Sub
+
+    ''' <summary>
+    ''' Makes companyNumber the current company: the old one is unlocked, the new one locked and
+    ''' loaded, and the open forms are closed so they reopen for the new company.
+    ''' </summary>
+    Public Function ChangeCurrentCompany(ByVal companyNumber As String) As Boolean
+        If companyNumber = CurrentCompanyNumber Then Return True
+        If Not Company.LockCurrentCompany(companyNumber, True) Then Return False
+        Company.UnlockCurrentCompany(CurrentCompanyNumber)
+        CloseAllForms("B", StartPage)
+        CurrentCompanyNumber = companyNumber
+        SaveUserIniSetting("Settings", "CurrentCompany", companyNumber)
+        BTObjects.RefreshCurrentCompanyObject()
+        LoadingCompanyList = True
+        For Each comp As CompanyDefinition In CompanyList.Items
+            If comp.CompanyNumber = companyNumber Then CompanyList.SelectedItem = comp
+        Next
+        LoadingCompanyList = False
+        If CompanyPicker IsNot Nothing AndAlso Not CompanyPicker.IsDisposed Then CompanyPicker.SyncMe("S")
+        RemoteShowStatusMessage(EF("Current company: ", "Entreprise courante : ") & CStr(IfNull(CompanyList.Text, "")))
+        SetupMenus("")
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Adds a company named name to the current data file and returns its number.
+    ''' </summary>
+    Public Function AddCompany(ByVal name As String) As String
+        DataAccessInterface.CreateTaxslipConnection()
+        Dim comp As New Company(True, False)
+        comp.BeforeAdd()
+        comp._Name1 = name
+        comp.NewSlipDirect(DataAccessInterface.DTMain)
+        comp.UpdateRow_Commit()
+        comp.AfterAdd()
+        BTObjects.WriteEvent(RatesConstants.TextCompany, "", EF("Company added: ", "Entreprise ajoutée : ") & name)
+        Return comp.CompanyNumber
+    End Function
+#End Region
+
+#Region "Data files"
+    ''' <summary>
+    ''' Makes the Access-format data file fileName with every table, and opens it.
+    ''' </summary>
+    Public Function NewDataFile(ByVal fileName As String) As Boolean
+        CloseDataFile()
+        AccessDatabaseSetup.CreateNewAccessDB(fileName)
+        CurrentDataFile = fileName
+        ReloadTableNames(fileName)
+        ConvertDB.CheckAllTables(False, True)
+        BTObjects.WriteEvent(RatesConstants.TextDatabase, "", EF("Database created: ", "Base de données créée : ") & fileName)
+        Return OpenDataFile(fileName)
+    End Function
+
+    ''' <summary>
+    ''' Releases the current data file: its forms, locks and connections.
+    ''' </summary>
+    Private Sub CloseDataFile()
+        CloseAllForms("B", StartPage)
+        If CurrentDataFile > "" Then
+            Company.UnlockCurrentCompany(CurrentCompanyNumber)
+            FileLocking.UnLockFile()
+        End If
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        CurrentCompanyNumber = ""
+        CompanyList.Items.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a data file: a file from a newer version is refused, an older one is upgraded. The
+    ''' company used last in it, or its first company, becomes current.
+    ''' </summary>
+    Public Function OpenDataFile(ByVal fileName As String) As Boolean
+        If Not File.Exists(fileName) Then
+            RemoteShowMessageBox(EF("The data file was not found: ", "Fichier de données introuvable : ") & fileName, "")
+            MruFilesList.Remove(fileName)
+            Return False
+        End If
+        Dim lastCompany As String = GetUserIniSetting("Settings", "CurrentCompany")
+        CloseDataFile()
+        CurrentDataFile = fileName
+        RemoteShowStatusMessage(EF(713, "Checking database version", "Vérification de la version de la base de données"))
+        If Not ConvertDB.IsDBVersionOK(fileName) Then
+            If Globals3.DowngradeAttemptDetected Then
+                Globals3.DowngradeAttemptDetected = False
+                RemoteShowMessageBox(EF("This data file was used with a newer version of the program and cannot be opened.", "Ce fichier de données a été utilisé avec une version plus récente du programme et ne peut être ouvert."), "")
+                CurrentDataFile = ""
+                SetupMenus("")
+                Return False
+            End If
+            ConvertDB.CheckDBVersion(fileName)
+        End If
+        ReloadTableNames(fileName)
+        CurrentDbVersion = CStr(IfNull(DataAccessInterface.DLookup("DBVersion", "Control", "True", "MAIN"), ""))
+        If IsMultiUserAccess() Then FileLocking.LockFile(fileName)
+        MruFilesList.Add(fileName)
+        SaveUserIniSetting("Settings", "CurrentDataFile", fileName)
+        RemoteShowStatusMessage("")
+
+        LoadCompanyList()
+        Dim first As String = ""
+        For Each comp As CompanyDefinition In CompanyList.Items
+            If first = "" Then first = comp.CompanyNumber
+            If comp.CompanyNumber = lastCompany Then first = lastCompany
+        Next
+        If first > "" Then ChangeCurrentCompany(first)
+        ShowCompanyPickList()
+        SetupMenus("")
+        If StartPage IsNot Nothing AndAlso Not StartPage.IsDisposed Then StartPage.StartPage_Activated(Nothing, Nothing)
+        Return True
+    End Function
+
+    Private Sub MruFilesList_OpenFile(ByVal fileName As String) Handles MruFilesList.OpenFile
+        OpenDataFile(fileName)
+    End Sub
+
+    Public Sub FileMenuNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileMenuNew.Click
+        Dim fileName As String
+        If IsLite Then
+            fileName = DefaultDataDir & "LITE." & RatesConstants.DBExt
+            If File.Exists(fileName) Then Exit Sub
+        Else
+            Dim dlg As New SaveFileDialog
+            dlg.InitialDirectory = DefaultDataDir
+            dlg.DefaultExt = RatesConstants.DBExt
+            dlg.Filter = String.Format(EF("GarneDex eForms databases ({0})|{0}", "Base de données de GarneDex eForms ({0})|{0}"), "*." & RatesConstants.DBExt)
+            dlg.Title = EF("New Database", "Nouvelle base de données")
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            fileName = dlg.FileName
+            If File.Exists(fileName) Then
+                If Not Confirm(EF("The file exists. Replace it?", "Le fichier existe. Le remplacer?"), "") Then Exit Sub
+                File.Delete(fileName)
+            End If
+        End If
+        NewDataFile(fileName)
+    End Sub
+
+    Private Sub FileMenuOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileMenuOpen.Click
+        Dim fileName As String = Dialogs.SelectT4Database()
+        If fileName > "" Then OpenDataFile(fileName)
+    End Sub
+
+    Public Sub FileMenuConfigureDatabase_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileMenuConfigureDatabase.Click
+        If ConfigureDbForm IsNot Nothing AndAlso Not ConfigureDbForm.IsDisposed Then
+            ConfigureDbForm.Activate()
+            Exit Sub
+        End If
+        ConfigureDbForm = New ConfigureDb
+        ConfigureDbForm.TabText = EF("Configure Database", "Configurer la base de données")
+        ConfigureDbForm.Text = ConfigureDbForm.TabText
+        If ConfigureDbForm.Startup(Me) Then ShowContent(ConfigureDbForm)
+    End Sub
+
+    Private Sub ConfigureDbForm_CloseMe(ByVal frm As Form) Handles ConfigureDbForm.CloseMe
+        Content_CloseMe(frm)
+    End Sub
+
+    Private Sub ConfigureDbForm_CloseAllButThis(ByVal frm As Form) Handles ConfigureDbForm.CloseAllButThis
+        Content_CloseAllButThis(frm)
+    End Sub
+
+    Public Sub FileMenuConvertLastYearsData_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileMenuConvertLastYearsData.Click
+        Dim source As String = Dialogs.SelectT4Database(EF("Select last year's database", "Sélectionner la base de données de l'an dernier"), True, "", Dialogs.DialogOptions.AllowLastYearOnly)
+        If source = "" Then Exit Sub
+        ConvertFiles(New String() {source})
+    End Sub
+
+    Public Sub ToolsMenuConvertLastYearsData_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuConvertLastYearsData.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Multiselect = True
+        dlg.InitialDirectory = DefaultDataDir
+        dlg.Filter = String.Format(EF("GarneDex eForms databases ({0})|{0}", "Base de données de GarneDex eForms ({0})|{0}"), "*." & RatesConstants.DBExtLastYear)
+        If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        ConvertFiles(dlg.FileNames)
+    End Sub
+
+    ''' <summary>
+    ''' Converts each of last year's files to this year's extension beside it and opens the last.
+    ''' </summary>
+    Private Sub ConvertFiles(ByVal sourceFiles As String())
+        CloseDataFile()
+        Dim converter As New ConvertDB
+        Dim target As String = ""
+        For i As Integer = 0 To sourceFiles.Length - 1
+            converter.SourceFileName = sourceFiles(i)
+            converter.SourceFileNames = sourceFiles
+            target = Path.ChangeExtension(sourceFiles(i), RatesConstants.DBExt)
+            converter.TargetFileName = target
+            If Not converter.ConvertDatabase(i + 1) Then Exit Sub
+        Next
+        If target > "" Then OpenDataFile(target)
+    End Sub
+
+    Public Sub ToolsMenuFindDatabase_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuFindDatabase.Click
+        Dim fileName As String = Dialogs.SelectT4Database(EF("Find database", "Trouver une base de données"), True, DefaultDataDir, Dialogs.DialogOptions.OpenThisYearOnly)
+        If fileName > "" Then OpenDataFile(fileName)
+    End Sub
+
+    Private Sub FileMenuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileMenuExit.Click
+        Me.Close()
+    End Sub
+#End Region
+
+#Region "Menus"
+    ''' <summary>
+    ''' Enables the menus that need a data file or a current company. The form name is not used.
+    ''' </summary>
+    Public Sub SetupMenus(ByVal formName As String)
+        Dim hasFile As Boolean = CurrentDataFile > ""
+        Dim hasCompany As Boolean = hasFile AndAlso CurrentCompanyNumber > ""
+        FileMenuConfigureDatabase.Enabled = hasFile
+        CompanyMenu.Enabled = hasFile
+        CompanyList.Enabled = hasFile
+        FormsMenu.Enabled = hasCompany
+        ReportsMenu.Enabled = hasFile
+        For Each item As ToolStripItem In ToolsMenu.DropDownItems
+            item.Enabled = hasFile OrElse item Is ToolsMenuFindDatabase OrElse item Is ToolsMenuConvertLastYearsData
+        Next
+        IsConfigureDbEnabled = hasFile
+        If formName = "" Then LoadFormsMenu()
+    End Sub
+
+    ''' <summary>
+    ''' One Forms menu item for each return type in the data file; each opens its slips.
+    ''' </summary>
+    Private Sub LoadFormsMenu()
+        FormsMenu.DropDownItems.Clear()
+        For Each tableName As String In SlipTables
+            Dim caption As String = tableName
+            If IsRLReturn(tableName) Then caption = "RL-" & tableName.Substring(1)
+            Dim item As New ToolStripMenuItem(caption)
+            item.Tag = tableName
+            AddHandler item.Click, AddressOf FormsMenuItem_Click
+            FormsMenu.DropDownItems.Add(item)
+        Next
+        If SlipTables.Contains("T5013") Then
+            Dim item As New ToolStripMenuItem(EF("T5013 forms list", "Liste des formulaires T5013"))
+            AddHandler item.Click, AddressOf FormsMenuT5013List_Click
+            FormsMenu.DropDownItems.Add(item)
+        End If
+    End Sub
+
+    Private Sub FormsMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+        RemoteClass.OpenFormRequest(CStr(CType(sender, ToolStripItem).Tag), 1, -1)
+    End Sub
+
+    Private Sub FormsMenuT5013List_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim list As New T5013FormsList
+        list.MdiParentX = Me
+        list.TabText = "T5013"
+        list.Text = list.TabText
+        ShowContent(list, DockState.DockRight)
+    End Sub
+
+    Public Sub ViewMenuStartPage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ViewMenuStartPage.Click
+        ShowStartPage()
+    End Sub
+
+    Private Sub ViewMenuCompanyList_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ViewMenuCompanyList.Click, CompanyMenuSelectCompany.Click
+        ShowCompanyPickList()
+    End Sub
+
+    Public Sub CompanyMenuNewCompany_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CompanyMenuNewCompany.Click
+        If CurrentDataFile = "" Then Exit Sub
+        If IsLite AndAlso CompanyList.Items.Count >= 5 Then
+            RemoteShowMessageBox(EF("The Lite version holds at most 5 companies.", "La version Lite permet au plus 5 entreprises."), "")
+            Exit Sub
+        End If
+        Dim name As String = InputBox(EF("Name of the new company:", "Nom de la nouvelle entreprise :"), EF("New Company", "Nouvelle entreprise"))
+        If name.Trim = "" Then Exit Sub
+        Dim number As String = AddCompany(name.Trim)
+        LoadCompanyList()
+        ChangeCurrentCompany(number)
+        RemoteClass.OpenFormRequest("COMPANY", 1, -1)
+    End Sub
+
+    Public Sub SetupMenuUserSettings_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SetupMenuUserSettings.Click
+        RemoteClass.OpenFormRequest("USERSETTINGS", 1, -1)
+    End Sub
+
+    Private Sub WindowsMenuCloseAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles WindowsMenuCloseAll.Click
+        CloseAllForms("A")
+    End Sub
+#End Region
+
+#Region "Tools"
+    Public Sub ToolsMenuImportTemplate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportTemplate.Click
+        Dim template As String = TemplatesDir & "ImportTemplate.xls"
+        If File.Exists(template) Then Start(template) Else RemoteShowMessageBox(EF("The import template was not found: ", "Modèle d'importation introuvable : ") & template, "")
+    End Sub
+
+    Public Sub ToolsMenuImportXmlCRA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportXmlCRA.Click
+        ImportXmlFile()
+    End Sub
+
+    Public Sub ToolsMenuImportXmlMRQ_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportXmlMRQ.Click
+        ImportXmlFile()
+    End Sub
+
+    Private Sub ImportXmlFile()
+        Dim fileName As String = Dialogs.SelectXmlImportFile()
+        If fileName = "" Then Exit Sub
+        SaveUserIniSetting("ImportXML", "FileName", fileName)
+        Dim importer As New ImportXml
+        importer.ImportData(fileName)
+        LoadCompanyList()
+    End Sub
+
+    Public Sub ToolsMenuImportFromExcel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportFromExcel.Click
+        ImportFile(Dialogs.SelectImportFile(), False)
+    End Sub
+
+    Public Sub ToolsMenuImportFromCSV_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportFromCSV.Click
+        ImportFile(Dialogs.SelectImportFile(, "(*.csv)|*.csv"), True)
+    End Sub
+
+    ''' <summary>
+    ''' Remembers the chosen file and opens it through the import class; choosing the sheet, the
+    ''' return and the key fields is the import job's own dialog.
+    ''' </summary>
+    Private Sub ImportFile(ByVal fileName As String, ByVal isCsv As Boolean)
+        If fileName = "" Then Exit Sub
+        SaveUserIniSetting("Import", "FileName", fileName)
+        Dim importer As New Import
+        importer.IsImportFromExcel = Not isCsv
+        If isCsv Then importer.OpenCsv() Else importer.OpenExcel()
+    End Sub
+
+    Private Sub ToolsMenuGlobalChangeAdjustmentOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuGlobalChangeAdjustmentOptions.Click
+        Dim frm As New GlobalChangeAdjustmentOptions
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        frm.Startup()
+        ShowContent(frm)
+    End Sub
+
+    Private Sub ToolsMenuGlobalChangeOther_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuGlobalChangeOther.Click
+        Dim frm As New GlobalChangeOther
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        frm.Startup()
+        ShowContent(frm)
+    End Sub
+
+    Private Sub ToolsMenuSetStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuSetStatus.Click
+        ShowContent(New SetStatus)
+    End Sub
+
+    Private Sub ToolsMenuFilingStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuFilingStatus.Click
+        Dim frm As New FilingStatusUpdateDialog
+        frm.Startup(CurrentCompanyNumber, "T4")
+        frm.ShowDialog(Me)
+    End Sub
+
+    Private Sub ToolsMenuEditListFilter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuEditListFilter.Click
+        Dim frm As New EditListFilterModify
+        frm.Startup("T4")
+        frm.ShowDialog(Me)
+    End Sub
+#End Region
+
+#Region "Help"
+    Public Sub HelpMenuUserGuide_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuUserGuide.Click
+        Help.ShowHelp(Me, T4NHelpFile)
+    End Sub
+
+    Public Sub HelpMenuTechnicalSupportOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuTechnicalSupportOptions.Click
+        Help.ShowHelp(Me, T4NHelpFile, HelpNavigator.Topic, "Technical_Support.htm")
+    End Sub
+
+    Public Sub HelpMenuDiagnostics_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuDiagnostics.Click
+        Dim diagnostics As New PT_Common.Diagnostics2
+        diagnostics.TabText = EF(1314, "Diagnostics2", "Diagnostic2")
+        diagnostics.Text = diagnostics.TabText
+        diagnostics.MdiParentForm = Me
+        ShowContent(diagnostics)
+    End Sub
+
+    Public Sub HelpMenuVideos_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuVideos.Click
+        Start(EF("http://vendor.example/eForms/Videos/Videos.html", "http://vendor.example/eForms/Videos/Videos-FR.html"))
+    End Sub
+
+    Public Sub HelpMenuSendErrorLog_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuSendErrorLog.Click
+        Dim sender2 As New Ftp
+        If sender2.SendErrorLog() Then RemoteShowStatusMessage(EF("Error log sent.", "Journal des erreurs envoyé."))
+    End Sub
+#End Region
+
+#Region "Developer"
+    Private Sub DeveloperMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuMelsatix1.Click, DeveloperMenuMelsatix2.Click, DeveloperMenuMelsatix3.Click, DeveloperMenuMelsatix4.Click,
+        DeveloperMenuStephen1.Click, DeveloperMenuStephen2.Click, DeveloperMenuStephen3.Click, DeveloperMenuStephen4.Click, DeveloperMenuTestGrid.Click, DeveloperMenuMelsatixForm.Click, DeveloperMenuFloater.Click
+        Select Case CType(sender, ToolStripItem).Name
+            Case "DeveloperMenuMelsatix1" : Melsatix.Setup1(Me)
+            Case "DeveloperMenuMelsatix2" : Melsatix.Setup2(Me)
+            Case "DeveloperMenuMelsatix3" : Melsatix.Setup3(Me)
+            Case "DeveloperMenuMelsatix4" : Melsatix.Setup4(Me)
+            Case "DeveloperMenuStephen1" : stephen.Setup1(Me)
+            Case "DeveloperMenuStephen2" : stephen.Setup2(Me)
+            Case "DeveloperMenuStephen3" : stephen.Setup3(Me)
+            Case "DeveloperMenuStephen4" : stephen.Setup4(Me)
+            Case "DeveloperMenuTestGrid" : Call New TestGrid().Show(Me)
+            Case "DeveloperMenuMelsatixForm" : Call New MelsatixForm().Show(Me)
+            Case "DeveloperMenuFloater" : Call New TORVOTEC.Floater().Show(Me)
+        End Select
+    End Sub
+#End Region
+
+#Region "Toolbar"
+    ''' <summary>
+    ''' Gives every toolbar button its picture, in its disabled look until a data-entry screen
+    ''' turns it on.
+    ''' </summary>
+    Public Sub LoadToolBarIcons()
+        For Each item As ToolStripItem In ToolStrip1.Items
+            If TypeOf item Is ToolStripButton Then ConfigureToolBarIcon(item, IIf(item.Enabled, "R", "D"))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Mode "R" shows the button ready to use, "D" disabled.
+    ''' </summary>
+    Public Sub ConfigureToolBarIcon(ByVal item As ToolStripItem, ByVal mode As String)
+        Dim image As Image = TryCast(My.Resources.Resources.ResourceManager.GetObject(item.Name), Image)
+        If image IsNot Nothing Then item.Image = image
+        item.Enabled = (mode = "R")
+    End Sub
+#End Region
+
+#Region "Remote requests"
+    Private Sub RemoteShowMessageBox(ByVal message As Object, ByVal caption As String)
+        MessageBox.Show(Me, CStr(message), IIf(caption = "", InformalAppName, caption))
+    End Sub
+
+    Private Sub RemoteShowErrorMessage(ByVal ex As Exception, ByVal specialMessage As String)
+        WriteToErrorLog(ex.Message, ex.StackTrace, specialMessage)
+        Dim dlg As New ErrorDialog
+        dlg.Setup(ex, specialMessage)
+        dlg.ShowDialog(Me)
+    End Sub
+
+    Private Sub RemoteShowStatusMessage(ByVal message As String)
+        StatusLabel.Text = message
+        StatusStrip1.Refresh()
+    End Sub
+
+    Private Sub RemoteShowPositionMessage(ByVal message As String)
+        tbPositionIndicator.Text = message
+    End Sub
+
+    Private Sub RemoteShowConfirmBox(ByVal message As Object, ByVal caption As String, ByRef returnValue As Boolean, ByVal defaultButton As MessageBoxDefaultButton)
+        returnValue = MessageBox.Show(Me, CStr(message), IIf(caption = "", InformalAppName, caption), MessageBoxButtons.YesNo, MessageBoxIcon.Question, defaultButton) = DialogResult.Yes
+    End Sub
+
+    ''' <summary>
+    ''' An open screen for formName comes to the front; otherwise the data-entry driver opens it.
+    ''' </summary>
+    Private Sub RemoteOpenFormRequest(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
+        For Each de As DataEntryDriver.DataEntryScreenInformation In DataEntryScreens.DECollection
+            If CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper AndAlso de.DataEntryVBForm IsNot Nothing Then
+                de.DataEntryVBForm.Activate()
+                Exit Sub
+            End If
+        Next
+        If pageNumber = OpenForms.ChangeFocus Then Exit Sub
+        DataEntryScreens.OpenForm(formName, pageNumber, id)
+    End Sub
+
+    ''' <summary>
+    ''' "7" makes param1 the current company; "5" leaves at once after an error.
+    ''' </summary>
+    Private Sub RemoteSpecialFunction(ByVal specialFunctionNumber As String, ByVal param1 As Object, ByVal param2 As Object, ByVal param3 As Object)
+        Select Case specialFunctionNumber
+            Case "7"
+                ChangeCurrentCompany(CStr(param1))
+            Case "5"
+                QuickExit = True
+                Me.Close()
+        End Select
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,147 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Common
+Imports Common.Globals
+
+' Printing and reports (006 PT print dialogs, SYRIVO PrintForms and PrintReportsDX), from the main
+' window on a new data file, under Xvfb. The PDFs are read back with pdftotext (poppler-utils).
+Public Class PrintTests
+
+    Private Shared ReadOnly OutDir As String = Path.Combine(Path.GetTempPath(), "print" & Guid.NewGuid().ToString("N")) & "/"
+
+    Private Shared Function Start() As PT.MDIParent
+        Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location)
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, bin & "/DB/")
+        GetType(Globals).GetField("PDFFormsDir").SetValue(Nothing, bin & "/DB/PDFForms/")
+        PT.DataEntryDriver.MakeMetadataFiles()
+        Directory.CreateDirectory(OutDir)
+        PDFOutputDir = OutDir
+        Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
+        ClosingDialogs(Sub()
+                           main.Show()
+                           Application.DoEvents()
+                           Try
+                               main.NewDataFile(Path.Combine(Path.GetTempPath(), "pr" & Guid.NewGuid().ToString("N") & ".mdb"))
+                           Catch ex As Exception
+                               Console.WriteLine("NEWDATAFILE " & ex.ToString)
+                           End Try
+                       End Sub)
+        Return main
+    End Function
+
+    Private Shared Function Member(ByVal obj As Object, ByVal name As String) As Object
+        Return obj.GetType.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(obj)
+    End Function
+
+    ''' <summary>Runs action while closing each modal window (message box, report preview) it opens.</summary>
+    Private Shared Sub ClosingDialogs(ByVal action As Action)
+        Dim closer As New Timer With {.Interval = 300}
+        AddHandler closer.Tick, Sub()
+                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If frm.Modal Then frm.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Try
+            action()
+        Finally
+            closer.Stop()
+        End Try
+    End Sub
+
+    Private Shared Function PdfText(ByVal file As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return text
+    End Function
+
+    Private Shared Function AddCompany(ByVal main As PT.MDIParent, ByVal name As String) As String
+        Dim number As String = Nothing
+        ClosingDialogs(Sub() number = main.AddCompany(name))
+        ' Each company has its summaries, which its slips belong to.
+        For Each summary As String In {"T4SUM", "T5013SUM"}
+            If DT.DataAccessInterface.DCount("*", summary, "CompanyNumber='" & number & "'", "MAIN") = 0 Then Sql("Insert Into " & summary & " (CompanyNumber) Values ('" & number & "')")
+        Next
+        Return number
+    End Function
+
+    Private Shared Sub Sql(ByVal statement As String)
+        DT.DataAccessInterface.DTMain.ExecuteSQLNoErrorHandling(statement)
+    End Sub
+
+    <Fact>
+    Public Sub PrintFormsPreviewMakesOnePdfOfTheSlipsOfTwoCompanies()
+        Dim main As PT.MDIParent = Start()
+        Dim alpha As String = AddCompany(main, "Alpha Ltd")
+        Dim beta As String = AddCompany(main, "Beta Inc")
+        main.ChangeCurrentCompany(alpha)
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, 9100.25, True, 2024)")
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'JONES', 'MARY', '046454286', 48500.5, 8000, True, 2024)")
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & beta & "', 'BROWN', 'PAUL', '046454286', 61000, 12000, True, 2024)")
+
+        Dim dialog As New PT.PrintFormsDialog
+        Assert.True(dialog.Startup("T4", "SLIP", 0, ""))
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        Dim companies As Object = Member(dialog, "CompanySelection1")
+        CType(Member(companies, "cboGroupList"), ComboBox).SelectedIndex = PT_Common.CompanySelection.GroupAll
+        Assert.Equal(2, CType(Member(companies, "lstSelectedCompanies"), ListBox).Items.Count)
+
+        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+        Assert.True(File.Exists(dialog.LastPdf), "no PDF made")
+        Dim text As String = PdfText(dialog.LastPdf)
+        For Each expected As String In {"Alpha Ltd", "Beta Inc", "SMITH", "JONES", "BROWN", "52,000.00", "48,500.50", "61,000.00", "9,100.25"}
+            Assert.Contains(expected, text)
+        Next
+        ' Two slips a page, one company a page: two pages for each of the three copies.
+        Assert.Equal(6, text.Split(ChrW(12)).Count(Function(page) page.Contains("Statement of Remuneration Paid")))
+        dialog.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CompanyStatisticsPreviewPagesHoldItsRows()
+        Dim main As PT.MDIParent = Start()
+        Dim alpha As String = AddCompany(main, "Alpha Ltd")
+        AddCompany(main, "Beta Inc")
+        Sql("Update Company Set T4Slips=3 Where CompanyNumber='" & alpha & "'")
+        If Not ReturnTypes.Contains("T4") Then ReturnTypes.Add("T4")
+        Dim report As New SYRIVO.PrintReportsDX
+        ClosingDialogs(Sub() report.CreateCompanyStatistics())
+        Dim texts As List(Of String) = report.Report.Pages.SelectMany(Function(p) p.Items).Select(Function(i) i.Text).ToList
+        Assert.Contains("Company Statistics", texts)
+        Assert.Contains("T4", texts)
+        Assert.Contains("3", texts)
+    End Sub
+
+    <Fact>
+    Public Sub T5013PackageCombinesItsFormsIntoOnePdf()
+        Dim main As PT.MDIParent = Start()
+        Dim alpha As String = AddCompany(main, "Alpha Partners")
+        main.ChangeCurrentCompany(alpha)
+        Sql("Update T5013SUM Set PartnershipID='123456789RZ0001' Where CompanyNumber='" & alpha & "'")
+        Sql("Insert Into T5013S1 (CompanyNumber, PartnershipName, NetIncomeFS) Values ('" & alpha & "', 'Alpha Partners', 1234.5)")
+
+        Dim dialog As New PT.PrintT5013FormsDialog
+        Assert.True(dialog.Startup())
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        Dim list As CheckedListBox = CType(Member(dialog, "ctlFormsToPrint"), CheckedListBox)
+        For i As Integer = 0 To list.Items.Count - 1
+            list.SetItemChecked(i, {"T5013SUM", "T5013S1"}.Contains(list.Items(i).FormName))
+        Next
+        CType(Member(dialog, "chkSuppressCalculations"), CheckBox).Checked = True
+        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+
+        Dim made() As String = Directory.GetFiles(OutDir, "T5013 Forms - *.pdf")
+        Assert.Single(made)
+        Dim pages() As String = PdfText(made(0)).Split(ChrW(12))
+        Assert.Contains(pages, Function(p) p.Contains("T5013 Summary of Partnership Income") And p.Contains("123456789RZ0001"))
+        Assert.Contains(pages, Function(p) p.Contains("Schedule 1 - Net Income") And p.Contains("1,234.50"))
+        dialog.Close()
+    End Sub
+
+End Class

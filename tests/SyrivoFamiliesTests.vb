@@ -1,0 +1,145 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+Imports Common
+Imports DT
+Imports SYRIVO
+
+' SYRIVO (001) families whose calculations have rules of their own: RL-1 net pay, and on a data
+' file made by DT the T3 allocation to the beneficiaries' slips and the T5013 allocation to the
+' partners' slips.
+Public Class SyrivoFamiliesTests
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+    End Sub
+
+    ''' <summary>A new data file with the given tables and one company, both made current.</summary>
+    Private Shared Sub NewCompany(ParamArray tables As String())
+        ' The selection lists that the slips check are read from the screen metadata beside BT.dll.
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(Company).Assembly.Location) & "/DB/")
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "fam" & Guid.NewGuid.ToString("N") & ".mdb")
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        For Each t As String In {"COMPANY"}.Concat(tables)
+            setup.TableSetup(t)
+        Next
+        setup.DisposeConnection()
+        Globals.CurrentDataFile = file
+        Globals.ReloadTableNames(file)
+        ' A new company takes its defaults from the user's settings; these are a new user's.
+        If BTObjects.objUser Is Nothing Then BTObjects.objUser = New UserSettings(True)
+        Dim comp As Company = Add(New Company(True, False), Sub(c) c._Name1 = "Family Co")
+        Globals.CurrentCompanyNumber = comp.CompanyNumber
+    End Sub
+
+    ''' <summary>Writes a new row for row, with its defaults and then what setFields sets.</summary>
+    Private Shared Function Add(Of T)(ByVal row As T, ByVal setFields As Action(Of T)) As T
+        CObj(row).BeforeAdd()
+        setFields(row)
+        CObj(row).NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        Return row
+    End Function
+
+    Private Shared Function Stored(ByVal field As String, ByVal table As String, ByVal criteria As String) As Object
+        Return DataAccessInterface.DLookup(field, table, criteria & " and CompanyNumber='" & Globals.CurrentCompanyNumber & "'", "MAIN")
+    End Function
+
+    <Fact>
+    Public Sub Rl1NetPayTakesOffBenefitsAndTakesTheAdjustedTransferIncome()
+        Dim comp As New Company(True, False)
+        comp._AdjNetMethod = "T"
+        comp._AdjXfrSIN = "046454286"
+        Dim slip As New R1Slip(True)
+        slip._SIN = "123-456-782" : slip._IncomeR1 = 50000 : slip._OtherInc = 1000
+        slip._QPP = 3000 : slip._EI = 700 : slip._PPIP = 250 : slip._Tax = 5000 : slip._TaxR1 = 6000
+        slip._Housing = 500 : slip._IncomeR1Adj = 52000
+        slip._QPPAdj = 3100 : slip._EIAdj = 720 : slip._PPIPAdj = 260 : slip._TaxAdj = 5100 : slip._TaxR1Adj = 6100
+        ' Net method "T" takes the taxable benefits off as well.
+        slip.CalcNetPayR1(comp, slip)
+        Assert.Equal(51000D - 14950D - 500D, CDec(slip._NetPayCalcR1))
+        ' Adjusted: the adjusted deductions; the adjusted income only for the transfer SIN.
+        slip._Adjusted = True
+        slip.CalcNetPayR1(comp, slip)
+        Assert.Equal(51000D - 15280D - 500D, CDec(slip._NetPayCalcR1))
+        slip._SIN = "046-454-286"
+        slip.CalcNetPayR1(comp, slip)
+        Assert.Equal(52000D - 15280D - 500D, CDec(slip._NetPayCalcR1))
+        comp._AdjNetMethod = "X"
+        slip.CalcNetPayR1(comp, slip)
+        Assert.Equal(52000D - 15280D, CDec(slip._NetPayCalcR1))
+    End Sub
+
+    <Fact>
+    Public Sub T3AllocationSharesTheSummaryAmountsByEachBeneficiarysPercent()
+        NewCompany("T3SUM", "T3")
+        Dim sum As T3Summary = Add(New T3Summary(True, False), Sub(s)
+                                                                  s._DistributeToSlips = True
+                                                                  s._DISTActual = 1000
+                                                                  s._DISTTaxable = 1380
+                                                                  s._DISTOtherIncome = 333.33D
+                                                                  s._DISTForeignBusIncome = 500
+                                                              End Sub)
+        For Each share As Double In {40, 60}
+            Add(New T3Slip(True), Sub(s) s._PercentShare = share)
+        Next
+        ' The slip on screen, then every slip of the company, as the summary's recalculation does.
+        Dim shown As New T3Slip(True)
+        shown.CompanyNumber = sum.CompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(False)
+        T3Slip.redistributeALL(sum, shown)
+        T3Slip.ReDistributeOne(sum, shown)
+
+        Assert.Equal(400D, CDec(shown._Actual))
+        For Each row In {New With {.Share = 40, .Actual = 400D, .Taxable = 552D, .Other = 133.33D, .Foreign = 200D},
+                         New With {.Share = 60, .Actual = 600D, .Taxable = 828D, .Other = 200D, .Foreign = 300D}}
+            Dim where As String = "PercentShare=" & row.Share
+            Assert.Equal(row.Actual, CDec(Stored("Actual", "T3", where)))
+            Assert.Equal(row.Taxable, CDec(Stored("Taxable", "T3", where)))
+            Assert.Equal(row.Other, CDec(Stored("OtherIncome", "T3", where)))
+            ' Box 24 (foreign business income) takes the first free other-amount slot.
+            Assert.Equal("24", CStr(Stored("OtherCode1", "T3", where)))
+            Assert.Equal(row.Foreign, CDec(Stored("OtherAmount1", "T3", where)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub T5013AllocationByUnitsKeepsAnOverriddenBoxAndTotalsIt()
+        NewCompany("T5013SUM", "T5013", "EVENT")
+        Dim sum As T5013Summary = Add(New T5013Summary(True, False), Sub(s)
+                                                                        s._AllocationMethod = "U"
+                                                                        s._TotalIncomeToAllocate = 10000
+                                                                        s._NetBusiness = 1234.57D
+                                                                    End Sub)
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "A" : s._UnitsOwned = 100
+                                 End Sub)
+        ' Partner B keyed its own interest: the box is overridden, so it is summed up, not allocated.
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "B" : s._UnitsOwned = 300 : s._Interest = 50 : s._Overrides = ",_INTEREST,"
+                                 End Sub)
+
+        sum.TotalSummary(New T5013Slip(True), "true")
+
+        For Each row In {New With {.Name = "A", .Share = 25D, .Income = 2500D, .Business = 308.64D, .Interest = 0D},
+                         New With {.Name = "B", .Share = 75D, .Income = 7500D, .Business = 925.93D, .Interest = 50D}}
+            Dim where As String = "Name1='" & row.Name & "'"
+            Assert.Equal(row.Share, CDec(Stored("PartnersShare", "T5013", where)))
+            Assert.Equal(row.Income, CDec(Stored("IncomeAllocated", "T5013", where)))
+            Assert.Equal(row.Income, CDec(Stored("CapitalEnd", "T5013", where)))
+            Assert.Equal(row.Business, CDec(Stored("NetBusiness", "T5013", where)))
+            Assert.Equal(row.Interest, CDec(Stored("Interest", "T5013", where)))
+        Next
+        Assert.Equal(50D, CDec(sum._Interest))
+        Assert.Equal(100D, CDec(sum._PartnersShare))
+        Assert.Equal(2, CInt(Stored("T5013Slips", "Company", "True")))
+    End Sub
+
+End Class

@@ -1,0 +1,229 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+Imports Common
+Imports Common.Globals
+Imports DT
+Imports SYRIVO
+
+' SYRIVO (001): a company and its T4 slips in a data file made by the DT layer, through the slip
+' and summary classes as the data-entry screens drive them.
+Public Class SyrivoTests
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+        ' The screen metadata (the lists that validate a slip) ships beside the program in DB/.
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(T4Slip).Assembly.Location) & "/DB/")
+        RatesConstants.SetDefaultRates()
+        ' An error the program would show in its error dialog fails the test.
+        RemoveHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+        AddHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+    End Sub
+
+    Private Shared Sub ErrorShown(ByVal ex As Exception, ByVal where As String)
+        Throw New Exception(where, ex)
+    End Sub
+
+    ''' <summary>The user's settings file with this user's row (BTObjects.objUser), made once.</summary>
+    Private Shared Sub OpenUserSettings()
+        If BTObjects.objUser IsNot Nothing Then Return
+        Globals.UserSettingsDir = Path.Combine(Path.GetTempPath(), "syrusr" & Guid.NewGuid.ToString("N")) & "/"
+        Directory.CreateDirectory(Globals.UserSettingsDir)
+        Globals.UserName = "TEST"
+        Dim file As String = Globals.UserSettingsDir & Globals.UserSettingsDB
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        setup.TableSetup("USERSETTINGS")
+        setup.DisposeConnection()
+        Dim user As New UserSettings(True)
+        user.UserName = Globals.UserName
+        user.RefreshMasterDataSet()
+        If user.RecordCount = 0 Then
+            ' New companies take their province and adjustment options from these.
+            user.BeforeAdd()
+            user._DefProvEmp = "ON"
+            user._AdjMaxPenWks = 52
+            user._AdjCppOU = True
+            user._AdjEIOnEarn = True
+            user.NewSlipDirect(DataAccessInterface.DTUser)
+        End If
+        BTObjects.RefreshUserClass()
+    End Sub
+
+    ''' <summary>A new data file with these slip tables and one company, which becomes current.</summary>
+    Private Shared Function NewCompany(ParamArray slipTables As String()) As Company
+        OpenUserSettings()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "syr" & Guid.NewGuid.ToString("N") & ".mdb")
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        If slipTables.Length = 0 Then slipTables = {"T4SUM", "T4", "R1SUM", "R1"}
+        For Each t As String In {"COMPANY", "RETURNSTATUS"}.Concat(slipTables)
+            setup.TableSetup(t)
+        Next
+        setup.DisposeConnection()
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        Globals.CurrentDataFile = file
+        Globals.ReloadTableNames(file)
+
+        Dim comp As New Company(True, False)
+        comp.BeforeAdd()
+        comp._Name1 = "Test Company"
+        comp.NewSlipDirect(DataAccessInterface.DTMain)
+        comp.UpdateRow_Commit()
+        comp.AfterAdd()
+        Globals.CurrentCompanyNumber = comp.CompanyNumber
+        BTObjects.RefreshCurrentCompanyObject()
+        Return comp
+    End Function
+
+    ''' <summary>Adds a slip to the company through Crud.NewSlip, with its amounts.</summary>
+    Private Shared Function AddSlip(ByVal slip As T4Slip, ByVal provEmp As String, ByVal sin As String, ByVal income As Decimal, ByVal cpp As Decimal, ByVal ei As Decimal, ByVal tax As Decimal) As T4Slip
+        slip.BeforeAdd()
+        slip.NewSlip()
+        slip._LastName = "Tremblay"
+        slip._ProvEmp = provEmp
+        slip._SIN = sin
+        slip._Income = income
+        ' Pensionable earnings go in the QPP box in Quebec, in the CPP box elsewhere.
+        If provEmp = "QC" Then
+            slip._QPPEarn = Math.Min(income, RatesConstants.CPPEarnMax)
+        Else
+            slip._CPPEarn = Math.Min(income, RatesConstants.CPPEarnMax)
+        End If
+        slip._EIEarn = Math.Min(income, RatesConstants.EIEarnMax)
+        slip._CPP = cpp
+        slip._EI = ei
+        slip._Tax = tax
+        slip.DoCalculationsOnThisDataEntryForm("")
+        Return slip
+    End Function
+
+    Private Shared Function CompanySlips(ByVal comp As Company) As T4Slip
+        Dim slip As New T4Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        Return slip
+    End Function
+
+    <Fact>
+    Public Sub T4SlipCalculationsInOntarioAndQuebecAreSavedAndReadBack()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+
+        ' Ontario: CPP stays CPP; CPP and EI are under the minimum for their earnings.
+        AddSlip(slip, "ON", "046454286", 60000D, 2000D, 800D, 9000D)
+        Assert.Equal(1, slip.RecordCount)
+        Assert.Equal(2000D, slip._CPP)
+        Assert.Equal(0D, slip._QPP)
+        Assert.Equal(60000D - 2000D - 800D - 9000D, slip._NetPayCalc)
+        slip.AdjustSlip()
+        Assert.Equal(RatesConstants.CPPMax, slip._CPPAdj)
+        Assert.Equal(RatesConstants.EIMax, slip._EIAdj)
+        Assert.Equal(9000D - (RatesConstants.CPPMax - 2000D) - (RatesConstants.EIMax - 800D), slip._TaxAdj)
+        slip.DoCalculationsOnThisDataEntryForm("")
+        Assert.Equal(60000D - RatesConstants.CPPMax - RatesConstants.EIMax - slip._TaxAdj, slip._NetPayCalc)
+        Dim ontarioId As Integer = slip.T4_ID
+        slip.UpdateRow_Commit()
+
+        ' Quebec: an amount keyed as CPP moves to QPP, the QC EI rate applies, and the QPP
+        ' increase comes off the RL-1 tax.
+        AddSlip(slip, "QC", "046454286", 60000D, 2000D, 800D, 9000D)
+        Assert.Equal(0D, slip._CPP)
+        Assert.Equal(2000D, slip._QPP)
+        Assert.Equal(60000D - 2000D - 800D - 9000D, slip._NetPayCalc)
+        Dim r1 As R1Slip = slip.GetLinkedSlip(True)
+        r1._TaxR1 = 5000D
+        slip.AdjustSlip(r1)
+        Assert.Equal(0D, slip._CPPAdj)
+        Assert.Equal(RatesConstants.QPPMax, slip._QPPAdj)
+        Assert.Equal(RatesConstants.EIQCMax, slip._EIAdj)
+        Assert.Equal(5000D - (RatesConstants.QPPMax - 2000D), slip._TaxR1Adj)
+        slip.UpdateRow_Commit()
+
+        Dim back As T4Slip = CompanySlips(comp)
+        Assert.Equal(2, back.RecordCount)
+        back.MoveFirst(False)
+        Assert.Equal(ontarioId, back.T4_ID)
+        Assert.Equal("ON", back._ProvEmp)
+        Assert.Equal(RatesConstants.CPPMax, back._CPPAdj)
+        Assert.Equal(60000D - RatesConstants.CPPMax - RatesConstants.EIMax - back._TaxAdj, back._NetPayCalc)
+        back.MoveNext(False)
+        Assert.Equal("QC", back._ProvEmp)
+        Assert.Equal(RatesConstants.QPPMax, back._QPPAdj)
+    End Sub
+
+    <Fact>
+    Public Sub T4SummaryTotalsTheSlipsAndFollowsADelete()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+        AddSlip(slip, "ON", "046454286", 10000D, 300D, 180D, 1000D)
+        slip.UpdateRow_Commit()
+        AddSlip(slip, "ON", "046454286", 20000D, 800D, 360D, 2000D)
+        slip.UpdateRow_Commit()
+        AddSlip(slip, "ON", "046454286", 30000D, 1300D, 540D, 3000D)
+        slip.UpdateRow_Commit()
+
+        Dim summary As New T4Summary(True, False)
+        summary.CompanyNumber = comp.CompanyNumber
+        summary.RefreshMasterDataSet(False)
+        summary.MoveFirst(False)
+        summary.TotalSummary(CompanySlips(comp))
+        Assert.Equal(3, summary._T4Slips)
+        Assert.Equal(60000D, summary._T4Income)
+        Assert.Equal(2400D, summary._T4EmpeCpp)
+        Assert.Equal(1080D, summary._T4EmpeEI)
+        Assert.Equal(6000D, summary._T4Tax)
+
+        ' The last slip added is the current one: deleting it leaves two.
+        Assert.True(slip.DeleteSlip(True))
+        Assert.Equal(2, slip.RecordCount)
+        summary.TotalSummary(CompanySlips(comp))
+        Assert.Equal(2, summary._T4Slips)
+        Assert.Equal(30000D, summary._T4Income)
+        Assert.Equal(1100D, summary._T4EmpeCpp)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvalidOrMissingSinGivesTheSlipsErrorText()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+        AddSlip(slip, "ON", "123456789", 10000D, 300D, 180D, 1000D)
+        slip.AdjustSlip()
+        Assert.Equal("123-456-789 (Invalid SIN)", slip._SINMsg)
+        slip._SIN = "046454286"
+        slip.AdjustSlip()
+        Assert.Equal("046-454-286", slip._SINMsg)
+        slip._SIN = ""
+        slip.AdjustSlip()
+        Assert.Equal("• Missing SIN", slip._SINMsg)
+    End Sub
+
+    <Fact>
+    Public Sub T5SlipGrossesUpDividendsButNotForRecipientType3()
+        Dim comp As Company = NewCompany("T5SUM", "T5", "R3SUM", "R3")
+        Dim slip As New T5Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip.NewSlip()
+        slip._LastName = "Tremblay"
+        slip._RecType = "1"
+        slip._Actual = 100D
+        slip._Actual_E = 1000D
+        slip.DoCalculationsOnThisDataEntryForm("")
+        Assert.Equal(RoundCur(100D * RatesConstants.T5GrossUpR), slip._Taxable)
+        Assert.Equal(RoundCur(slip._Taxable * RatesConstants.T5TCFactorR), slip._Credit)
+        Assert.Equal(RoundCur(1000D * RatesConstants.T5GrossUpE), slip._Taxable_E)
+        Assert.Equal(RoundCur(slip._Taxable_E * RatesConstants.T5TCFactorE), slip._Credit_E)
+        Assert.True(slip._Taxable_E > 1000D)
+        slip._RecType = "3"
+        slip.DoCalculationsOnThisDataEntryForm("")
+        Assert.Equal(0D, slip._Taxable_E)
+        Assert.Equal(0D, slip._Credit_E)
+    End Sub
+End Class

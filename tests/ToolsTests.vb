@@ -1,0 +1,215 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Xunit
+Imports Common
+Imports DT
+Imports SYRIVO
+
+' The Tools and Help jobs (issue 12) through the program's own classes: T4 adjustments, global
+' changes, import, electronic filing, converting a data file and sending the error log.
+Public Class ToolsTests
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+        ' The program's folder is bin/, not the test runner's.
+        Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/"
+        GetType(Globals).GetField("AppHomeDir").SetValue(Nothing, bin)
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, bin & "DB/")
+        PT.DataEntryDriver.MakeMetadataFiles()
+    End Sub
+
+    Private Shared Function NewTempDir() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "tools-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+    ''' <summary>A new data file with the given tables, made current.</summary>
+    Private Shared Function NewDataFile(ParamArray tables As String()) As String
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        Dim file As String = Path.Combine(NewTempDir(), "Taxes.mdb")
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        For Each t As String In tables.Concat({"COMPANY"})
+            setup.TableSetup(t)
+        Next
+        setup.DisposeConnection()
+        Globals.CurrentDataFile = file
+        Globals.ReloadTableNames(file)
+        DataAccessInterface.CreateTaxslipConnection()
+        DataAccessInterface.CreateTaxslipConnectionP("")
+        If BTObjects.objUser Is Nothing Then BTObjects.objUser = New UserSettings(True)
+        Return file
+    End Function
+
+    ''' <summary>A new company in the current data file, made current.</summary>
+    Private Shared Function NewCompany(ByVal name As String, Optional ByVal setFields As Action(Of Company) = Nothing) As Company
+        Dim comp As New Company(True, False)
+        comp.BeforeAdd()
+        comp._Name1 = name
+        If setFields IsNot Nothing Then setFields(comp)
+        comp.NewSlipDirect(DataAccessInterface.DTMain)
+        comp.UpdateRow_Commit()
+        Globals.CurrentCompanyNumber = comp.CompanyNumber
+        BTObjects.RefreshCurrentCompanyObject()
+        Return comp
+    End Function
+
+    Private Shared Function AddT4(ByVal companyNumber As String, ByVal lastName As String, ByVal setFields As Action(Of T4Slip)) As T4Slip
+        Dim slip As New T4Slip(True)
+        slip.CompanyNumber = companyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip._LastName = lastName
+        setFields(slip)
+        slip.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        Return slip
+    End Function
+
+    Private Shared Function Stored(ByVal field As String, ByVal table As String, ByVal criteria As String) As Object
+        Return DataAccessInterface.DLookup(field, table, criteria, "MAIN")
+    End Function
+
+    ''' <summary>
+    ''' Runs action with the program's questions (Confirm) answered yes and its messages kept in
+    ''' messages instead of shown; the handlers the main window may have joined are put back after.
+    ''' </summary>
+    Private Shared Sub Answering(ByVal action As Action, Optional ByVal messages As List(Of String) = Nothing)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim confirmField As Reflection.FieldInfo = GetType(RemoteClass).GetField("ShowConfirmBoxEventHandlerEvent", flags)
+        Dim messageField As Reflection.FieldInfo = GetType(RemoteClass).GetField("ShowMessageBoxEventHandlerEvent", flags)
+        Dim savedConfirm As Object = confirmField.GetValue(Nothing), savedMessage As Object = messageField.GetValue(Nothing)
+        confirmField.SetValue(Nothing, Nothing)
+        messageField.SetValue(Nothing, Nothing)
+        Dim yes As RemoteShowConfirmBoxEventHandler = Sub(message As Object, caption As String, ByRef returnValue As Boolean, button As MessageBoxDefaultButton) returnValue = True
+        Dim keep As RemoteShowMessageBoxEventHandler = Sub(message As Object, caption As String) If messages IsNot Nothing Then messages.Add(CStr(message))
+        AddHandler RemoteClass.ShowConfirmBoxEventHandler, yes
+        AddHandler RemoteClass.ShowMessageBoxEventHandler, keep
+        Try
+            action()
+        Finally
+            confirmField.SetValue(Nothing, savedConfirm)
+            messageField.SetValue(Nothing, savedMessage)
+        End Try
+    End Sub
+
+    Private Shared Function FindControl(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub AdjustThenUnadjustT4sRestoresTheSlip()
+        RatesConstants.SetDefaultRates()
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM", "ADJUSTMENT_TOTALS")
+        Dim comp As Company = NewCompany("Adjust Co", Sub(c)
+                                                           c._DefProvEmp = "ON"
+                                                           c._AdjCppOU = True
+                                                           c._AdjEIOnEarn = True
+                                                       End Sub)
+        AddT4(comp.CompanyNumber, "Tremblay", Sub(s)
+                                                  s._ProvEmp = "ON"
+                                                  s._Income = 60000D
+                                                  s._CPPEarn = 50100D
+                                                  s._EIEarn = 45900D
+                                                  s._CPP = 2000D
+                                                  s._EI = 800D
+                                                  s._Tax = 9000D
+                                              End Sub)
+        Dim where As String = "CompanyNumber='" & comp.CompanyNumber & "'"
+
+        Adjustments.AdjustT4s(comp.CompanyNumber)
+        Assert.True(CBool(Stored("Adjusted", "T4", where)))
+        Assert.Equal(RatesConstants.CPPMax, CDec(Stored("CPPAdj", "T4", where)))
+        Assert.NotEqual(0D, CDec(Stored("CPPDiff", "T4", where)))
+
+        Adjustments.UnadjustT4s(comp.CompanyNumber)
+        Assert.False(CBool(Stored("Adjusted", "T4", where)))
+        Assert.Equal(0D, CDec(Stored("CPPAdj", "T4", where)))
+        Assert.Equal(0D, CDec(Stored("CPPDiff", "T4", where)))
+        Assert.Equal(2000D, CDec(Stored("CPP", "T4", where)))
+    End Sub
+
+    <Fact>
+    Public Sub GlobalChangeOfProvinceChangesTheT4sOfBothSelectedCompanies()
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM")
+        Dim first As Company = NewCompany("First Co", Sub(c) c._DefProvEmp = "ON")
+        AddT4(first.CompanyNumber, "Roy", Sub(s) s._ProvEmp = "ON")
+        Dim second As Company = NewCompany("Second Co", Sub(c) c._DefProvEmp = "ON")
+        AddT4(second.CompanyNumber, "Gagnon", Sub(s) s._ProvEmp = "ON")
+        AddT4(second.CompanyNumber, "Cote", Sub(s) s._ProvEmp = "ON")
+
+        Dim frm As New PT.GlobalChangeOther
+        frm.Startup()
+        frm.Show()
+        Application.DoEvents()
+        Dim selection As Control = FindControl(Of Control)(frm, "CompanySelection1")
+        selection.Controls.OfType(Of ComboBox).First.SelectedIndex = PT_Common.CompanySelection.GroupAll
+        Dim returns As CheckedListBox = FindControl(Of CheckedListBox)(frm, "ctlReturns")
+        returns.SetItemChecked(returns.Items.IndexOf("T4"), True)
+        FindControl(Of CheckBox)(frm, "chkChangeProvEmp").Checked = True
+        FindControl(Of TextBox)(frm, "txtProvEmp").Text = "AB"
+        Dim messages As New List(Of String)
+        Answering(Sub() GetType(PT.GlobalChangeOther).GetMethod("btnApply_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty}), messages)
+        frm.Close()
+
+        Assert.Contains("Update complete.", messages)
+        Assert.Equal(3, CInt(DataAccessInterface.DCount("*", "T4", "ProvEmp='AB'", "MAIN")))
+        Assert.Equal(0, CInt(DataAccessInterface.DCount("*", "T4", "ProvEmp='ON'", "MAIN")))
+    End Sub
+
+    ''' <summary>The import steps in the order the import job takes them, up to the required fields.</summary>
+    Private Shared Function OpenCsvForImport(ByVal csv As String) As SYRIVO.Import
+        Dim importer As New SYRIVO.Import
+        importer.IsImportFromExcel = False
+        importer.OpenCsv()
+        Assert.True(importer.OpenExcelFile(csv))
+        Assert.Equal("T4", importer.ValidateCsv(csv))
+        Assert.True(importer.GetSelectedSheet(importer.GetWorksheetNames(0)))
+        Return importer
+    End Function
+
+    <Fact>
+    Public Sub ImportFromCsvAddsTheSlipsAndRefusesAMissingRequiredField()
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM")
+        Dim comp As Company = NewCompany("Import Co", Sub(c) c._DefProvEmp = "ON")
+        Dim dir As String = NewTempDir()
+        Dim good As String = Path.Combine(dir, "slips.csv")
+        File.WriteAllText(good, "T4,LASTNAME,FIRSTNAME,INCOME,PROVEMP" & vbCrLf & "T4,Tremblay,Marc,""52,000.50"",ON" & vbCrLf & "T4,Gagnon,Julie,48000,ON" & vbCrLf)
+
+        Dim importer As SYRIVO.Import = OpenCsvForImport(good)
+        Try
+            Assert.Equal("", importer.MissingRequiredFields)
+            Dim messages As New List(Of String)
+            Dim exported As String = ""
+            Answering(Sub() exported = importer.ExportXlsToText(good, Path.GetFileName(good)), messages)
+            Assert.True(exported <> "", String.Join(" | ", messages))
+            Assert.Equal("", importer.ValidateFieldNames)
+            Assert.Equal("", importer.ValidateNoDuplicateFieldNames)
+            Assert.Equal("", importer.ValidateData)
+            importer.KeyField = ""
+            importer.UpdateAction = ""
+            importer.ImportData()
+        Finally
+            importer.CloseExcel()
+        End Try
+        Assert.Equal(2, importer.RowsImported)
+        Assert.Equal(52000.5D, CDec(Stored("Income", "T4", "LastName='TREMBLAY' And CompanyNumber='" & comp.CompanyNumber & "'")))
+        Assert.Equal(2, CInt(DataAccessInterface.DCount("*", "T4", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+
+        Dim missing As String = Path.Combine(NewTempDir(), "missing.csv")
+        File.WriteAllText(missing, "T4,LASTNAME,INCOME" & vbCrLf & "T4,Roy,1000" & vbCrLf & "T4,,2000" & vbCrLf)
+        importer = OpenCsvForImport(missing)
+        Try
+            Assert.Contains("LASTNAME", importer.MissingRequiredFields)
+        Finally
+            importer.CloseExcel()
+        End Try
+    End Sub
+
+End Class
