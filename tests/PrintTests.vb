@@ -17,18 +17,14 @@ Public Class PrintTests
         GetType(Globals).GetField("PDFFormsDir").SetValue(Nothing, bin & "/DB/PDFForms/")
         PT.DataEntryDriver.MakeMetadataFiles()
         Directory.CreateDirectory(OutDir)
-        PDFOutputDir = OutDir
         Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
         ClosingDialogs(Sub()
                            main.Show()
                            Application.DoEvents()
-                           Try
-                               main.NewDataFile(Path.Combine(Path.GetTempPath(), "pr" & Guid.NewGuid().ToString("N") & ".mdb"))
-                           Catch ex As Exception
-                               Console.WriteLine("NEWDATAFILE " & ex.ToString)
-                           End Try
+                           main.NewDataFile(Path.Combine(Path.GetTempPath(), "pr" & Guid.NewGuid().ToString("N") & ".mdb"))
                        End Sub)
+        PDFOutputDir = OutDir
         Return main
     End Function
 
@@ -133,6 +129,7 @@ Public Class PrintTests
         For i As Integer = 0 To list.Items.Count - 1
             list.SetItemChecked(i, {"T5013SUM", "T5013S1"}.Contains(list.Items(i).FormName))
         Next
+        ' Recalculating the return (T5013Summary.TotalReturn) is left out here: its schedule grids do not build under Mono yet.
         CType(Member(dialog, "chkSuppressCalculations"), CheckBox).Checked = True
         ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
 

@@ -211,7 +211,6 @@ Public Class SyrivoTests
         slip.RefreshMasterDataSet(False)
         slip.BeforeAdd()
         slip.NewSlip()
-        slip._LastName = "Tremblay"
         slip._RecType = "1"
         slip._Actual = 100D
         slip._Actual_E = 1000D

@@ -26,6 +26,26 @@ Public Class ToolsTests
         Return dir
     End Function
 
+    ''' <summary>The user's settings file with this user's row (BTObjects.objUser), made once.</summary>
+    Private Shared Sub OpenUserSettings()
+        If BTObjects.objUser IsNot Nothing AndAlso Globals.UserSettingsDir <> "" AndAlso IO.File.Exists(Globals.UserSettingsDir & Globals.UserSettingsDB) Then Return
+        Globals.UserSettingsDir = NewTempDir() & "/"
+        Globals.UserName = "TEST"
+        Dim file As String = Globals.UserSettingsDir & Globals.UserSettingsDB
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        setup.TableSetup("USERSETTINGS")
+        setup.DisposeConnection()
+        Dim user As New UserSettings(True)
+        user.UserName = Globals.UserName
+        user.RefreshMasterDataSet()
+        user.BeforeAdd()
+        user._DefProvEmp = "ON"
+        user.NewSlipDirect(DataAccessInterface.DTUser)
+        BTObjects.RefreshUserClass()
+    End Sub
+
     ''' <summary>A new data file with the given tables, made current.</summary>
     Private Shared Function NewDataFile(ParamArray tables As String()) As String
         DataAccessInterface.CloseAllConnections(False)
@@ -43,7 +63,7 @@ Public Class ToolsTests
         Globals.ReloadTableNames(file)
         DataAccessInterface.CreateTaxslipConnection()
         DataAccessInterface.CreateTaxslipConnectionP("")
-        If BTObjects.objUser Is Nothing Then BTObjects.objUser = New UserSettings(True)
+        OpenUserSettings()
         Return file
     End Function
 
@@ -55,6 +75,10 @@ Public Class ToolsTests
         If setFields IsNot Nothing Then setFields(comp)
         comp.NewSlipDirect(DataAccessInterface.DTMain)
         comp.UpdateRow_Commit()
+        ' The summaries, as the import makes them for a new company.
+        CompanyFlags.CheckFieldsCode = False
+        comp.AfterAdd()
+        CompanyFlags.CheckFieldsCode = True
         Globals.CurrentCompanyNumber = comp.CompanyNumber
         BTObjects.RefreshCurrentCompanyObject()
         Return comp
@@ -67,6 +91,7 @@ Public Class ToolsTests
         slip.BeforeAdd()
         slip._LastName = lastName
         setFields(slip)
+        slip.DoCalculationsOnThisDataEntryForm("")
         slip.NewSlipDirect(DataAccessInterface.DTMain)
         DataAccessInterface.DTMain.CloseConnection()
         Return slip
@@ -84,18 +109,22 @@ Public Class ToolsTests
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
         Dim confirmField As Reflection.FieldInfo = GetType(RemoteClass).GetField("ShowConfirmBoxEventHandlerEvent", flags)
         Dim messageField As Reflection.FieldInfo = GetType(RemoteClass).GetField("ShowMessageBoxEventHandlerEvent", flags)
-        Dim savedConfirm As Object = confirmField.GetValue(Nothing), savedMessage As Object = messageField.GetValue(Nothing)
+        Dim errorField As Reflection.FieldInfo = GetType(RemoteClass).GetField("ShowErrorMessageEventHandlerEvent", flags)
+        Dim savedConfirm As Object = confirmField.GetValue(Nothing), savedMessage As Object = messageField.GetValue(Nothing), savedError As Object = errorField.GetValue(Nothing)
         confirmField.SetValue(Nothing, Nothing)
         messageField.SetValue(Nothing, Nothing)
+        errorField.SetValue(Nothing, Nothing)
         Dim yes As RemoteShowConfirmBoxEventHandler = Sub(message As Object, caption As String, ByRef returnValue As Boolean, button As MessageBoxDefaultButton) returnValue = True
         Dim keep As RemoteShowMessageBoxEventHandler = Sub(message As Object, caption As String) If messages IsNot Nothing Then messages.Add(CStr(message))
         AddHandler RemoteClass.ShowConfirmBoxEventHandler, yes
         AddHandler RemoteClass.ShowMessageBoxEventHandler, keep
+        AddHandler RemoteClass.ShowErrorMessageEventHandler, Sub(ex As Exception, special As String) If messages IsNot Nothing Then messages.Add(ex.ToString)
         Try
             action()
         Finally
             confirmField.SetValue(Nothing, savedConfirm)
             messageField.SetValue(Nothing, savedMessage)
+            errorField.SetValue(Nothing, savedError)
         End Try
     End Sub
 
@@ -210,6 +239,61 @@ Public Class ToolsTests
         Finally
             importer.CloseExcel()
         End Try
+    End Sub
+
+    ''' <summary>A company with two T4 slips (and their summary) in a new data file, with BN bn.</summary>
+    Private Shared Function T4FilingCompany(ByVal bn As String) As Company
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM", "ADJUSTMENT_TOTALS")
+        BTObjects.objUser._MagName1 = "Transmitter Inc"
+        Dim comp As Company = NewCompany("Filing Co", Sub(c)
+                                                          c._DefProvEmp = "ON"
+                                                          c._AccountNo = bn
+                                                      End Sub)
+        AddT4(comp.CompanyNumber, "Tremblay", Sub(s)
+                                                  s._FirstName = "Marc"
+                                                  s._SIN = "046454286"
+                                                  s._ProvEmp = "ON"
+                                                  s._Income = 52000D
+                                                  s._Tax = 9000D
+                                              End Sub)
+        AddT4(comp.CompanyNumber, "Gagnon", Sub(s)
+                                                s._FirstName = "Julie"
+                                                s._SIN = "193456787"
+                                                s._ProvEmp = "ON"
+                                                s._Income = 48000D
+                                                s._Tax = 8000D
+                                            End Sub)
+        Return comp
+    End Function
+
+    ''' <summary>Writes and validates the CRA XML of the current company's T4s (validation only, as the demo allows).</summary>
+    Private Shared Function FileXml(ByVal comp As Company, ByVal messages As List(Of String)) As SYRIVO.XmlFiling
+        Globals.XmlOutputDir = NewTempDir() & "/"
+        Directory.CreateDirectory(Globals.XmlOutputDir & "Temp")
+        Dim filing As New SYRIVO.XmlFiling
+        filing.ProgressControl = New Label
+        filing.ProgressControl2 = New Label
+        filing.CompanyFilter = "CompanyNumber='" & comp.CompanyNumber & "'"
+        filing.ReturnTypesSelected = "T4"
+        filing.MagDiskType = "I"
+        filing.MagDataType = "O"
+        filing.ValidationOnly = True
+        Answering(Sub()
+                      Assert.True(filing.XmlPrepare(), String.Join(" | ", messages))
+                      filing.XmlProcess()
+                  End Sub, messages)
+        Return filing
+    End Function
+
+    <Fact>
+    Public Sub CraXmlOfTwoT4sValidatesAgainstTheShippedSchema()
+        Dim comp As Company = T4FilingCompany("123456782RP0001")
+        Dim messages As New List(Of String)
+        Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+        Assert.True(filing.MMUserFileName <> "", String.Join(" | ", messages))
+        Dim xml As String = File.ReadAllText(filing.XmlOutputDirTemp.Replace("\", "/") & filing.MMUserFileName)
+        Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(xml, "<T4Slip>").Count)
+        Assert.Contains("No critical errors found.", File.ReadAllText(filing.CriticalFileName.Replace("\", "/")))
     End Sub
 
 End Class

@@ -265,7 +265,8 @@ Partial Public Class DataEntryDriver
                 removeEvents(thisScreenInformation)
 
                 For Each thisControlInfoElement In thisScreenInformation.TaxSlipClass.RegisteredControlList
-                    thisScreenInformation.DataEntryVBForm.Controls.Remove(thisControlInfoElement.Control)
+                    ' Mono's Remove takes the parent away even from a control that is not the form's own child.
+                    If thisControlInfoElement.Control.Parent Is thisScreenInformation.DataEntryVBForm Then thisScreenInformation.DataEntryVBForm.Controls.Remove(thisControlInfoElement.Control)
 
                     ' The match is on the exact full type name, so a subclass of these controls
                     ' falls to Case Else and keeps its data-changed event and tooltips.
@@ -276,8 +277,11 @@ Partial Public Class DataEntryDriver
                             onlyTbx = CType(thisControlInfoElement.Control, ControlLibrary.DynamicTextBox)
                             panelTbx = New ControlLibrary.DataEntryPanel
                             panelTbx = onlyTbx.Parent
-                            panelTbx.removeDataChangedEvent(onlyTbx)
-                            panelTbx.removeToolTips()
+                            ' Under Mono the closed form is already disposed here, and its boxes have no parent.
+                            If panelTbx IsNot Nothing Then
+                                panelTbx.removeDataChangedEvent(onlyTbx)
+                                panelTbx.removeToolTips()
+                            End If
 
                         Case "ControlLibrary.DynamicPictureBox"
 
@@ -293,7 +297,7 @@ Partial Public Class DataEntryDriver
 
                             textBoxWithDCE = New ControlLibrary.DataEntryPanel
                             textBoxWithDCE = onlyPicLineIndicator.Parent
-                            textBoxWithDCE.removeToolTips()
+                            If textBoxWithDCE IsNot Nothing Then textBoxWithDCE.removeToolTips()
                         Case Else
 
                     End Select

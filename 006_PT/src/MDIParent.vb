@@ -174,14 +174,13 @@ Public Class MDIParent
         Dim area As Rectangle = DockPanel.DocumentWindowBounds
         area.Offset(DockPanel.Location)
         If CType(sender, Control).Bounds <> area Then CType(sender, Control).Bounds = area
-    End Sub
-
-    Private Sub MDIParent_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
-        If DockPanel Is Nothing Then Exit Sub
-        ArrangeDockPanel()
         For Each child As Form In Me.MdiChildren
             FitDocument(child)
         Next
+    End Sub
+
+    Private Sub MDIParent_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
+        If DockPanel IsNot Nothing Then ArrangeDockPanel()
     End Sub
 
     Private Sub DockPanel_ContentRemoved(ByVal sender As Object, ByVal e As DockContentEventArgs) Handles DockPanel.ContentRemoved

@@ -212,7 +212,7 @@ Public Class PrintAdjustmentDialog
     ''' </summary>
     Private Sub CheckLockedCompanies()
         'Check to see if any selected companies are locked
-        Dim cos As DataSet = CompanySelection.GetCompanyData("True", "Name1,Company_ID")
+        Dim cos As DataSet = CompanySelection.GetCompanyData("True", "Name1,Company_ID,CompanyNumber,T4RL1LockAdjustments")
         Dim selectionsOk As Boolean = True
         Dim blockingCos(CompanySelection1.ctlAllCompanies.Items.Count - 1) As String
         Dim blockingCosCount As Int32 = 0
