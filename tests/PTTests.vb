@@ -33,6 +33,10 @@ Public Class PTTests
         Dim ui As New Threading.Thread(
             Sub()
                 PT.SetupClass.SetupApp()
+                ' The window starts with no data file, whatever an earlier run left in the settings.
+                Common.Globals.ReadT4NetPaths()
+                Common.Globals.UserName = Environment.UserName
+                Common.Globals2.SaveUserIniSetting("Settings", "CurrentDataFile", "")
                 Dim myProject As Type = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject")
                 Dim forms As Object = myProject.GetProperty("Forms", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Nothing, Nothing)
                 window = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms, Nothing), PT.MDIParent)

@@ -95,6 +95,13 @@ Public Class PrintTests
         Next
         ' Two slips a page, one company a page: two pages for each of the three copies.
         Assert.Equal(6, text.Split(ChrW(12)).Count(Function(page) page.Contains("Statement of Remuneration Paid")))
+
+        ' One company: each copy again makes one page of its two slips.
+        CType(Member(companies, "cboGroupList"), ComboBox).SelectedIndex = PT_Common.CompanySelection.GroupCurrent
+        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+        Dim pages() As String = PdfText(dialog.LastPdf).Split(ChrW(12))
+        Assert.Equal(3, pages.Count(Function(page) page.Contains("SMITH") And page.Contains("JONES")))
+        Assert.DoesNotContain(pages, Function(page) page.Contains("BROWN"))
         dialog.Close()
     End Sub
 

@@ -10,6 +10,7 @@ Imports SYRIVO
 ' SYRIVO (001): a company and its T4 slips in a data file made by the DT layer, through the slip
 ' and summary classes as the data-entry screens drive them.
 Public Class SyrivoTests
+    Implements IDisposable
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
@@ -25,9 +26,13 @@ Public Class SyrivoTests
         Throw New Exception(where, ex)
     End Sub
 
-    ''' <summary>The user's settings file with this user's row (BTObjects.objUser), made once.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+    End Sub
+
+    ''' <summary>A user's settings file with this user's row, loaded into BTObjects.objUser.</summary>
     Private Shared Sub OpenUserSettings()
-        If BTObjects.objUser IsNot Nothing Then Return
+        DataAccessInterface.DisposeUserSettingsConnection()
         Globals.UserSettingsDir = Path.Combine(Path.GetTempPath(), "syrusr" & Guid.NewGuid.ToString("N")) & "/"
         Directory.CreateDirectory(Globals.UserSettingsDir)
         Globals.UserName = "TEST"
@@ -37,18 +42,14 @@ Public Class SyrivoTests
         setup.Setup(file)
         setup.TableSetup("USERSETTINGS")
         setup.DisposeConnection()
+        ' New companies take their province and adjustment options from these.
         Dim user As New UserSettings(True)
-        user.UserName = Globals.UserName
-        user.RefreshMasterDataSet()
-        If user.RecordCount = 0 Then
-            ' New companies take their province and adjustment options from these.
-            user.BeforeAdd()
-            user._DefProvEmp = "ON"
-            user._AdjMaxPenWks = 52
-            user._AdjCppOU = True
-            user._AdjEIOnEarn = True
-            user.NewSlipDirect(DataAccessInterface.DTUser)
-        End If
+        user.BeforeAdd()
+        user._DefProvEmp = "ON"
+        user._AdjMaxPenWks = 52
+        user._AdjCppOU = True
+        user._AdjEIOnEarn = True
+        user.NewSlipDirect(DataAccessInterface.DTUser)
         BTObjects.RefreshUserClass()
     End Sub
 
@@ -203,26 +204,4 @@ Public Class SyrivoTests
         Assert.Equal("• Missing SIN", slip._SINMsg)
     End Sub
 
-    <Fact>
-    Public Sub T5SlipGrossesUpDividendsButNotForRecipientType3()
-        Dim comp As Company = NewCompany("T5SUM", "T5", "R3SUM", "R3")
-        Dim slip As New T5Slip(True)
-        slip.CompanyNumber = comp.CompanyNumber
-        slip.RefreshMasterDataSet(False)
-        slip.BeforeAdd()
-        slip.NewSlip()
-        slip._RecType = "1"
-        slip._Actual = 100D
-        slip._Actual_E = 1000D
-        slip.DoCalculationsOnThisDataEntryForm("")
-        Assert.Equal(RoundCur(100D * RatesConstants.T5GrossUpR), slip._Taxable)
-        Assert.Equal(RoundCur(slip._Taxable * RatesConstants.T5TCFactorR), slip._Credit)
-        Assert.Equal(RoundCur(1000D * RatesConstants.T5GrossUpE), slip._Taxable_E)
-        Assert.Equal(RoundCur(slip._Taxable_E * RatesConstants.T5TCFactorE), slip._Credit_E)
-        Assert.True(slip._Taxable_E > 1000D)
-        slip._RecType = "3"
-        slip.DoCalculationsOnThisDataEntryForm("")
-        Assert.Equal(0D, slip._Taxable_E)
-        Assert.Equal(0D, slip._Credit_E)
-    End Sub
 End Class

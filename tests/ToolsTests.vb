@@ -15,8 +15,11 @@ Public Class ToolsTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
         ' The program's folder is bin/, not the test runner's.
         Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/"
-        GetType(Globals).GetField("AppHomeDir").SetValue(Nothing, bin)
-        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, bin & "DB/")
+        Dim home As String = Globals.AppHomeDir
+        For Each dir As Reflection.FieldInfo In GetType(Globals).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+            Dim value As String = TryCast(dir.GetValue(Nothing), String)
+            If dir.FieldType Is GetType(String) AndAlso value IsNot Nothing AndAlso value.StartsWith(home) Then dir.SetValue(Nothing, bin & value.Substring(home.Length))
+        Next
         PT.DataEntryDriver.MakeMetadataFiles()
     End Sub
 
@@ -55,7 +58,7 @@ Public Class ToolsTests
         AccessDatabaseSetup.CreateNewAccessDB(file)
         Dim setup As New AccessDatabaseSetup
         setup.Setup(file)
-        For Each t As String In tables.Concat({"COMPANY"})
+        For Each t As String In tables.Concat({"COMPANY", "RETURNSTATUS", "TRANSLATEERROR"})
             setup.TableSetup(t)
         Next
         setup.DisposeConnection()
@@ -294,6 +297,69 @@ Public Class ToolsTests
         Dim xml As String = File.ReadAllText(filing.XmlOutputDirTemp.Replace("\", "/") & filing.MMUserFileName)
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(xml, "<T4Slip>").Count)
         Assert.Contains("No critical errors found.", File.ReadAllText(filing.CriticalFileName.Replace("\", "/")))
+
+        ' A business number of another program account passes the company check but not the schema.
+        comp = T4FilingCompany("123456782RC0001")
+        filing = FileXml(comp, messages)
+        Dim critical As String = File.ReadAllText(filing.CriticalFileName.Replace("\", "/"))
+        Assert.DoesNotContain("No critical errors found.", critical)
+        Assert.Contains("123456782RC0001", critical)
+    End Sub
+
+    <Fact>
+    Public Sub CraXmlImportsBackIntoANewDataFile()
+        Dim comp As Company = T4FilingCompany("123456782RP0001")
+        Dim messages As New List(Of String)
+        Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+        Dim xml As String = Path.Combine(NewTempDir(), "T4.xml")
+        File.Copy(filing.XmlOutputDirTemp.Replace("\", "/") & filing.MMUserFileName, xml)
+
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM")
+        Dim importer As New SYRIVO.ImportXml
+        importer.ImportedReturns = New ArrayList
+        importer.Progress = New Label
+        importer.IsQuebec = False
+        importer.NewCompany = True
+        Answering(Sub()
+                      Assert.True(importer.ValidateXmlFile(xml))
+                      importer.ImportData(xml)
+                  End Sub, messages)
+
+        Dim number As String = CStr(Stored("CompanyNumber", "Company", "Name1='Filing Co'"))
+        Assert.Equal("123456782RP0001", CStr(Stored("AccountNo", "Company", "Name1='Filing Co'")))
+        Assert.Equal(2, CInt(DataAccessInterface.DCount("*", "T4", "CompanyNumber='" & number & "'", "MAIN")))
+        Assert.Equal("046454286", CStr(Stored("SIN", "T4", "LastName='Tremblay' Or LastName='TREMBLAY'")))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertingLastYearsFileCopiesItsCompaniesAndSlips()
+        RatesConstants.SetDefaultRates()
+        Dim source As String = NewDataFile("CONTROL", "T4", "T4SUM", "R1", "R1SUM")
+        DataAccessInterface.DTMain.ExecuteUpdate("Insert Into Control (DBVersion) Values ('2011.1.0')", 0)
+        Dim comp As Company = NewCompany("Convert Co", Sub(c) c._DefProvEmp = "ON")
+        AddT4(comp.CompanyNumber, "Roy", Sub(s)
+                                             s._ProvEmp = "ON"
+                                             s._Income = 30000D
+                                         End Sub)
+        DataAccessInterface.CloseAllConnections(False)
+        Dim target As String = Path.Combine(NewTempDir(), "Taxes." & RatesConstants.DBExt)
+
+        Dim converter As New ConvertDB
+        converter.SourceFileName = source
+        converter.SourceFileNames = {source}
+        converter.SourceFileType = "T4NET"
+        converter.TargetFileName = target
+        Dim messages As New List(Of String)
+        Answering(Sub() converter.ConvertDatabase(1), messages)
+
+        Assert.False(converter.ConversionFailed, String.Join(" | ", messages))
+        Dim copy As New DataAccess(target, DataAccess.DatabaseType.Access)
+        Dim ds As New DataSet
+        copy.CreateDataSet(ds, "T4", "Select T4.LastName, T4.Income, Company.Name1 From T4 Inner Join Company On T4.CompanyNumber = Company.CompanyNumber")
+        copy.CloseConnection()
+        Assert.Equal(1, ds.Tables(0).Rows.Count)
+        Assert.Equal("Convert Co", CStr(ds.Tables(0).Rows(0)("Name1")))
+        Assert.Equal(30000D, CDec(ds.Tables(0).Rows(0)("Income")))
     End Sub
 
 End Class

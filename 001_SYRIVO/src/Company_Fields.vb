@@ -27,6 +27,7 @@ Public Class Company_Fields
   Private m_Category As String
   Private m_Name1 As String
   Private m_Name2 As String
+  Private m_CompanyTag As String
   Private m_CareOf As String
   Private m_Address1 As String
   Private m_Address2 As String
@@ -273,6 +274,15 @@ Public Class Company_Fields
     End Get
     Set(ByVal Value As String)
       m_Name2 = Value
+    End Set
+  End Property
+
+  Public Property _CompanyTag() As String
+    Get
+      _CompanyTag = m_CompanyTag
+    End Get
+    Set(ByVal Value As String)
+      m_CompanyTag = Value
     End Set
   End Property
 
@@ -1783,6 +1793,7 @@ Public Class Company_Fields
     m_Category = ""
     m_Name1 = ""
     m_Name2 = ""
+    m_CompanyTag = ""
     m_CareOf = ""
     m_Address1 = ""
     m_Address2 = ""
@@ -2012,6 +2023,10 @@ Public Class Company_Fields
       m_Name2 = CType(dr("Name2"), String)
     End If
     origValues.Add(New CommonSpace.ArrayInfoElement(m_Name2, "_Name2"))
+    If Not IsDBNull(dr("CompanyTag")) Then
+      m_CompanyTag = CType(dr("CompanyTag"), String)
+    End If
+    origValues.Add(New CommonSpace.ArrayInfoElement(m_CompanyTag, "_CompanyTag"))
     If Not IsDBNull(dr("CareOf")) Then
       m_CareOf = CType(dr("CareOf"), String)
     End If

@@ -305,6 +305,8 @@ Public Class PrintForms
                 mingleSpecial = CShort(IIf(copyNumber = 1, slipsCopy1, IIf(copyNumber = 2, slipsCopy2, slipsCopy3)))
 
                 If mingleSpecial >= 1 Then
+                    ' Each copy starts again at the first company, so its slip count starts again too.
+                    thisCompanyNumber = ""
 
                     If RecipientPdfs And copyNumber = RecipientCopy Then
                         ' Added only for the recipient copy and filled before its rows print;

@@ -117,6 +117,8 @@ Partial Public Class XmlFiling
             Case Else
 
                 Dim formSchedule As String
+                ' The messages are in the print metadata of the form's family; nothing else opens it first.
+                DT.DataAccessInterface.CreateMetadataRConnection(form, DT.DataAccess.ConnectionStateType.Normal)
 
                 ' The column is "French" when UILanguage is "F" and "English" otherwise. Single
                 ' quotes are doubled so the key and form can sit inside SQL string literals. A

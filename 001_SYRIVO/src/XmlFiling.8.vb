@@ -189,6 +189,14 @@ Partial Public Class XmlFiling
         IsMagInitOK = True
         DiskNumber = 0
 
+        ' Each run numbers its lines afresh for the error report and holds the data file's XML lock
+        ' until WriteToDisk_Cleanup releases it.
+        If Not XMLSlipLine.Init() Then
+            IsMagInitOK = False
+            Aborted = True
+            Exit Sub
+        End If
+
         ' Limits in bytes: "D" is 1440 x 1024 = 1,474,560, "C" is 560,000,000 and "V"/"L" is
         ' 4,700,000,000. "E" leaves DiskSize unchanged from any earlier run, or 0 on a new
         ' instance.

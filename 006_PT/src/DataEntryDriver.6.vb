@@ -24,13 +24,16 @@ Partial Public Class DataEntryDriver
     End Sub
 
     ''' <summary>
-    ''' Each DB\MetaData*.sql (the screen metadata MetaDataD*, the print layout MetaDataR*) that has no .mdb beside it becomes that data file, once.
+    ''' Each DB\MetaData*.sql (the screen metadata MetaDataD*, the print layout MetaDataR*) becomes the .mdb beside it, once, and again when the text is newer.
     ''' </summary>
     Public Shared Sub MakeMetadataFiles()
         If Not IO.Directory.Exists(MetadataDir) Then Exit Sub
         For Each sqlFile As String In IO.Directory.GetFiles(MetadataDir, "MetaData*.sql")
             Dim mdb As String = IO.Path.ChangeExtension(sqlFile, ".mdb")
-            If IO.File.Exists(mdb) Then Continue For
+            If IO.File.Exists(mdb) AndAlso IO.File.GetLastWriteTime(mdb) >= IO.File.GetLastWriteTime(sqlFile) Then Continue For
+            For Each old As String In {mdb, mdb & "-wal", mdb & "-shm"}
+                IO.File.Delete(old)
+            Next
             AccessDatabaseSetup.CreateNewAccessDB(mdb)
             Dim db As New DataAccess(mdb, DataAccess.DatabaseType.Access)
             db.ConnectionType = DataAccess.ConnectionStateType.Manual
@@ -91,13 +94,14 @@ Partial Public Class DataEntryDriver
     End Sub
 
     ''' <summary>
-    ''' A class with no screen of its own (a linked summary or RL slip): it gets a hidden form, which
-    ''' CloseAllForms("H") closes, so that it leaves DECollection as a shown one does.
+    ''' A class that is not shown (a linked summary or RL slip): its screen is built on a hidden form,
+    ''' so that its code finds its boxes, and CloseAllForms("H") closes that form, so that it leaves
+    ''' DECollection as a shown one does.
     ''' </summary>
     Public Sub Add(ByVal deClass As Object)
         Dim frm As New Form
-        frm.CreateControl()
-        Register(deClass, frm)
+        frm.Handle.ToInt32()
+        Register(deClass, frm).Go(frm, deClass)
         deClass.RefreshMasterDataSet()
         deClass.MoveFirst()
     End Sub

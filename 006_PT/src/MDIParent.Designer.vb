@@ -62,9 +62,17 @@ Partial Class MDIParent
         Me.CompanyMenuSelectCompany = New System.Windows.Forms.ToolStripMenuItem()
         Me.FormsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ReportsMenuEventViewer = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuPrintForms = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuT5013Package = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ReportsMenuEditList = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuCompanyFilingStatus = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuCompanyStatistics = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuCompanySummary = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuGroupException = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuEventViewer = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuR1Errors = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuXmlHistory = New System.Windows.Forms.ToolStripMenuItem()
         Me.WindowsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.WindowsMenuCloseAll = New System.Windows.Forms.ToolStripMenuItem()
         Me.SetupMenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -72,13 +80,13 @@ Partial Class MDIParent
         Me.ToolsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuFindDatabase = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuConvertLastYearsData = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolsMenuImportFromExcel = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuImportFromCSV = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuImportTemplate = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuImportXmlCRA = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuImportXmlMRQ = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolsMenuAdjustments = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuGlobalChangeAdjustmentOptions = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsMenuGlobalChangeOther = New System.Windows.Forms.ToolStripMenuItem()
@@ -92,6 +100,10 @@ Partial Class MDIParent
         Me.HelpMenuVideos = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpMenuSendErrorLog = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuJim1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuJim2 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuJim3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuJim4 = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuMelsatix1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuMelsatix2 = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuMelsatix3 = New System.Windows.Forms.ToolStripMenuItem()
@@ -136,6 +148,7 @@ Partial Class MDIParent
         Me.FileMenuPrintThisForm.Name = "FileMenuPrintThisForm"
         Me.FileMenuPrintThisForm.Text = "&Print this form"
         Me.FileMenuPrintThisForm.ShortcutKeys = CType(Keys.Control Or Keys.P, System.Windows.Forms.Keys)
+        Me.FileMenuPrintThisForm.Enabled = False
         Me.FileMenuExit.Name = "FileMenuExit"
         Me.FileMenuExit.Text = "E&xit"
         Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenuNew, Me.FileMenuOpen, Me.ToolStripSeparator1, Me.FileMenuConfigureDatabase, Me.FileMenuConvertLastYearsData, Me.ToolStripSeparator2, Me.FileMenuPrintThisForm, Me.ToolStripSeparator3, Me.FileMenuExit})
@@ -144,34 +157,47 @@ Partial Class MDIParent
         Me.EditMenuOverrideCalculatedField.Name = "EditMenuOverrideCalculatedField"
         Me.EditMenuOverrideCalculatedField.Text = "&Override calculated field"
         Me.EditMenuOverrideCalculatedField.ShortcutKeys = CType(Keys.F4, System.Windows.Forms.Keys)
+        Me.EditMenuOverrideCalculatedField.Enabled = False
         Me.EditMenuListValidOptions.Name = "EditMenuListValidOptions"
         Me.EditMenuListValidOptions.Text = "&List valid options"
         Me.EditMenuListValidOptions.ShortcutKeys = CType(Keys.F2, System.Windows.Forms.Keys)
+        Me.EditMenuListValidOptions.Enabled = False
         Me.EditMenuRevert.Name = "EditMenuRevert"
         Me.EditMenuRevert.Text = "&Revert"
+        Me.EditMenuRevert.Enabled = False
         Me.EditMenuCopyEmployeeInformation.Name = "EditMenuCopyEmployeeInformation"
         Me.EditMenuCopyEmployeeInformation.Text = "&Copy employee information"
         Me.EditMenuCopyEmployeeInformation.ShortcutKeys = CType(Keys.F7, System.Windows.Forms.Keys)
+        Me.EditMenuCopyEmployeeInformation.Enabled = False
         Me.EditMenuPasteEmployeeInformation.Name = "EditMenuPasteEmployeeInformation"
         Me.EditMenuPasteEmployeeInformation.Text = "&Paste employee information"
         Me.EditMenuPasteEmployeeInformation.ShortcutKeys = CType(Keys.Shift Or Keys.F7, System.Windows.Forms.Keys)
+        Me.EditMenuPasteEmployeeInformation.Enabled = False
         Me.EditMenuInsertCompanyAddress.Name = "EditMenuInsertCompanyAddress"
         Me.EditMenuInsertCompanyAddress.Text = "&Insert company address"
         Me.EditMenuInsertCompanyAddress.ShortcutKeys = CType(Keys.Shift Or Keys.F6, System.Windows.Forms.Keys)
+        Me.EditMenuInsertCompanyAddress.Enabled = False
         Me.EditMenuFirstSlip.Name = "EditMenuFirstSlip"
         Me.EditMenuFirstSlip.Text = "&First slip"
+        Me.EditMenuFirstSlip.Enabled = False
         Me.EditMenuPreviousSlip.Name = "EditMenuPreviousSlip"
         Me.EditMenuPreviousSlip.Text = "Pre&vious slip"
+        Me.EditMenuPreviousSlip.Enabled = False
         Me.EditMenuNextSlip.Name = "EditMenuNextSlip"
         Me.EditMenuNextSlip.Text = "&Next slip"
+        Me.EditMenuNextSlip.Enabled = False
         Me.EditMenuLastSlip.Name = "EditMenuLastSlip"
         Me.EditMenuLastSlip.Text = "&Last slip"
+        Me.EditMenuLastSlip.Enabled = False
         Me.EditMenuAddSlip.Name = "EditMenuAddSlip"
         Me.EditMenuAddSlip.Text = "&Add slip"
+        Me.EditMenuAddSlip.Enabled = False
         Me.EditMenuDeleteSlip.Name = "EditMenuDeleteSlip"
         Me.EditMenuDeleteSlip.Text = "&Delete slip"
+        Me.EditMenuDeleteSlip.Enabled = False
         Me.EditMenuSelectSlip.Name = "EditMenuSelectSlip"
         Me.EditMenuSelectSlip.Text = "&Select slip..."
+        Me.EditMenuSelectSlip.Enabled = False
         Me.EditMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditMenuOverrideCalculatedField, Me.EditMenuListValidOptions, Me.EditMenuRevert, Me.ToolStripSeparator4, Me.EditMenuCopyEmployeeInformation, Me.EditMenuPasteEmployeeInformation, Me.EditMenuInsertCompanyAddress, Me.ToolStripSeparator5, Me.EditMenuFirstSlip, Me.EditMenuPreviousSlip, Me.EditMenuNextSlip, Me.EditMenuLastSlip, Me.ToolStripSeparator6, Me.EditMenuAddSlip, Me.EditMenuDeleteSlip, Me.EditMenuSelectSlip})
         Me.ViewMenu.Name = "ViewMenu"
         Me.ViewMenu.Text = "&View"
@@ -191,13 +217,27 @@ Partial Class MDIParent
         Me.FormsMenu.Text = "F&orms"
         Me.ReportsMenu.Name = "ReportsMenu"
         Me.ReportsMenu.Text = "&Reports"
-        Me.ReportsMenuEventViewer.Name = "ReportsMenuEventViewer"
-        Me.ReportsMenuEventViewer.Text = "&Event viewer"
+        Me.ReportsMenuPrintForms.Name = "ReportsMenuPrintForms"
+        Me.ReportsMenuPrintForms.Text = "&Print forms"
+        Me.ReportsMenuT5013Package.Name = "ReportsMenuT5013Package"
+        Me.ReportsMenuT5013Package.Text = "T5013 return &package..."
+        Me.ReportsMenuEditList.Name = "ReportsMenuEditList"
+        Me.ReportsMenuEditList.Text = "E&dit list"
         Me.ReportsMenuCompanyFilingStatus.Name = "ReportsMenuCompanyFilingStatus"
         Me.ReportsMenuCompanyFilingStatus.Text = "Company &filing status"
         Me.ReportsMenuCompanyStatistics.Name = "ReportsMenuCompanyStatistics"
         Me.ReportsMenuCompanyStatistics.Text = "Company &statistics"
-        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuEventViewer, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics})
+        Me.ReportsMenuCompanySummary.Name = "ReportsMenuCompanySummary"
+        Me.ReportsMenuCompanySummary.Text = "Company s&ummary"
+        Me.ReportsMenuGroupException.Name = "ReportsMenuGroupException"
+        Me.ReportsMenuGroupException.Text = "&Group exceptions"
+        Me.ReportsMenuEventViewer.Name = "ReportsMenuEventViewer"
+        Me.ReportsMenuEventViewer.Text = "&Event viewer"
+        Me.ReportsMenuR1Errors.Name = "ReportsMenuR1Errors"
+        Me.ReportsMenuR1Errors.Text = "&RL-1 errors"
+        Me.ReportsMenuXmlHistory.Name = "ReportsMenuXmlHistory"
+        Me.ReportsMenuXmlHistory.Text = "&XML history"
+        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuPrintForms, Me.ReportsMenuT5013Package, Me.ToolStripSeparator7, Me.ReportsMenuEditList, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics, Me.ReportsMenuCompanySummary, Me.ReportsMenuGroupException, Me.ReportsMenuEventViewer, Me.ReportsMenuR1Errors, Me.ReportsMenuXmlHistory})
         Me.WindowsMenu.Name = "WindowsMenu"
         Me.WindowsMenu.Text = "&Windows"
         Me.WindowsMenuCloseAll.Name = "WindowsMenuCloseAll"
@@ -236,7 +276,7 @@ Partial Class MDIParent
         Me.ToolsMenuFilingStatus.Text = "&Filing status..."
         Me.ToolsMenuEditListFilter.Name = "ToolsMenuEditListFilter"
         Me.ToolsMenuEditListFilter.Text = "Edit list fi&lter..."
-        Me.ToolsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenuFindDatabase, Me.ToolsMenuConvertLastYearsData, Me.ToolStripSeparator7, Me.ToolsMenuImportFromExcel, Me.ToolsMenuImportFromCSV, Me.ToolsMenuImportTemplate, Me.ToolsMenuImportXmlCRA, Me.ToolsMenuImportXmlMRQ, Me.ToolStripSeparator8, Me.ToolsMenuAdjustments, Me.ToolsMenuGlobalChangeAdjustmentOptions, Me.ToolsMenuGlobalChangeOther, Me.ToolsMenuSetStatus, Me.ToolsMenuFilingStatus, Me.ToolsMenuEditListFilter})
+        Me.ToolsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenuFindDatabase, Me.ToolsMenuConvertLastYearsData, Me.ToolStripSeparator8, Me.ToolsMenuImportFromExcel, Me.ToolsMenuImportFromCSV, Me.ToolsMenuImportTemplate, Me.ToolsMenuImportXmlCRA, Me.ToolsMenuImportXmlMRQ, Me.ToolStripSeparator9, Me.ToolsMenuAdjustments, Me.ToolsMenuGlobalChangeAdjustmentOptions, Me.ToolsMenuGlobalChangeOther, Me.ToolsMenuSetStatus, Me.ToolsMenuFilingStatus, Me.ToolsMenuEditListFilter})
         Me.HelpMenu.Name = "HelpMenu"
         Me.HelpMenu.Text = "&Help"
         Me.HelpMenuUserGuide.Name = "HelpMenuUserGuide"
@@ -253,6 +293,14 @@ Partial Class MDIParent
         Me.HelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HelpMenuUserGuide, Me.HelpMenuTechnicalSupportOptions, Me.HelpMenuDiagnostics, Me.HelpMenuVideos, Me.HelpMenuSendErrorLog})
         Me.DeveloperMenu.Name = "DeveloperMenu"
         Me.DeveloperMenu.Text = "&Developer"
+        Me.DeveloperMenuJim1.Name = "DeveloperMenuJim1"
+        Me.DeveloperMenuJim1.Text = "Jim 1"
+        Me.DeveloperMenuJim2.Name = "DeveloperMenuJim2"
+        Me.DeveloperMenuJim2.Text = "Jim 2"
+        Me.DeveloperMenuJim3.Name = "DeveloperMenuJim3"
+        Me.DeveloperMenuJim3.Text = "Jim 3"
+        Me.DeveloperMenuJim4.Name = "DeveloperMenuJim4"
+        Me.DeveloperMenuJim4.Text = "Jim 4"
         Me.DeveloperMenuMelsatix1.Name = "DeveloperMenuMelsatix1"
         Me.DeveloperMenuMelsatix1.Text = "Melsatix 1"
         Me.DeveloperMenuMelsatix2.Name = "DeveloperMenuMelsatix2"
@@ -275,7 +323,7 @@ Partial Class MDIParent
         Me.DeveloperMenuMelsatixForm.Text = "Melsatix form"
         Me.DeveloperMenuFloater.Name = "DeveloperMenuFloater"
         Me.DeveloperMenuFloater.Text = "Floater"
-        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater})
+        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuJim1, Me.DeveloperMenuJim2, Me.DeveloperMenuJim3, Me.DeveloperMenuJim4, Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater})
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.EditMenu, Me.ViewMenu, Me.CompanyMenu, Me.FormsMenu, Me.ReportsMenu, Me.WindowsMenu, Me.SetupMenu, Me.ToolsMenu, Me.HelpMenu, Me.DeveloperMenu})
         Me.MenuStrip1.MdiWindowListItem = Me.WindowsMenu
         Me.MenuStrip1.Name = "MenuStrip1"
@@ -401,9 +449,17 @@ Partial Class MDIParent
     Friend WithEvents CompanyMenuSelectCompany As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FormsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ReportsMenuEventViewer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuPrintForms As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuT5013Package As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ReportsMenuEditList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuCompanyFilingStatus As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuCompanyStatistics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuCompanySummary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuGroupException As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuEventViewer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuR1Errors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuXmlHistory As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents WindowsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents WindowsMenuCloseAll As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SetupMenu As System.Windows.Forms.ToolStripMenuItem
@@ -411,13 +467,13 @@ Partial Class MDIParent
     Friend WithEvents ToolsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuFindDatabase As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuConvertLastYearsData As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolsMenuImportFromExcel As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuImportFromCSV As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuImportTemplate As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuImportXmlCRA As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuImportXmlMRQ As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolsMenuAdjustments As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuGlobalChangeAdjustmentOptions As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsMenuGlobalChangeOther As System.Windows.Forms.ToolStripMenuItem
@@ -431,6 +487,10 @@ Partial Class MDIParent
     Friend WithEvents HelpMenuVideos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpMenuSendErrorLog As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuJim1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuJim2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuJim3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuJim4 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuMelsatix1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuMelsatix2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuMelsatix3 As System.Windows.Forms.ToolStripMenuItem

@@ -50,6 +50,7 @@ Public Class MDIParent
         AddHandler RemoteClass.ShowFolderDialogEventHandler, AddressOf Dialogs.SelectFolderSub
         AddHandler RemoteClass.OpenFormRequestEventHandler, AddressOf RemoteOpenFormRequest
         AddHandler RemoteClass.SpecialFunctionEventHandler, AddressOf RemoteSpecialFunction
+        AddHandler RemoteClass.ShowPleaseWaitFormEventHandler, AddressOf RemoteShowPleaseWait
 
         If UILanguage = "F" Then RatesConstants.SetTextToFrench() Else RatesConstants.SetTextToEnglish()
         Me.Text = InformalAppName & " " & RatesConstants.ThisYear
@@ -475,6 +476,7 @@ Public Class MDIParent
         For i As Integer = 0 To sourceFiles.Length - 1
             converter.SourceFileName = sourceFiles(i)
             converter.SourceFileNames = sourceFiles
+            converter.SourceFileType = "T4NET"
             target = Path.ChangeExtension(sourceFiles(i), RatesConstants.DBExt)
             converter.TargetFileName = target
             If Not converter.ConvertDatabase(i + 1) Then Exit Sub
@@ -524,6 +526,14 @@ Public Class MDIParent
             AddHandler item.Click, AddressOf FormsMenuItem_Click
             FormsMenu.DropDownItems.Add(item)
         Next
+        ReportsMenuPrintForms.DropDownItems.Clear()
+        For Each tableName As String In SlipTables
+            Dim item As New ToolStripMenuItem(CStr(IIf(IsRLReturn(tableName), "RL-" & tableName.Substring(1), tableName)))
+            item.Tag = tableName
+            AddHandler item.Click, AddressOf ReportsMenuPrintFormsItem_Click
+            ReportsMenuPrintForms.DropDownItems.Add(item)
+        Next
+        ReportsMenuT5013Package.Visible = SlipTables.Contains("T5013")
         If SlipTables.Contains("T5013") Then
             Dim item As New ToolStripMenuItem(EF("T5013 forms list", "Liste des formulaires T5013"))
             AddHandler item.Click, AddressOf FormsMenuT5013List_Click
@@ -574,6 +584,47 @@ Public Class MDIParent
     End Sub
 #End Region
 
+#Region "Reports"
+    ''' <summary>
+    ''' The print dialog of one return type: its slips and summary.
+    ''' </summary>
+    Private Sub ReportsMenuPrintFormsItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim returnType As String = CStr(CType(sender, ToolStripItem).Tag)
+        Dim frm As New PrintFormsDialog
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        If frm.Startup(returnType, "SLIP", 0, "") Then
+            frm.TabText = CType(sender, ToolStripItem).Text
+            ShowContent(frm)
+        End If
+    End Sub
+
+    Private Sub ReportsMenuT5013Package_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuT5013Package.Click
+        Dim frm As New PrintT5013FormsDialog
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        If frm.Startup() Then ShowContent(frm)
+    End Sub
+
+    ''' <summary>
+    ''' Each report item previews its report of the data file.
+    ''' </summary>
+    Private Sub ReportsMenuReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuEditList.Click, ReportsMenuCompanyFilingStatus.Click,
+        ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
+        Dim report As New PrintReportsDX
+        Select Case CType(sender, ToolStripItem).Name
+            Case "ReportsMenuEditList" : report.CreateEditList()
+            Case "ReportsMenuCompanyFilingStatus" : report.CreateCompanyFilingStatus()
+            Case "ReportsMenuCompanyStatistics" : report.CreateCompanyStatistics()
+            Case "ReportsMenuCompanySummary" : report.CreateCompanySummary()
+            Case "ReportsMenuGroupException" : report.CreateCompanyGroupExceptionReport()
+            Case "ReportsMenuEventViewer" : report.CreateEventViewerReport()
+            Case "ReportsMenuR1Errors" : report.CreateR1ErrorReport()
+            Case "ReportsMenuXmlHistory" : report.CreateXMLHistoryReport()
+        End Select
+    End Sub
+#End Region
+
 #Region "Tools"
     Public Sub ToolsMenuImportTemplate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportTemplate.Click
         Dim template As String = TemplatesDir & "ImportTemplate.xls"
@@ -581,18 +632,30 @@ Public Class MDIParent
     End Sub
 
     Public Sub ToolsMenuImportXmlCRA_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportXmlCRA.Click
-        ImportXmlFile()
+        ImportXmlFile(False)
     End Sub
 
     Public Sub ToolsMenuImportXmlMRQ_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuImportXmlMRQ.Click
-        ImportXmlFile()
+        ImportXmlFile(True)
     End Sub
 
-    Private Sub ImportXmlFile()
+    ''' <summary>
+    ''' Imports the returns of a CRA or MRQ file into the companies it names (made when missing),
+    ''' once the file passes its schema.
+    ''' </summary>
+    Private Sub ImportXmlFile(ByVal isQuebec As Boolean)
         Dim fileName As String = Dialogs.SelectXmlImportFile()
         If fileName = "" Then Exit Sub
         SaveUserIniSetting("ImportXML", "FileName", fileName)
         Dim importer As New ImportXml
+        importer.ImportedReturns = New ArrayList
+        importer.Progress = New Label
+        importer.IsQuebec = isQuebec
+        importer.NewCompany = True
+        If Not importer.ValidateXmlFile(fileName) Then
+            RemoteShowMessageBox(EF("The file does not pass the filing schema and was not imported: ", "Le fichier n'est pas conforme au schéma et n'a pas été importé : ") & fileName, "")
+            Exit Sub
+        End If
         importer.ImportData(fileName)
         LoadCompanyList()
     End Sub
@@ -615,6 +678,14 @@ Public Class MDIParent
         Dim importer As New Import
         importer.IsImportFromExcel = Not isCsv
         If isCsv Then importer.OpenCsv() Else importer.OpenExcel()
+    End Sub
+
+    Private Sub ToolsMenuAdjustments_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuAdjustments.Click
+        Dim frm As New PrintAdjustmentDialog
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        frm.Startup()
+        ShowContent(frm)
     End Sub
 
     Private Sub ToolsMenuGlobalChangeAdjustmentOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuGlobalChangeAdjustmentOptions.Click
@@ -652,11 +723,24 @@ Public Class MDIParent
 
 #Region "Help"
     Public Sub HelpMenuUserGuide_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuUserGuide.Click
-        Help.ShowHelp(Me, T4NHelpFile)
+        ShowHelpTopic("")
     End Sub
 
     Public Sub HelpMenuTechnicalSupportOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuTechnicalSupportOptions.Click
-        Help.ShowHelp(Me, T4NHelpFile, HelpNavigator.Topic, "Technical_Support.htm")
+        ShowHelpTopic("Technical_Support.htm")
+    End Sub
+
+    ''' <summary>
+    ''' Opens the help file (DB\eForms.chm beside the program) at topic, or says that it is missing.
+    ''' </summary>
+    Private Sub ShowHelpTopic(ByVal topic As String)
+        If Not File.Exists(T4NHelpFile) Then
+            RemoteShowMessageBox(EF("The help file was not found: ", "Fichier d'aide introuvable : ") & T4NHelpFile, "")
+        ElseIf topic = "" Then
+            Help.ShowHelp(Me, T4NHelpFile)
+        Else
+            Help.ShowHelp(Me, T4NHelpFile, HelpNavigator.Topic, topic)
+        End If
     End Sub
 
     Public Sub HelpMenuDiagnostics_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuDiagnostics.Click
@@ -678,9 +762,13 @@ Public Class MDIParent
 #End Region
 
 #Region "Developer"
-    Private Sub DeveloperMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuMelsatix1.Click, DeveloperMenuMelsatix2.Click, DeveloperMenuMelsatix3.Click, DeveloperMenuMelsatix4.Click,
+    Private Sub DeveloperMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuJim1.Click, DeveloperMenuJim2.Click, DeveloperMenuJim3.Click, DeveloperMenuJim4.Click, DeveloperMenuMelsatix1.Click, DeveloperMenuMelsatix2.Click, DeveloperMenuMelsatix3.Click, DeveloperMenuMelsatix4.Click,
         DeveloperMenuStephen1.Click, DeveloperMenuStephen2.Click, DeveloperMenuStephen3.Click, DeveloperMenuStephen4.Click, DeveloperMenuTestGrid.Click, DeveloperMenuMelsatixForm.Click, DeveloperMenuFloater.Click
         Select Case CType(sender, ToolStripItem).Name
+            Case "DeveloperMenuJim1" : Jim.Setup1(Me)
+            Case "DeveloperMenuJim2" : Jim.Setup2(Me)
+            Case "DeveloperMenuJim3" : Jim.Setup3(Me)
+            Case "DeveloperMenuJim4" : Jim.Setup4(Me)
             Case "DeveloperMenuMelsatix1" : Melsatix.Setup1(Me)
             Case "DeveloperMenuMelsatix2" : Melsatix.Setup2(Me)
             Case "DeveloperMenuMelsatix3" : Melsatix.Setup3(Me)
@@ -734,6 +822,14 @@ Public Class MDIParent
         StatusStrip1.Refresh()
     End Sub
 
+    ''' <summary>
+    ''' The wait message shows in the status bar until the request to close it.
+    ''' </summary>
+    Private Sub RemoteShowPleaseWait(ByVal message1 As String, ByVal message2 As String, ByVal closeForm As Boolean)
+        RemoteShowStatusMessage(IIf(closeForm, "", Trim(message1 & " " & message2)))
+        Me.Cursor = IIf(closeForm, Cursors.Default, Cursors.WaitCursor)
+    End Sub
+
     Private Sub RemoteShowPositionMessage(ByVal message As String)
         tbPositionIndicator.Text = message
     End Sub
@@ -747,8 +843,9 @@ Public Class MDIParent
     ''' </summary>
     Private Sub RemoteOpenFormRequest(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
         For Each de As DataEntryDriver.DataEntryScreenInformation In DataEntryScreens.DECollection
-            If CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper AndAlso de.DataEntryVBForm IsNot Nothing Then
+            If CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper AndAlso de.DataEntryVBForm IsNot Nothing AndAlso de.DataEntryVBForm.Visible Then
                 de.DataEntryVBForm.Activate()
+                If pageNumber > 0 Then de.DataEntryScreen.GoToPage(pageNumber, "FORM")
                 Exit Sub
             End If
         Next
@@ -757,15 +854,41 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' "7" makes param1 the current company; "5" leaves at once after an error.
+    ''' Requests by number (RemoteClass.SpecialFunction_*): "1" redraws the open screens, "4"
+    ''' reloads the screens of table param1, "5" reports a lost connection (ErrorDialogQuit), "6"
+    ''' asks a question with a check box, "7" makes param1 the current company, "9" loads the
+    ''' screenless class param2.
     ''' </summary>
     Private Sub RemoteSpecialFunction(ByVal specialFunctionNumber As String, ByVal param1 As Object, ByVal param2 As Object, ByVal param3 As Object)
         Select Case specialFunctionNumber
+            Case "1", "4"
+                For Each de As DataEntryDriver.DataEntryScreenInformation In New ArrayList(DataEntryScreens.DECollection)
+                    If specialFunctionNumber = "1" Then
+                        de.TaxSlipClass.RefreshDisplay("")
+                    ElseIf CStr(de.TaxSlipClass.TableName).ToUpper = CStr(param1).ToUpper Then
+                        de.TaxSlipClass.RefreshMasterDataSet()
+                    End If
+                Next
+            Case "5"
+                Dim dlg As New ErrorDialogQuit
+                dlg.da = TryCast(param1, DataAccess)
+                dlg.ex = param2
+                dlg.ShowDialog(Me)
+            Case "6"
+                Dim question As ArrayList = CType(param1, ArrayList)
+                Dim dlg As New PT_Common.MessageWithCheckbox
+                dlg.StartPosition = FormStartPosition.CenterParent
+                dlg.Message = CStr(question(0))
+                dlg.CheckboxQuestion = CStr(question(1))
+                dlg.CheckboxAnswer = CBool(question(2))
+                dlg.Caption = CStr(question(3))
+                dlg.AddYesNo()
+                question(4) = (dlg.ShowDialog(Me) = DialogResult.Yes)
+                question(2) = dlg.CheckboxAnswer
             Case "7"
                 ChangeCurrentCompany(CStr(param1))
-            Case "5"
-                QuickExit = True
-                Me.Close()
+            Case "9"
+                DataEntryScreens.Add(param2)
         End Select
     End Sub
 #End Region

@@ -149,11 +149,11 @@ Partial Public Class PrintFormsDialog
         cboGroupReturns.Items.Clear()
         cboGroupReturns.Items.AddRange(New Object() {TextCopyNumber, TextCompany})
 
+        ConfigureControls()
         SetSlipFilterDropdown("0", False)
         CompanySelection1.LoadAllCompanies()
         CompanySelection1.cboGroupList.SelectedIndex = 1
         PrinterSetup()
-        ConfigureControls()
         GetUserSettings()
         ConfigureControls(False)
         SetLegalOrLetter()
@@ -180,10 +180,12 @@ Partial Public Class PrintFormsDialog
         If cboSlipFilter.DataSource Is Nothing Then
             Dim list As New ArrayList
             Dim isSlip As Boolean = (ReportType = "SLIP")
-            list.Add(New IncludeSlipTypes(EF("All active slips", "Tous les feuillets actifs"), eSlipFilterType.sfAllActive))
-            list.Add(New IncludeSlipTypes(EF("Original slips", "Feuillets originaux"), eSlipFilterType.sfByText))
+            ' Amended forms print amended or chosen slips only: the other entries show as "-".
+            Dim amended As Boolean = (ReportFormat = "AMENDED")
+            list.Add(New IncludeSlipTypes(IIf(amended, "-", EF("All active slips", "Tous les feuillets actifs")), eSlipFilterType.sfAllActive))
+            list.Add(New IncludeSlipTypes(IIf(amended, "-", EF("Original slips", "Feuillets originaux")), eSlipFilterType.sfByText))
             list.Add(New IncludeSlipTypes(EF("Amended slips", "Feuillets modifiés"), eSlipFilterType.sfByCopy))
-            list.Add(New IncludeSlipTypes(EF("Cancelled slips", "Feuillets annulés"), eSlipFilterType.sfByStatus))
+            list.Add(New IncludeSlipTypes(IIf(amended, "-", EF("Cancelled slips", "Feuillets annulés")), eSlipFilterType.sfByStatus))
             If isSlip Then
                 list.Add(New IncludeSlipTypes(EF("Selected slips", "Feuillets sélectionnés"), eSlipFilterType.sfBySelect))
                 list.Add(New IncludeSlipTypes(EF("Slips without consent to email", "Feuillets sans consentement au courriel"), eSlipFilterType.sfNoEmailConsent))
@@ -277,7 +279,7 @@ Partial Public Class PrintFormsDialog
             SuppressCompanyInfo()
             MyPrintForms.RelatedTables = GetRelatedTables()
 
-            MyPrintForms.RecipientPdfs = chkSeparateRecipientPdfs.Checked And chkSeparateRecipientPdfs.Visible
+            MyPrintForms.RecipientPdfs = chkSeparateRecipientPdfs.Checked
             If MyPrintForms.RecipientPdfs Then
                 MyPrintForms.SetDataToPrint()
                 If Not CheckUniqueFieldValues() Then Exit Sub

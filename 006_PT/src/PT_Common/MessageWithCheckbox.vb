@@ -1,3 +1,5 @@
+Imports Common.Globals
+
 Namespace Global.PT_Common
 
     ''' <summary>
@@ -24,6 +26,21 @@ Namespace Global.PT_Common
             btnOK.DialogResult = DialogResult.OK
             Me.AcceptButton = btnOK
             Me.Controls.AddRange(New Control() {lblMessage, chkAnswer, btnOK})
+        End Sub
+
+        ''' <summary>
+        ''' Turns the dialog into a question: Yes and No buttons in place of OK.
+        ''' </summary>
+        Public Sub AddYesNo()
+            Dim btnNo As New Button
+            btnNo.SetBounds(333, 136, 75, 25)
+            btnNo.Text = EF("No", "Non")
+            btnNo.DialogResult = DialogResult.No
+            btnOK.SetBounds(252, 136, 75, 25)
+            btnOK.Text = EF("Yes", "Oui")
+            btnOK.DialogResult = DialogResult.Yes
+            Me.CancelButton = btnNo
+            Me.Controls.Add(btnNo)
         End Sub
 
         Public Property Message As String

@@ -329,9 +329,12 @@ Namespace OleDb
 
         Function DropTable(ByVal conn As OleDbConnection, ByVal name As String) As Integer
             Dim table As String = NeedTable(conn, name)
+            ' The table's relationships go with it (the program drops a slip table, then its
+            ' summary, without dropping their constraints first).
             For Each fk As String() In ForeignKeys(conn)
-                If Not String.Equals(fk(1), fk(3), StringComparison.OrdinalIgnoreCase) AndAlso (String.Equals(fk(1), table, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(fk(3), table, StringComparison.OrdinalIgnoreCase)) Then
-                    Throw New OleDbException("Cannot delete table '" & table & "'; it participates in one or more relationships.")
+                If String.Equals(fk(1), table, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(fk(3), table, StringComparison.OrdinalIgnoreCase) Then
+                    Exec(conn, "DROP TRIGGER " & Bracket(fk(0)))
+                    Exec(conn, "DROP TRIGGER IF EXISTS " & Bracket(fk(0) & "~del"))
                 End If
             Next
             Exec(conn, "DROP TABLE " & Bracket(table))
