@@ -12,6 +12,9 @@ Imports SYRIVO
 Public Class SyrivoTests
     Implements IDisposable
 
+    ' What the tests change in the program's shared state, put back by Dispose.
+    Private ReadOnly Saved As Object() = {Globals.UserSettingsDir, Globals.UserName, Globals.CurrentDataFile, Globals.CurrentCompanyNumber, Globals.MetadataDir, BTObjects.objUser, BTObjects.objCurrentCompany}
+
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
         ' The screen metadata (the lists that validate a slip) ships beside the program in DB/.
@@ -28,6 +31,17 @@ Public Class SyrivoTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         RemoveHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        DataAccessInterface.DisposeUserSettingsConnection()
+        Globals.UserSettingsDir = CStr(Saved(0))
+        Globals.UserName = CStr(Saved(1))
+        Globals.CurrentDataFile = CStr(Saved(2))
+        Globals.CurrentCompanyNumber = CStr(Saved(3))
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Saved(4))
+        BTObjects.objUser = CType(Saved(5), UserSettings)
+        BTObjects.objCurrentCompany = CType(Saved(6), Company)
     End Sub
 
     ''' <summary>A user's settings file with this user's row, loaded into BTObjects.objUser.</summary>

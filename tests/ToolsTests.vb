@@ -122,9 +122,21 @@ Public Class ToolsTests
         AddHandler RemoteClass.ShowConfirmBoxEventHandler, yes
         AddHandler RemoteClass.ShowMessageBoxEventHandler, keep
         AddHandler RemoteClass.ShowErrorMessageEventHandler, Sub(ex As Exception, special As String) If messages IsNot Nothing Then messages.Add(ex.ToString)
+        ' A message box the code shows itself (MsgBox) is answered OK.
+        Dim closer As New Timer With {.Interval = 300}
+        AddHandler closer.Tick, Sub()
+                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If frm.Modal AndAlso frm.GetType.Name.Contains("MessageBox") Then
+                                            If messages IsNot Nothing Then messages.Add(frm.Text & ": " & String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                            frm.DialogResult = DialogResult.OK
+                                        End If
+                                    Next
+                                End Sub
+        closer.Start()
         Try
             action()
         Finally
+            closer.Stop()
             confirmField.SetValue(Nothing, savedConfirm)
             messageField.SetValue(Nothing, savedMessage)
             errorField.SetValue(Nothing, savedError)
