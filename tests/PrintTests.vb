@@ -11,42 +11,69 @@ Public Class PrintTests
 
     Private Shared ReadOnly OutDir As String = Path.Combine(Path.GetTempPath(), "print" & Guid.NewGuid().ToString("N")) & "/"
 
-    Private Shared Function Start() As PT.MDIParent
-        Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location)
-        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, bin & "/DB/")
-        GetType(Globals).GetField("PDFFormsDir").SetValue(Nothing, bin & "/DB/PDFForms/")
-        PT.DataEntryDriver.MakeMetadataFiles()
-        Directory.CreateDirectory(OutDir)
-        Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
-        ClosingDialogs(Sub()
-                           main.Show()
-                           Application.DoEvents()
-                           main.NewDataFile(Path.Combine(Path.GetTempPath(), "pr" & Guid.NewGuid().ToString("N") & ".mdb"))
-                       End Sub)
-        PDFOutputDir = OutDir
-        Return main
-    End Function
+    ''' <summary>
+    ''' Runs steps on a new main window's thread (My.Forms.MDIParent of that thread) with a new data
+    ''' file, closing each modal window they open (message box, report preview) as a user would; an
+    ''' error dialog fails the test with its text.
+    ''' </summary>
+    Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent))
+        Dim errors As New List(Of String)
+        Dim failure As Exception = Nothing
+        ' The main windows of earlier tests are closed; as when the program ends, their handlers of
+        ' the shared RemoteClass events go with them.
+        For Each field As FieldInfo In GetType(RemoteClass).GetFields(BindingFlags.NonPublic Or BindingFlags.Static)
+            Dim handlers As [Delegate] = TryCast(field.GetValue(Nothing), [Delegate])
+            If handlers Is Nothing Then Continue For
+            For Each handler As [Delegate] In handlers.GetInvocationList()
+                If TypeOf handler.Target Is Form AndAlso CType(handler.Target, Form).IsDisposed Then handlers = [Delegate].Remove(handlers, handler)
+            Next
+            field.SetValue(Nothing, handlers)
+        Next
+        Dim ui As New Threading.Thread(
+            Sub()
+                PT.SetupClass.SetupApp()
+                RatesConstants.SetDefaultRates()
+                Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location)
+                GetType(Globals).GetField("MetadataDir").SetValue(Nothing, bin & "/DB/")
+                GetType(Globals).GetField("PDFFormsDir").SetValue(Nothing, bin & "/DB/PDFForms/")
+                PT.DataEntryDriver.MakeMetadataFiles()
+                Directory.CreateDirectory(OutDir)
+                Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
+                Dim closer As New System.Windows.Forms.Timer With {.Interval = 300}
+                AddHandler closer.Tick,
+                    Sub()
+                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                            If Not frm.Modal Then Continue For
+                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                            frm.Close()
+                        Next
+                    End Sub
+                AddHandler main.Shown,
+                    Sub()
+                        closer.Start()
+                        Try
+                            main.NewDataFile(Path.Combine(Path.GetTempPath(), "pr" & Guid.NewGuid().ToString("N") & ".mdb"))
+                            PDFOutputDir = OutDir
+                            steps(main)
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                        closer.Stop()
+                        main.Close()
+                    End Sub
+                Application.Run(main)
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        ui.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Assert.Empty(errors)
+    End Sub
 
     Private Shared Function Member(ByVal obj As Object, ByVal name As String) As Object
         Return obj.GetType.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(obj)
     End Function
-
-    ''' <summary>Runs action while closing each modal window (message box, report preview) it opens.</summary>
-    Private Shared Sub ClosingDialogs(ByVal action As Action)
-        Dim closer As New Timer With {.Interval = 300}
-        AddHandler closer.Tick, Sub()
-                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                        If frm.Modal Then frm.Close()
-                                    Next
-                                End Sub
-        closer.Start()
-        Try
-            action()
-        Finally
-            closer.Stop()
-        End Try
-    End Sub
 
     Private Shared Function PdfText(ByVal file As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -56,8 +83,7 @@ Public Class PrintTests
     End Function
 
     Private Shared Function AddCompany(ByVal main As PT.MDIParent, ByVal name As String) As String
-        Dim number As String = Nothing
-        ClosingDialogs(Sub() number = main.AddCompany(name))
+        Dim number As String = main.AddCompany(name)
         ' Each company has its summaries, which its slips belong to.
         For Each summary As String In {"T4SUM", "T5013SUM"}
             If DT.DataAccessInterface.DCount("*", summary, "CompanyNumber='" & number & "'", "MAIN") = 0 Then Sql("Insert Into " & summary & " (CompanyNumber) Values ('" & number & "')")
@@ -71,7 +97,10 @@ Public Class PrintTests
 
     <Fact>
     Public Sub PrintFormsPreviewMakesOnePdfOfTheSlipsOfTwoCompanies()
-        Dim main As PT.MDIParent = Start()
+        OnMainWindow(AddressOf PrintFormsPreview)
+    End Sub
+
+    Private Shared Sub PrintFormsPreview(ByVal main As PT.MDIParent)
         Dim alpha As String = AddCompany(main, "Alpha Ltd")
         Dim beta As String = AddCompany(main, "Beta Inc")
         main.ChangeCurrentCompany(alpha)
@@ -87,7 +116,7 @@ Public Class PrintTests
         CType(Member(companies, "cboGroupList"), ComboBox).SelectedIndex = PT_Common.CompanySelection.GroupAll
         Assert.Equal(2, CType(Member(companies, "lstSelectedCompanies"), ListBox).Items.Count)
 
-        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
         Assert.True(File.Exists(dialog.LastPdf), "no PDF made")
         Dim text As String = PdfText(dialog.LastPdf)
         For Each expected As String In {"Alpha Ltd", "Beta Inc", "SMITH", "JONES", "BROWN", "52,000.00", "48,500.50", "61,000.00", "9,100.25"}
@@ -98,7 +127,7 @@ Public Class PrintTests
 
         ' One company: each copy again makes one page of its two slips.
         CType(Member(companies, "cboGroupList"), ComboBox).SelectedIndex = PT_Common.CompanySelection.GroupCurrent
-        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
         Dim pages() As String = PdfText(dialog.LastPdf).Split(ChrW(12))
         Assert.Equal(3, pages.Count(Function(page) page.Contains("SMITH") And page.Contains("JONES")))
         Assert.DoesNotContain(pages, Function(page) page.Contains("BROWN"))
@@ -107,13 +136,16 @@ Public Class PrintTests
 
     <Fact>
     Public Sub CompanyStatisticsPreviewPagesHoldItsRows()
-        Dim main As PT.MDIParent = Start()
+        OnMainWindow(AddressOf CompanyStatistics)
+    End Sub
+
+    Private Shared Sub CompanyStatistics(ByVal main As PT.MDIParent)
         Dim alpha As String = AddCompany(main, "Alpha Ltd")
         AddCompany(main, "Beta Inc")
         Sql("Update Company Set T4Slips=3 Where CompanyNumber='" & alpha & "'")
         If Not ReturnTypes.Contains("T4") Then ReturnTypes.Add("T4")
         Dim report As New SYRIVO.PrintReportsDX
-        ClosingDialogs(Sub() report.CreateCompanyStatistics())
+        report.CreateCompanyStatistics()
         Dim texts As List(Of String) = report.Report.Pages.SelectMany(Function(p) p.Items).Select(Function(i) i.Text).ToList
         Assert.Contains("Company Statistics", texts)
         Assert.Contains("T4", texts)
@@ -122,11 +154,15 @@ Public Class PrintTests
 
     <Fact>
     Public Sub T5013PackageCombinesItsFormsIntoOnePdf()
-        Dim main As PT.MDIParent = Start()
+        OnMainWindow(AddressOf T5013Package)
+    End Sub
+
+    Private Shared Sub T5013Package(ByVal main As PT.MDIParent)
         Dim alpha As String = AddCompany(main, "Alpha Partners")
         main.ChangeCurrentCompany(alpha)
         Sql("Update T5013SUM Set PartnershipID='123456789RZ0001' Where CompanyNumber='" & alpha & "'")
-        Sql("Insert Into T5013S1 (CompanyNumber, PartnershipName, NetIncomeFS) Values ('" & alpha & "', 'Alpha Partners', 1234.5)")
+        If DT.DataAccessInterface.DCount("*", "T5013S1", "CompanyNumber='" & alpha & "'", "MAIN") = 0 Then Sql("Insert Into T5013S1 (CompanyNumber) Values ('" & alpha & "')")
+        Sql("Update T5013S1 Set PartnershipName='Alpha Partners', NetIncomeFS=1234.5 Where CompanyNumber='" & alpha & "'")
 
         Dim dialog As New PT.PrintT5013FormsDialog
         Assert.True(dialog.Startup())
@@ -138,7 +174,7 @@ Public Class PrintTests
         Next
         ' Recalculating the return (T5013Summary.TotalReturn) is left out here: its schedule grids do not build under Mono yet.
         CType(Member(dialog, "chkSuppressCalculations"), CheckBox).Checked = True
-        ClosingDialogs(Sub() CType(Member(dialog, "btnPreview"), Button).PerformClick())
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
 
         Dim made() As String = Directory.GetFiles(OutDir, "T5013 Forms - *.pdf")
         Assert.Single(made)

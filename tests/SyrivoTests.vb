@@ -15,6 +15,9 @@ Public Class SyrivoTests
     ' What the tests change in the program's shared state, put back by Dispose.
     Private ReadOnly Saved As Object() = {Globals.UserSettingsDir, Globals.UserName, Globals.CurrentDataFile, Globals.CurrentCompanyNumber, Globals.MetadataDir, BTObjects.objUser, BTObjects.objCurrentCompany}
 
+    ' The data and settings files the test made, deleted by Dispose.
+    Private Shared ReadOnly Made As New List(Of String)
+
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
         ' The screen metadata (the lists that validate a slip) ships beside the program in DB/.
@@ -42,6 +45,10 @@ Public Class SyrivoTests
         GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Saved(4))
         BTObjects.objUser = CType(Saved(5), UserSettings)
         BTObjects.objCurrentCompany = CType(Saved(6), Company)
+        For Each f As String In Made
+            If Directory.Exists(f) Then Directory.Delete(f, True) Else File.Delete(f)
+        Next
+        Made.Clear()
     End Sub
 
     ''' <summary>A user's settings file with this user's row, loaded into BTObjects.objUser.</summary>
@@ -49,6 +56,7 @@ Public Class SyrivoTests
         DataAccessInterface.DisposeUserSettingsConnection()
         Globals.UserSettingsDir = Path.Combine(Path.GetTempPath(), "syrusr" & Guid.NewGuid.ToString("N")) & "/"
         Directory.CreateDirectory(Globals.UserSettingsDir)
+        Made.Add(Globals.UserSettingsDir)
         Globals.UserName = "TEST"
         Dim file As String = Globals.UserSettingsDir & Globals.UserSettingsDB
         AccessDatabaseSetup.CreateNewAccessDB(file)
@@ -72,6 +80,7 @@ Public Class SyrivoTests
         OpenUserSettings()
         Dim file As String = Path.Combine(Path.GetTempPath(), "syr" & Guid.NewGuid.ToString("N") & ".mdb")
         AccessDatabaseSetup.CreateNewAccessDB(file)
+        Made.Add(file)
         Dim setup As New AccessDatabaseSetup
         setup.Setup(file)
         If slipTables.Length = 0 Then slipTables = {"T4SUM", "T4", "R1SUM", "R1"}
@@ -218,4 +227,28 @@ Public Class SyrivoTests
         Assert.Equal("• Missing SIN", slip._SINMsg)
     End Sub
 
+    <Fact>
+    Public Sub T5SlipGrossesUpDividendsButNotForRecipientType3()
+        Dim comp As Company = NewCompany("T5SUM", "T5", "R3SUM", "R3")
+        Dim slip As New T5Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip.NewSlip()
+        slip._RecType = "1"
+        slip._Actual = 100D
+        slip._Actual_E = 1000D
+        slip.DoCalculationsOnThisDataEntryForm("")
+        Assert.Equal(RoundCur(100D * RatesConstants.T5GrossUpR), slip._Taxable)
+        Assert.Equal(RoundCur(slip._Taxable * RatesConstants.T5TCFactorR), slip._Credit)
+        Assert.Equal(RoundCur(1000D * RatesConstants.T5GrossUpE), slip._Taxable_E)
+        Assert.Equal(RoundCur(slip._Taxable_E * RatesConstants.T5TCFactorE), slip._Credit_E)
+        Assert.True(slip._Taxable_E > 1000D)
+        ' A recipient of type 3 gets none, as the summary's totalling pass (ScanOneSlip) finds.
+        slip._RecType = "3"
+        slip.ScanOneSlip(slip)
+        Assert.Equal(0D, slip._Taxable)
+        Assert.Equal(0D, slip._Taxable_E)
+        Assert.Equal(0D, slip._Credit_E)
+    End Sub
 End Class

@@ -84,10 +84,27 @@ Namespace OleDb
             If start < s.Length Then Yield s.Substring(start)
         End Function
 
-        ''' <summary>The file the connection opens, with the separators of this machine.</summary>
+        ''' <summary>
+        ''' The file the connection opens, with the separators of this machine, each part found in
+        ''' any case as MONO_IOMAP finds the program's own files (SQLite opens the path as given).
+        ''' </summary>
         Public Shared Function LocalPath(ByVal path As String) As String
-            If IO.Path.DirectorySeparatorChar = "/"c Then path = path.Replace("\"c, "/"c)
-            Return path
+            If IO.Path.DirectorySeparatorChar <> "/"c OrElse path = "" Then Return path
+            path = path.Replace("\"c, "/"c)
+            Dim dir As String = If(path.StartsWith("/"), "/", "")
+            For Each part As String In path.Split("/"c)
+                If part = "" Then Continue For
+                Dim look As String = If(dir = "", ".", dir)
+                If part <> "." AndAlso part <> ".." AndAlso IO.Directory.Exists(look) Then
+                    Dim names As String() = IO.Directory.GetFileSystemEntries(look).Select(Function(e) IO.Path.GetFileName(e)).ToArray
+                    If Not names.Contains(part) Then
+                        Dim other As String = names.FirstOrDefault(Function(n) String.Equals(n, part, StringComparison.OrdinalIgnoreCase))
+                        If other IsNot Nothing Then part = other
+                    End If
+                End If
+                dir = If(dir = "" OrElse dir.EndsWith("/"), dir & part, dir & "/" & part)
+            Next
+            Return dir
         End Function
 
         Public Overrides ReadOnly Property DataSource As String
