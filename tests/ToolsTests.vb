@@ -343,7 +343,7 @@ Public Class ToolsTests
         Assert.Equal("046454286", CStr(Stored("SIN", "T4", "LastName='Tremblay' Or LastName='TREMBLAY'")))
     End Sub
 
-    <Fact(Skip:="The Jet stand-in does not yet match INSERT INTO T SELECT columns FROM S by name (ConvertDB.Convert1Table).")>
+    <Fact>
     Public Sub ConvertingLastYearsFileCopiesItsCompaniesAndSlips()
         RatesConstants.SetDefaultRates()
         Dim source As String = NewDataFile("CONTROL", "T4", "T4SUM", "R1", "R1SUM")

@@ -209,6 +209,9 @@ Namespace OleDb
                             sb.Append("DISTINCT")
                         ElseIf u = "MOD" Then
                             sb.Append("%")
+                        ElseIf u = "UNION" AndAlso Not (nxt < toks.Count AndAlso (toks(nxt).Is_("SELECT") OrElse toks(nxt).Is_("ALL") OrElse toks(nxt).Is_("("))) Then
+                            ' A Union that no SELECT follows is a field's name to Jet (T4.Union); SQLite reserves it.
+                            sb.Append(Bracket(t.Text))
                         ElseIf u = "SELECT" Then
                             sb.Append(t.Text)
                             ' SELECT [DISTINCT] TOP n [PERCENT]: the TOP goes, a LIMIT closes this level.
@@ -297,6 +300,8 @@ Namespace OleDb
                         Dim fromAt As Integer = FindTop(toks, "FROM")
                         Dim deleteAt As Integer = toks.IndexOf(s(0))
                         If fromAt > deleteAt + 1 Then toks.RemoveRange(deleteAt + 1, fromAt - deleteAt - 1) : toks.Insert(deleteAt + 1, New Tok(TokKind.Space, " "))
+                    Case "INSERT"
+                        If s.Count > 3 AndAlso second = "INTO" AndAlso s(3).Is_("SELECT") Then NameInsertColumns(conn, txn, toks, s(2), values)
                     Case "UPDATE"
                         Dim j As Integer = FindTop(toks, "JOIN")
                         If j > 0 AndAlso j < FindTop(toks, "SET") Then Return UpdateJoin(conn, txn, toks, values)
@@ -339,6 +344,36 @@ Namespace OleDb
             End Using
             Return t
         End Function
+
+        ''' <summary>
+        ''' Insert Into T Select ... with no list of T's fields: Jet appends each field of the SELECT to the
+        ''' field of T that has its name, not by position, and refuses a name that T lacks. The list of
+        ''' those names is written after T, so SQLite matches them the same way.
+        ''' </summary>
+        Private Sub NameInsertColumns(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal toks As List(Of Tok), ByVal target As Tok, ByVal values As IList(Of Object))
+            Dim selectAt As Integer = toks.IndexOf(target) + 1
+            While Not toks(selectAt).Is_("SELECT") : selectAt += 1 : End While
+            Dim n As Integer = 0
+            Dim sql As String = "SELECT * FROM (" & Emit(toks.GetRange(selectAt, toks.Count - selectAt), n) & ") LIMIT 0"
+            Dim names As New List(Of String)
+            Using cmd As SqliteCommand = MakeCommand(conn, txn, sql, values, n)
+                Using r As SqliteDataReader = cmd.ExecuteReader()
+                    For i As Integer = 0 To r.FieldCount - 1
+                        names.Add(r.GetName(i))
+                    Next
+                End Using
+            End Using
+            Dim fields As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            For Each row As DataRow In Rows(conn, "PRAGMA table_info(" & Bracket(target.Name) & ")").Rows
+                fields.Add(CStr(row("name")))
+            Next
+            If fields.Count = 0 Then Return ' no such table: SQLite reports it
+            For Each name As String In names
+                If Not fields.Contains(name) Then Throw New OleDbException("The INSERT INTO statement contains the following unknown field name: '" & name & "'. Make sure you have typed the name correctly, and try the operation again.")
+            Next
+            toks.Insert(selectAt, New Tok(TokKind.Space, " "))
+            toks.Insert(selectAt, New Tok(TokKind.Word, "(" & String.Join(", ", names.Select(Function(x) Bracket(x))) & ")"))
+        End Sub
 
         ''' <summary>
         ''' Update A Inner Join B On cond Set X.f = expr[, ...] [Where w] sets the table that the

@@ -1,0 +1,51 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+Imports Common
+Imports DT
+Imports SYRIVO
+
+Public Class FollowupTests
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+    End Sub
+
+    Private Shared Function NewCompany(ParamArray tables As String()) As Company
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(Company).Assembly.Location) & "/DB/")
+        DataAccessInterface.CloseAllConnections(False)
+        DataAccessInterface.DisposeTaxslipConnection()
+        DataAccessInterface.DisposeTaxslipConnectionP()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "fol" & Guid.NewGuid.ToString("N") & ".mdb")
+        AccessDatabaseSetup.CreateNewAccessDB(file)
+        Dim setup As New AccessDatabaseSetup
+        setup.Setup(file)
+        For Each t As String In {"COMPANY"}.Concat(tables)
+            setup.TableSetup(t)
+        Next
+        setup.DisposeConnection()
+        Globals.CurrentDataFile = file
+        Globals.ReloadTableNames(file)
+        If BTObjects.objUser Is Nothing Then BTObjects.objUser = New UserSettings(True)
+        Dim comp As New Company(True, False)
+        comp.BeforeAdd()
+        comp._Name1 = "Followup Co"
+        comp.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        Globals.CurrentCompanyNumber = comp.CompanyNumber
+        Return comp
+    End Function
+
+    <Fact>
+    Public Sub T5013TotalReturn()
+        Dim comp As Company = NewCompany("T5013SUM", "T5013", "T5013S1", "T5013S2", "T5013S6", "T5013S6GB", "T5013S8", "T5013S10", "T5013S12", "T5013S52", "T5013S125", "EVENT")
+        Dim sum As New T5013Summary(True, False)
+        sum.BeforeAdd()
+        sum.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        sum.CompanyNumber = comp.CompanyNumber
+        sum.RefreshMasterDataSet(False)
+        sum.MoveFirst(False)
+        sum.TotalReturn(comp.CompanyNumber)
+    End Sub
+End Class
