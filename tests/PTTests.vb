@@ -32,6 +32,13 @@ Public Class PTTests
         Dim window As PT.MDIParent = Nothing
         Dim ui As New Threading.Thread(
             Sub()
+                ' The program's folder is bin/ (where DB\ lies), not the test runner's.
+                Dim bin As String = Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/"
+                Dim home As String = Common.Globals.AppHomeDir
+                For Each dir As Reflection.FieldInfo In GetType(Common.Globals).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+                    Dim value As String = TryCast(dir.GetValue(Nothing), String)
+                    If dir.FieldType Is GetType(String) AndAlso value IsNot Nothing AndAlso value.StartsWith(home) Then dir.SetValue(Nothing, bin & value.Substring(home.Length))
+                Next
                 PT.SetupClass.SetupApp()
                 ' The window starts with no data file, whatever an earlier run left in the settings.
                 Common.Globals.ReadT4NetPaths()

@@ -58,7 +58,9 @@ Public Class ToolsTests
         AccessDatabaseSetup.CreateNewAccessDB(file)
         Dim setup As New AccessDatabaseSetup
         setup.Setup(file)
-        For Each t As String In tables.Concat({"COMPANY", "RETURNSTATUS", "TRANSLATEERROR"})
+        ' In the program's order (Globals.AllTablesAll): Company, then the summary tables, then the
+        ' rest, since each table's constraints refer to the tables before it.
+        For Each t As String In {"COMPANY"}.Concat(tables.OrderBy(Function(x) If(x.EndsWith("SUM"), 0, 1))).Concat({"RETURNSTATUS", "TRANSLATEERROR"})
             setup.TableSetup(t)
         Next
         setup.DisposeConnection()

@@ -90,7 +90,7 @@ Public NotInheritable Class Jim
         If newdialog.Startup("RRSP", "SLIP", 0, "") Then
             newdialog.TabText = "RRSP"
             newdialog.Name = "Print RRSP"
-            newdialog.Show(MDIParent.DockPanel)
+            CType(MdiForm, MDIParent).ShowContent(newdialog)
         End If
 
     End Sub

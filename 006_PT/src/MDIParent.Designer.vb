@@ -62,6 +62,7 @@ Partial Class MDIParent
         Me.CompanyMenuSelectCompany = New System.Windows.Forms.ToolStripMenuItem()
         Me.FormsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ElectronicFilingMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuPrintForms = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuT5013Package = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
@@ -115,6 +116,10 @@ Partial Class MDIParent
         Me.DeveloperMenuTestGrid = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuMelsatixForm = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuFloater = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuHattie1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuHattie2 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuHattie3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuHattie4 = New System.Windows.Forms.ToolStripMenuItem()
         Me.tbMoveFirstSlip = New System.Windows.Forms.ToolStripButton()
         Me.tbMovePreviousSlip = New System.Windows.Forms.ToolStripButton()
         Me.tbPositionIndicator = New System.Windows.Forms.ToolStripLabel()
@@ -217,6 +222,8 @@ Partial Class MDIParent
         Me.FormsMenu.Text = "F&orms"
         Me.ReportsMenu.Name = "ReportsMenu"
         Me.ReportsMenu.Text = "&Reports"
+        Me.ElectronicFilingMenu.Name = "ElectronicFilingMenu"
+        Me.ElectronicFilingMenu.Text = "E&lectronic Filing"
         Me.ReportsMenuPrintForms.Name = "ReportsMenuPrintForms"
         Me.ReportsMenuPrintForms.Text = "&Print forms"
         Me.ReportsMenuT5013Package.Name = "ReportsMenuT5013Package"
@@ -323,8 +330,16 @@ Partial Class MDIParent
         Me.DeveloperMenuMelsatixForm.Text = "Melsatix form"
         Me.DeveloperMenuFloater.Name = "DeveloperMenuFloater"
         Me.DeveloperMenuFloater.Text = "Floater"
-        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuJim1, Me.DeveloperMenuJim2, Me.DeveloperMenuJim3, Me.DeveloperMenuJim4, Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater})
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.EditMenu, Me.ViewMenu, Me.CompanyMenu, Me.FormsMenu, Me.ReportsMenu, Me.WindowsMenu, Me.SetupMenu, Me.ToolsMenu, Me.HelpMenu, Me.DeveloperMenu})
+        Me.DeveloperMenuHattie1.Name = "DeveloperMenuHattie1"
+        Me.DeveloperMenuHattie1.Text = "Hattie 1"
+        Me.DeveloperMenuHattie2.Name = "DeveloperMenuHattie2"
+        Me.DeveloperMenuHattie2.Text = "Hattie 2"
+        Me.DeveloperMenuHattie3.Name = "DeveloperMenuHattie3"
+        Me.DeveloperMenuHattie3.Text = "Hattie 3"
+        Me.DeveloperMenuHattie4.Name = "DeveloperMenuHattie4"
+        Me.DeveloperMenuHattie4.Text = "Hattie 4"
+        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuJim1, Me.DeveloperMenuJim2, Me.DeveloperMenuJim3, Me.DeveloperMenuJim4, Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater, Me.DeveloperMenuHattie1, Me.DeveloperMenuHattie2, Me.DeveloperMenuHattie3, Me.DeveloperMenuHattie4})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.EditMenu, Me.ViewMenu, Me.CompanyMenu, Me.FormsMenu, Me.ReportsMenu, Me.ElectronicFilingMenu, Me.WindowsMenu, Me.SetupMenu, Me.ToolsMenu, Me.HelpMenu, Me.DeveloperMenu})
         Me.MenuStrip1.MdiWindowListItem = Me.WindowsMenu
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.tbMoveFirstSlip.Name = "tbMoveFirstSlip"
@@ -449,6 +464,7 @@ Partial Class MDIParent
     Friend WithEvents CompanyMenuSelectCompany As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FormsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ElectronicFilingMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuPrintForms As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuT5013Package As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
@@ -502,6 +518,10 @@ Partial Class MDIParent
     Friend WithEvents DeveloperMenuTestGrid As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuMelsatixForm As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuFloater As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuHattie1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuHattie2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuHattie3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuHattie4 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tbMoveFirstSlip As System.Windows.Forms.ToolStripButton
     Friend WithEvents tbMovePreviousSlip As System.Windows.Forms.ToolStripButton
     Friend WithEvents tbPositionIndicator As System.Windows.Forms.ToolStripLabel

@@ -51,6 +51,7 @@ Public Class MDIParent
         AddHandler RemoteClass.OpenFormRequestEventHandler, AddressOf RemoteOpenFormRequest
         AddHandler RemoteClass.SpecialFunctionEventHandler, AddressOf RemoteSpecialFunction
         AddHandler RemoteClass.ShowPleaseWaitFormEventHandler, AddressOf RemoteShowPleaseWait
+        AddHandler RemoteClass.PrintThisFormEventHandler, AddressOf RemotePrintThisForm
 
         If UILanguage = "F" Then RatesConstants.SetTextToFrench() Else RatesConstants.SetTextToEnglish()
         Me.Text = InformalAppName & " " & RatesConstants.ThisYear
@@ -506,6 +507,7 @@ Public Class MDIParent
         CompanyList.Enabled = hasFile
         FormsMenu.Enabled = hasCompany
         ReportsMenu.Enabled = hasFile
+        ElectronicFilingMenu.Enabled = hasFile
         For Each item As ToolStripItem In ToolsMenu.DropDownItems
             item.Enabled = hasFile OrElse item Is ToolsMenuFindDatabase OrElse item Is ToolsMenuConvertLastYearsData
         Next
@@ -533,12 +535,36 @@ Public Class MDIParent
             AddHandler item.Click, AddressOf ReportsMenuPrintFormsItem_Click
             ReportsMenuPrintForms.DropDownItems.Add(item)
         Next
+        ElectronicFilingMenu.DropDownItems.Clear()
+        For Each tableName As String In SlipTables
+            Dim item As New ToolStripMenuItem(CStr(IIf(IsRLReturn(tableName), "RL-" & tableName.Substring(1), tableName)))
+            item.Tag = tableName
+            item.DropDownItems.Add(EF("Create XML file", "Créer le fichier XML"), Nothing, AddressOf ElectronicFilingItem_Click).Tag = False
+            item.DropDownItems.Add(EF("Validate only", "Valider seulement"), Nothing, AddressOf ElectronicFilingItem_Click).Tag = True
+            ElectronicFilingMenu.DropDownItems.Add(item)
+        Next
         ReportsMenuT5013Package.Visible = SlipTables.Contains("T5013")
         If SlipTables.Contains("T5013") Then
             Dim item As New ToolStripMenuItem(EF("T5013 forms list", "Liste des formulaires T5013"))
             AddHandler item.Click, AddressOf FormsMenuT5013List_Click
             FormsMenu.DropDownItems.Add(item)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Electronic filing of one return type for the companies that have its slips, sent by
+    ''' Internet as an original return; "Validate only" checks the data and writes no file.
+    ''' </summary>
+    Private Sub ElectronicFilingItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As ToolStripItem = CType(sender, ToolStripItem)
+        Dim filing As New XmlFiling
+        filing.ReturnTypesSelected = CStr(item.OwnerItem.Tag)
+        filing.ValidationOnly = CBool(item.Tag)
+        filing.MagDiskType = "I"
+        filing.MagDataType = IIf(IsRLReturn(filing.ReturnTypesSelected), "1", "O")
+        filing.ProgressControl = New Label
+        filing.ProgressControl2 = New Label
+        If filing.XmlPrepare() Then filing.XmlProcess()
     End Sub
 
     Private Sub FormsMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
@@ -607,21 +633,63 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' Each report item previews its report of the data file.
+    ''' Each report item previews its report of the data file: company statistics shows its own
+    ''' preview; the others get their layout (ReportInfo, which must be there) and data first, for
+    ''' every company.
     ''' </summary>
     Private Sub ReportsMenuReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuEditList.Click, ReportsMenuCompanyFilingStatus.Click,
         ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
         Dim report As New PrintReportsDX
-        Select Case CType(sender, ToolStripItem).Name
-            Case "ReportsMenuEditList" : report.CreateEditList()
-            Case "ReportsMenuCompanyFilingStatus" : report.CreateCompanyFilingStatus()
-            Case "ReportsMenuCompanyStatistics" : report.CreateCompanyStatistics()
-            Case "ReportsMenuCompanySummary" : report.CreateCompanySummary()
-            Case "ReportsMenuGroupException" : report.CreateCompanyGroupExceptionReport()
-            Case "ReportsMenuEventViewer" : report.CreateEventViewerReport()
-            Case "ReportsMenuR1Errors" : report.CreateR1ErrorReport()
-            Case "ReportsMenuXmlHistory" : report.CreateXMLHistoryReport()
+        Dim name As String = CType(sender, ToolStripItem).Name
+        If name = "ReportsMenuCompanyStatistics" Then
+            report.CreateCompanyStatistics()
+            Exit Sub
+        End If
+        report.MainTable = "T4"
+        report.ReturnType = "T4"
+        report.CompanyOrder = "Company.Name1"
+        report.CreateReportInfo(name.Substring("ReportsMenu".Length))
+        If report.ReportInfo.Tables(0).Rows.Count = 0 Then
+            RemoteShowMessageBox("The ReportInfo records for " & name.Substring("ReportsMenu".Length) & " are missing from MetaDataR.mdb.", "")
+            Exit Sub
+        End If
+        Select Case name
+            Case "ReportsMenuEditList" : report.DataToPrint = report.GetEditListData() : report.CreateEditList()
+            Case "ReportsMenuCompanyFilingStatus" : report.DataToPrint = report.GetCompanyData() : report.CreateCompanyFilingStatus()
+            Case "ReportsMenuCompanySummary" : report.DataToPrint = report.GetCompanyData() : report.CreateCompanySummary()
+            Case "ReportsMenuGroupException" : report.DataToPrint = ReportData("UserData", "Select * From Company Order By Name1") : report.CreateCompanyGroupExceptionReport()
+            Case "ReportsMenuEventViewer" : report.DataToPrint = ReportData("Company", "Select * From Event Order By EventDate") : report.CreateEventViewerReport()
+            Case "ReportsMenuR1Errors" : report.DataToPrint = ReportData("R1", "Select * From R1") : report.CreateR1ErrorReport()
+            Case "ReportsMenuXmlHistory" : report.DataToPrint = report.GetXmlHistoryData() : report.CreateXMLHistoryReport()
         End Select
+        If Not report.ReportAborted Then report.Report.ShowPreview()
+    End Sub
+
+    Private Function ReportData(ByVal tableName As String, ByVal sql As String) As DataSet
+        Dim ds As New DataSet
+        DataAccessInterface.CreateTaxslipConnection()
+        DataAccessInterface.DTMain.CreateDataSet(ds, tableName, sql, Globals.ConnectionAction.None)
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' Print this form (File menu, toolbar): the print dialog of the screen's table with its
+    ''' current slip checked.
+    ''' </summary>
+    Private Sub RemotePrintThisForm(ByVal formToPrint As Object)
+        Dim table As String = CStr(formToPrint.TableName).ToUpper
+        Dim slipId As Double = 0
+        Try
+            slipId = CDbl(IfNull(CallByName(formToPrint, formToPrint.IdentityField, CallType.Get), 0))
+        Catch ex As Exception
+        End Try
+        Dim frm As New PrintFormsDialog
+        AddHandler frm.CloseMe, AddressOf Content_CloseMe
+        AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
+        If frm.Startup(table, "SLIP", slipId, "") Then
+            frm.TabText = table
+            ShowContent(frm)
+        End If
     End Sub
 #End Region
 
@@ -669,15 +737,72 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' Remembers the chosen file and opens it through the import class; choosing the sheet, the
-    ''' return and the key fields is the import job's own dialog.
+    ''' Imports the chosen workbook or CSV file through the import class, step by step: the sheet,
+    ''' the table named in its first cell, the required fields, the column names, the companies
+    ''' and the data, then the rows themselves. Each failed check says why and stops.
     ''' </summary>
     Private Sub ImportFile(ByVal fileName As String, ByVal isCsv As Boolean)
         If fileName = "" Then Exit Sub
         SaveUserIniSetting("Import", "FileName", fileName)
+        Dim caption As String = EF(70, "Import Failed", "L'importation a échoué")
         Dim importer As New Import
         importer.IsImportFromExcel = Not isCsv
         If isCsv Then importer.OpenCsv() Else importer.OpenExcel()
+        Try
+            If Not importer.OpenExcelFile(fileName) Then
+                RemoteShowMessageBox(EF("The file could not be opened: ", "Impossible d'ouvrir le fichier : ") & fileName, caption)
+                Exit Sub
+            End If
+            Dim sheets As ArrayList = importer.GetWorksheetNames()
+            If sheets.Count = 0 OrElse Not importer.GetSelectedSheet(sheets(0)) Then
+                RemoteShowMessageBox(EF("The file holds no sheet to import.", "Le fichier ne contient aucune feuille à importer."), caption)
+                Exit Sub
+            End If
+            Dim table As String = IIf(isCsv, importer.ValidateCsv(fileName), importer.ValidateDataTable())
+            If table = "" OrElse table.StartsWith("~") Then
+                RemoteShowMessageBox(EF("The first cell must name the table to import (COMPANY or a return type in this file): ", "La première cellule doit nommer la table à importer (COMPANY ou un type de déclaration de ce fichier) : ") & table.TrimStart("~"c), caption)
+                Exit Sub
+            End If
+            Dim msg As String = importer.MissingRequiredFields()
+            If msg > "" Then
+                RemoteShowMessageBox(EF("Required fields are missing: ", "Champs obligatoires manquants : ") & msg, caption)
+                Exit Sub
+            End If
+            If importer.ExportXlsToText(fileName, IIf(isCsv, Path.GetFileName(fileName), CStr(sheets(0)))) = "" Then Exit Sub
+            msg = importer.ValidateFieldNames() & importer.ValidateNoDuplicateFieldNames()
+            If msg > "" Then
+                RemoteShowMessageBox(EF("These columns cannot be imported: ", "Ces colonnes ne peuvent être importées : ") & msg, caption)
+                Exit Sub
+            End If
+            ' Slips go into the companies that a COMPANY.NAME1 column names, else into the current one.
+            importer.UseCompanyInSheet = table <> "COMPANY" AndAlso importer.FindColumnInHeaderRow("COMPANY.NAME1") > 0
+            Dim cannotImport As Boolean = False
+            msg = ""
+            If table = "COMPANY" Then
+                msg = importer.ValidateCompanies2(cannotImport)
+            ElseIf importer.UseCompanyInSheet Then
+                msg = importer.ValidateCompanies1(cannotImport)
+            End If
+            If cannotImport Then
+                RemoteShowMessageBox(msg, caption)
+                Exit Sub
+            ElseIf msg > "" AndAlso Not Confirm(msg & vbCrLf & vbCrLf & EF("Continue the import?", "Poursuivre l'importation?"), "") Then
+                Exit Sub
+            End If
+            msg = importer.ValidateData()
+            If msg > "" Then
+                RemoteShowMessageBox(msg, caption)
+                Exit Sub
+            End If
+            ' No key field: every row is added as a new slip.
+            importer.KeyField = ""
+            importer.UpdateAction = ""
+            importer.ImportData()
+            RemoteShowStatusMessage(String.Format(EF("{0} rows imported.", "{0} rangées importées."), importer.RowsImported))
+        Finally
+            importer.CloseExcel()
+        End Try
+        LoadCompanyList()
     End Sub
 
     Private Sub ToolsMenuAdjustments_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuAdjustments.Click
@@ -763,7 +888,8 @@ Public Class MDIParent
 
 #Region "Developer"
     Private Sub DeveloperMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuJim1.Click, DeveloperMenuJim2.Click, DeveloperMenuJim3.Click, DeveloperMenuJim4.Click, DeveloperMenuMelsatix1.Click, DeveloperMenuMelsatix2.Click, DeveloperMenuMelsatix3.Click, DeveloperMenuMelsatix4.Click,
-        DeveloperMenuStephen1.Click, DeveloperMenuStephen2.Click, DeveloperMenuStephen3.Click, DeveloperMenuStephen4.Click, DeveloperMenuTestGrid.Click, DeveloperMenuMelsatixForm.Click, DeveloperMenuFloater.Click
+        DeveloperMenuStephen1.Click, DeveloperMenuStephen2.Click, DeveloperMenuStephen3.Click, DeveloperMenuStephen4.Click, DeveloperMenuTestGrid.Click, DeveloperMenuMelsatixForm.Click, DeveloperMenuFloater.Click,
+        DeveloperMenuHattie1.Click, DeveloperMenuHattie2.Click, DeveloperMenuHattie3.Click, DeveloperMenuHattie4.Click
         Select Case CType(sender, ToolStripItem).Name
             Case "DeveloperMenuJim1" : Jim.Setup1(Me)
             Case "DeveloperMenuJim2" : Jim.Setup2(Me)
@@ -780,6 +906,10 @@ Public Class MDIParent
             Case "DeveloperMenuTestGrid" : Call New TestGrid().Show(Me)
             Case "DeveloperMenuMelsatixForm" : Call New MelsatixForm().Show(Me)
             Case "DeveloperMenuFloater" : Call New TORVOTEC.Floater().Show(Me)
+            Case "DeveloperMenuHattie1" : Hattie.Setup1(Me)
+            Case "DeveloperMenuHattie2" : Hattie.Setup2(Me)
+            Case "DeveloperMenuHattie3" : Hattie.Setup3(Me)
+            Case "DeveloperMenuHattie4" : Hattie.Setup4(Me)
         End Select
     End Sub
 #End Region

@@ -46,6 +46,7 @@ Namespace OleDb
     End Class
 
     Friend Module JetSql
+        Public LastSql33 As String 'TEMPTRACE33
 
         ' ---------------------------------------------------------------- tokens
 
@@ -266,6 +267,7 @@ Namespace OleDb
         End Function
 
         Function Query(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object), ByVal behavior As CommandBehavior) As OleDbDataReader
+            LastSql33 = commandText 'TEMPTRACE33
             Dim n As Integer = 0
             Dim sql As String = Emit(Tokenize(commandText), n)
             Dim cmd As SqliteCommand = MakeCommand(conn, txn, sql, values, n)
@@ -279,6 +281,7 @@ Namespace OleDb
         End Function
 
         Function Execute(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object)) As Integer
+            LastSql33 = commandText 'TEMPTRACE33
             Dim toks As List(Of Tok) = Tokenize(commandText)
             Dim s As List(Of Tok) = Sig(toks)
             Dim first As String = If(s.Count > 0, s(0).Text.ToUpperInvariant, "")
