@@ -27,8 +27,8 @@ Public Class DataEntryFamiliesTests
                     Sub()
                         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                             If Not frm.Modal Then Continue For
-                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text))) : frm.Close()
-                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes
+                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)).Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Aggregate(Function(a, b) a & " | " & b)) : frm.Close()
+                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
                         Next
                     End Sub
                 AddHandler main.Shown,
@@ -64,13 +64,15 @@ Public Class DataEntryFamiliesTests
                         main.DataEntryScreens.OpenForm(f, 1, -1)
                         Application.DoEvents()
                     Catch ex As Exception
-                        msg = ex.ToString.Split(vbLf(0)).Take(6).Aggregate(Function(a, b) a & " | " & b)
+                        msg = String.Join(" | ", ex.ToString.Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Take(8))
                     End Try
-                    report.Add(f & ": " & msg & " ERR: " & String.Join(" || ", errors))
-                    main.CloseAllForms("B", Nothing)
+                    File.AppendAllText("/tmp/probe36.txt", f & ": " & msg & " ERR: " & String.Join(" || ", errors) & vbLf)
+                    For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection.ToArray
+                        If de.TaxSlipClass.ToBeDisplayed Then CType(de.TaxSlipClass.VBForm, Form).Close()
+                    Next
+                    Application.DoEvents()
                 Next
             End Sub)
-        File.WriteAllLines("/tmp/probe36.txt", report)
     End Sub
 
 End Class

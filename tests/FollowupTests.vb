@@ -9,6 +9,13 @@ Imports SYRIVO
 Public Class FollowupTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+        If Globals.ScheduleTablesT5013All.Count = 0 Then Globals.LoadTableNamesAll()
+        RemoveHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+        AddHandler RemoteClass.ShowErrorMessageEventHandler, AddressOf ErrorShown
+    End Sub
+
+    Private Shared Sub ErrorShown(ByVal ex As Exception, ByVal where As String)
+        Throw New Exception(where, ex)
     End Sub
 
     Private Shared Function NewCompany(ParamArray tables As String()) As Company
@@ -38,7 +45,8 @@ Public Class FollowupTests
 
     <Fact>
     Public Sub T5013TotalReturn()
-        Dim comp As Company = NewCompany("T5013SUM", "T5013", "T5013S1", "T5013S2", "T5013S6", "T5013S6GB", "T5013S8", "T5013S10", "T5013S12", "T5013S52", "T5013S125", "EVENT")
+        Dim comp As Company = NewCompany({"T5013SUM", "T5013", "EVENT"}.Concat(Globals.ScheduleTablesT5013All.Cast(Of String)).ToArray)
+        DataAccessInterface.CreateTaxslipConnectionP("")
         Dim sum As New T5013Summary(True, False)
         sum.BeforeAdd()
         sum.NewSlipDirect(DataAccessInterface.DTMain)

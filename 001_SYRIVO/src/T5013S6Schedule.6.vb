@@ -375,6 +375,7 @@ Partial Public Class T5013S6Schedule
     Private Sub DGVProperties(ByVal dgv As DataGridView, ByVal backgroundcolor As Color, ByVal section As String)
 
         dgv.CreateControl()
+        Console.WriteLine("DBGX cols=" & dgv.ColumnCount & " ds=" & (dgv.DataSource IsNot Nothing) & " bc=" & (dgv.BindingContext IsNot Nothing) & " parent=" & (dgv.Parent IsNot Nothing) & " chh=" & dgv.ColumnHeadersHeight & " vis=" & dgv.ColumnHeadersVisible)
         dgv.Top = 0
         dgv.Left = LeftMargin
         dgv.RowTemplate.Height = StdRowHeight

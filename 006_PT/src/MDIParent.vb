@@ -532,7 +532,8 @@ Public Class MDIParent
         For Each tableName As String In SlipTables
             Dim item As New ToolStripMenuItem(CStr(IIf(IsRLReturn(tableName), "RL-" & tableName.Substring(1), tableName)))
             item.Tag = tableName
-            AddHandler item.Click, AddressOf ReportsMenuPrintFormsItem_Click
+            item.DropDownItems.Add(EF("Slips", "Feuillets"), Nothing, AddressOf ReportsMenuPrintFormsItem_Click).Tag = "SLIP"
+            item.DropDownItems.Add(EF("Summary", "Sommaire"), Nothing, AddressOf ReportsMenuPrintFormsItem_Click).Tag = "SUM"
             ReportsMenuPrintForms.DropDownItems.Add(item)
         Next
         ElectronicFilingMenu.DropDownItems.Clear()
@@ -612,15 +613,16 @@ Public Class MDIParent
 
 #Region "Reports"
     ''' <summary>
-    ''' The print dialog of one return type: its slips and summary.
+    ''' The print dialog of one return type's slips (SLIP) or summary (SUM).
     ''' </summary>
     Private Sub ReportsMenuPrintFormsItem_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim returnType As String = CStr(CType(sender, ToolStripItem).Tag)
+        Dim item As ToolStripItem = CType(sender, ToolStripItem)
+        Dim returnType As String = CStr(item.OwnerItem.Tag)
         Dim frm As New PrintFormsDialog
         AddHandler frm.CloseMe, AddressOf Content_CloseMe
         AddHandler frm.CloseAllButThis, AddressOf Content_CloseAllButThis
-        If frm.Startup(returnType, "SLIP", 0, "") Then
-            frm.TabText = CType(sender, ToolStripItem).Text
+        If frm.Startup(returnType, CStr(item.Tag), 0, "") Then
+            frm.TabText = item.OwnerItem.Text & " " & item.Text
             ShowContent(frm)
         End If
     End Sub

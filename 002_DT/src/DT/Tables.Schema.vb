@@ -4585,6 +4585,13 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
+                ' One set of columns per box code that BTObjects.PopulateT5013SumTemp writes.
+                For Each code As String In {"A01", "A02", "B01", "B02", "B03", "B04", "B05", "B06", "B07", "B08", "C01", "C02", "C03", "E01", "E02", "E03", "E04", "E05", "E06", "E07", "E08", "E09", "E10", "F01"}
+                    LoadFieldArray(fields, tableName, "", code & "Text1", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Text2", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Text3", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Amount", EFT.Dec, 0, False, "!X!", False)
+                Next
 
             Case "T5013SUMTEMP2"
 
@@ -4593,6 +4600,13 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
+                ' One set of columns per box code that BTObjects.PopulateT5013SumTemp writes.
+                For Each code As String In Enumerable.Range(1, 25).Select(Function(n) "D" & n.ToString("00"))
+                    LoadFieldArray(fields, tableName, "", code & "Text1", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Text2", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Text3", EFT.Str, 255, True, "!X!", False)
+                    LoadFieldArray(fields, tableName, "", code & "Amount", EFT.Dec, 0, False, "!X!", False)
+                Next
 
             Case "T5013S1"
 
