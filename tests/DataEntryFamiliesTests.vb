@@ -52,6 +52,39 @@ Public Class DataEntryFamiliesTests
         If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
     End Sub
 
+    Private Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
+        main.DataEntryScreens.OpenForm(form, 1, -1)
+        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
+            If de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = form Then Return de.TaxSlipClass
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
+        Dim box As ControlLibrary.DynamicTextBox = slip.GControl(field)
+        box.Text = text
+        CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)
+    End Sub
+
+    ''' <summary>T4A: each amount box is the element BOXnn that the slip's box list shows or hides; an amount typed is kept.</summary>
+    <Fact>
+    Public Sub T4AShowsItsBoxesAndKeepsAnAmount()
+        Dim errs As New List(Of String)
+        OnMainWindow(
+            Sub(main, errors)
+                Dim t4a As Object = Open(main, "T4A")
+                Enter(t4a, "_LastName", "FIRST")
+                Enter(t4a, "_Scholarship", "500")
+                Assert.Equal("_Scholarship", CStr(t4a.GControlByElmName("BOX105", False, -1).DataField))
+                CType(t4a.VBForm, Form).Close()
+                Application.DoEvents()
+                t4a = Open(main, "T4A")
+                Assert.Equal(ValidationAndFormatting.FormatMaster("500", BoxType.Money, "DE"), t4a.GControl("_Scholarship").Text)
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
     <Fact>
     Public Sub Probe()
         Dim report As New List(Of String)
@@ -61,9 +94,33 @@ Public Class DataEntryFamiliesTests
                     errors.Clear()
                     Dim msg As String = ""
                     Try
-                        main.DataEntryScreens.OpenForm(f, 1, -1)
+                        Dim c As Object = Open(main, f)
+                        Dim box As Control = Nothing
+                        For Each cie As Common.CommonSpace.ControlInfoElement In c.RegisteredControlList
+                            If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.BoxType = BoxType.Money AndAlso cie.Control.Enabled Then box = cie.Control : Exit For
+                        Next
+                        If box IsNot Nothing Then
+                            box.Text = "123"
+                            CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(box.Name)
+                            msg = "typed " & box.Name
+                        End If
+                        main.DataEntryScreens.ConfigureNavigationToolBar(f)
+                        For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
+                            If bar.Items.ContainsKey("tbNewSlip") Then bar.Items("tbNewSlip").PerformClick()
+                        Next
+                        CType(c.VBForm, Form).Close()
+                        Application.DoEvents()
+                        c = Open(main, f)
+                        msg &= " count " & CStr(c.RecordCount)
                         Application.DoEvents()
                     Catch ex As Exception
+                        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection.ToArray
+                            Try
+                                If de.TaxSlipClass.ToBeDisplayed Then de.TaxSlipClass.GetType.GetMethod("DoCalculationsOnThisDataEntryForm").Invoke(de.TaxSlipClass, {""})
+                            Catch ex2 As Exception
+                                File.AppendAllText("/tmp/probe36.txt", ex2.InnerException.ToString & vbLf)
+                            End Try
+                        Next
                         msg = String.Join(" | ", ex.ToString.Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Take(8))
                     End Try
                     File.AppendAllText("/tmp/probe36.txt", f & ": " & msg & " ERR: " & String.Join(" || ", errors) & vbLf)

@@ -56,4 +56,23 @@ Public Class FollowupTests
         sum.MoveFirst(False)
         sum.TotalReturn(comp.CompanyNumber)
     End Sub
+
+    <Fact>
+    Public Sub AdjustT4s()
+        PT.SetupClass.SetupApp()
+        Dim comp As Company = NewCompany("T4SUM", "T4", "R1SUM", "R1", "ADJUSTMENT_TOTALS", "EVENT")
+        DataAccessInterface.CreateTaxslipConnectionP("")
+        Adjustments.AdjustT4s(comp.CompanyNumber)
+    End Sub
+
+    <Fact>
+    Public Sub CompanyFieldCheck()
+        Dim comp As Company = NewCompany("T4SUM", "T4")
+        For Each c As String In {"", "fr-CA", "en-CA", "en-US"}
+            Thread.CurrentThread.CurrentCulture = New CultureInfo(c, False)
+            Console.WriteLine("DBGC " & c & " " & New Company(True, False).FieldCheck(False))
+        Next
+        Assert.True(New Company(True, False).FieldCheck(False))
+        Assert.True(Company.CheckAllFieldsCode(False))
+    End Sub
 End Class

@@ -389,10 +389,6 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        ' Data is bound first so the columns exist before DGVColumnProperties1 and the resize
-        ' calls.
-        CreateDGV_Populate1(dgv, Section)
-
 
         'This will lookup the colour from the parent panel (so the panel must not look like to the underlying paper.)
         Dim DefaultColor As Color = Color.White
@@ -424,7 +420,10 @@ Partial Public Class T5013S6Schedule
             VBForm.controls.add(dgv)
         End If
 
-        ' The grid takes the colour of the panel it was placed in.
+        ' The grid takes the colour of the panel it was placed in. Data is bound once the grid
+        ' is placed (Mono makes its columns only when it has a parent) and before
+        ' DGVColumnProperties1 and the resize calls.
+        CreateDGV_Populate1(dgv, Section)
         DGVProperties(dgv, DefaultColor, Section)
         DGVColumnProperties1(dgv, Section)
         ResizeGridHeight(dgv)

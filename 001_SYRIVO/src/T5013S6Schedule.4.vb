@@ -209,7 +209,6 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
-        CreateDGV_Populate2(dgv, Section)
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls
@@ -231,6 +230,7 @@ Partial Public Class T5013S6Schedule
         End If
 
 
+        CreateDGV_Populate2(dgv, Section)
         Call DGVProperties(dgv, dgvColour, Section)
         Call DGVColumnProperties2(dgv, Section)
         Call ResizeGridHeight(dgv)
@@ -247,7 +247,6 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
-        CreateDGV_Populate3(dgv, Section)
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls
@@ -269,6 +268,7 @@ Partial Public Class T5013S6Schedule
         End If
 
 
+        CreateDGV_Populate3(dgv, Section)
         Call DGVProperties(dgv, dgvColour, Section)
         Call DGVColumnProperties3(dgv, Section)
         Call ResizeGridHeight(dgv)

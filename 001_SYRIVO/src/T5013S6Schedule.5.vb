@@ -161,7 +161,6 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
-        CreateDGV_Populate4(dgv, Section)
         Dim thisColor As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctrl As Object In VBForm.controls
@@ -188,6 +187,7 @@ Partial Public Class T5013S6Schedule
             ' searched.
             VBForm.controls.add(dgv)
         End If
+        CreateDGV_Populate4(dgv, Section)
         DGVProperties(dgv, thisColor, Section)
         DGVColumnProperties4(dgv, Section)
         ResizeGridHeight(dgv)
@@ -306,7 +306,6 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
-        CreateDGV_Populate5(dgv, Section)
         Dim thisColor As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctrl As Object In VBForm.controls
@@ -326,6 +325,7 @@ Partial Public Class T5013S6Schedule
         Else
             VBForm.controls.add(dgv)
         End If
+        CreateDGV_Populate5(dgv, Section)
         DGVProperties(dgv, thisColor, Section)
         DGVColumnProperties5(dgv, Section)
         ResizeGridHeight(dgv)

@@ -194,7 +194,6 @@ Partial Public Class T5013S6Schedule
 
         Dim BackCol As Color
 
-        CreateDGV_Populate6(dgv, Section)
 
         ' White is kept when the grid is not displayed or no panel matches.
         BackCol = Color.White
@@ -222,6 +221,7 @@ Partial Public Class T5013S6Schedule
         End If
         ' Properties are set after the grid has a parent; they also set the Name and the Tag that
         ' the insert uses as the section code.
+        CreateDGV_Populate6(dgv, Section)
         DGVProperties(dgv, BackCol, Section)
         DGVColumnProperties6(dgv, Section)
 
@@ -375,7 +375,6 @@ Partial Public Class T5013S6Schedule
     Private Sub DGVProperties(ByVal dgv As DataGridView, ByVal backgroundcolor As Color, ByVal section As String)
 
         dgv.CreateControl()
-        Console.WriteLine("DBGX cols=" & dgv.ColumnCount & " ds=" & (dgv.DataSource IsNot Nothing) & " bc=" & (dgv.BindingContext IsNot Nothing) & " parent=" & (dgv.Parent IsNot Nothing) & " chh=" & dgv.ColumnHeadersHeight & " vis=" & dgv.ColumnHeadersVisible)
         dgv.Top = 0
         dgv.Left = LeftMargin
         dgv.RowTemplate.Height = StdRowHeight

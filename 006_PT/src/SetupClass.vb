@@ -48,6 +48,9 @@ Public Class SetupClass
         DBExtLastYearVB6 = "T08"
 
         MRUListKey = "MruList"
+        ' The year's rates (CPP, QPP, EI, PPIP, gross-ups), which the slips, summaries and
+        ' adjustments divide and multiply by.
+        SetDefaultRates()
     End Sub
 
 End Class

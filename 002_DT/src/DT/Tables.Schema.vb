@@ -13,6 +13,41 @@ Namespace DT
 ''' </summary>
 Partial Public NotInheritable Class Tables
 
+    ''' <summary>
+    ''' The columns that BTObjects.PopulateT5013S6Temp writes for these sections: five lines each, then
+    ''' the section totals (the gain splits for K1-K3 and the K adjustments on the K1 table).
+    ''' </summary>
+    Private Shared Sub LoadT5013S6TempFields(ByVal fields As ArrayList, ByVal tableName As String, ByVal sections As String())
+        For Each sc As String In sections
+            For n As Integer = 1 To 5
+                LoadFieldArray(fields, tableName, "", sc & "TextA" & n, EFT.Str, 255, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", sc & "DateAcq" & n, EFT.Dat, 0, True, "!X!", False)
+                For Each col As String In {"Proceeds", "ACB", "Outlays", "Gain"}
+                    LoadFieldArray(fields, tableName, "", sc & col & n, EFT.Dec, 0, False, "!X!", False)
+                Next
+                Dim extra As String() = {}
+                Select Case sc
+                    Case "A", "D", "J" : extra = {"NumberShares", "ClassShares"}
+                    Case "C" : extra = {"TextB"}
+                    Case "F" : extra = {"FaceValue", "DateMaturity"}
+                    Case "K1", "K2" : extra = {"NumberShares", "ClassShares", "Eligible", "Gain0", "Gain25", "Gain50"}
+                    Case "K3" : extra = {"Eligible", "Gain0", "Gain25", "Gain50"}
+                End Select
+                For Each col As String In extra
+                    LoadFieldArray(fields, tableName, "", sc & col & n, If(col = "DateMaturity", EFT.Dat, If(col Like "*Shares" OrElse col = "TextB", EFT.Str, EFT.Dec)), If(col Like "*Shares" OrElse col = "TextB", 255, 0), True, "!X!", False)
+                Next
+            Next
+            For Each col As String In If(sc.StartsWith("K"), {"TotalGain0", "TotalGain25", "TotalGain50"}, {"TotalProceeds", "TotalACB", "TotalOutlays", "TotalGain"})
+                LoadFieldArray(fields, tableName, "", sc & col, EFT.Dec, 0, False, "!X!", False)
+            Next
+        Next
+        If sections(0) = "K1" Then
+            For Each col As String In {"KAllTotalGain0", "KAllTotalGain25", "KAllTotalGain50", "KAdjustGain0", "KAdjustGain25", "KAdjustTotal"}
+                LoadFieldArray(fields, tableName, "", col, EFT.Dec, 0, False, "!X!", False)
+            Next
+        End If
+    End Sub
+
     Public Shared Sub LoadTable(ByVal tableName As String, ByVal fields As ArrayList, ByVal indexes As ArrayList, ByVal constraints As ArrayList, ByVal primaryKeys As ArrayList)
 
         Dim strTable As String
@@ -4996,6 +5031,7 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "SeeLastForm", EFT.Str, 50, False, "!X!", False)
+                LoadT5013S6TempFields(fields, tableName, {"A", "B", "C", "D", "E"})
 
             Case "T5013S6TEMP2"
 
@@ -5005,6 +5041,7 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "SeeLastForm", EFT.Str, 50, False, "!X!", False)
+                LoadT5013S6TempFields(fields, tableName, {"F", "G", "H", "I", "J"})
 
             Case "T5013S6TEMP3"
 
@@ -5014,6 +5051,7 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "SeeLastForm", EFT.Str, 50, False, "!X!", False)
+                LoadT5013S6TempFields(fields, tableName, {"K1", "K2", "K3"})
 
             Case "T5013S8"
 

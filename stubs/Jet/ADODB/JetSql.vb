@@ -1,10 +1,11 @@
 ' Part of the Jet stand-in (see OleDb.vb): carries the meaning of Jet's SQL over to SQLite.
 ' Queries keep their text but for Jet's own forms: "..." strings, #date# literals, TOP n, True and
 ' False (-1 and 0, as Jet stores yes/no), & concatenation, LIKE's * and ?, ? parameters, the Access
-' functions, SELECT @@IDENTITY, Select ... into ... [IN ''[;Database=f]] and
-' Update A Inner Join B On ... Set .... Jet's DDL (create/alter/drop table, column, constraint,
-' index) is done on SQLite's schema: a table is rebuilt where SQLite has no ALTER for it, a primary
-' key is a unique index named T~name~pk, an index T~name, a foreign key a pair of triggers, and
+' functions, SELECT @@IDENTITY, Select ... into ... [IN ''[;Database=f]], Insert Into T Select ... (fields
+' matched by name), Union as a field's name and Update A Inner Join B On ... Set .... Jet's DDL
+' (create/alter/drop table, column, constraint, index) is done on SQLite's schema: a table is
+' rebuilt where SQLite has no ALTER for it, a primary key is a unique index named T~name~pk, an
+' index T~name, a foreign key a pair of triggers, and
 ' each column keeps its Jet default text in a --jet: comment of the table's CREATE text.
 Imports System.Globalization
 Imports System.Text
@@ -46,7 +47,6 @@ Namespace OleDb
     End Class
 
     Friend Module JetSql
-        Public LastSql33 As String 'TEMPTRACE33
 
         ' ---------------------------------------------------------------- tokens
 
@@ -267,7 +267,6 @@ Namespace OleDb
         End Function
 
         Function Query(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object), ByVal behavior As CommandBehavior) As OleDbDataReader
-            LastSql33 = commandText 'TEMPTRACE33
             Dim n As Integer = 0
             Dim sql As String = Emit(Tokenize(commandText), n)
             Dim cmd As SqliteCommand = MakeCommand(conn, txn, sql, values, n)
@@ -281,7 +280,6 @@ Namespace OleDb
         End Function
 
         Function Execute(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object)) As Integer
-            LastSql33 = commandText 'TEMPTRACE33
             Dim toks As List(Of Tok) = Tokenize(commandText)
             Dim s As List(Of Tok) = Sig(toks)
             Dim first As String = If(s.Count > 0, s(0).Text.ToUpperInvariant, "")

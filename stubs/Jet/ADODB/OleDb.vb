@@ -22,7 +22,6 @@ Namespace OleDb
         Inherits DbException
         Public Sub New(ByVal message As String, Optional ByVal errorCode As Integer = -2147467259)
             MyBase.New(message, errorCode)
-            If Environment.GetEnvironmentVariable("JETTRACE33") <> "" Then IO.File.AppendAllText(Environment.GetEnvironmentVariable("JETTRACE33"), message & vbLf & JetSql.LastSql33 & vbLf & Environment.StackTrace.Split(CChar(vbLf)).Where(Function(l) l.Contains(" BT.") OrElse l.Contains("DT.")).FirstOrDefault & vbLf & "----" & vbLf) 'TEMPTRACE33
         End Sub
     End Class
 
