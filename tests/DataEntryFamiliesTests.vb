@@ -97,7 +97,7 @@ Public Class DataEntryFamiliesTests
                         Dim c As Object = Open(main, f)
                         Dim box As Control = Nothing
                         For Each cie As Common.CommonSpace.ControlInfoElement In c.RegisteredControlList
-                            If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.BoxType = BoxType.Money AndAlso cie.Control.Enabled Then box = cie.Control : Exit For
+                            If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.DynTextBoxType = BoxType.Money AndAlso cie.Control.Enabled Then box = cie.Control : Exit For
                         Next
                         If box IsNot Nothing Then
                             box.Text = "123"

@@ -34,7 +34,7 @@ Public Class ReportTests
                             If Not frm.Modal Then Continue For
                             Dim report As Object = frm.GetType.GetField("m_report", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(frm)
                             If report IsNot Nothing Then
-                                texts = CType(report, DevExpress.XtraReports.UI.XtraReport).Pages.SelectMany(Function(p) p.Items).Select(Function(i) i.Text).ToList : ScratchTexts = texts
+                                texts = CType(report, DevExpress.XtraReports.UI.XtraReport).Pages.SelectMany(Function(p) p.Items).Select(Function(i) i.Text).ToList
                             Else
                                 messages.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)))
                             End If
@@ -82,33 +82,5 @@ Public Class ReportTests
         Assert.Contains("ANNE", texts)
         Assert.Contains("T4 return filed", texts)
     End Sub
-
-    <Fact>
-    Public Sub ScratchAll()
-        For Each item As String In {"ReportsMenuEditList", "ReportsMenuCompanyFilingStatus", "ReportsMenuCompanySummary", "ReportsMenuGroupException", "ReportsMenuR1Errors", "ReportsMenuXmlHistory"}
-            ScratchItems.Add(item)
-        Next
-        Dim texts As List(Of String) = PreviewTexts("ReportsMenuEventViewer",
-            Sub(main)
-                Dim alpha As String = main.AddCompany("Alpha Ltd")
-                main.ChangeCurrentCompany(alpha)
-                Sql("Update Company Set T4Slips=2, AccountNo='123456789RP0001', Category='Retail' Where CompanyNumber='" & alpha & "'")
-                Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, 9100.25, True, 2024)")
-                Sql("Insert Into R1 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'TREMBLAY', 'LUC', '046454286', 41000, 5100, True, 2024)")
-                Sql("Insert Into XMLHistory (CompanyNumber, ReturnType, DateXMLCreated, EFileName) Values ('" & alpha & "', 'T4', #2024-02-15#, 'T4_2024.xml')")
-                For Each it As String In ScratchItems
-                    ScratchTexts = Nothing
-                    Try
-                        CType(main.GetType.GetProperty(it, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(main), ToolStripMenuItem).PerformClick()
-                    Catch ex As Exception
-                        File.WriteAllText("/tmp/rep_" & it & ".txt", ex.ToString)
-                        Continue For
-                    End Try
-                    File.WriteAllText("/tmp/rep_" & it & ".txt", If(ScratchTexts Is Nothing, "NOTHING", String.Join(" | ", ScratchTexts)))
-                Next
-            End Sub)
-    End Sub
-    Public Shared ScratchItems As New List(Of String)
-    Public Shared ScratchTexts As List(Of String)
 
 End Class
