@@ -85,51 +85,31 @@ Public Class DataEntryFamiliesTests
         Assert.Empty(errs)
     End Sub
 
+    ''' <summary>Each family's slip form opens from the screen metadata, takes an amount in its first amount box and keeps it once closed.</summary>
     <Fact>
-    Public Sub Probe()
-        Dim report As New List(Of String)
+    Public Sub EachFamilysSlipFormOpensAndKeepsAnAmount()
+        Dim faults As New List(Of String)
         OnMainWindow(
             Sub(main, errors)
-                For Each f As String In Environment.GetEnvironmentVariable("PROBE_FORMS").Split(" "c)
+                For Each f As String In "T5 R1 T3 TRUSTSETUP R8 T1204 T2200 T5007 T5008 TFSA R3 NR4 R2 R18 R25 RRSP T4RSP T4RIF T4PS T5018 T2202A R17 T4ANR T4ARCA R16".Split(" "c)
                     errors.Clear()
-                    Dim msg As String = ""
-                    Try
-                        Dim c As Object = Open(main, f)
-                        Dim box As Control = Nothing
-                        For Each cie As Common.CommonSpace.ControlInfoElement In c.RegisteredControlList
-                            If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.DynTextBoxType = BoxType.Money AndAlso cie.Control.Enabled Then box = cie.Control : Exit For
-                        Next
-                        If box IsNot Nothing Then
-                            box.Text = "123"
-                            CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(box.Name)
-                            msg = "typed " & box.Name
-                        End If
-                        main.DataEntryScreens.ConfigureNavigationToolBar(f)
-                        For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
-                            If bar.Items.ContainsKey("tbNewSlip") Then bar.Items("tbNewSlip").PerformClick()
-                        Next
-                        CType(c.VBForm, Form).Close()
-                        Application.DoEvents()
-                        c = Open(main, f)
-                        msg &= " count " & CStr(c.RecordCount)
-                        Application.DoEvents()
-                    Catch ex As Exception
-                        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection.ToArray
-                            Try
-                                If de.TaxSlipClass.ToBeDisplayed Then de.TaxSlipClass.GetType.GetMethod("DoCalculationsOnThisDataEntryForm").Invoke(de.TaxSlipClass, {""})
-                            Catch ex2 As Exception
-                                File.AppendAllText("/tmp/probe36.txt", ex2.InnerException.ToString & vbLf)
-                            End Try
-                        Next
-                        msg = String.Join(" | ", ex.ToString.Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Take(8))
-                    End Try
-                    File.AppendAllText("/tmp/probe36.txt", f & ": " & msg & " ERR: " & String.Join(" || ", errors) & vbLf)
-                    For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection.ToArray
-                        If de.TaxSlipClass.ToBeDisplayed Then CType(de.TaxSlipClass.VBForm, Form).Close()
+                    Dim slip As Object = Open(main, f)
+                    Dim field As String = ""
+                    For Each cie As Common.CommonSpace.ControlInfoElement In slip.RegisteredControlList
+                        If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.DynTextBoxType = BoxType.Money AndAlso cie.Control.Enabled Then field = cie.Deline.DataField : Exit For
                     Next
+                    If slip.GControl("_LastName") IsNot Nothing Then Enter(slip, "_LastName", "FIRST")
+                    Enter(slip, field, "123")
+                    CType(slip.VBForm, Form).Close()
+                    Application.DoEvents()
+                    slip = Open(main, f)
+                    If CInt(slip.RecordCount) <> 1 OrElse slip.GControl(field).Text <> ValidationAndFormatting.FormatMaster("123", BoxType.Money, "DE") Then faults.Add(f & " " & field & " " & CStr(slip.RecordCount) & " [" & slip.GControl(field).Text & "]")
+                    faults.AddRange(errors.Select(Function(x) f & ": " & x))
+                    CType(slip.VBForm, Form).Close()
                     Application.DoEvents()
                 Next
             End Sub)
+        Assert.True(faults.Count = 0, String.Join("; ", faults))
     End Sub
 
 End Class

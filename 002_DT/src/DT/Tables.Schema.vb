@@ -15,7 +15,7 @@ Partial Public NotInheritable Class Tables
 
     ''' <summary>
     ''' The columns that BTObjects.PopulateT5013S6Temp writes for these sections: five lines each, then
-    ''' the section totals (the gain splits for K1-K3 and the K adjustments on the K1 table).
+    ''' the section totals (the gain splits for K1-K3, and the K adjustments in T5013S6TEMP3).
     ''' </summary>
     Private Shared Sub LoadT5013S6TempFields(ByVal fields As ArrayList, ByVal tableName As String, ByVal sections As String())
         For Each sc As String In sections
