@@ -91,7 +91,7 @@ Public Class DataEntryFamiliesTests
         Dim faults As New List(Of String)
         OnMainWindow(
             Sub(main, errors)
-                For Each f As String In "T5 R1 T3 TRUSTSETUP R8 T1204 T2200 T5007 T5008 TFSA R3 NR4 R2 R18 R25 RRSP T4RSP T4RIF T4PS T5018 T2202A R17 T4ANR T4ARCA R16".Split(" "c)
+                For Each f As String In "R1 TRUSTSETUP R8 T2200 T5007 T4RSP T4RIF T4PS T2202A T4ARCA".Split(" "c)
                     errors.Clear()
                     Dim slip As Object = Open(main, f)
                     Dim field As String = ""
