@@ -91,7 +91,7 @@ Public Class DataEntryFamiliesTests
         Dim faults As New List(Of String)
         OnMainWindow(
             Sub(main, errors)
-                For Each f As String In "R1 TRUSTSETUP R8 T2200 T5007 T4RSP T4RIF T4PS T2202A T4ARCA".Split(" "c)
+                For Each f As String In "R1 TRUSTSETUP R8 T2200 T5007 T4RSP T4RIF T4PS T2202A T4ARCA T5 T1204 R3 R2 T5018 T4ANR".Split(" "c)
                     errors.Clear()
                     Dim slip As Object = Open(main, f)
                     Dim field As String = ""
