@@ -57,6 +57,8 @@ Public Class UserSettings
     End Sub
     Public Sub InitFieldsDef()
         UserName = Common.Globals.UserName
+        ' A company copies these; its screen accepts 52, 53 or 54 maximum pensionable weeks.
+        _AdjMaxPenWks = 52
     End Sub
     Public Sub Revert()
         RevertSlip(False)
