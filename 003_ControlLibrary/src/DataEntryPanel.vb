@@ -3646,6 +3646,11 @@ Public Class DataEntryPanel
 
         Next i
 
+        ' Under Mono a new label's window stays over the boxes whatever its index: the other
+        ' controls are brought forward again, the backmost first, so their own order stays.
+        For Each t In Me.Controls.Cast(Of Control).Reverse().ToArray()
+            If Not t.Name.Contains("BandLabel_") Then t.BringToFront()
+        Next
 
     End Sub
 
