@@ -107,6 +107,12 @@ Public Class DataEntryTests
                 Assert.Equal("THIRD", t4._LastName)
                 Click(main, "tbMovePreviousSlip")
                 Assert.Equal("SECOND", t4._LastName)
+                ' The Summary button opens the T4 summary.
+                CType(t4.GControlByElmName("SummaryButton", False, -1), Button).PerformClick()
+                Application.DoEvents()
+                Dim sum As Object = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Single(Function(de) de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = "T4SUM").TaxSlipClass
+                Assert.Equal("2012", sum.GControl("_T4Year").Text)
+                CType(sum.VBForm, Form).Close()
 
                 ' Closed, the screen and its hidden linked classes are gone; opened again, the first
                 ' slip shows what was saved.
