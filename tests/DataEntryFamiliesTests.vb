@@ -85,20 +85,22 @@ Public Class DataEntryFamiliesTests
         Assert.Empty(errs)
     End Sub
 
-    ''' <summary>Each family's slip form opens from the screen metadata, takes an amount in its first amount box and keeps it once closed.</summary>
+    ''' <summary>Each family's slip form opens from the screen metadata, takes an amount in its first amount box and keeps it once closed; a slip with no name (TFSA: no contract number) is blank and is dropped at close.</summary>
     <Fact>
     Public Sub EachFamilysSlipFormOpensAndKeepsAnAmount()
         Dim faults As New List(Of String)
         OnMainWindow(
             Sub(main, errors)
-                For Each f As String In "R1 TRUSTSETUP R8 T2200 T5007 T4RSP T4RIF T4PS T2202A T4ARCA T5 T1204 R3 R2 T5018 T4ANR".Split(" "c)
+                For Each f As String In "R1 TRUSTSETUP R8 T2200 T5007 T4RSP T4RIF T4PS T2202A T4ARCA T5 T1204 R3 R2 T5018 T4ANR T3 T5008 TFSA NR4 R18 R25 RRSP R17 R16".Split(" "c)
                     errors.Clear()
                     Dim slip As Object = Open(main, f)
                     Dim field As String = ""
                     For Each cie As Common.CommonSpace.ControlInfoElement In slip.RegisteredControlList
                         If TypeOf cie.Control Is ControlLibrary.DynamicTextBox AndAlso cie.Deline.DynTextBoxType = BoxType.Money AndAlso cie.Control.Enabled Then field = cie.Deline.DataField : Exit For
                     Next
-                    If slip.GControl("_LastName") IsNot Nothing Then Enter(slip, "_LastName", "FIRST")
+                    For Each n As String In {"_LastName", "_LastName1", "_ContractNumber"}
+                        If slip.GControl(n) IsNot Nothing Then Enter(slip, n, "FIRST")
+                    Next
                     Enter(slip, field, "123")
                     CType(slip.VBForm, Form).Close()
                     Application.DoEvents()
