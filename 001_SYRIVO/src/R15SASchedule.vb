@@ -498,7 +498,7 @@ Public Class R15SASchedule
 
 
             .Columns(xR15_ID).HeaderText = "ID"
-            .Columns(xR15_ID).Width = 0
+            .Columns(xR15_ID).Width = .Columns(xR15_ID).MinimumWidth
             .Columns(xR15_ID).ReadOnly = True
 
             .Columns(xName1).Width = 220
@@ -558,7 +558,7 @@ Public Class R15SASchedule
             .Columns(xCapitalEnd).SortMode = DataGridViewColumnSortMode.NotSortable
 
 
-            .Columns(xCompanyNumber).Width = 0
+            .Columns(xCompanyNumber).Width = .Columns(xCompanyNumber).MinimumWidth
             .Columns(xCompanyNumber).HeaderText = EF("Company Number", "Numéro d'entreprise")
             .Columns(xCompanyNumber).ReadOnly = True
             ' Hides the R15_ID column. Its value is still read to match slips and to open the
@@ -636,8 +636,6 @@ Public Class R15SASchedule
 
     Private Sub CreateDGV()
 
-        CreateDGV_Populate(DGV)
-
         DGV.Top = 0
         DGV.Left = 10
 
@@ -664,6 +662,8 @@ Public Class R15SASchedule
             VBForm.controls.add(DGV)
         End If
 
+        ' The grid is filled once it has a parent, whose binding context makes its columns.
+        CreateDGV_Populate(DGV)
         DGV.CreateControl()
 
         DGV.AllowUserToAddRows = False

@@ -504,9 +504,9 @@ Public Class T5013S50Schedule
     Private Sub DGVColumnProperties(ByVal dgv As DataGridView)
         With dgv
             .Columns(xT5013_ID).HeaderText = "ID"
-            ' The ID and company number columns have zero width and are also hidden below. This
+            ' The ID and company number columns take their minimum width and are hidden below. This
             ' keeps them out of ResizeGridWidth.
-            .Columns(xT5013_ID).Width = 0
+            .Columns(xT5013_ID).Width = .Columns(xT5013_ID).MinimumWidth
             .Columns(xT5013_ID).ReadOnly = True
 
             .Columns(xName1).Width = 134
@@ -571,7 +571,7 @@ Public Class T5013S50Schedule
             .Columns(xCapitalEnd).DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopRight
             .Columns(xCapitalEnd).ReadOnly = True
 
-            .Columns(xCompanyNumber).Width = 0
+            .Columns(xCompanyNumber).Width = .Columns(xCompanyNumber).MinimumWidth
             .Columns(xCompanyNumber).HeaderText = EF("Company Number", "Numéro de compte de la société de personnes")
             .Columns(xCompanyNumber).ReadOnly = True
 
@@ -642,8 +642,6 @@ Public Class T5013S50Schedule
     End Sub
     Private Sub CreateDGV()
 
-        CreateDGV_Populate(SlipGrid)
-
         SlipGrid.Top = 0
         SlipGrid.Left = 10
         SlipGrid.RowTemplate.Height = 20
@@ -670,6 +668,8 @@ Public Class T5013S50Schedule
         End If
 
 
+        ' The grid is filled once it has a parent, whose binding context makes its columns.
+        CreateDGV_Populate(SlipGrid)
         ' Forces the grid's handle to be created, even when the form is hidden.
         SlipGrid.CreateControl()
 

@@ -404,6 +404,9 @@ Public Class T5013Slip
         InternalCalculations(sum)
         If ToBeDisplayed Then RefreshDisplay(controlInFocus)
 
+        ' Called back from the summary: the slip is saved first, so the summary, reached again
+        ' through the event, finds no change left to add.
+        If UpdadeDependStackCount_1 = 1 Then UpdateRow(Me)
         RaiseEvent DataChangedEvent(TableName, Common.Globals3.ActionType.UpdateRow)
 
         NeedToResetTabStops = False

@@ -69,6 +69,8 @@ Partial Public Class DataEntryDriver
     Public Sub OpenForm(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
         Dim deClass As Object = NewDEClass(formName)
         If deClass Is Nothing Then Exit Sub
+        ' A hidden copy of a class would take the linked changes in place of the shown one.
+        My.Forms.MDIParent.CloseAllForms("H", Nothing)
         Dim frm As New Empty
         Dim screen As DataEntryScreen = Register(deClass, frm)
         frm.Text = deClass.FormTitle

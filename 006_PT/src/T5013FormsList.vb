@@ -37,7 +37,8 @@ Public Class T5013FormsList
     End Sub
 
     Private Sub T5013FormsList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-
+        ' A docked list is not activated as a window is, so it is filled when it is first shown too.
+        Populate()
     End Sub
 
     Private Sub ResizeMe()
