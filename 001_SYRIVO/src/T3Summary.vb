@@ -852,15 +852,15 @@ FinishedSettingByPercentAndEqually:
 
             If Not IsOverridden("_Slips") Then
 
-                ' Deletes lower the count only when the slip was active. Adds compare the original
-                ' and new active flags, so a slip that turns active adds one and one that turns
-                ' inactive removes one.
+                ' Deletes lower the count only when the slip was active. Adds and updates compare the
+                ' original and new active flags, so a slip that turns active adds one and one that
+                ' turns inactive removes one.
                 Select Case CInt(e)
                     Case UpdateType.DEDELETED
                         If OrigIsActive Then
                             _Slips -= 1
                         End If
-                    Case UpdateType.DEADDED
+                    Case UpdateType.DEADDED, UpdateType.DEUPDATED
                         If OrigIsActive And declass._isactive Then          ' doing an extra check here because a delete/update-create occurs after a funds transfer
                         ElseIf Not OrigIsActive And declass._isactive Then
                             _Slips += 1
@@ -868,12 +868,11 @@ FinishedSettingByPercentAndEqually:
                             _Slips -= 1
                         ElseIf Not OrigIsActive And Not declass._isactive Then
                         End If
-                    Case UpdateType.DEUPDATED
                 End Select
             End If
-            ' Slip count and totals react only to adds and updates of a slip; other action types
-            ' leave the totals unchanged.
-            If e = Common.Globals3.ActionType.Add Or e = Common.Globals3.ActionType.Update Then
+            ' Totals react to adds, updates and deletes of a slip (a deleted slip's amounts count as
+            ' zero); other action types leave the totals unchanged.
+            If e = Common.Globals3.ActionType.Add Or e = Common.Globals3.ActionType.Update Or e = UpdateType.DEDELETED Then
                 ' A changed percent share alone triggers a recalculation of the summary.
                 If Not Crud2._PercentShare = Me.GetOrigValue("_PercentShare", Crud2.OrigValues) Then SomeThingWasChangedInUDD = True
                 If _DistributeToSlips Then

@@ -5,7 +5,8 @@ Imports Common.Globals
 ''' Formats a value for the box type it is shown in, and takes the formatting off again when the
 ''' entry is stored. Numbers follow the current culture: FormatMaster(1234.5, Money) gives
 ''' "1,234.50" and UnFormatMaster gives back "1234.50", which CDbl and CDec read. An empty or
-''' non-numeric entry in a number box counts as zero. Dates, SINs, business numbers and phone numbers
+''' non-numeric entry in a number box counts as zero, and an empty date box as the empty date
+''' (1900-01-01). Dates, SINs, business numbers and phone numbers
 ''' use the Globals helpers; text is left as it is. Only the data-entry display ("DE") is known, and
 ''' any other context formats the same way.
 ''' </summary>
@@ -154,8 +155,8 @@ Public Class ValidationAndFormatting
             Case Kind.Dollars, Kind.Decimal8, Kind.DecimalAny, Kind.WholeNumber, Kind.WholeNumberBlankZero
                 Return ToAmount(value).ToString("0.##########", CultureInfo.CurrentCulture)
             Case Kind.DateShort, Kind.DateFixed
-                Dim d As Date
-                If boxType = BoxType.hh_sep_mm_sep_ss_AMPM OrElse Not ToDate(value, d) Then Return text.Trim
+                Dim d As Date = RatesConstants.EmptyDate
+                If boxType = BoxType.hh_sep_mm_sep_ss_AMPM OrElse Not (text.Trim = "" OrElse ToDate(value, d)) Then Return text.Trim
                 Return d.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
             Case Kind.Sin, Kind.BusinessNumber, Kind.SinBnTrust : Return UnFormatSIN(text) & ""
             Case Kind.Serial, Kind.Phone, Kind.AreaCode : Return StrDigits(text)
