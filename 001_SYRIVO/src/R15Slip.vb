@@ -565,7 +565,7 @@ Public Class R15Slip
                     ' means the user has just removed it. The summary is flagged for totals, and
                     ' its share is shown as 100. The match depends on each name in the override
                     ' list having a comma on both sides.
-                    Dim fs As String = GetOrigValue("Overrides", OrigValues).ToString.ToUpper
+                    Dim fs As String = UCase(GetOrigValue("Overrides", OrigValues))
                     If fs.Contains(",_PARTNERSSHARE,") Then
                         SUM._NeedTotals = True      '  This can cause CleanupAfterUpdates to run on the summary
                         UControlByElmName("SUM_PartnersShare", "Text", Common.ValidationAndFormatting.FormatMaster(100, Common.Globals.BoxType.NonNegativePercent, "DE"), -1)
@@ -578,7 +578,7 @@ Public Class R15Slip
                 If Not IsOverridden("_IncomeAllocated") Then
                     ' This works like the share case above. A just-cleared income override flags
                     ' the summary totals and shows the full income to allocate.
-                    Dim fs As String = GetOrigValue("Overrides", OrigValues).ToString.ToUpper
+                    Dim fs As String = UCase(GetOrigValue("Overrides", OrigValues))
                     If fs.Contains(",_INCOMEALLOCATED,") Then
                         SUM._NeedTotals = True      '  This can cause CleanupAfterUpdates to run on the summary
                         UControlByElmName("SUM_IncomeAllocated", "Text", Common.ValidationAndFormatting.FormatMaster(SUM._TotalIncomeToAllocate, Common.Globals.BoxType.Text2, "DE"), -1)

@@ -69,10 +69,13 @@ Partial Public Class DataEntryDriver
     Public Sub OpenForm(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
         Dim deClass As Object = NewDEClass(formName)
         If deClass Is Nothing Then Exit Sub
-        ' A hidden copy of a class would take the linked changes in place of the shown one.
-        My.Forms.MDIParent.CloseAllForms("H", Nothing)
+        ' A hidden copy of this form's class would take the linked changes in place of the shown one.
+        For Each de As DataEntryScreenInformation In New ArrayList(DECollection)
+            If Not de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper Then de.DataEntryVBForm.Close()
+        Next
         Dim frm As New Empty
         Dim screen As DataEntryScreen = Register(deClass, frm)
+        AddEventHandlersForHiddenClasses(deClass)
         frm.Text = deClass.FormTitle
         frm.TabText = frm.Text
         deClass.VBForm = frm
@@ -86,7 +89,7 @@ Partial Public Class DataEntryDriver
         If id >= 0 Then
             deClass.MoveToId(id)
         ElseIf deClass.RecordCount = 0 AndAlso deClass.AutoAddAtEof Then
-            screen.NewSlip(Nothing, Nothing)
+            deClass.NewSlip()
         Else
             deClass.MoveFirst()
         End If
@@ -119,7 +122,6 @@ Partial Public Class DataEntryDriver
         frm.Tag = screen.Guid
         AddHandler frm.FormClosed, AddressOf RemoveItem
         DECollection.Add(New DataEntryScreenInformation(deClass, frm, My.Forms.MDIParent, screen))
-        AddEventHandlersForHiddenClasses(deClass)
         Return screen
     End Function
 

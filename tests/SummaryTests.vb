@@ -1,0 +1,166 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Common
+Imports Common.Globals
+
+''' <summary>
+''' Summaries and linked forms (006 PT): a summary's totals follow the slips typed on their own form,
+''' and a Quebec T4 keeps its RL-1 in step. Needs DISPLAY.
+''' </summary>
+Public Class SummaryTests
+
+    ''' <summary>Runs steps on a new main window's thread with a new data file and company, answering Yes to message boxes; error dialogs' texts go to errors.</summary>
+    Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent, List(Of String)))
+        Dim errors As New List(Of String)
+        Dim failure As Exception = Nothing
+        Dim ui As New Threading.Thread(
+            Sub()
+                PT.SetupClass.SetupApp()
+                RatesConstants.SetDefaultRates()
+                GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
+                Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
+                Dim answer As New Timer With {.Interval = 200}
+                AddHandler answer.Tick,
+                    Sub()
+                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                            If Not frm.Modal Then Continue For
+                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)).Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Aggregate(Function(a, b) a & " | " & b)) : frm.Close()
+                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
+                        Next
+                    End Sub
+                AddHandler main.Shown,
+                    Sub()
+                        answer.Start()
+                        Try
+                            main.NewDataFile(Path.Combine(Path.GetTempPath(), "def" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
+                            main.ChangeCurrentCompany(main.AddCompany("Test Co"))
+                            steps(main, errors)
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                        answer.Stop()
+                        main.Close()
+                    End Sub
+                Application.Run(main)
+            End Sub)
+        ui.SetApartmentState(Threading.ApartmentState.STA)
+        ui.Start()
+        ui.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
+    End Sub
+
+    Private Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
+        main.DataEntryScreens.OpenForm(form, 1, -1)
+        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
+            If de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = form Then Return de.TaxSlipClass
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
+        Dim box As ControlLibrary.DynamicTextBox = slip.GControl(field)
+        box.Text = text
+        CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)
+    End Sub
+
+    Private Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
+        For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
+            If bar.Items.ContainsKey(name) Then bar.Items(name).PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>The hidden class of table that the open forms hold.</summary>
+    Private Shared Function Hidden(ByVal main As PT.MDIParent, ByVal table As String) As Object
+        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
+            If Not de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = table Then Return de.TaxSlipClass
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub T4SummaryTotalsFollowTwoSlips()
+        Dim errs As New List(Of String)
+        OnMainWindow(
+            Sub(main, errors)
+                Dim t4 As Object = Open(main, "T4")
+                main.DataEntryScreens.ConfigureNavigationToolBar("T4")
+                Enter(t4, "_LastName", "FIRST")
+                Enter(t4, "_Income", "1000")
+                Enter(t4, "_Tax", "100")
+                Click(main, "tbNewSlip")
+                Enter(t4, "_LastName", "SECOND")
+                Enter(t4, "_Income", "2000")
+                Enter(t4, "_Tax", "50")
+                Dim sum As Object = Open(main, "T4SUM")
+                Assert.Equal(2, CInt(sum._T4Slips))
+                Assert.Equal(3000D, CDec(sum._T4Income))
+                Assert.Equal(150D, CDec(sum._T4Tax))
+                Assert.Equal(ValidationAndFormatting.FormatMaster("3000", BoxType.Money, "DE"), sum.GControl("_T4Income").Text)
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
+    ''' <summary>A T4 employed in QC makes its RL-1 and carries its name and amounts there; the RL-1 summary counts it once.</summary>
+    <Fact>
+    Public Sub QuebecT4KeepsItsRL1InStep()
+        Dim errs As New List(Of String)
+        OnMainWindow(
+            Sub(main, errors)
+                Dim t4 As Object = Open(main, "T4")
+                Enter(t4, "_LastName", "FIRST")
+                Enter(t4, "_ProvEmp", "QC")
+                Enter(t4, "_Income", "1000")
+                Enter(t4, "_QPP", "30")
+                Enter(t4, "_LastName", "RENAMED")
+                Dim r1 As Object = Hidden(main, "R1")
+                Assert.Equal("RENAMED", CStr(r1._LastName))
+                Assert.Equal(1000D, CDec(r1._IncomeR1))
+                Assert.Equal(30D, CDec(r1._QPP))
+                Dim r1sum As Object = Hidden(main, "R1SUM")
+                Assert.Equal(1, CInt(r1sum._R1Slips))
+                Assert.Equal(30D, CDec(r1sum._R1EmpeQPP))
+                r1 = Open(main, "R1")
+                Assert.Equal(1, CInt(r1.RecordCount))
+                Assert.Equal("RENAMED", r1.GControl("_LastName").Text)
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
+    ''' <summary>RL-15: the summary keeps its amounts, each slip gets its share of them, and the summary totals the slips.</summary>
+    <Fact>
+    Public Sub R15SlipsShareTheSummary()
+        Dim errs As New List(Of String)
+        OnMainWindow(
+            Sub(main, errors)
+                Dim sum As Object = Open(main, "R15SUM")
+                Enter(sum, "_NetBusiness", "1000")
+                CType(sum.VBForm, Form).Close()
+                Application.DoEvents()
+                Dim r15 As Object = Open(main, "R15")
+                main.DataEntryScreens.ConfigureNavigationToolBar("R15")
+                Enter(r15, "_LastName", "FIRST")
+                Enter(r15, "_IncomeAllocated", "300")
+                Click(main, "tbNewSlip")
+                Enter(r15, "_LastName", "SECOND")
+                Enter(r15, "_IncomeAllocated", "100")
+                Assert.Equal(25D, CDec(r15._PartnersShare))
+                Assert.Equal(250D, CDec(r15._Box1))
+                Click(main, "tbMoveFirstSlip")
+                Assert.Equal(75D, CDec(r15._PartnersShare))
+                Assert.Equal(ValidationAndFormatting.FormatMaster("750", BoxType.Money, "DE"), r15.GControl("_Box1").Text)
+                CType(r15.VBForm, Form).Close()
+                Application.DoEvents()
+                sum = Open(main, "R15SUM")
+                Assert.Equal(1000D, CDec(sum._NetBusiness))
+                Assert.Equal(400D, CDec(sum._IncomeAllocated))
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
+End Class
