@@ -70,7 +70,7 @@ Public Class PartnershipTests
         CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)
     End Sub
 
-    ''' <summary>A T5013 slip keeps an amount once closed, and the T5013 summary, opened beside it, totals it and follows a change.</summary>
+    ''' <summary>A T5013 slip keeps an amount once closed, and the T5013 summary, opened beside it, counts and totals it and follows a change.</summary>
     <Fact>
     Public Sub T5013SlipKeepsAnAmountAndTheSummaryTotalsIt()
         Dim errs As New List(Of String)
@@ -86,6 +86,7 @@ Public Class PartnershipTests
                 Assert.Equal(money("123"), slip.GControl("_CapitalStart").Text)
                 Dim sum As Object = Open(main, "T5013SUM")
                 Assert.Equal(money("123"), sum.GControl("_CapitalStart").Text)
+                Assert.Equal("1", sum.GControl("_T5013Slips").Text)
                 Enter(slip, "_CapitalStart", "200")
                 Assert.Equal(money("200"), sum.GControl("_CapitalStart").Text)
                 errs.AddRange(errors)
@@ -93,7 +94,7 @@ Public Class PartnershipTests
         Assert.Empty(errs)
     End Sub
 
-    ''' <summary>Forms > T5013 forms list: a double-click on Schedule 50 opens it, listing the partner's slip.</summary>
+    ''' <summary>Forms > T5013 forms list: a double-click on Schedule 50 opens it, listing the partner's slip; the other schedules with a class open too.</summary>
     <Fact>
     Public Sub T5013FormsListOpensSchedule50()
         Dim errs As New List(Of String)
@@ -105,12 +106,22 @@ Public Class PartnershipTests
                 Application.DoEvents()
                 Dim list As PT.T5013FormsList = Application.OpenForms.OfType(Of PT.T5013FormsList).First
                 Dim grid As DataGridView = CType(list.GetType.GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list), DataGridView)
-                grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "T5013S50").Cells(2)
-                GetType(DataGridView).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {EventArgs.Empty})
-                Application.DoEvents()
-                Dim s50 As Object = Screen(main, "T5013S50")
+                Dim pick As Func(Of String, Object) =
+                    Function(form)
+                        grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = form).Cells(2)
+                        GetType(DataGridView).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {EventArgs.Empty})
+                        Application.DoEvents()
+                        Return Screen(main, form)
+                    End Function
+                Dim s50 As Object = pick("T5013S50")
                 Dim slips As DataGridView = CType(s50.GetType.GetField("SlipGrid", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(s50), DataGridView)
                 Assert.Equal("FIRST", CStr(slips.Rows(0).Cells(1).Value))
+                For Each form As String In {"T5013S1", "T5013S2", "T5013S6", "T5013S8", "T5013S10", "T5013S12", "T5013S52", "T5013S100", "T5013S125", "T5013S141"}
+                    Dim schedule As Object = pick(form)
+                    Assert.True(schedule IsNot Nothing, form)
+                    CType(schedule.VBForm, Form).Close()
+                    Application.DoEvents()
+                Next
                 errs.AddRange(errors)
             End Sub)
         Assert.Empty(errs)

@@ -119,7 +119,7 @@ Partial Public Class Crud
             StatusNote = GControlByElmName("STATUSNOTE", False, -1)
         End If
 
-        If Not StatusNote Is Nothing Then StatusNote.text = message
+        If Not StatusNote Is Nothing AndAlso Not StatusNote.IsDisposed Then StatusNote.text = message
     End Sub
     '   Calculate number of records available.
     '   @return Double representing number of slips in current DataSet.

@@ -286,8 +286,6 @@ Public Class T5013S100Schedule
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
         '
-        CreateDGV_Populate(dgv, section)
-        '
         Dim bsColour As Color = Color.White
         Dim myControl As Object
         '
@@ -313,6 +311,10 @@ Public Class T5013S100Schedule
             VBForm.controls.add(dgv)
         End If
 
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate(dgv, section)
         DGVProperties(dgv, bsColour, section)
         DGVColumnProperties(dgv, section)
         ResizeGridHeight(dgv)
@@ -533,7 +535,6 @@ Public Class T5013S100Schedule
             .RowHeadersDefaultCellStyle.BackColor = bsColour
             .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
-            .AutoResizeColumnHeadersHeight()
             .BringToFront()
             .AllowUserToAddRows = False
             .AllowUserToDeleteRows = False
@@ -564,6 +565,7 @@ Public Class T5013S100Schedule
                 dgv.Columns(I).SortMode = DataGridViewColumnSortMode.NotSortable
             Next
             '
+            .AutoResizeColumnHeadersHeight()
             ResizeGridHeight(dgv)
             ResizeGridWidth(dgv)
         End With

@@ -282,10 +282,6 @@ Public Class T5013S125Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        ' The data source is bound before the column setup, because DGVColumnProperties indexes
-        ' the columns the binding creates.
-        CreateDGV_Populate(dgv, section)
-
         Dim backgroundColor As Color = Color.White
         If ToBeDisplayed Then
             'If we are on screen then interrogate the panel to get its backcolour
@@ -306,6 +302,12 @@ Public Class T5013S125Schedule
             VBForm.controls.add(dgv)
         End If
 
+        ' The data source is bound once the grid is placed, and before the column setup, because
+        ' DGVColumnProperties indexes the columns the binding creates.
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate(dgv, section)
         DGVProperties(dgv, backgroundColor, section)
 
         DGVColumnProperties(dgv, section)
@@ -512,7 +514,6 @@ Public Class T5013S125Schedule
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        dgv.AutoResizeColumnHeadersHeight()
 
         dgv.BringToFront()
 
@@ -547,6 +548,7 @@ Public Class T5013S125Schedule
             dgv.Columns(ctr).SortMode = DataGridViewColumnSortMode.NotSortable
         Next ctr
 
+        dgv.AutoResizeColumnHeadersHeight()
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
     End Sub

@@ -453,8 +453,6 @@ Public Class T5013S2Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        CreateDGV_Populate1(dgv, Section)
-
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
             ' The page panel is named "BF_Master" plus the page number, and the section panel
@@ -478,6 +476,10 @@ Public Class T5013S2Schedule
             VBForm.controls.add(dgv)
         End If
 
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate1(dgv, Section)
         'set dgv basic properties.
         DGVProperties(dgv, mybackcolor, Section)
         'set up columns for the dgv
@@ -623,8 +625,6 @@ Public Class T5013S2Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        CreateDGV_Populate2(dgv, Section)
-
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
             For Each c As Object In VBForm.controls
@@ -643,6 +643,8 @@ Public Class T5013S2Schedule
             VBForm.controls.add(dgv)
         End If
 
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate2(dgv, Section)
         DGVProperties(dgv, mybackcolor, Section)
         DGVColumnProperties2(dgv, Section)
 

@@ -668,7 +668,9 @@ Public Class T5013S50Schedule
         End If
 
 
-        ' The grid is filled once it has a parent, whose binding context makes its columns.
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        SlipGrid.Handle.ToInt32()
         CreateDGV_Populate(SlipGrid)
         ' Forces the grid's handle to be created, even when the form is hidden.
         SlipGrid.CreateControl()

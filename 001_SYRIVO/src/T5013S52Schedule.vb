@@ -575,8 +575,6 @@ Public Class T5013S52Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        CreateDGV_Populate1(dgv, Section)
-
         Dim defaultColour As Color = Color.White
         If ToBeDisplayed Then 'False When Deciding whether to load Forms). 
             For Each ctl In VBForm.controls
@@ -596,6 +594,10 @@ Public Class T5013S52Schedule
             VBForm.controls.add(dgv)
         End If
 
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate1(dgv, Section)
         DGVProperties(dgv, defaultColour, Section)
         DGVColumnProperties1(dgv, Section)
         ResizeGridHeight(dgv)
@@ -722,8 +724,6 @@ Public Class T5013S52Schedule
         AddHandler dgv.KeyUp, AddressOf KeyUp 'Key press catcher
 
 
-        CreateDGV_Populate2(dgv, Section)
-
         Dim defaultColour As Color = Color.White
         If ToBeDisplayed Then 'False When Deciding whether to load Forms). 
             For Each ctl In VBForm.controls
@@ -743,6 +743,8 @@ Public Class T5013S52Schedule
         Else
             VBForm.controls.add(dgv)
         End If
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate2(dgv, Section)
         DGVProperties(dgv, defaultColour, Section)
         DGVColumnProperties2(dgv, Section)
         ResizeGridHeight(dgv)
@@ -861,7 +863,6 @@ Public Class T5013S52Schedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        CreateDGV_Populate3(dgv, Section)
         Dim defaultColour As Color = Color.White
 
         If ToBeDisplayed Then 'False When Deciding whether to load Forms). 
@@ -883,6 +884,8 @@ Public Class T5013S52Schedule
             VBForm.controls.add(dgv)
         End If
 
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate3(dgv, Section)
         DGVProperties(dgv, defaultColour, Section)
         DGVColumnProperties3(dgv, Section)
         ResizeGridHeight(dgv)

@@ -55,7 +55,6 @@ Partial Public Class T5013S6Schedule
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
         dgv.RowHeadersDefaultCellStyle.BackColor = bColor
-        dgv.AutoResizeColumnHeadersHeight()
         dgv.BringToFront()
         dgv.AllowUserToAddRows = 0
         dgv.AllowUserToDeleteRows = 0
@@ -117,6 +116,7 @@ Partial Public Class T5013S6Schedule
         Next
 
         ' Called only after the columns are in place, so the sizing sees the final column set.
+        dgv.AutoResizeColumnHeadersHeight()
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
 

@@ -421,8 +421,9 @@ Partial Public Class T5013S6Schedule
         End If
 
         ' The grid takes the colour of the panel it was placed in. Data is bound once the grid
-        ' is placed (Mono makes its columns only when it has a parent) and before
-        ' DGVColumnProperties1 and the resize calls.
+        ' is placed (Mono makes its columns only when it has a parent) and has its handle (Mono
+        ' binds again when the handle is made), and before DGVColumnProperties1 and the resize calls.
+        dgv.Handle.ToInt32()
         CreateDGV_Populate1(dgv, Section)
         DGVProperties(dgv, DefaultColor, Section)
         DGVColumnProperties1(dgv, Section)

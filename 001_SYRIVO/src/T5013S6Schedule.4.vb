@@ -230,6 +230,9 @@ Partial Public Class T5013S6Schedule
         End If
 
 
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
         CreateDGV_Populate2(dgv, Section)
         Call DGVProperties(dgv, dgvColour, Section)
         Call DGVColumnProperties2(dgv, Section)
@@ -268,6 +271,7 @@ Partial Public Class T5013S6Schedule
         End If
 
 
+        dgv.Handle.ToInt32()
         CreateDGV_Populate3(dgv, Section)
         Call DGVProperties(dgv, dgvColour, Section)
         Call DGVColumnProperties3(dgv, Section)

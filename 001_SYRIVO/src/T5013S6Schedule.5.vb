@@ -187,6 +187,9 @@ Partial Public Class T5013S6Schedule
             ' searched.
             VBForm.controls.add(dgv)
         End If
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
         CreateDGV_Populate4(dgv, Section)
         DGVProperties(dgv, thisColor, Section)
         DGVColumnProperties4(dgv, Section)
@@ -325,6 +328,7 @@ Partial Public Class T5013S6Schedule
         Else
             VBForm.controls.add(dgv)
         End If
+        dgv.Handle.ToInt32()
         CreateDGV_Populate5(dgv, Section)
         DGVProperties(dgv, thisColor, Section)
         DGVColumnProperties5(dgv, Section)

@@ -221,6 +221,9 @@ Partial Public Class T5013S6Schedule
         End If
         ' Properties are set after the grid has a parent; they also set the Name and the Tag that
         ' the insert uses as the section code.
+        ' Its handle is made before it is filled: Mono binds a grid again when its handle is made,
+        ' dropping the column settings below.
+        dgv.Handle.ToInt32()
         CreateDGV_Populate6(dgv, Section)
         DGVProperties(dgv, BackCol, Section)
         DGVColumnProperties6(dgv, Section)

@@ -336,7 +336,7 @@ Partial Public Class T5013S6Schedule
                     .Columns(2).DefaultCellStyle.Format = "#,##0.00"
                     ' Only the KT grid is labelled as the overall total. K1, K2 and K3 show
                     ' subtotals.
-                    .Rows.Add({IIf(section.StartsWith("KT"), EF("Totals", "Totaux"), EF("Subtotals", "Totaux partiels")), "0.00", "0.00", "0.00"})
+                    .Rows.Add({IIf(section.StartsWith("KT"), EF("Totals", "Totaux"), EF("Subtotals", "Totaux partiels")), "0.00", "0.00"})
                 End If
                 For dc = 0 To .ColumnCount - 1
                     .Columns(dc).DefaultCellStyle.BackColor = Color.WhiteSmoke

@@ -382,7 +382,6 @@ Public Class T5013S8Schedule
         StyleNotOverridden.SelectionBackColor = Color.Blue
         StyleNotOverridden.SelectionForeColor = Color.White
 
-        CreateDGV_Populate(DGV_A, strSec)
         With DGV_A
             .Top = 0
             .Left = 10
@@ -411,6 +410,10 @@ Public Class T5013S8Schedule
         Else
             VBForm.controls.add(DGV_A)
         End If
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        DGV_A.Handle.ToInt32()
+        CreateDGV_Populate(DGV_A, strSec)
         DGV_A.CreateControl()
         DGV_A.BringToFront()
 

@@ -208,10 +208,11 @@ Public Class T5013Slip
     End Sub
 
     ''' <summary>
-    ''' As on the RL-15, every partner's slip counts as active.
+    ''' Every partner's slip counts as active once it names or addresses the partner; a blank new
+    ''' slip does not, so the summary does not count it as the empty form is recalculated.
     ''' </summary>
     Public Function IsActiveSlip() As Boolean
-        Return True
+        Return Not BlankForm()
     End Function
 
     Shared Sub SetIsActiveForAllSlips(ByVal companyNumber As String, Optional ByVal leaveConnectionOpen As Boolean = False, Optional ByVal initMode As String = "")

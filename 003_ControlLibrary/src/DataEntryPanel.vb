@@ -852,6 +852,7 @@ Public Class DataEntryPanel
         ElseIf NewLine.CanOverride Then
             If Not txt.FakedForProgrammer Then
                 AddOverrideArrow(txt, NewLine.clone)
+                If Not m_FormLine.IsOverridable(NewLine.DataField) Then m_FormLine.OverridableFields.Add(NewLine.DataField)
 
             End If
 

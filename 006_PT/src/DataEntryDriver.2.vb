@@ -134,7 +134,7 @@ Partial Public Class DataEntryDriver
     End Sub
     Private Sub SaveLabel(sender As Object, e As System.ComponentModel.CancelEventArgs)
         Dim theControl As ControlInfoElement
-
+        DEClass = GetDEClass(sender)
         If DEClass.registeredcontrollist Is Nothing Then
             Return
         End If

@@ -73,6 +73,7 @@ Partial Public Class DataEntryDriver
         For Each de As DataEntryScreenInformation In New ArrayList(DECollection)
             If Not de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper Then de.DataEntryVBForm.Close()
         Next
+        deClass.ProgrammersMode = Common.ProgrammersModeVariables.ProgrammersMode
         Dim frm As New Empty
         Dim screen As DataEntryScreen = Register(deClass, frm)
         AddEventHandlersForHiddenClasses(deClass)
@@ -85,6 +86,7 @@ Partial Public Class DataEntryDriver
         TurnOnEventsInternalToDEScreen(deClass.RegisteredControlList)
         If deClass.ProgrammersMode Then TurnOnProgrammersModeEvents(deClass)
         AddHandler frm.Resize, AddressOf resizeForm
+        deClass.SortOrder = Common.Globals.IfZLS(Common.Globals2.GetUserIniSetting(deClass.TableName & "SLIP De_Options", "SortOrder"), deClass.SortOrder)
         deClass.RefreshMasterDataSet()
         If id >= 0 Then
             deClass.MoveToId(id)

@@ -28,3 +28,12 @@ insert into DEFORMS (FormName,PageCount) values ('R15',1),('R15SA',1),('R15SB',1
 insert into DEPANELS (FormName,PageNumber) values ('R15',1),('R15SA',1),('R15SB',1),('R15SC',1),('R15SD',1),('R15SE',1),('R15SUM',1),('T5013',1),('T5013S1',1),('T5013S10',1),('T5013S100',1),('T5013S12',1),('T5013S125',1),('T5013S141',1),('T5013S19',1),('T5013S2',1),('T5013S25',1),('T5013S50',1),('T5013S52',1),('T5013S6',1),('T5013S8',1),('T5013SUM',1);
 insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S50',1,4);
 insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('R15SA',1,4);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S2',1,5),('T5013S2',1,8),('T5013S2',1,11),('T5013S2',1,14),('T5013S2',1,17),('T5013S2',1,20);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S8',1,5);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S52',1,5),('T5013S52',1,6),('T5013S52',1,7),('T5013S52',1,8),('T5013S52',1,9),('T5013S52',1,10),('T5013S52',1,11),('T5013S52',1,12);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S100',1,4),('T5013S100',1,6),('T5013S100',1,8),('T5013S100',1,10);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S125',1,4),('T5013S125',1,6),('T5013S125',1,8),('T5013S125',1,10),('T5013S125',1,12),('T5013S125',1,14),('T5013S125',1,16);
+update DEFORMS set PageCount=4 where FormName='T5013S6';
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S6',2,4),('T5013S6',2,5),('T5013S6',2,6),('T5013S6',2,7),('T5013S6',2,8),('T5013S6',2,9),('T5013S6',2,10),('T5013S6',2,11),('T5013S6',2,12),('T5013S6',2,13),('T5013S6',2,14);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S6',3,4),('T5013S6',3,5),('T5013S6',3,6),('T5013S6',3,7),('T5013S6',3,8),('T5013S6',3,9),('T5013S6',3,10),('T5013S6',3,11),('T5013S6',3,12),('T5013S6',3,13),('T5013S6',3,14);
+insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('T5013S6',4,4),('T5013S6',4,5),('T5013S6',4,6),('T5013S6',4,7),('T5013S6',4,8),('T5013S6',4,9),('T5013S6',4,10),('T5013S6',4,11);
