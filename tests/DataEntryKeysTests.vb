@@ -176,7 +176,7 @@ Public Class DataEntryProgrammersModeTests
     Public Sub ATitleTypedOnTheScreenIsWrittenToTheMetadataAndShown()
         DataEntryKeysTests.OnMainWindow(
             Sub(main)
-                ProgrammersModeVariables.ProgrammersMode = True
+                DataEntryKeysTests.Tool(Of ToolStripMenuItem)(main, "DeveloperMenu").DropDownItems("DeveloperMenuProgrammersMode").PerformClick()
                 Try
                     Dim t4 As Object = DataEntryKeysTests.Open(main, "T4")
                     Dim id As Double = CType(t4.RegisteredControlList, ArrayList).Cast(Of CommonSpace.ControlInfoElement).First(Function(c) c.PropertyName = "_LastName").Id
@@ -185,7 +185,7 @@ Public Class DataEntryProgrammersModeTests
                     DataEntryKeysTests.Call0(title, "OnValidating", New System.ComponentModel.CancelEventArgs)
                     CType(t4.VBForm, Form).Close()
                     Application.DoEvents()
-                    ProgrammersModeVariables.ProgrammersMode = False
+                    DataEntryKeysTests.Tool(Of ToolStripMenuItem)(main, "DeveloperMenu").DropDownItems("DeveloperMenuProgrammersMode").PerformClick()
                     t4 = DataEntryKeysTests.Open(main, "T4")
                     Assert.Contains("Family name", CType(t4.RegisteredControlList2, ArrayList).Cast(Of CommonSpace.ControlInfoElement).Select(Function(c) CStr(c.Control.Text)))
                 Finally

@@ -116,6 +116,7 @@ Partial Class MDIParent
         Me.DeveloperMenuTestGrid = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuMelsatixForm = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuFloater = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeveloperMenuProgrammersMode = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuHattie1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuHattie2 = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeveloperMenuHattie3 = New System.Windows.Forms.ToolStripMenuItem()
@@ -330,6 +331,9 @@ Partial Class MDIParent
         Me.DeveloperMenuMelsatixForm.Text = "Melsatix form"
         Me.DeveloperMenuFloater.Name = "DeveloperMenuFloater"
         Me.DeveloperMenuFloater.Text = "Floater"
+        Me.DeveloperMenuProgrammersMode.Name = "DeveloperMenuProgrammersMode"
+        Me.DeveloperMenuProgrammersMode.Text = "Programmer's mode"
+        Me.DeveloperMenuProgrammersMode.CheckOnClick = True
         Me.DeveloperMenuHattie1.Name = "DeveloperMenuHattie1"
         Me.DeveloperMenuHattie1.Text = "Hattie 1"
         Me.DeveloperMenuHattie2.Name = "DeveloperMenuHattie2"
@@ -338,7 +342,7 @@ Partial Class MDIParent
         Me.DeveloperMenuHattie3.Text = "Hattie 3"
         Me.DeveloperMenuHattie4.Name = "DeveloperMenuHattie4"
         Me.DeveloperMenuHattie4.Text = "Hattie 4"
-        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuJim1, Me.DeveloperMenuJim2, Me.DeveloperMenuJim3, Me.DeveloperMenuJim4, Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater, Me.DeveloperMenuHattie1, Me.DeveloperMenuHattie2, Me.DeveloperMenuHattie3, Me.DeveloperMenuHattie4})
+        Me.DeveloperMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeveloperMenuJim1, Me.DeveloperMenuJim2, Me.DeveloperMenuJim3, Me.DeveloperMenuJim4, Me.DeveloperMenuMelsatix1, Me.DeveloperMenuMelsatix2, Me.DeveloperMenuMelsatix3, Me.DeveloperMenuMelsatix4, Me.DeveloperMenuStephen1, Me.DeveloperMenuStephen2, Me.DeveloperMenuStephen3, Me.DeveloperMenuStephen4, Me.DeveloperMenuTestGrid, Me.DeveloperMenuMelsatixForm, Me.DeveloperMenuFloater, Me.DeveloperMenuHattie1, Me.DeveloperMenuHattie2, Me.DeveloperMenuHattie3, Me.DeveloperMenuHattie4, Me.DeveloperMenuProgrammersMode})
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.EditMenu, Me.ViewMenu, Me.CompanyMenu, Me.FormsMenu, Me.ReportsMenu, Me.ElectronicFilingMenu, Me.WindowsMenu, Me.SetupMenu, Me.ToolsMenu, Me.HelpMenu, Me.DeveloperMenu})
         Me.MenuStrip1.MdiWindowListItem = Me.WindowsMenu
         Me.MenuStrip1.Name = "MenuStrip1"
@@ -518,6 +522,7 @@ Partial Class MDIParent
     Friend WithEvents DeveloperMenuTestGrid As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuMelsatixForm As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuFloater As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeveloperMenuProgrammersMode As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuHattie1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuHattie2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeveloperMenuHattie3 As System.Windows.Forms.ToolStripMenuItem

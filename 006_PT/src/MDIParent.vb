@@ -889,6 +889,11 @@ Public Class MDIParent
 #End Region
 
 #Region "Developer"
+    ''' <summary>Forms opened while programmer's mode is on let their screen metadata be edited.</summary>
+    Private Sub DeveloperMenuProgrammersMode_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuProgrammersMode.Click
+        ProgrammersModeVariables.ProgrammersMode = DeveloperMenuProgrammersMode.Checked
+    End Sub
+
     Private Sub DeveloperMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeveloperMenuJim1.Click, DeveloperMenuJim2.Click, DeveloperMenuJim3.Click, DeveloperMenuJim4.Click, DeveloperMenuMelsatix1.Click, DeveloperMenuMelsatix2.Click, DeveloperMenuMelsatix3.Click, DeveloperMenuMelsatix4.Click,
         DeveloperMenuStephen1.Click, DeveloperMenuStephen2.Click, DeveloperMenuStephen3.Click, DeveloperMenuStephen4.Click, DeveloperMenuTestGrid.Click, DeveloperMenuMelsatixForm.Click, DeveloperMenuFloater.Click,
         DeveloperMenuHattie1.Click, DeveloperMenuHattie2.Click, DeveloperMenuHattie3.Click, DeveloperMenuHattie4.Click
