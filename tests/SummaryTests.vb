@@ -123,6 +123,7 @@ Public Class SummaryTests
                 Dim r1sum As Object = Hidden(main, "R1SUM")
                 Assert.Equal(1, CInt(r1sum._R1Slips))
                 Assert.Equal(30D, CDec(r1sum._R1EmpeQPP))
+                CType(t4.VBForm, Form).Close()
                 r1 = Open(main, "R1")
                 Assert.Equal(1, CInt(r1.RecordCount))
                 Assert.Equal("RENAMED", r1.GControl("_LastName").Text)

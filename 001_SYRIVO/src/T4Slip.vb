@@ -1291,7 +1291,7 @@ Public Class T4Slip
                 R1.InitFields()
                 R1.InitFieldsDef()
                 R1.NewSlip()
-                R1.PotentialCancelAdd = True
+                R1.PotentialCancelAdd = R1.AutoAddAtEof
                 Call DataAccessInterface.CloseAllConnections(False)
                 R1.CompanyNumber = Me.CompanyNumber
 

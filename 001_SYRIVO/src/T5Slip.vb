@@ -444,13 +444,14 @@ Public Class T5Slip
       If createIfMissing And _SlipGuid <> "NIL" Then                                         '  to create, then add it
 
         DT.DataAccessInterface.CreateTaxslipConnection(DT.DataAccess.ConnectionStateType.Normal)            ' make sure it is open for encoding
-        ' PotentialCancelAdd is off only while NewSlip runs, then turned on again so the new R3
-        ' counts as a potentially cancelled add until data is entered.
+        ' PotentialCancelAdd is off only while NewSlip runs, then set as NewSlip sets it: a shown R3
+        ' counts as a potentially cancelled add until data is entered; a hidden one, whose own
+        ' calculations never clear the flag, is not deleted when it closes.
         rl3.PotentialCancelAdd = False
         rl3.InitFields()
         rl3.InitFieldsDef()
         rl3.NewSlip()
-        rl3.PotentialCancelAdd = True
+        rl3.PotentialCancelAdd = rl3.AutoAddAtEof
 
         DT.DataAccessInterface.CloseAllConnections(False)
         rl3.CompanyNumber = CompanyNumber
