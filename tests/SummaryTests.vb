@@ -164,4 +164,23 @@ Public Class SummaryTests
         Assert.Empty(errs)
     End Sub
 
+    <Fact>
+    Public Sub R15SummaryOpensItsSchedules()
+        Dim errs As New List(Of String)
+        OnMainWindow(
+            Sub(main, errors)
+                Dim sum As Object = Open(main, "R15SUM")
+                For Each letter As String In {"A", "B", "C", "D", "E"}
+                    CType(sum.GControlByElmName("Schedule" & letter & "Button", False, -1), Button).PerformClick()
+                    Application.DoEvents()
+                    Dim schedule As Object = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Select(Function(d) d.TaxSlipClass).FirstOrDefault(Function(c) c.ToBeDisplayed AndAlso CStr(c.TableName) = "R15S" & letter)
+                    Assert.NotNull(schedule)
+                    CType(schedule.VBForm, Form).Close()
+                    Application.DoEvents()
+                Next
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
 End Class

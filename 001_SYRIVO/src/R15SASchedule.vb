@@ -662,7 +662,9 @@ Public Class R15SASchedule
             VBForm.controls.add(DGV)
         End If
 
-        ' The grid is filled once it has a parent, whose binding context makes its columns.
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        DGV.Handle.ToInt32()
         CreateDGV_Populate(DGV)
         DGV.CreateControl()
 

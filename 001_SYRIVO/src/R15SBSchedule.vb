@@ -380,7 +380,6 @@ Public Class R15SBSchedule
         StyleNotOverridden.SelectionBackColor = Color.Blue
         StyleNotOverridden.SelectionForeColor = Color.White
 
-        CreateDGV_Populate(DGV_A, section)
         With DGV_A
             .Top = 0
             .Left = 10
@@ -409,6 +408,10 @@ Public Class R15SBSchedule
                 ' A hidden instance has no panels, so the grid sits directly on the form.
                 VBForm.controls.add(DGV_A)
             End If
+            ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+            ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+            .Handle.ToInt32()
+            CreateDGV_Populate(DGV_A, section)
             .CreateControl()
             .BringToFront()
             .AllowUserToAddRows = True

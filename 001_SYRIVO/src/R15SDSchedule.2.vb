@@ -387,8 +387,6 @@ Partial Public Class R15SDSchedule
         AddHandler dgv.DataError, AddressOf DataError
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        CreateDGV_Populate1(dgv, Section)
-
         If (ToBeDisplayed) Then
             For Each c In VBForm.controls
                 If c.GetType.ToString = "System.Windows.Forms.Panel" Then
@@ -406,6 +404,10 @@ Partial Public Class R15SDSchedule
             VBForm.controls.add(dgv)
         End If
 
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate1(dgv, Section)
         DGVProperties(dgv, BackColor, Section)
         DGVColumnProperties1(dgv, Section)
         ResizeGridHeight(dgv)
@@ -552,8 +554,6 @@ Partial Public Class R15SDSchedule
         StyleNotOverridden.SelectionBackColor = Color.Blue
         StyleNotOverridden.SelectionForeColor = Color.White
 
-        CreateDGV_Populate2(dgv, Section)
-
         If (ToBeDisplayed) Then
             For Each c In VBForm.controls
                 If c.GetType.ToString = "System.Windows.Forms.Panel" Then
@@ -573,6 +573,8 @@ Partial Public Class R15SDSchedule
             VBForm.controls.add(dgv)
         End If
 
+        dgv.Handle.ToInt32()
+        CreateDGV_Populate2(dgv, Section)
         DGVProperties(dgv, BackColor, Section)
         DGVColumnProperties2(dgv, Section)
         ResizeGridHeight(dgv)

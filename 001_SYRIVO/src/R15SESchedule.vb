@@ -530,8 +530,6 @@ Public Class R15SESchedule
 
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        Me.CreateDGV_Populate1(dgv, Section)
-
         Dim bk_ As Color = Color.White
 
         If Me.ToBeDisplayed Then
@@ -553,6 +551,10 @@ Public Class R15SESchedule
             Me.VBForm.controls.add(dgv)
         End If
 
+        ' The grid is filled once it has a parent, whose binding context makes its columns, and a
+        ' handle: Mono binds a grid again when its handle is made, dropping its column settings.
+        dgv.Handle.ToInt32()
+        Me.CreateDGV_Populate1(dgv, Section)
         Me.DGVProperties(dgv, bk_, Section)
         Me.DGVColumnProperties1(dgv, Section)
         Me.ResizeGridHeight(dgv)
@@ -714,15 +716,6 @@ Public Class R15SESchedule
 
         AddHandler dgv.KeyUp, AddressOf KeyUp
 
-        If Section = "A2" Then
-            Me.CreateDGV_Populate2_A2(dgv, Section)
-        ElseIf Section = "A3" Then
-            Me.CreateDGV_Populate2_A3(dgv, Section)
-        Else
-            Debug.Assert(True, "Invalid section code " & Section)
-        End If
-
-
         Dim bk_ As Color = Color.White
 
         If Me.ToBeDisplayed Then
@@ -745,6 +738,14 @@ Public Class R15SESchedule
             Me.VBForm.controls.add(dgv)
         End If
 
+        dgv.Handle.ToInt32()
+        If Section = "A2" Then
+            Me.CreateDGV_Populate2_A2(dgv, Section)
+        ElseIf Section = "A3" Then
+            Me.CreateDGV_Populate2_A3(dgv, Section)
+        Else
+            Debug.Assert(True, "Invalid section code " & Section)
+        End If
         Me.DGVProperties(dgv, bk_, Section)
 
         Me.DGVColumnProperties2(dgv, Section)
