@@ -12,7 +12,7 @@ Imports Common.Globals
 Public Class DataEntryFamiliesTests
 
     ''' <summary>Runs steps on a new main window's thread with a new data file and company, answering Yes to message boxes; error dialogs' texts go to errors.</summary>
-    Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent, List(Of String)))
+    Friend Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent, List(Of String)))
         Dim errors As New List(Of String)
         Dim failure As Exception = Nothing
         Dim ui As New Threading.Thread(
@@ -52,7 +52,7 @@ Public Class DataEntryFamiliesTests
         If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
     End Sub
 
-    Private Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
+    Friend Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
         main.DataEntryScreens.OpenForm(form, 1, -1)
         For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
             If de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = form Then Return de.TaxSlipClass
@@ -60,7 +60,7 @@ Public Class DataEntryFamiliesTests
         Return Nothing
     End Function
 
-    Private Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
+    Friend Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
         Dim box As ControlLibrary.DynamicTextBox = slip.GControl(field)
         box.Text = text
         CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)

@@ -11,47 +11,6 @@ Imports Common.Globals
 ''' </summary>
 Public Class PartnershipTests
 
-    ''' <summary>Runs steps on a new main window's thread with a new data file and company, answering Yes to message boxes; error dialogs' texts go to errors.</summary>
-    Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent, List(Of String)))
-        Dim errors As New List(Of String)
-        Dim failure As Exception = Nothing
-        Dim ui As New Threading.Thread(
-            Sub()
-                PT.SetupClass.SetupApp()
-                RatesConstants.SetDefaultRates()
-                GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
-                Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-                Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
-                Dim answer As New Timer With {.Interval = 200}
-                AddHandler answer.Tick,
-                    Sub()
-                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                            If Not frm.Modal Then Continue For
-                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text))) : frm.Close()
-                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
-                        Next
-                    End Sub
-                AddHandler main.Shown,
-                    Sub()
-                        answer.Start()
-                        Try
-                            main.NewDataFile(Path.Combine(Path.GetTempPath(), "t5013" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
-                            main.ChangeCurrentCompany(main.AddCompany("Test Co"))
-                            steps(main, errors)
-                        Catch ex As Exception
-                            failure = ex
-                        End Try
-                        answer.Stop()
-                        main.Close()
-                    End Sub
-                Application.Run(main)
-            End Sub)
-        ui.SetApartmentState(Threading.ApartmentState.STA)
-        ui.Start()
-        ui.Join()
-        If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
-    End Sub
-
     Private Shared Function Screen(ByVal main As PT.MDIParent, ByVal form As String) As Object
         For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
             If de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = form Then Return de.TaxSlipClass
@@ -59,35 +18,24 @@ Public Class PartnershipTests
         Return Nothing
     End Function
 
-    Private Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
-        main.DataEntryScreens.OpenForm(form, 1, -1)
-        Return Screen(main, form)
-    End Function
-
-    Private Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
-        Dim box As ControlLibrary.DynamicTextBox = slip.GControl(field)
-        box.Text = text
-        CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)
-    End Sub
-
     ''' <summary>A T5013 slip keeps an amount once closed, and the T5013 summary, opened beside it, counts and totals it and follows a change.</summary>
     <Fact>
     Public Sub T5013SlipKeepsAnAmountAndTheSummaryTotalsIt()
         Dim errs As New List(Of String)
         Dim money As Func(Of String, String) = Function(v) ValidationAndFormatting.FormatMaster(v, BoxType.Money, "DE")
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Dim slip As Object = Open(main, "T5013")
-                Enter(slip, "_Name1", "FIRST")
-                Enter(slip, "_CapitalStart", "123")
+                Dim slip As Object = DataEntryFamiliesTests.Open(main, "T5013")
+                DataEntryFamiliesTests.Enter(slip, "_Name1", "FIRST")
+                DataEntryFamiliesTests.Enter(slip, "_CapitalStart", "123")
                 CType(slip.VBForm, Form).Close()
                 Application.DoEvents()
-                slip = Open(main, "T5013")
+                slip = DataEntryFamiliesTests.Open(main, "T5013")
                 Assert.Equal(money("123"), slip.GControl("_CapitalStart").Text)
-                Dim sum As Object = Open(main, "T5013SUM")
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "T5013SUM")
                 Assert.Equal(money("123"), sum.GControl("_CapitalStart").Text)
                 Assert.Equal("1", sum.GControl("_T5013Slips").Text)
-                Enter(slip, "_CapitalStart", "200")
+                DataEntryFamiliesTests.Enter(slip, "_CapitalStart", "200")
                 Assert.Equal(money("200"), sum.GControl("_CapitalStart").Text)
                 errs.AddRange(errors)
             End Sub)
@@ -98,9 +46,9 @@ Public Class PartnershipTests
     <Fact>
     Public Sub T5013FormsListOpensSchedule50()
         Dim errs As New List(Of String)
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Enter(Open(main, "T5013"), "_Name1", "FIRST")
+                DataEntryFamiliesTests.Enter(DataEntryFamiliesTests.Open(main, "T5013"), "_Name1", "FIRST")
                 Dim formsMenu As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "F&orms")
                 formsMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "T5013 forms list").PerformClick()
                 Application.DoEvents()

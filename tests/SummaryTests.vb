@@ -11,61 +11,6 @@ Imports Common.Globals
 ''' </summary>
 Public Class SummaryTests
 
-    ''' <summary>Runs steps on a new main window's thread with a new data file and company, answering Yes to message boxes; error dialogs' texts go to errors.</summary>
-    Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent, List(Of String)))
-        Dim errors As New List(Of String)
-        Dim failure As Exception = Nothing
-        Dim ui As New Threading.Thread(
-            Sub()
-                PT.SetupClass.SetupApp()
-                RatesConstants.SetDefaultRates()
-                GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
-                Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-                Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
-                Dim answer As New Timer With {.Interval = 200}
-                AddHandler answer.Tick,
-                    Sub()
-                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                            If Not frm.Modal Then Continue For
-                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)).Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Aggregate(Function(a, b) a & " | " & b)) : frm.Close()
-                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
-                        Next
-                    End Sub
-                AddHandler main.Shown,
-                    Sub()
-                        answer.Start()
-                        Try
-                            main.NewDataFile(Path.Combine(Path.GetTempPath(), "def" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
-                            main.ChangeCurrentCompany(main.AddCompany("Test Co"))
-                            steps(main, errors)
-                        Catch ex As Exception
-                            failure = ex
-                        End Try
-                        answer.Stop()
-                        main.Close()
-                    End Sub
-                Application.Run(main)
-            End Sub)
-        ui.SetApartmentState(Threading.ApartmentState.STA)
-        ui.Start()
-        ui.Join()
-        If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
-    End Sub
-
-    Private Shared Function Open(ByVal main As PT.MDIParent, ByVal form As String) As Object
-        main.DataEntryScreens.OpenForm(form, 1, -1)
-        For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
-            If de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = form Then Return de.TaxSlipClass
-        Next
-        Return Nothing
-    End Function
-
-    Private Shared Sub Enter(ByVal slip As Object, ByVal field As String, ByVal text As String)
-        Dim box As ControlLibrary.DynamicTextBox = slip.GControl(field)
-        box.Text = text
-        CType(box.Parent, ControlLibrary.DataEntryPanel).InvokeRefresh(field)
-    End Sub
-
     Private Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
         For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
             If bar.Items.ContainsKey(name) Then bar.Items(name).PerformClick()
@@ -83,18 +28,18 @@ Public Class SummaryTests
     <Fact>
     Public Sub T4SummaryTotalsFollowTwoSlips()
         Dim errs As New List(Of String)
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Dim t4 As Object = Open(main, "T4")
+                Dim t4 As Object = DataEntryFamiliesTests.Open(main, "T4")
                 main.DataEntryScreens.ConfigureNavigationToolBar("T4")
-                Enter(t4, "_LastName", "FIRST")
-                Enter(t4, "_Income", "1000")
-                Enter(t4, "_Tax", "100")
+                DataEntryFamiliesTests.Enter(t4, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(t4, "_Income", "1000")
+                DataEntryFamiliesTests.Enter(t4, "_Tax", "100")
                 Click(main, "tbNewSlip")
-                Enter(t4, "_LastName", "SECOND")
-                Enter(t4, "_Income", "2000")
-                Enter(t4, "_Tax", "50")
-                Dim sum As Object = Open(main, "T4SUM")
+                DataEntryFamiliesTests.Enter(t4, "_LastName", "SECOND")
+                DataEntryFamiliesTests.Enter(t4, "_Income", "2000")
+                DataEntryFamiliesTests.Enter(t4, "_Tax", "50")
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "T4SUM")
                 Assert.Equal(2, CInt(sum._T4Slips))
                 Assert.Equal(3000D, CDec(sum._T4Income))
                 Assert.Equal(150D, CDec(sum._T4Tax))
@@ -108,14 +53,14 @@ Public Class SummaryTests
     <Fact>
     Public Sub QuebecT4KeepsItsRL1InStep()
         Dim errs As New List(Of String)
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Dim t4 As Object = Open(main, "T4")
-                Enter(t4, "_LastName", "FIRST")
-                Enter(t4, "_ProvEmp", "QC")
-                Enter(t4, "_Income", "1000")
-                Enter(t4, "_QPP", "30")
-                Enter(t4, "_LastName", "RENAMED")
+                Dim t4 As Object = DataEntryFamiliesTests.Open(main, "T4")
+                DataEntryFamiliesTests.Enter(t4, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(t4, "_ProvEmp", "QC")
+                DataEntryFamiliesTests.Enter(t4, "_Income", "1000")
+                DataEntryFamiliesTests.Enter(t4, "_QPP", "30")
+                DataEntryFamiliesTests.Enter(t4, "_LastName", "RENAMED")
                 Dim r1 As Object = Hidden(main, "R1")
                 Assert.Equal("RENAMED", CStr(r1._LastName))
                 Assert.Equal(1000D, CDec(r1._IncomeR1))
@@ -124,7 +69,7 @@ Public Class SummaryTests
                 Assert.Equal(1, CInt(r1sum._R1Slips))
                 Assert.Equal(30D, CDec(r1sum._R1EmpeQPP))
                 CType(t4.VBForm, Form).Close()
-                r1 = Open(main, "R1")
+                r1 = DataEntryFamiliesTests.Open(main, "R1")
                 Assert.Equal(1, CInt(r1.RecordCount))
                 Assert.Equal("RENAMED", r1.GControl("_LastName").Text)
                 errs.AddRange(errors)
@@ -136,19 +81,19 @@ Public Class SummaryTests
     <Fact>
     Public Sub R15SlipsShareTheSummary()
         Dim errs As New List(Of String)
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Dim sum As Object = Open(main, "R15SUM")
-                Enter(sum, "_NetBusiness", "1000")
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "R15SUM")
+                DataEntryFamiliesTests.Enter(sum, "_NetBusiness", "1000")
                 CType(sum.VBForm, Form).Close()
                 Application.DoEvents()
-                Dim r15 As Object = Open(main, "R15")
+                Dim r15 As Object = DataEntryFamiliesTests.Open(main, "R15")
                 main.DataEntryScreens.ConfigureNavigationToolBar("R15")
-                Enter(r15, "_LastName", "FIRST")
-                Enter(r15, "_IncomeAllocated", "300")
+                DataEntryFamiliesTests.Enter(r15, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "300")
                 Click(main, "tbNewSlip")
-                Enter(r15, "_LastName", "SECOND")
-                Enter(r15, "_IncomeAllocated", "100")
+                DataEntryFamiliesTests.Enter(r15, "_LastName", "SECOND")
+                DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "100")
                 Assert.Equal(25D, CDec(r15._PartnersShare))
                 Assert.Equal(250D, CDec(r15._Box1))
                 Click(main, "tbMoveFirstSlip")
@@ -156,7 +101,7 @@ Public Class SummaryTests
                 Assert.Equal(ValidationAndFormatting.FormatMaster("750", BoxType.Money, "DE"), r15.GControl("_Box1").Text)
                 CType(r15.VBForm, Form).Close()
                 Application.DoEvents()
-                sum = Open(main, "R15SUM")
+                sum = DataEntryFamiliesTests.Open(main, "R15SUM")
                 Assert.Equal(1000D, CDec(sum._NetBusiness))
                 Assert.Equal(400D, CDec(sum._IncomeAllocated))
                 errs.AddRange(errors)
@@ -167,9 +112,9 @@ Public Class SummaryTests
     <Fact>
     Public Sub R15SummaryOpensItsSchedules()
         Dim errs As New List(Of String)
-        OnMainWindow(
+        DataEntryFamiliesTests.OnMainWindow(
             Sub(main, errors)
-                Dim sum As Object = Open(main, "R15SUM")
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "R15SUM")
                 For Each letter As String In {"A", "B", "C", "D", "E"}
                     CType(sum.GControlByElmName("Schedule" & letter & "Button", False, -1), Button).PerformClick()
                     Application.DoEvents()
