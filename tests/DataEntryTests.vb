@@ -70,7 +70,7 @@ Public Class DataEntryTests
     End Sub
 
     ''' <summary>Clicks a button of the main window's toolbar.</summary>
-    Private Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
+    Friend Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
         For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
             If bar.Items.ContainsKey(name) Then bar.Items(name).PerformClick()
         Next

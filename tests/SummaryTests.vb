@@ -11,12 +11,6 @@ Imports Common.Globals
 ''' </summary>
 Public Class SummaryTests
 
-    Private Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
-        For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
-            If bar.Items.ContainsKey(name) Then bar.Items(name).PerformClick()
-        Next
-    End Sub
-
     ''' <summary>The hidden class of table that the open forms hold.</summary>
     Private Shared Function Hidden(ByVal main As PT.MDIParent, ByVal table As String) As Object
         For Each de As PT.DataEntryDriver.DataEntryScreenInformation In main.DataEntryScreens.DECollection
@@ -35,7 +29,7 @@ Public Class SummaryTests
                 DataEntryFamiliesTests.Enter(t4, "_LastName", "FIRST")
                 DataEntryFamiliesTests.Enter(t4, "_Income", "1000")
                 DataEntryFamiliesTests.Enter(t4, "_Tax", "100")
-                Click(main, "tbNewSlip")
+                DataEntryTests.Click(main, "tbNewSlip")
                 DataEntryFamiliesTests.Enter(t4, "_LastName", "SECOND")
                 DataEntryFamiliesTests.Enter(t4, "_Income", "2000")
                 DataEntryFamiliesTests.Enter(t4, "_Tax", "50")
@@ -91,12 +85,12 @@ Public Class SummaryTests
                 main.DataEntryScreens.ConfigureNavigationToolBar("R15")
                 DataEntryFamiliesTests.Enter(r15, "_LastName", "FIRST")
                 DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "300")
-                Click(main, "tbNewSlip")
+                DataEntryTests.Click(main, "tbNewSlip")
                 DataEntryFamiliesTests.Enter(r15, "_LastName", "SECOND")
                 DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "100")
                 Assert.Equal(25D, CDec(r15._PartnersShare))
                 Assert.Equal(250D, CDec(r15._Box1))
-                Click(main, "tbMoveFirstSlip")
+                DataEntryTests.Click(main, "tbMoveFirstSlip")
                 Assert.Equal(75D, CDec(r15._PartnersShare))
                 Assert.Equal(ValidationAndFormatting.FormatMaster("750", BoxType.Money, "DE"), r15.GControl("_Box1").Text)
                 CType(r15.VBForm, Form).Close()

@@ -22,12 +22,6 @@ Public Class TrustTests
         Return Nothing
     End Function
 
-    Private Shared Sub Click(ByVal main As PT.MDIParent, ByVal name As String)
-        For Each bar As ToolStrip In main.Controls.OfType(Of ToolStrip)()
-            If bar.Items.ContainsKey(name) Then bar.Items(name).PerformClick()
-        Next
-    End Sub
-
     ''' <summary>Forms > T3, then the slip form's T3 summary button: the return opens (its T3RET dates and check boxes filled in) and keeps an amount typed.</summary>
     <Fact>
     Public Sub T3ReturnOpensFromTheSlipFormAndKeepsAnAmount()
@@ -57,7 +51,7 @@ Public Class TrustTests
                 Dim t3 As Object = Open(main, "T3")
                 DataEntryFamiliesTests.Enter(t3, "_LastName1", "SMITH")
                 DataEntryFamiliesTests.Enter(t3, "_OtherIncome", "300")
-                Click(main, "tbNewSlip")
+                DataEntryTests.Click(main, "tbNewSlip")
                 DataEntryFamiliesTests.Enter(t3, "_LastName1", "BROWN")
                 DataEntryFamiliesTests.Enter(t3, "_OtherIncome", "70")
                 Dim sum As Object = Open(main, "T3SUM")
