@@ -80,6 +80,20 @@ Public Class ControlLibraryTests
         Assert.Equal({"Amount"}, host.Recalculated.ToArray)
     End Sub
 
+    ' A money box as the screen metadata gives it (BoxType 2): keys arrive as the message loop hands
+    ' them on (WM_CHAR), and the letter stays out.
+    <Fact>
+    Public Sub LetterKeyedIntoMoneyBoxIsRefused()
+        Dim host As New ScreenHost
+        Dim box = Boxes(BuildPanel(host, Line(1, host, "Amount", CType(2, Globals.BoxType))))(0)
+        Dim wndProc = GetType(TextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each c As Char In "1a2"
+            wndProc.Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+        Next
+        Assert.Equal("12", box.Text)
+        Assert.Equal(12D, host.Amount)
+    End Sub
+
     <Fact>
     Public Sub DateBoxStoresDateAndReplacesBadEntry()
         Dim host As New ScreenHost

@@ -50,7 +50,9 @@ Public Class Globals
         DateFieldMMDD = 107
         DollarsOnly = 108
         DollarsOnly_AllowNegative = 109
-        ' Names the screens, labels and data-entry classes use; FormatMaster formats each.
+        ' Names the screens, labels and data-entry classes use; FormatMaster formats each. A name
+        ' for a type that the screen metadata gives by number has that type's value, so the
+        ' boxes' key filters and checks (DynamicTextBox) run for it.
         _DATEY = 200
         _INTEGER = 201
         _MONEY = 202
@@ -96,13 +98,13 @@ Public Class Globals
         hh_sep_mm_sep_ss_AMPM = 242
         hidden = 243
         [integer] = 244
-        integerEntryBox = 245
+        integerEntryBox = PositiveInteger
         LongInteger2 = 246
         MixedCharsAndDigits = 247
         mm_dd_cc_yy = 248
-        moneyEntryBox = 249
+        moneyEntryBox = Money
         moneyEntryCombo = 250
-        moneyEntryComboKeyed = 251
+        moneyEntryComboKeyed = Money_AllowNegative
         monthEntryComboInt = 252
         monthEntryComboIntKeyed = 253
         monthEntryComboKeyed = 254
@@ -112,8 +114,8 @@ Public Class Globals
         mthOnlySdxIntKeyed = 258
         NonNegativePercent = 259
         Numeric_Text_box = 260
-        phoneno = 261
-        PosOrNegInteger = 262
+        phoneno = PhoneNumber
+        PosOrNegInteger = Int
         ShortDate = 263
         StringMDY = 264
         Text2 = 265
