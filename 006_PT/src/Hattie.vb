@@ -11,9 +11,10 @@ Public NotInheritable Class Hattie
 
         'Popup a blank Dock Form
         Dim Diagnostics2 As PT_Common.Diagnostics2
-        ' A new MDIParent is built here instead of using MdiForm, so the tab docks into this new
-        ' instance's panel.
-        Dim formMDI As PT.MDIParent = New MDIParent
+        ' The main window's panel keeps documents as MDI children (DocumentStyle SystemMdi), which
+        ' refuses the Document dock state, so the tab is shown the way the main window shows its
+        ' documents.
+        Dim formMDI As PT.MDIParent = CType(MdiForm, MDIParent)
         Diagnostics2 = New PT_Common.Diagnostics2
         Diagnostics2.TabText = Common.Globals.EF(1314, "Diagnostics2", "Diagnostic2")
         Diagnostics2.Name = "Diagnostics2"
@@ -21,7 +22,7 @@ Public NotInheritable Class Hattie
         ' Document-only, so the tab cannot float or dock to an edge.
         Diagnostics2.DockAreas = WeifenLuo.WinFormsUI.Docking.DockAreas.Document
         Diagnostics2.MdiParentForm = formMDI
-        Diagnostics2.Show(formMDI.DockPanel)
+        formMDI.ShowContent(Diagnostics2)
 
     End Sub
 

@@ -951,7 +951,8 @@ Public Class MDIParent
         WriteToErrorLog(ex.Message, ex.StackTrace, specialMessage)
         Dim dlg As New ErrorDialog
         dlg.Setup(ex, specialMessage)
-        dlg.ShowDialog(Me)
+        ' Quit (Abort) ends the program.
+        If dlg.ShowDialog(Me) = DialogResult.Abort Then Application.Exit()
     End Sub
 
     Private Sub RemoteShowStatusMessage(ByVal message As String)

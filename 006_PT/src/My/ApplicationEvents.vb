@@ -8,6 +8,15 @@ Namespace My
         Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Global.Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
             SetupClass.SetupApp()
         End Sub
+
+        ''' <summary>
+        ''' An error that no code catches goes to the program's own error path (the error log and
+        ''' ErrorDialog), and the program goes on.
+        ''' </summary>
+        Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Global.Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            e.ExitApplication = False
+            RemoteClass.ShowErrorMessage(e.Exception, "")
+        End Sub
     End Class
 
 End Namespace
