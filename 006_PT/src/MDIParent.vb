@@ -951,8 +951,12 @@ Public Class MDIParent
         WriteToErrorLog(ex.Message, ex.StackTrace, specialMessage)
         Dim dlg As New ErrorDialog
         dlg.Setup(ex, specialMessage)
-        ' Quit (Abort) ends the program.
-        If dlg.ShowDialog(Me) = DialogResult.Abort Then Application.Exit()
+        ' Quit (Abort) ends the program: the windows close (settings saved, file unlocked), then End
+        ' stops it also when the error came from inside another dialog.
+        If dlg.ShowDialog(Me) = DialogResult.Abort Then
+            Application.Exit()
+            End
+        End If
     End Sub
 
     Private Sub RemoteShowStatusMessage(ByVal message As String)
