@@ -320,6 +320,65 @@ Public Class ToolsTests
         Assert.Contains("123456782RC0001", critical)
     End Sub
 
+    ''' <summary>
+    ''' Electronic Filing > T4 > Validate only, as the user clicks it: the XML that it validates (a
+    ''' working file in XML Output/Temp, held open here while it exists, since the run removes it)
+    ''' carries each slip's income, tax and insurable earnings, and the outcome is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub T4ValidateOnlyFromTheMenuFilesEachSlipsAmounts()
+        Dim xml As String = "", shown As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                BTObjects.RefreshCurrentCompanyObject()
+                BTObjects.objCurrentCompany._AccountNo = "123456782RP0001"
+                BTObjects.objCurrentCompany._DefProvEmp = "ON"
+                BTObjects.objCurrentCompany.UpdateRow_Commit()
+                BTObjects.objUser._MagName1 = "Transmitter Inc"
+                ' The slips typed on the T4 screen, as the user enters them: it works out the insurable earnings.
+                Dim t4slip As Object = DataEntryFamiliesTests.Open(main, "T4")
+                main.DataEntryScreens.ConfigureNavigationToolBar("T4")
+                Dim fields As String() = {"_LastName", "_SIN", "_ProvEmp", "_Income", "_Tax"}
+                For Each slip As String() In {New String() {"ROY", "046454286", "ON", "45000", "7000"}, New String() {"GAGNON", "193456787", "ON", "60000", "11000"}}
+                    If slip(0) <> "ROY" Then DataEntryTests.Click(main, "tbNewSlip")
+                    For i As Integer = 0 To fields.Length - 1
+                        DataEntryFamiliesTests.Enter(t4slip, fields(i), slip(i))
+                    Next
+                Next
+                CType(t4slip.VBForm, Form).Close()
+                Application.DoEvents()
+                Globals.XmlOutputDir = NewTempDir() & "/"
+                Dim temp As String = Globals.XmlOutputDir & "Temp"
+                Directory.CreateDirectory(temp)
+                Dim held As FileStream = Nothing, watching As Boolean = True
+                Dim watcher As New Thread(Sub()
+                                              While watching AndAlso held Is Nothing
+                                                  For Each f As String In Directory.GetFiles(temp, "MMUSER*")
+                                                      Try
+                                                          held = New FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete)
+                                                      Catch ex As IOException
+                                                      End Try
+                                                  Next
+                                                  Thread.Sleep(2)
+                                              End While
+                                          End Sub)
+                watcher.Start()
+                Dim t4 As ToolStripMenuItem = main.Controls.OfType(Of MenuStrip).First.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Name = "ElectronicFilingMenu").DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) CStr(m.Tag) = "T4")
+                Answering(Sub() t4.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) CBool(m.Tag)).PerformClick(), shown)
+                watching = False
+                watcher.Join()
+                Assert.NotNull(held)
+                xml = New StreamReader(held).ReadToEnd()
+                held.Dispose()
+            End Sub)
+        Dim slips As String() = xml.Split({"<T4Slip>"}, StringSplitOptions.None).Skip(1).ToArray()
+        Assert.Equal(2, slips.Length)
+        For Each expected As String() In {New String() {"45000.00", "7000.00", "45000.00"}, New String() {"60000.00", "11000.00", "45900.00"}}
+            Assert.Single(slips, Function(s) s.Contains("<empt_incamt>" & expected(0) & "</empt_incamt>") AndAlso s.Contains("<itx_ddct_amt>" & expected(1) & "</itx_ddct_amt>") AndAlso s.Contains("<ei_insu_ern_amt>" & expected(2) & "</ei_insu_ern_amt>"))
+        Next
+        Assert.Contains(shown, Function(m) m.Contains("No critical errors found."))
+    End Sub
+
     <Fact>
     Public Sub CraXmlImportsBackIntoANewDataFile()
         Dim comp As Company = T4FilingCompany("123456782RP0001")

@@ -542,6 +542,10 @@ Public Class MDIParent
             item.Tag = tableName
             item.DropDownItems.Add(EF("Create XML file", "Créer le fichier XML"), Nothing, AddressOf ElectronicFilingItem_Click).Tag = False
             item.DropDownItems.Add(EF("Validate only", "Valider seulement"), Nothing, AddressOf ElectronicFilingItem_Click).Tag = True
+            If IsRLReturn(tableName) Then
+                item.DropDownItems.Add(EF("Remove serial numbers", "Supprimer les numéros de série"), Nothing, AddressOf ElectronicFilingRemoveSerialNumbers_Click)
+                item.DropDownItems.Add(EF("RL transmittal (ED400)", "Sommaire de transmission RL (ED400)"), Nothing, AddressOf ElectronicFilingRLTransmittal_Click)
+            End If
             ElectronicFilingMenu.DropDownItems.Add(item)
         Next
         ReportsMenuT5013Package.Visible = SlipTables.Contains("T5013")
@@ -552,9 +556,16 @@ Public Class MDIParent
         End If
     End Sub
 
+    ''' <summary>The reports of the last filing run, which the next run's WriteToDisk_Cleanup2 deletes.</summary>
+    Private LastFilingReports() As String = {"", "", ""}
+    ''' <summary>The last RL submission created, whose transmittal the RL transmittal item prints.</summary>
+    Private LastRLSubmission As XmlFiling
+
     ''' <summary>
     ''' Electronic filing of one return type for the companies that have its slips, sent by
-    ''' Internet as an original return; "Validate only" checks the data and writes no file.
+    ''' Internet as an original return; "Validate only" checks the data and writes no file. The
+    ''' slips' Use amounts, which the XML takes, are filled first; an RL submission numbers its slips.
+    ''' The outcome is shown and the critical errors and warnings reports opened.
     ''' </summary>
     Private Sub ElectronicFilingItem_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim item As ToolStripItem = CType(sender, ToolStripItem)
@@ -565,7 +576,63 @@ Public Class MDIParent
         filing.MagDataType = IIf(IsRLReturn(filing.ReturnTypesSelected), "1", "O")
         filing.ProgressControl = New Label
         filing.ProgressControl2 = New Label
-        If filing.XmlPrepare() Then filing.XmlProcess()
+        If Not filing.XmlPrepare() Then Exit Sub
+        Dim companies As New List(Of String)
+        For Each row As DataRow In filing.CreateCompanyDS().Tables("Company").Rows
+            companies.Add(CStr(row("CompanyNumber")))
+        Next
+        If filing.ReturnTypesSelected = "T4" Then T4Slip.UseFieldsForAllSlips(String.Join(",", companies.ToArray))
+        If filing.ReturnTypesSelected = "R1" Then R1Slip.UseFieldsForAllSlips(String.Join(",", companies.ToArray))
+        filing.IsRLSubmissionMode = filing.IsRLMagMedia AndAlso Not filing.ValidationOnly
+        filing.XmlProcess()
+        ' A run stopped before its reports has said why.
+        If filing.Aborted OrElse filing.CriticalFileName = "" Then Exit Sub
+        ' WriteToDisk_Cleanup2 first deletes the reports that its fields name, as those of the last
+        ' run: it is given the last run's, so this run's stay for the user. It then copies the final
+        ' file out of Temp (a created file without critical errors) and removes the working file.
+        Dim reports() As String = {filing.CriticalFileName, filing.WarningFileName, filing.EFileName}
+        filing.CriticalFileName = LastFilingReports(0)
+        filing.WarningFileName = LastFilingReports(1)
+        filing.EFileName = LastFilingReports(2)
+        filing.WriteToDisk_Cleanup2()
+        LastFilingReports = reports
+        Dim written As Boolean = Not filing.ValidationOnly AndAlso Not filing.Aborted
+        If written AndAlso filing.IsRLMagMedia Then LastRLSubmission = filing
+        Dim outcome As String = CStr(IIf(filing.XmlErrorCount = 0, EF("No critical errors found.", "Aucune erreur critique relevée."),
+            String.Format(EF("{0} critical errors found: they must be corrected before filing.", "{0} erreurs critiques relevées : elles doivent être corrigées avant la transmission."), filing.XmlErrorCount)))
+        If written Then
+            outcome &= vbCrLf & String.Format(EF("The XML file was written: {0}", "Le fichier XML a été créé : {0}"), filing.TargetFileName)
+        ElseIf Not filing.ValidationOnly Then
+            outcome &= vbCrLf & EF("No XML file was written.", "Aucun fichier XML n'a été créé.")
+        End If
+        outcome &= vbCrLf & String.Format(EF("The reports are in {0}", "Les rapports se trouvent dans {0}"), filing.XmlOutputDirTemp.TrimEnd("\"c, "/"c))
+        RemoteClass.ShowMessageBox(outcome, item.OwnerItem.Text & " - " & item.Text)
+        For Each report As String In {reports(0), reports(1)}
+            If File.Exists(report) Then Start(report)
+        Next
+    End Sub
+
+    ''' <summary>Clears the serial numbers of one RL return's slips, once the user agrees.</summary>
+    Private Sub ElectronicFilingRemoveSerialNumbers_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As ToolStripItem = CType(sender, ToolStripItem)
+        If Not Confirm(String.Format(EF("Remove the serial numbers of the {0} slips?", "Supprimer les numéros de série des relevés {0}?"), item.OwnerItem.Text), "") Then Exit Sub
+        Dim filing As New XmlFiling
+        filing.ReturnTypesSelected = CStr(item.OwnerItem.Tag)
+        filing.RemoveSerialNumbers()
+        RemoteClass.ShowMessageBox(EF("The serial numbers were removed.", "Les numéros de série ont été supprimés."), item.OwnerItem.Text)
+    End Sub
+
+    ''' <summary>
+    ''' The transmittal (ED400) of the last RL submission created for this return: its transmitter,
+    ''' companies and slips.
+    ''' </summary>
+    Private Sub ElectronicFilingRLTransmittal_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As ToolStripItem = CType(sender, ToolStripItem)
+        If LastRLSubmission Is Nothing OrElse LastRLSubmission.ReturnTypesSelected <> CStr(item.OwnerItem.Tag) Then
+            RemoteClass.ShowMessageBox(EF("The transmittal goes with an RL submission: create the XML file first.", "Le sommaire de transmission accompagne une transmission RL : créez d'abord le fichier XML."), item.OwnerItem.Text)
+        Else
+            LastRLSubmission.PrintRLTransmittal()
+        End If
     End Sub
 
     Private Sub FormsMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
