@@ -74,6 +74,8 @@ Public Class UserSettings
         If ToBeDisplayed Then RefreshDisplay(controlInFocus)
         RaiseEvent DataChangedEvent(TableName, Common.Globals3.ActionType.Change)
         UpdateRow(Me)
+        ' What the screen saved reaches the rest of the program (the filing's transmitter) at once.
+        If ToBeDisplayed Then BTObjects.RefreshUserClass()
     End Sub
     Public Sub UpdateDependentData(ByVal declass As Object, Optional ByVal e As Common.Globals3.ActionType = Common.Globals3.ActionType.Change)
         If Common.CompanyNumberControl.Suspended Or Suspended Then Return

@@ -43,3 +43,6 @@ update DEFORMS set PageCount=2 where FormName='R15SD';
 insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('R15SD',2,4),('R15SD',2,7),('R15SD',2,8);
 update DEFORMS set PageCount=2 where FormName='R15SE';
 insert into DEPANELS (FormName,PageNumber,PanelNumber) values ('R15SE',2,4),('R15SE',2,5),('R15SE',2,7),('R15SE',2,8),('R15SE',2,10),('R15SE',2,11);
+update DEELEMENTS set BoxType=101 where DataField='_RL1Id';
+update DEELEMENTS set BoxType=106 where DataField in ('_Serial','_SerialOriginal','_SerialOriginalToPrint','_SerialMM','_SerialMMPrevious','_SerialFirst','_SerialLast');
+update DEELEMENTS set BoxType=267 where BoxType=1 and (DataField like '*Name*' or DataField like '*Address*' or DataField like '*City*' or DataField like '*Street*' or DataField like '*Email*' or DataField like '*Folder*') and DataField not in ('_EmailStatus','_PdfFilename') and FormName not in ('DEELEMENTS','DEFORMS','DEPANELS','DEEDIT','REPORTINFO');

@@ -9,3 +9,7 @@ insert into DEPANELS (FormName,PageNumber) values ('T3',1),('TRUSTSETUP',1),('TR
 update DEELEMENTS set ErrorLink='TS001' where FormName='TRUSTSETUP' and DataField='_TrusteeLastName';
 update DEELEMENTS set ErrorLink='TS002' where FormName='TRUSTSETUP' and DataField='_TrusteeFirstName';
 insert into DEELEMENTS (FormName,BandNumber,TabIndex,ElementCode,TitleLabel_E,DataField,BoxType,ElmName,InitialFocus,PageNumber,L4) values ('T3',141,141,'S','T3 summary','',1,'T3SUMButton',False,1,10),('T3',142,142,'S','T3 return','',1,'T3RETButton',False,1,3);
+update DEELEMENTS set BoxType=101 where DataField in ('_IDNOQ','_IDNOQFILER');
+update DEELEMENTS set BoxType=102 where DataField='_NEQ';
+update DEELEMENTS set BoxType=7 where DataField='_NonProfitBN';
+update DEELEMENTS set BoxType=267 where BoxType=1 and (DataField like '*Name*' or DataField like '*Address*' or DataField like '*City*' or DataField like '*Street*' or DataField like '*Email*' or DataField like '*Folder*') and DataField not in ('_EmailStatus','_PdfFilename') and FormName not in ('DEELEMENTS','DEFORMS','DEPANELS','DEEDIT','REPORTINFO');
