@@ -74,7 +74,7 @@ update DEELEMENTS set CanOverride=True where FormName='T4' and DataField in ('_C
 update DEELEMENTS set SelectionListName='PROVINCECODES' where FormName='T4' and DataField='_ProvEmp';
 update DEELEMENTS set BoxType=101 where DataField in ('_IdNoQ','_R1IdNo','_MagIdNoQ');
 update DEELEMENTS set BoxType=102 where DataField in ('_NEQ','_MagNEQ');
-update DEELEMENTS set BoxType=7 where (FormName='COMPANY' and DataField in ('_AccountNo','_AccountNoRZ','_AccountNoRZ_T5013','_AccountNoRZ_T5018','_AccountNoRZ_TFSA')) or DataField in ('_BN','_RecBN');
+update DEELEMENTS set BoxType=7 where FormName='COMPANY' and DataField='_AccountNo';
 update DEELEMENTS set BoxType=100 where DataField='_T5FilerId';
 update DEELEMENTS set BoxType=106 where DataField in ('_Serial','_SerialOriginal','_SerialOriginalToPrint','_SerialMM','_SerialMMPrevious','_SerialFirst','_SerialLast');
 update DEELEMENTS set BoxType=267 where BoxType=1 and (DataField like '*Name*' or DataField like '*Address*' or DataField like '*City*' or DataField like '*Street*' or DataField like '*Email*' or DataField like '*Folder*') and DataField not in ('_EmailStatus','_PdfFilename') and FormName not in ('DEELEMENTS','DEFORMS','DEPANELS','DEEDIT','REPORTINFO');
