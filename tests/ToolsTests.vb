@@ -338,8 +338,8 @@ Public Class ToolsTests
                 ' The slips typed on the T4 screen, as the user enters them: it works out the insurable earnings.
                 Dim t4slip As Object = DataEntryFamiliesTests.Open(main, "T4")
                 main.DataEntryScreens.ConfigureNavigationToolBar("T4")
-                Dim fields As String() = {"_LastName", "_SIN", "_ProvEmp", "_Income", "_Tax"}
-                For Each slip As String() In {New String() {"ROY", "046454286", "ON", "45000", "7000"}, New String() {"GAGNON", "193456787", "ON", "60000", "11000"}}
+                Dim fields As String() = {"_LastName", "_SIN", "_Income", "_Tax"}
+                For Each slip As String() In {New String() {"ROY", "046454286", "45000", "7000"}, New String() {"GAGNON", "193456787", "60000", "11000"}}
                     If slip(0) <> "ROY" Then DataEntryTests.Click(main, "tbNewSlip")
                     For i As Integer = 0 To fields.Length - 1
                         DataEntryFamiliesTests.Enter(t4slip, fields(i), slip(i))
@@ -353,12 +353,11 @@ Public Class ToolsTests
                 Dim held As FileStream = Nothing, watching As Boolean = True
                 Dim watcher As New Thread(Sub()
                                               While watching AndAlso held Is Nothing
-                                                  For Each f As String In Directory.GetFiles(temp, "MMUSER*")
-                                                      Try
-                                                          held = New FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete)
-                                                      Catch ex As IOException
-                                                      End Try
-                                                  Next
+                                                  Dim f As String = Directory.GetFiles(temp, "MMUSER*").FirstOrDefault
+                                                  Try
+                                                      If f IsNot Nothing Then held = New FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete)
+                                                  Catch ex As IOException
+                                                  End Try
                                                   Thread.Sleep(2)
                                               End While
                                           End Sub)
