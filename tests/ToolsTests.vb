@@ -107,8 +107,8 @@ Public Class ToolsTests
     End Function
 
     ''' <summary>
-    ''' Runs action with the program's questions (Confirm) answered yes and its messages kept in
-    ''' messages instead of shown; the handlers the main window may have joined are put back after.
+    ''' Runs action with the program's questions (Confirm) answered yes and its questions and
+    ''' messages kept in messages instead of shown; the handlers the main window may have joined are put back after.
     ''' </summary>
     Private Shared Sub Answering(ByVal action As Action, Optional ByVal messages As List(Of String) = Nothing)
         Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
@@ -119,7 +119,10 @@ Public Class ToolsTests
         confirmField.SetValue(Nothing, Nothing)
         messageField.SetValue(Nothing, Nothing)
         errorField.SetValue(Nothing, Nothing)
-        Dim yes As RemoteShowConfirmBoxEventHandler = Sub(message As Object, caption As String, ByRef returnValue As Boolean, button As MessageBoxDefaultButton) returnValue = True
+        Dim yes As RemoteShowConfirmBoxEventHandler = Sub(message As Object, caption As String, ByRef returnValue As Boolean, button As MessageBoxDefaultButton)
+                                                          returnValue = True
+                                                          If messages IsNot Nothing Then messages.Add(CStr(message))
+                                                      End Sub
         Dim keep As RemoteShowMessageBoxEventHandler = Sub(message As Object, caption As String) If messages IsNot Nothing Then messages.Add(CStr(message))
         AddHandler RemoteClass.ShowConfirmBoxEventHandler, yes
         AddHandler RemoteClass.ShowMessageBoxEventHandler, keep
@@ -179,6 +182,25 @@ Public Class ToolsTests
         Assert.Equal(0D, CDec(Stored("CPPAdj", "T4", where)))
         Assert.Equal(0D, CDec(Stored("CPPDiff", "T4", where)))
         Assert.Equal(2000D, CDec(Stored("CPP", "T4", where)))
+    End Sub
+
+    <Fact>
+    Public Sub CompanyLockedByAnotherUserIsTakenOnlyAfterAsking()
+        NewDataFile()
+        Dim comp As Company = NewCompany("Locked Co")
+        Dim user As String = Globals.UserName
+        ' Another user's session opened the company a moment ago.
+        Globals.UserName = "OTHER"
+        Assert.True(Company.LockCurrentCompany(comp.CompanyNumber))
+        Globals.UserName = user
+        Globals.CurrentCompanyLockedWhen = New DateTime(1900, 1, 1)
+
+        Dim messages As New List(Of String)
+        Dim taken As Boolean
+        Answering(Sub() taken = Company.LockCurrentCompany(comp.CompanyNumber, True), messages)
+        Assert.True(taken)
+        Assert.Contains(messages, Function(m) m.Contains("'In Use' by user [OTHER]"))
+        Assert.Equal(user, CStr(Stored("LockedBy", "Company", "CompanyNumber='" & comp.CompanyNumber & "'")))
     End Sub
 
     <Fact>

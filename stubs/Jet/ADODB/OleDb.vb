@@ -694,7 +694,8 @@ Namespace OleDb
             Try
                 raw = m_Reader.GetValue(ordinal)
             Catch ex As FormatException
-                raw = DBNull.Value
+                ' A date written as text in the user's format (CStr): Jet takes it as that date.
+                raw = If(m_Types(ordinal) Is GetType(DateTime), m_Reader.GetString(ordinal), DBNull.Value)
             End Try
             Return JetTypes.ToClr(raw, m_Types(ordinal))
         End Function
