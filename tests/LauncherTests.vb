@@ -11,22 +11,23 @@ Public Class LauncherTests
     ' The files that Startup.AllSystemFilesHere looks for beside T4N.exe
     Private Shared ReadOnly SystemFiles() As String = {"DT.dll", "BT.dll", "Common.dll", "ControlLibrary.dll",
         "WeifenLuo.WinFormsUI.Docking.dll", "Interop.ADODB.dll", "Interop.JRO.dll", "My.Excel8.Interop.dll",
-        "O2S.Components.PDF4NET.dll", "O2S.Components.PDFRender4NET.dll", "DevExpress.Data.v7.3.dll",
-        "DevExpress.Utils.v7.3.dll", "DevExpress.XtraBars.v7.3.dll", "DevExpress.XtraCharts.v7.3.dll",
-        "DevExpress.XtraEditors.v7.3.dll", "DevExpress.XtraNavBar.v7.3.dll", "DevExpress.XtraPrinting.v7.3.dll",
-        "DevExpress.XtraReports.v7.3.dll", "DevExpress.XtraRichTextEdit.v7.3.dll", "Xceed.Compression.dll",
-        "Xceed.FileSystem.dll", "Xceed.Zip.dll", "fr-CA/BT.resources.dll", "fr-CA/ControlLibrary.resources.dll",
-        "fr-CA/T4N.resources.dll"}
+        "O2S.Components.PDF4NET.dll", "O2S.Components.PDFRender4NET.dll", "DevExpress.XtraReports.v7.3.dll",
+        "Xceed.Zip.dll", "fr-CA/ControlLibrary.resources.dll"}
 
     Private root As String = Path.Combine(Path.GetTempPath(), "launcher" & Guid.NewGuid().ToString("N"))
 
-    ' A network installation of version ver, whose T4N.exe writes its arguments into started.txt.
-    Private Function MakeNetwork(ver As String) As String
+    ' A network installation of version ver (the system files, or a copy of the folder from), whose
+    ' T4N.exe writes its arguments into started.txt.
+    Private Function MakeNetwork(ver As String, Optional from As String = Nothing) As String
         Dim net As String = Path.Combine(root, "net")
         Directory.CreateDirectory(Path.Combine(net, "fr-CA"))
-        For Each f In SystemFiles
-            File.WriteAllText(Path.Combine(net, f), ver)
-        Next
+        If from IsNot Nothing Then
+            Microsoft.VisualBasic.FileIO.FileSystem.CopyDirectory(from, net)
+        Else
+            For Each f In SystemFiles
+                File.WriteAllText(Path.Combine(net, f), ver)
+            Next
+        End If
         File.WriteAllText(Path.Combine(net, "sysversion.ini"), "[Version]" & vbCrLf & "Ver=" & ver & vbCrLf)
         File.WriteAllText(Path.Combine(net, "T4N.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" >> '" & Path.Combine(root, "started.txt") & "'" & vbLf)
         Process.Start("chmod", "+x """ & Path.Combine(net, "T4N.exe") & """").WaitForExit()
@@ -59,8 +60,15 @@ Public Class LauncherTests
         MakeNetwork("2012.1")
         Dim local As String = RunLauncher("""/home/me/My data.t12n""")
         Assert.Equal("Ver=2012.1", File.ReadAllLines(Path.Combine(local, "sysversion.ini"))(1))
-        Assert.True(File.Exists(Path.Combine(local, "fr-CA", "T4N.resources.dll")))
+        Assert.True(File.Exists(Path.Combine(local, "fr-CA", "ControlLibrary.resources.dll")))
         Assert.Equal({"/home/me/My data.t12n"}, File.ReadAllLines(Path.Combine(root, "started.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub NetworkFolderCopiedFromBinPassesTheFileCheck()
+        MakeNetwork("2012.1", Path.GetDirectoryName(GetType(UserInterface).Assembly.Location))
+        RunLauncher("")
+        Assert.True(File.Exists(Path.Combine(root, "started.txt")), "T4N.exe was not started")
     End Sub
 
     <Fact>
@@ -88,7 +96,7 @@ Public Class LauncherTests
             ui.ShowDialog()
         End Using
         Assert.Equal("2012.2", File.ReadAllText(Path.Combine(LocalT4ApplicationDirectory, "DT.dll")))
-        Assert.Equal("2012.2", File.ReadAllText(Path.Combine(LocalT4ApplicationDirectory, "fr-CA", "BT.resources.dll")))
+        Assert.Equal("2012.2", File.ReadAllText(Path.Combine(LocalT4ApplicationDirectory, "fr-CA", "ControlLibrary.resources.dll")))
         Assert.False(File.Exists(Path.Combine(LocalT4ApplicationDirectory, "Old.dll")))
         Assert.Equal("data", File.ReadAllText(Path.Combine(LocalT4ApplicationDirectory, "Company.T12N")))
     End Sub

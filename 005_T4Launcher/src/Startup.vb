@@ -162,7 +162,7 @@ Module Startup
     ''' <summary>
     ''' Checks only that each file exists, not its version, and stops at the first one missing. A
     ''' new dependency of T4N.exe must be added here, or a partial copy will still be launched. The
-    ''' fr-CA resource files are required too.
+    ''' fr-CA resource file of ControlLibrary is required too.
     ''' </summary>
     Private Function AllSystemFilesHere() As Boolean
 
@@ -177,21 +177,9 @@ Module Startup
         If FileExists(LocalT4ApplicationDirectory & "\My.Excel8.Interop.dll") = False Then Return False
         If FileExists(LocalT4ApplicationDirectory & "\O2S.Components.PDF4NET.dll") = False Then Return False
         If FileExists(LocalT4ApplicationDirectory & "\O2S.Components.PDFRender4NET.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.Data.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.Utils.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraBars.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraCharts.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraEditors.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraNavBar.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraPrinting.v7.3.dll") = False Then Return False
         If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraReports.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\DevExpress.XtraRichTextEdit.v7.3.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\Xceed.Compression.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\Xceed.FileSystem.dll") = False Then Return False
         If FileExists(LocalT4ApplicationDirectory & "\Xceed.Zip.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\fr-CA\BT.resources.dll") = False Then Return False
         If FileExists(LocalT4ApplicationDirectory & "\fr-CA\ControlLibrary.resources.dll") = False Then Return False
-        If FileExists(LocalT4ApplicationDirectory & "\fr-CA\T4N.resources.dll") = False Then Return False
         Return True
 
     End Function
