@@ -59,6 +59,7 @@ Partial Class MDIParent
         Me.ViewMenuCompanyList = New System.Windows.Forms.ToolStripMenuItem()
         Me.CompanyMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.CompanyMenuNewCompany = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CompanyMenuEditCompany = New System.Windows.Forms.ToolStripMenuItem()
         Me.CompanyMenuSelectCompany = New System.Windows.Forms.ToolStripMenuItem()
         Me.FormsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -216,9 +217,11 @@ Partial Class MDIParent
         Me.CompanyMenu.Text = "&Company"
         Me.CompanyMenuNewCompany.Name = "CompanyMenuNewCompany"
         Me.CompanyMenuNewCompany.Text = "&New company..."
+        Me.CompanyMenuEditCompany.Name = "CompanyMenuEditCompany"
+        Me.CompanyMenuEditCompany.Text = "&Edit Company Information"
         Me.CompanyMenuSelectCompany.Name = "CompanyMenuSelectCompany"
         Me.CompanyMenuSelectCompany.Text = "&Select company..."
-        Me.CompanyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CompanyMenuNewCompany, Me.CompanyMenuSelectCompany})
+        Me.CompanyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CompanyMenuNewCompany, Me.CompanyMenuEditCompany, Me.CompanyMenuSelectCompany})
         Me.FormsMenu.Name = "FormsMenu"
         Me.FormsMenu.Text = "F&orms"
         Me.ReportsMenu.Name = "ReportsMenu"
@@ -465,6 +468,7 @@ Partial Class MDIParent
     Friend WithEvents ViewMenuCompanyList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CompanyMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CompanyMenuNewCompany As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CompanyMenuEditCompany As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CompanyMenuSelectCompany As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FormsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenu As System.Windows.Forms.ToolStripMenuItem

@@ -602,6 +602,14 @@ Public Class MDIParent
         RemoteClass.OpenFormRequest("COMPANY", 1, -1)
     End Sub
 
+    ''' <summary>
+    ''' Opens the current company's form, whose edits are saved as a new company's are.
+    ''' </summary>
+    Private Sub CompanyMenuEditCompany_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CompanyMenuEditCompany.Click
+        If CurrentCompanyNumber = "" Then Exit Sub
+        RemoteClass.OpenFormRequest("COMPANY", 1, -1)
+    End Sub
+
     Public Sub SetupMenuUserSettings_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SetupMenuUserSettings.Click
         RemoteClass.OpenFormRequest("USERSETTINGS", 1, -1)
     End Sub
