@@ -296,7 +296,9 @@ Public Class MDIParent
     ''' </summary>
     Public Function ChangeCurrentCompany(ByVal companyNumber As String) As Boolean
         If companyNumber = CurrentCompanyNumber Then Return True
-        If Not Company.LockCurrentCompany(companyNumber, True) Then Return False
+        ' As the file lock, and its unlock (Company.UnlockCurrentCompany), only in the editions
+        ' for several users: a single-user edition would find its own mark from before.
+        If IsMultiUserAccess() AndAlso Not Company.LockCurrentCompany(companyNumber, True) Then Return False
         Company.UnlockCurrentCompany(CurrentCompanyNumber)
         CloseAllForms("B", StartPage)
         CurrentCompanyNumber = companyNumber
@@ -367,6 +369,7 @@ Public Class MDIParent
         If Not File.Exists(fileName) Then
             RemoteShowMessageBox(EF("The data file was not found: ", "Fichier de données introuvable : ") & fileName, "")
             MruFilesList.Remove(fileName)
+            RefreshStartPage()
             Return False
         End If
         Dim lastCompany As String = GetUserIniSetting("Settings", "CurrentCompany")
@@ -378,7 +381,9 @@ Public Class MDIParent
                 Globals3.DowngradeAttemptDetected = False
                 RemoteShowMessageBox(EF("This data file was used with a newer version of the program and cannot be opened.", "Ce fichier de données a été utilisé avec une version plus récente du programme et ne peut être ouvert."), "")
                 CurrentDataFile = ""
+                If CompanyPicker IsNot Nothing AndAlso Not CompanyPicker.IsDisposed Then CompanyPicker.Close()
                 SetupMenus("")
+                RefreshStartPage()
                 Return False
             End If
             ConvertDB.CheckDBVersion(fileName)
@@ -399,9 +404,16 @@ Public Class MDIParent
         If first > "" Then ChangeCurrentCompany(first)
         ShowCompanyPickList()
         SetupMenus("")
-        If StartPage IsNot Nothing AndAlso Not StartPage.IsDisposed Then StartPage.StartPage_Activated(Nothing, Nothing)
+        RefreshStartPage()
         Return True
     End Function
+
+    ''' <summary>
+    ''' Shows the current data file and the recent files on the start page.
+    ''' </summary>
+    Private Sub RefreshStartPage()
+        If StartPage IsNot Nothing AndAlso Not StartPage.IsDisposed Then StartPage.StartPage_Activated(Nothing, Nothing)
+    End Sub
 
     Private Sub MruFilesList_OpenFile(ByVal fileName As String) Handles MruFilesList.OpenFile
         OpenDataFile(fileName)
