@@ -121,7 +121,7 @@ Public Class GlobalChangeAdjustmentOptions
                         "Souhaitez-vous appliquer ces paramètres aux entreprises sélectionnées?"), "")) Then Return
 
         ' Checks each company selected to see if the user has an override on changing permissions
-        compList = CompanySelection.GetCompanyData("True", "Name1,Company_ID")
+        compList = CompanySelection.GetCompanyData("True", "Name1,Company_ID,CompanyNumber,AdjustmentOptionsLocked")
         ' This flag also limits the locked-company warning to one message per click.
         allComApproved = True
         For i = 0 To CompanySelection1.ctlAllCompanies.Items.Count - 1
