@@ -230,7 +230,7 @@ Partial Public Class DataEntryDriver
 
     End Sub
 
-    Private Sub RemoveItem(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub RemoveItem(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim thisFormToClose As Form = DirectCast(sender, Form)
         Dim thisScreenInformation As DataEntryScreenInformation
         Dim EventArgsClosing As EventArgs

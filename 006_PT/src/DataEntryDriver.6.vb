@@ -122,7 +122,9 @@ Partial Public Class DataEntryDriver
         screen.VBForm = frm
         screen.VBParentForm = My.Forms.MDIParent
         frm.Tag = screen.Guid
-        AddHandler frm.FormClosed, AddressOf RemoveItem
+        ' Closed, not FormClosed: Mono's MDI client activates the next form from Closed, and RemoveItem's
+        ' deactivation of this screen has to come before that activation, which hands over the main window's commands.
+        AddHandler frm.Closed, AddressOf RemoveItem
         DECollection.Add(New DataEntryScreenInformation(deClass, frm, My.Forms.MDIParent, screen))
         Return screen
     End Function
@@ -140,7 +142,9 @@ Partial Public Class DataEntryDriver
         JoinEvent(info.TaxSlipClass, "CloseRequestedEvent", Me, "ForceClose", False)
         JoinEvent(info.TaxSlipClass, "MaintainPicklistEvent", info.DataEntryScreen, "MaintainPicklist", False)
         JoinEvent(info.TaxSlipClass, "LoadPicklistEvent", info.DataEntryScreen, "LoadPickListRequest", False)
-        RemoveHandler info.DataEntryVBForm.FormClosed, AddressOf RemoveItem
+        RemoveHandler info.DataEntryVBForm.Closed, AddressOf RemoveItem
+        RemoveHandler info.DataEntryVBForm.Activated, AddressOf info.DataEntryScreen.Form_Activated
+        RemoveHandler info.DataEntryVBForm.Deactivate, AddressOf info.DataEntryScreen.Form_Deactivate
         RemoveHandler info.DataEntryVBForm.Resize, AddressOf resizeForm
     End Sub
 
