@@ -180,7 +180,7 @@ Partial Public Class DataEntryDriver
     ''' <summary>
     ''' The data-entry keys: F4 overrides a calculated box or gives it back to the calculation, F2
     ''' lists the valid options, F7 copies and Shift-F7 pastes the employee information, Shift-F6
-    ''' inserts the company address. A key handled here is kept from the box (KillKey).
+    ''' inserts the company address, Esc drops the slip being added. A key handled here is kept from the box (KillKey).
     ''' </summary>
     Private Sub KeyHandler(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs)
         Dim deClass As Object = GetDEClass(sender)
@@ -200,6 +200,8 @@ Partial Public Class DataEntryDriver
             Case Keys.F6
                 If Not e.Shift Then Exit Sub
                 deClass.Paste_Company_Info()
+            Case Keys.Escape
+                If Not deClass.CheckPotentialCancelAdd() Then Exit Sub
             Case Else
                 Exit Sub
         End Select
