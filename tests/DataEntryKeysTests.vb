@@ -123,6 +123,42 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>Esc on a slip just added drops it; the slip before it is shown.</summary>
+    <Fact>
+    Public Sub EscCancelsAnAdd()
+        OnMainWindow(
+            Sub(main)
+                Dim t4 As Object = Open(main, "T4")
+                Enter(t4, "_LastName", "FIRST")
+                Tool(Of ToolStripItem)(main, "tbNewSlip").PerformClick()
+                Assert.Equal(2, CInt(t4.RecordCount))
+                Press(t4, "_FirstName", Keys.Escape)
+                Assert.Equal(1, CInt(t4.RecordCount))
+                Assert.Equal("FIRST", t4.GControl("_LastName").Text)
+            End Sub)
+    End Sub
+
+    ''' <summary>A QC T4's RL-1 takes the T4's pensionable earnings as its QPP earnings, and keeps them when the T4 is edited after it is opened again.</summary>
+    <Fact>
+    Public Sub LinkedRL1KeepsItsQPPEarningsAfterAnEdit()
+        OnMainWindow(
+            Sub(main)
+                Dim t4 As Object = Open(main, "T4")
+                Enter(t4, "_LastName", "FIRST")
+                Enter(t4, "_ProvEmp", "QC")
+                Enter(t4, "_Income", "50000")
+                Dim r1 As Object = t4.GetAssociatedDeClass("R1")
+                Assert.Equal(50000D, CDec(r1._QPPEarn))
+                CType(t4.VBForm, Form).Close()
+                Application.DoEvents()
+                t4 = Open(main, "T4")
+                Enter(t4, "_LastName", "RENAMED")
+                r1 = t4.GetAssociatedDeClass("R1")
+                Assert.Equal("RENAMED", CStr(r1._LastName))
+                Assert.Equal(50000D, CDec(r1._QPPEarn))
+            End Sub)
+    End Sub
+
 End Class
 
 ''' <summary>The slip tools in a process of their own: the main window's shared message handlers stay joined after it closes.</summary>

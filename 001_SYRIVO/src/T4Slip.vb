@@ -1030,6 +1030,7 @@ Public Class T4Slip
                 If R1Slip.CurrentlyAdding = True Then
                     If R1Slip._QPPEarn = 0 Then
                         R1Slip._QPPEarn = T4Slip._CPPEarn
+                        T4Slip._QPPEarn = T4Slip._CPPEarn
                     End If
 
                     If R1Slip._IncomeR1 = 0 Then
