@@ -6,7 +6,7 @@ Imports Common.Globals
 ''' entry is stored. Numbers follow the current culture: FormatMaster(1234.5, Money) gives
 ''' "1,234.50" and UnFormatMaster gives back "1234.50", which CDbl and CDec read. An empty or
 ''' non-numeric entry in a number box counts as zero, and an empty date box as the empty date
-''' (1900-01-01). Dates, SINs, business numbers and phone numbers
+''' (1900-01-01), which shows as an empty box. Dates, SINs, business numbers and phone numbers
 ''' use the Globals helpers; text is left as it is. Only the data-entry display ("DE") is known, and
 ''' any other context formats the same way.
 ''' </summary>
@@ -135,6 +135,7 @@ Public Class ValidationAndFormatting
             Case Kind.DateShort, Kind.DateFixed
                 Dim d As Date
                 If Not ToDate(value, d) Then Return text.Trim
+                If d = RatesConstants.EmptyDate Then Return ""
                 If KindOf(boxType) = Kind.DateShort Then Return d.ToShortDateString
                 Return d.ToString(DateFormat(boxType), CultureInfo.CurrentCulture)
             Case Kind.Sin : If text.Trim = "" Then Return "" Else Return FormatSin(text)

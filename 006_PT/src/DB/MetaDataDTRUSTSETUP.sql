@@ -8,4 +8,4 @@ insert into DEFORMS (FormName,PageCount) values ('T3',1),('TRUSTSETUP',2);
 insert into DEPANELS (FormName,PageNumber) values ('T3',1),('TRUSTSETUP',1),('TRUSTSETUP',2);
 update DEELEMENTS set ErrorLink='TS001' where FormName='TRUSTSETUP' and DataField='_TrusteeLastName';
 update DEELEMENTS set ErrorLink='TS002' where FormName='TRUSTSETUP' and DataField='_TrusteeFirstName';
-insert into DEELEMENTS (FormName,BandNumber,TabIndex,ElementCode,TitleLabel_E,DataField,BoxType,ElmName,InitialFocus,PageNumber,L4) values ('T3',141,141,'S','T3 summary','',1,'T3SUMButton',False,1,10),('T3',142,142,'S','T3 return','',1,'T3RETButton',False,1,3);
+insert into DEELEMENTS (FormName,BandNumber,TabIndex,ElementCode,TitleLabel_E,DataField,BoxType,ElmName,InitialFocus,PageNumber,L4,DynamicBoxHeight) values ('T3',141,141,'S','T3 summary','',1,'T3SUMButton',False,1,10,23),('T3',142,142,'S','T3 return','',1,'T3RETButton',False,1,3,23),('T3',143,143,'S','Trust setup','',1,'TrustSetupButton',False,1,7,23);
