@@ -122,7 +122,9 @@ Partial Public Class DataEntryDriver
         screen.VBForm = frm
         screen.VBParentForm = My.Forms.MDIParent
         frm.Tag = screen.Guid
-        AddHandler frm.FormClosed, AddressOf RemoveItem
+        ' Closed, not FormClosed: Mono's MDI client activates the next form from Closed, and RemoveItem's
+        ' deactivation of this screen has to come before that activation, which hands over the main window's commands.
+        AddHandler frm.Closed, AddressOf RemoveItem
         DECollection.Add(New DataEntryScreenInformation(deClass, frm, My.Forms.MDIParent, screen))
         Return screen
     End Function
@@ -140,7 +142,9 @@ Partial Public Class DataEntryDriver
         JoinEvent(info.TaxSlipClass, "CloseRequestedEvent", Me, "ForceClose", False)
         JoinEvent(info.TaxSlipClass, "MaintainPicklistEvent", info.DataEntryScreen, "MaintainPicklist", False)
         JoinEvent(info.TaxSlipClass, "LoadPicklistEvent", info.DataEntryScreen, "LoadPickListRequest", False)
-        RemoveHandler info.DataEntryVBForm.FormClosed, AddressOf RemoveItem
+        RemoveHandler info.DataEntryVBForm.Closed, AddressOf RemoveItem
+        RemoveHandler info.DataEntryVBForm.Activated, AddressOf info.DataEntryScreen.Form_Activated
+        RemoveHandler info.DataEntryVBForm.Deactivate, AddressOf info.DataEntryScreen.Form_Deactivate
         RemoveHandler info.DataEntryVBForm.Resize, AddressOf resizeForm
     End Sub
 
@@ -176,7 +180,7 @@ Partial Public Class DataEntryDriver
     ''' <summary>
     ''' The data-entry keys: F4 overrides a calculated box or gives it back to the calculation, F2
     ''' lists the valid options, F7 copies and Shift-F7 pastes the employee information, Shift-F6
-    ''' inserts the company address. A key handled here is kept from the box (KillKey).
+    ''' inserts the company address, Esc drops the slip being added. A key handled here is kept from the box (KillKey).
     ''' </summary>
     Private Sub KeyHandler(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs)
         Dim deClass As Object = GetDEClass(sender)
@@ -196,6 +200,8 @@ Partial Public Class DataEntryDriver
             Case Keys.F6
                 If Not e.Shift Then Exit Sub
                 deClass.Paste_Company_Info()
+            Case Keys.Escape
+                If Not deClass.CheckPotentialCancelAdd() Then Exit Sub
             Case Else
                 Exit Sub
         End Select
