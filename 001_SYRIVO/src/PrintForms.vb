@@ -59,7 +59,7 @@ Public Class PrintForms
     ''' Printer offsets in inches, added to every x and y after conversion to points.
     ''' </summary>
     Public PPAdjustY, PPAdjustX As Single
-    Public RelatedTables As ArrayList
+    Public RelatedTables As New ArrayList
     Public RelatedTableKey2 As String
     Public ReportAborted As Boolean
     Public ReportInfo As New DataSet
@@ -215,9 +215,12 @@ Public Class PrintForms
             Next
         Else
             For Each myFile2 As String In filesExist
-                ' When files are kept, those outside the temp folder stay where they are.
-                If myFile2.Contains(Path.GetTempPath) Then
-                    My.Computer.FileSystem.MoveFile(myFile2, myFile2.Replace(Path.GetTempPath, Common.Globals.PDFOutputDir))
+                ' When files are kept, those in the temp folder itself move to the output folder
+                ' under their own names; the others (an output folder may lie under the temp
+                ' folder) stay where they are.
+                Dim fileName As String = myFile2.Substring(Math.Min(myFile2.Length, Path.GetTempPath.Length))
+                If myFile2.StartsWith(Path.GetTempPath) And fileName.IndexOfAny(New Char() {"\"c, "/"c}) < 0 Then
+                    My.Computer.FileSystem.MoveFile(myFile2, Common.Globals.PDFOutputDir & fileName)
                 End If
             Next
         End If

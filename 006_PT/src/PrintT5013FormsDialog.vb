@@ -188,6 +188,24 @@ Public Class PrintT5013FormsDialog
         Return PDFFolder
     End Function
 
+    ''' <summary>
+    ''' Adds the company's row to a print table that has none.
+    ''' </summary>
+    Private Shared Sub AddCompanyRow(ByVal tableName As String, ByVal companyNumber As String)
+        DataAccessInterface.DTMain.OpenConnection()
+        Using cmd As IDbCommand = DataAccessInterface.DTMain.DbConnection.CreateCommand()
+            Dim p As IDbDataParameter = cmd.CreateParameter()
+            p.Value = companyNumber
+            cmd.Parameters.Add(p)
+            cmd.CommandText = "Select Count(*) From " & tableName & " Where CompanyNumber = ?"
+            If CInt(cmd.ExecuteScalar()) = 0 Then
+                cmd.CommandText = "Insert Into " & tableName & " (CompanyNumber) Values (?)"
+                cmd.ExecuteNonQuery()
+            End If
+        End Using
+        DataAccessInterface.DTMain.CloseConnection()
+    End Sub
+
     Private Function GetRelatedTables(ByVal mainTable As String) As ArrayList
         Dim ret As New ArrayList
 
@@ -605,6 +623,10 @@ Public Class PrintT5013FormsDialog
                         Exit Sub
                     End If
 
+                    ' The financial return and Schedule 5 keep no fields of their own (README): the
+                    ' company's one row prints the form with the partnership's identification.
+                    If FormToPrint.MainTable = "T5013FIN" Or FormToPrint.MainTable = "T5013S5TEMP" Then AddCompanyRow(FormToPrint.MainTable, CompanyNumber)
+
                     ' Summary and financial forms stamp the optional print date through
                     ' UpdateSummaries before their data is loaded.
                     If FormToPrint.MainTable.ToUpper = "T5013SUM" Or FormToPrint.MainTable.ToUpper = "T5013FIN" Then
@@ -650,9 +672,9 @@ Public Class PrintT5013FormsDialog
                 ' Direct printing sends pages to the printer, so no per-company file is combined.
                 ' The name is still added to PDFFiles.
                 If Not MyPrintForms.DirectPrinting Then
-                    MyPrintForms.CombineDeleteMovePDFs(MyPrintForms.OutputFileNames, filename, False)
+                    MyPrintForms.CombineDeleteMovePDFs(MyPrintForms.OutputFileNames, filename & ".pdf", False)
                 End If
-                PDFFiles.Add(filename)
+                PDFFiles.Add(filename & ".pdf")
             Next 'Company
 
             SaveUserSettings()

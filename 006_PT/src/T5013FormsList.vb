@@ -107,7 +107,13 @@ Public Class T5013FormsList
                     Exit For
                 End If
             Next
-            RemoteClass.OpenFormRequest(Requested.TableName, page, -1.0)
+            Select Case Requested.TableName
+                Case "T5013S9" : TestGrid.ShowSchedule9Grid()
+                Case "T5013FIN", "T5013S5"
+                    ' No screen holds their fields: they print as their template with the
+                    ' partnership's identification (README).
+                Case Else : RemoteClass.OpenFormRequest(Requested.TableName, page, -1.0)
+            End Select
         End If
     End Sub
 

@@ -6,6 +6,13 @@ Imports Common
 Public Class TestGrid
 
     Private Sub btnS9_Click(sender As Object, e As EventArgs) Handles btnS9.Click
+        ShowSchedule9Grid()
+    End Sub
+
+    ''' <summary>
+    ''' The Schedule 9 grid of the current company, as this window and the T5013 forms list open it.
+    ''' </summary>
+    Public Shared Sub ShowSchedule9Grid()
         ' A new dialog is built on every click, so nothing carries over between openings.
         Dim t5013s9gb As New SYRIVO.DataGridViewForm
         t5013s9gb.TableName = "T5013S9GB"

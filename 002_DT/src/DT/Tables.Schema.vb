@@ -5298,6 +5298,42 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", "Total11", EFT.Dec, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "Total12", EFT.Dec, 0, False, "!X!", False)
 
+            Case "T5013S9GB"
+
+                ' One row per affiliated entity, as the Schedule 9 grid (TestGrid) edits it.
+                LoadIndexArray(indexes, strTable, strTable & "_IDX", strTable & "_ID")
+
+                LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "NameOfEntity", EFT.Str, 80, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "Country", EFT.Str, 3, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "IDNumber", EFT.Str, 9, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "AffiliationCode", EFT.Str, 1, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "UnitsOwned", EFT.NumberType, 0, False, "0", True)
+                LoadFieldArray(fields, tableName, "", "TypeOwned", EFT.Str, 1, True, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "PercentageOwned", EFT.NumberType, 0, False, "0", True)
+                LoadFieldArray(fields, tableName, "", "BookValue", EFT.Dec, 0, False, "!X!", False)
+
+            Case "T5013FIN"
+
+                ' The financial return keeps no fields of its own: its row prints the form with the
+                ' partnership's identification and takes the print date (PrintForms.UpdateSummaries).
+                LoadIndexArray(indexes, strTable, strTable & "_IDX", strTable & "_ID")
+                LoadPrimaryKeyArray(primaryKeys, strTable, "CompanyNumber", "")
+
+                LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "CertDate", EFT.Dat, 0, False, "!X!", False)
+
+            Case "T5013S5TEMP", "T5013S9TEMP", "T5013S50TEMP1"
+
+                ' The print tables of Schedules 5, 9 and 50: one row per company and copy.
+                LoadIndexArray(indexes, strTable, strTable & "_IDX", strTable & "_ID")
+
+                LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
+
             Case "T5013S10"
 
                 LoadIndexArray(indexes, strTable, strTable & "_IDX", strTable & "_ID")
@@ -6083,6 +6119,7 @@ Partial Public NotInheritable Class Tables
                 LoadFieldArray(fields, tableName, "", strTable & "_ID", EFT.Int, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CompanyNumber", EFT.Str, 36, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "CopyNumber", EFT.Int, 0, False, "!X!", False)
+                LoadFieldArray(fields, tableName, "", "SeeLastForm", EFT.Str, 50, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "NOFieldCode01", EFT.Str, 255, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "NOAmount01", EFT.Dec, 0, False, "!X!", False)
                 LoadFieldArray(fields, tableName, "", "NOFieldCode02", EFT.Str, 255, False, "!X!", False)
