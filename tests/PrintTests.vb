@@ -106,7 +106,7 @@ Public Class PrintTests
         main.ChangeCurrentCompany(alpha)
         Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, 9100.25, True, 2024)")
         Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'JONES', 'MARY', '046454286', 48500.5, 8000, True, 2024)")
-        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & beta & "', 'BROWN', 'PAUL', '046454286', 61000, 12000, True, 2024)")
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, QPP, PPIP, ProvEmp, IsActive, TaxYear) Values ('" & beta & "', 'BROWN', 'PAUL', '046454286', 61000, 12000, 2356.2, 290, 'QC', True, 2024)")
 
         Dim dialog As New PT.PrintFormsDialog
         Assert.True(dialog.Startup("T4", "SLIP", 0, ""))
@@ -119,7 +119,7 @@ Public Class PrintTests
         CType(Member(dialog, "btnPreview"), Button).PerformClick()
         Assert.True(File.Exists(dialog.LastPdf), "no PDF made")
         Dim text As String = PdfText(dialog.LastPdf)
-        For Each expected As String In {"Alpha Ltd", "Beta Inc", "SMITH", "JONES", "BROWN", "52,000.00", "48,500.50", "61,000.00", "9,100.25"}
+        For Each expected As String In {"Alpha Ltd", "Beta Inc", "SMITH", "JONES", "BROWN", "52,000.00", "48,500.50", "61,000.00", "9,100.25", "2,356.20", "290.00"}
             Assert.Contains(expected, text)
         Next
         ' Two slips a page, one company a page: two pages for each of the three copies.
@@ -131,6 +131,32 @@ Public Class PrintTests
         Dim pages() As String = PdfText(dialog.LastPdf).Split(ChrW(12))
         Assert.Equal(3, pages.Count(Function(page) page.Contains("SMITH") And page.Contains("JONES")))
         Assert.DoesNotContain(pages, Function(page) page.Contains("BROWN"))
+        dialog.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RL1SlipsPrintWithTheirReleveNumbers()
+        OnMainWindow(AddressOf RL1Slips)
+    End Sub
+
+    Private Shared Sub RL1Slips(ByVal main As PT.MDIParent)
+        Dim alpha As String = AddCompany(main, "Alpha Ltd")
+        main.ChangeCurrentCompany(alpha)
+        Sql("Insert Into R1 (CompanyNumber, LastName, FirstName, SIN, IncomeR1, QPP, PPIP, TaxR1, IsActive, TaxYear) Values ('" & alpha & "', 'TREMBLAY', 'LUC', '046454286', 52000, 2356.2, 290, 6100.5, True, 2024)")
+
+        Dim dialog As New PT.PrintFormsDialog
+        Assert.True(dialog.Startup("R1", "SLIP", 0, ""))
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
+        Assert.True(File.Exists(dialog.LastPdf), "no PDF made")
+        ' The slip got its releve number when it was printed, and prints it.
+        Dim serial As Integer = CInt(DT.DataAccessInterface.DLookup("Serial", "R1", "CompanyNumber='" & alpha & "'", "MAIN"))
+        Assert.True(serial > 0)
+        Dim text As String = PdfText(dialog.LastPdf)
+        For Each expected As String In {"RL-1", "Alpha Ltd", "TREMBLAY, LUC", "52,000.00", "2,356.20", "290.00", "6,100.50", FormatSerial(serial)}
+            Assert.Contains(expected, text)
+        Next
         dialog.Close()
     End Sub
 
@@ -153,7 +179,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub T5013PackageCombinesItsFormsIntoOnePdf()
+    Public Sub T5013PackageWithAllFormsCombinesThemIntoOnePdf()
         OnMainWindow(AddressOf T5013Package)
     End Sub
 
@@ -162,25 +188,30 @@ Public Class PrintTests
         main.ChangeCurrentCompany(alpha)
         Sql("Update T5013SUM Set PartnershipID='123456789RZ0001' Where CompanyNumber='" & alpha & "'")
         If DT.DataAccessInterface.DCount("*", "T5013S1", "CompanyNumber='" & alpha & "'", "MAIN") = 0 Then Sql("Insert Into T5013S1 (CompanyNumber) Values ('" & alpha & "')")
-        Sql("Update T5013S1 Set PartnershipName='Alpha Partners', NetIncomeFS=1234.5 Where CompanyNumber='" & alpha & "'")
+        Sql("Update T5013S1 Set PartnershipName='Alpha Partners' Where CompanyNumber='" & alpha & "'")
 
         Dim dialog As New PT.PrintT5013FormsDialog
         Assert.True(dialog.Startup())
         main.ShowContent(dialog)
         Application.DoEvents()
-        Dim list As CheckedListBox = CType(Member(dialog, "ctlFormsToPrint"), CheckedListBox)
-        For i As Integer = 0 To list.Items.Count - 1
-            list.SetItemChecked(i, {"T5013SUM", "T5013S1"}.Contains(list.Items(i).FormName))
-        Next
-        ' Recalculating the return (T5013Summary.TotalReturn) is left out here: its schedule grids do not build under Mono yet.
-        CType(Member(dialog, "chkSuppressCalculations"), CheckBox).Checked = True
+        CType(Member(dialog, "btnSelectAllForms"), Button).PerformClick()
+        ' The PDFs are kept in the output folder, which lies under the temp folder here.
+        CType(Member(dialog, "chkSavePDFs"), CheckBox).Checked = True
         CType(Member(dialog, "btnPreview"), Button).PerformClick()
 
         Dim made() As String = Directory.GetFiles(OutDir, "T5013 Forms - *.pdf")
         Assert.Single(made)
+        Assert.Single(Directory.GetFiles(OutDir, "T5013 - Alpha Partners-*.pdf"))
+        Assert.Empty(Directory.GetDirectories(OutDir))
         Dim pages() As String = PdfText(made(0)).Split(ChrW(12))
-        Assert.Contains(pages, Function(p) p.Contains("T5013 Summary of Partnership Income") And p.Contains("123456789RZ0001"))
-        Assert.Contains(pages, Function(p) p.Contains("Schedule 1 - Net Income") And p.Contains("1,234.50"))
+        ' The financial return, the summary and Schedule 5 with the partnership's identification; the
+        ' schedules (Schedules 9 and 50 have no rows: nothing fills their print tables).
+        For Each title As String In {"Partnership Financial Return", "T5013 Summary of Partnership Income", "Schedule 5 - Allocation"}
+            Assert.Contains(pages, Function(p) p.Contains(title) And p.Contains("Alpha Partners") And p.Contains("123456789RZ0001"))
+        Next
+        For Each title As String In {"Schedule 1 - Net Income", "Schedule 2", "Schedule 6", "Schedule 8", "Schedule 10", "Schedule 12", "Schedule 52", "Schedule 100", "Schedule 125", "Schedule 141"}
+            Assert.Contains(pages, Function(p) p.Contains(title))
+        Next
         dialog.Close()
     End Sub
 
