@@ -79,6 +79,13 @@ Namespace Global.SYRIVO
             Using cmd As IDbCommand = CompanyCommand("Select * From " & TableName)
                 Rows.Tables(0).Load(cmd.ExecuteReader())
             End Using
+            ' A row that the grid adds is taken into the table before DefaultValuesNeeded runs: it
+            ' gets the company's number now and may leave the other fields empty (the closing
+            ' insert leaves them to the file's defaults).
+            For Each col As DataColumn In Rows.Tables(0).Columns
+                If Not Rows.Tables(0).PrimaryKey.Contains(col) Then col.AllowDBNull = True
+            Next
+            Rows.Tables(0).Columns("CompanyNumber").DefaultValue = Common.Globals.CurrentCompanyNumber
             Grid.AutoGenerateColumns = False
             For Each c As DGVColumn In DGVColumns
                 Dim col As New DataGridViewTextBoxColumn
@@ -109,6 +116,8 @@ Namespace Global.SYRIVO
         ''' </summary>
         Private Sub DataGridViewForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
             Grid.EndEdit()
+            ' The row being typed is still the view's new row until its edit ends.
+            BindingContext(Grid.DataSource).EndCurrentEdit()
             Dim table As DataTable = Rows.Tables(0).GetChanges()
             If table Is Nothing Then Exit Sub
             Using cmd As IDbCommand = CompanyCommand("Delete From " & TableName)
@@ -117,6 +126,8 @@ Namespace Global.SYRIVO
             Dim connection As IDbConnection = DT.DataAccessInterface.DTMain.DbConnection
             For Each row As DataRow In Rows.Tables(0).Rows
                 If row.RowState = DataRowState.Deleted Then Continue For
+                ' A row left empty (Mono's grid adds one when its new row is clicked) is not kept.
+                If DGVColumns.All(Function(c) row.IsNull(c.FieldName) OrElse CStr(row(c.FieldName)).Trim = "") Then Continue For
                 Dim fields As New List(Of String)
                 Using cmd As IDbCommand = connection.CreateCommand()
                     For Each col As DataColumn In Rows.Tables(0).Columns
