@@ -19,16 +19,7 @@ Public Class PrintTests
     Private Shared Sub OnMainWindow(ByVal steps As Action(Of PT.MDIParent))
         Dim errors As New List(Of String)
         Dim failure As Exception = Nothing
-        ' The main windows of earlier tests are closed; as when the program ends, their handlers of
-        ' the shared RemoteClass events go with them.
-        For Each field As FieldInfo In GetType(RemoteClass).GetFields(BindingFlags.NonPublic Or BindingFlags.Static)
-            Dim handlers As [Delegate] = TryCast(field.GetValue(Nothing), [Delegate])
-            If handlers Is Nothing Then Continue For
-            For Each handler As [Delegate] In handlers.GetInvocationList()
-                If TypeOf handler.Target Is Form AndAlso CType(handler.Target, Form).IsDisposed Then handlers = [Delegate].Remove(handlers, handler)
-            Next
-            field.SetValue(Nothing, handlers)
-        Next
+        DropHandlersOfClosedWindows()
         Dim ui As New Threading.Thread(
             Sub()
                 PT.SetupClass.SetupApp()
@@ -69,6 +60,21 @@ Public Class PrintTests
         ui.Join()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Assert.Empty(errors)
+    End Sub
+
+    ''' <summary>
+    ''' The main windows of earlier tests are closed; as when the program ends, their handlers of
+    ''' the shared RemoteClass events go with them.
+    ''' </summary>
+    Friend Shared Sub DropHandlersOfClosedWindows()
+        For Each field As FieldInfo In GetType(RemoteClass).GetFields(BindingFlags.NonPublic Or BindingFlags.Static)
+            Dim handlers As [Delegate] = TryCast(field.GetValue(Nothing), [Delegate])
+            If handlers Is Nothing Then Continue For
+            For Each handler As [Delegate] In handlers.GetInvocationList()
+                If TypeOf handler.Target Is Form AndAlso CType(handler.Target, Form).IsDisposed Then handlers = [Delegate].Remove(handlers, handler)
+            Next
+            field.SetValue(Nothing, handlers)
+        Next
     End Sub
 
     Private Shared Function Member(ByVal obj As Object, ByVal name As String) As Object

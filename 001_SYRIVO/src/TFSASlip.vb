@@ -196,7 +196,7 @@ Partial Public Class TFSASlip
     Public Shared Sub SetIsActiveForAllSlips(ByVal companyNumber As String, Optional ByVal leaveConnectionOpen As Boolean = False, Optional ByVal initMode As String = "")
         ' This expression must stay in step with IsActiveSlip, so that the stored IsActive agrees
         ' with what the form computes.
-        Dim isActiveClause As String = "(ContributionAmount + WithdrawalAmount + MarriageBreakdownTransferOut + MarriageBreakdownTransferOut + AcquisitionOfNonQualified + WithdrawalOfNonQualified + FairMarketValueAtDeath + CalendarYearEndFairMarketValue) <> 0Or IdentInactive"
+        Dim isActiveClause As String = "(ContributionAmount + WithdrawalAmount + MarriageBreakdownTransferOut + MarriageBreakdownTransferOut + AcquisitionOfNonQualified + WithdrawalOfNonQualified + FairMarketValueAtDeath + CalendarYearEndFairMarketValue) <> 0 Or IdentInactive"
         Crud.SetIsActiveForAllSlips_Code("TFSA", companyNumber, isActiveClause, initMode, "IsActive", "")
         ' Callers updating many companies can keep the connection open between calls.
         If Not leaveConnectionOpen Then DT.DataAccessInterface.CloseTaxslipConnectionP()

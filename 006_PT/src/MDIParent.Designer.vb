@@ -71,6 +71,7 @@ Partial Class MDIParent
         Me.ReportsMenuCompanyStatistics = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuCompanySummary = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuGroupException = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuGroupList = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuEventViewer = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuR1Errors = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuXmlHistory = New System.Windows.Forms.ToolStripMenuItem()
@@ -239,13 +240,15 @@ Partial Class MDIParent
         Me.ReportsMenuCompanySummary.Text = "Company s&ummary"
         Me.ReportsMenuGroupException.Name = "ReportsMenuGroupException"
         Me.ReportsMenuGroupException.Text = "&Group exceptions"
+        Me.ReportsMenuGroupList.Name = "ReportsMenuGroupList"
+        Me.ReportsMenuGroupList.Text = "Group &list"
         Me.ReportsMenuEventViewer.Name = "ReportsMenuEventViewer"
         Me.ReportsMenuEventViewer.Text = "&Event viewer"
         Me.ReportsMenuR1Errors.Name = "ReportsMenuR1Errors"
         Me.ReportsMenuR1Errors.Text = "&RL-1 errors"
         Me.ReportsMenuXmlHistory.Name = "ReportsMenuXmlHistory"
         Me.ReportsMenuXmlHistory.Text = "&XML history"
-        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuPrintForms, Me.ReportsMenuT5013Package, Me.ToolStripSeparator7, Me.ReportsMenuEditList, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics, Me.ReportsMenuCompanySummary, Me.ReportsMenuGroupException, Me.ReportsMenuEventViewer, Me.ReportsMenuR1Errors, Me.ReportsMenuXmlHistory})
+        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuPrintForms, Me.ReportsMenuT5013Package, Me.ToolStripSeparator7, Me.ReportsMenuEditList, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics, Me.ReportsMenuCompanySummary, Me.ReportsMenuGroupException, Me.ReportsMenuGroupList, Me.ReportsMenuEventViewer, Me.ReportsMenuR1Errors, Me.ReportsMenuXmlHistory})
         Me.WindowsMenu.Name = "WindowsMenu"
         Me.WindowsMenu.Text = "&Windows"
         Me.WindowsMenuCloseAll.Name = "WindowsMenuCloseAll"
@@ -283,7 +286,7 @@ Partial Class MDIParent
         Me.ToolsMenuFilingStatus.Name = "ToolsMenuFilingStatus"
         Me.ToolsMenuFilingStatus.Text = "&Filing status..."
         Me.ToolsMenuEditListFilter.Name = "ToolsMenuEditListFilter"
-        Me.ToolsMenuEditListFilter.Text = "Edit list fi&lter..."
+        Me.ToolsMenuEditListFilter.Text = "Edit list fi&lter"
         Me.ToolsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenuFindDatabase, Me.ToolsMenuConvertLastYearsData, Me.ToolStripSeparator8, Me.ToolsMenuImportFromExcel, Me.ToolsMenuImportFromCSV, Me.ToolsMenuImportTemplate, Me.ToolsMenuImportXmlCRA, Me.ToolsMenuImportXmlMRQ, Me.ToolStripSeparator9, Me.ToolsMenuAdjustments, Me.ToolsMenuGlobalChangeAdjustmentOptions, Me.ToolsMenuGlobalChangeOther, Me.ToolsMenuSetStatus, Me.ToolsMenuFilingStatus, Me.ToolsMenuEditListFilter})
         Me.HelpMenu.Name = "HelpMenu"
         Me.HelpMenu.Text = "&Help"
@@ -477,6 +480,7 @@ Partial Class MDIParent
     Friend WithEvents ReportsMenuCompanyStatistics As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuCompanySummary As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuGroupException As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuGroupList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuEventViewer As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuR1Errors As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuXmlHistory As System.Windows.Forms.ToolStripMenuItem

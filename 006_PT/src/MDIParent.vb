@@ -529,12 +529,16 @@ Public Class MDIParent
             FormsMenu.DropDownItems.Add(item)
         Next
         ReportsMenuPrintForms.DropDownItems.Clear()
+        ReportsMenuEditList.DropDownItems.Clear()
+        ToolsMenuEditListFilter.DropDownItems.Clear()
         For Each tableName As String In SlipTables
             Dim item As New ToolStripMenuItem(CStr(IIf(IsRLReturn(tableName), "RL-" & tableName.Substring(1), tableName)))
             item.Tag = tableName
             item.DropDownItems.Add(EF("Slips", "Feuillets"), Nothing, AddressOf ReportsMenuPrintFormsItem_Click).Tag = "SLIP"
             item.DropDownItems.Add(EF("Summary", "Sommaire"), Nothing, AddressOf ReportsMenuPrintFormsItem_Click).Tag = "SUM"
             ReportsMenuPrintForms.DropDownItems.Add(item)
+            ReportsMenuEditList.DropDownItems.Add(item.Text, Nothing, AddressOf ReportsMenuReport_Click).Tag = tableName
+            ToolsMenuEditListFilter.DropDownItems.Add(item.Text, Nothing, AddressOf ToolsMenuEditListFilterItem_Click).Tag = tableName
         Next
         ElectronicFilingMenu.DropDownItems.Clear()
         For Each tableName As String In SlipTables
@@ -635,33 +639,61 @@ Public Class MDIParent
     End Sub
 
     ''' <summary>
-    ''' Each report item previews its report of the data file: company statistics shows its own
-    ''' preview; the others get their layout (ReportInfo, which must be there) and data first, for
-    ''' every company.
+    ''' Each report item previews its report of the data file, for every company: company
+    ''' statistics shows its own preview; the others get their layout (ReportInfo, which must be
+    ''' there) and data first. Statistics and summary count the slips of each company first; the
+    ''' filing status fills CompanySummaryTemp with each company's returns. An Edit list item lists
+    ''' the slips of its return type that pass the filter saved by Tools > Edit list filter.
     ''' </summary>
-    Private Sub ReportsMenuReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuEditList.Click, ReportsMenuCompanyFilingStatus.Click,
-        ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
+    Private Sub ReportsMenuReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuCompanyFilingStatus.Click,
+        ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuGroupList.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
+        Dim item As ToolStripItem = CType(sender, ToolStripItem)
         Dim report As New PrintReportsDX
-        Dim name As String = CType(sender, ToolStripItem).Name
+        Dim name As String = item.Name
+        Dim reportName As String
+        If item.OwnerItem Is ReportsMenuEditList Then
+            name = ReportsMenuEditList.Name
+            report.MainTable = CStr(item.Tag)
+            report.ReturnTypeToPrint = item.Text
+            reportName = report.MainTable & "Edit"
+        Else
+            report.MainTable = "T4"
+            reportName = name.Substring("ReportsMenu".Length)
+        End If
+        If name = "ReportsMenuCompanyStatistics" Or name = "ReportsMenuCompanySummary" Then Company.SetAllIsActive()
         If name = "ReportsMenuCompanyStatistics" Then
             report.CreateCompanyStatistics()
             Exit Sub
         End If
-        report.MainTable = "T4"
-        report.ReturnType = "T4"
+        report.ReturnType = report.MainTable
         report.CompanyOrder = "Company.Name1"
-        report.CreateReportInfo(name.Substring("ReportsMenu".Length))
+        report.CreateReportInfo(reportName)
         If report.ReportInfo.Tables(0).Rows.Count = 0 Then
-            RemoteShowMessageBox("The ReportInfo records for " & name.Substring("ReportsMenu".Length) & " are missing from MetaDataR.mdb.", "")
+            RemoteShowMessageBox("The ReportInfo records for " & reportName & " are missing from MetaDataR.mdb.", "")
             Exit Sub
         End If
         Select Case name
-            Case "ReportsMenuEditList" : report.DataToPrint = report.GetEditListData() : report.CreateEditList()
-            Case "ReportsMenuCompanyFilingStatus" : report.DataToPrint = report.GetCompanyData() : report.CreateCompanyFilingStatus()
+            Case "ReportsMenuEditList"
+                Dim filter As String = GetUserIniSetting(report.ReturnType & " Slip Filter", "SqlClause")
+                If filter > "" Then report.SlipFilter = filter
+                BTObjects.PopulatePrintFields(report.MainTable)
+                report.DataToPrint = report.GetEditListData() : report.CreateEditList()
+            Case "ReportsMenuCompanyFilingStatus"
+                Dim companies As New List(Of String)
+                For Each row As DataRow In ReportData("Company", "Select CompanyNumber From Company").Tables(0).Rows
+                    companies.Add(CStr(row("CompanyNumber")))
+                Next
+                BTObjects.PopulatePrintTables("COMPANYSUMMARYTEMP", String.Join(",", companies), False, "", New With {.CheckedItems = ReturnTypes})
+                report.CompanyOrder = "Company.Name1, CST.ReturnType"
+                report.DataToPrint = report.GetCompanyData() : report.CreateCompanyFilingStatus()
             Case "ReportsMenuCompanySummary" : report.DataToPrint = report.GetCompanyData() : report.CreateCompanySummary()
             Case "ReportsMenuGroupException" : report.DataToPrint = ReportData("UserData", "Select * From Company Order By Name1") : report.CreateCompanyGroupExceptionReport()
+            Case "ReportsMenuGroupList" : report.DataToPrint = ReportData("Company", "Select * From Company Order By Name1") : report.CreateCompanyGroupList(EF("All companies", "Toutes les entreprises"))
             Case "ReportsMenuEventViewer" : report.DataToPrint = ReportData("Company", "Select * From Event Order By EventDate") : report.CreateEventViewerReport()
-            Case "ReportsMenuR1Errors" : report.DataToPrint = ReportData("R1", "Select * From R1") : report.CreateR1ErrorReport()
+            Case "ReportsMenuR1Errors"
+                ' The errors of R1Slip.SlipErrors: no last name, or a Box O amount without its code.
+                report.DataToPrint = ReportData("R1", "Select * From R1 Where LastName Is Null Or LastName = '' Or (OtherInc <> 0 And (CodeBoxOR1 Is Null Or CodeBoxOR1 = ''))")
+                report.CreateR1ErrorReport()
             Case "ReportsMenuXmlHistory" : report.DataToPrint = report.GetXmlHistoryData() : report.CreateXMLHistoryReport()
         End Select
         If Not report.ReportAborted Then report.Report.ShowPreview()
@@ -835,16 +867,20 @@ Public Class MDIParent
         ShowContent(New SetStatus)
     End Sub
 
+    ''' <summary>
+    ''' The filing status of the current company's T4 return (the dialog shows itself).
+    ''' </summary>
     Private Sub ToolsMenuFilingStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuFilingStatus.Click
         Dim frm As New FilingStatusUpdateDialog
         frm.Startup(CurrentCompanyNumber, "T4")
-        frm.ShowDialog(Me)
     End Sub
 
-    Private Sub ToolsMenuEditListFilter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolsMenuEditListFilter.Click
+    ''' <summary>
+    ''' The edit-list filter of one return type (the dialog shows itself), which its Edit list uses.
+    ''' </summary>
+    Private Sub ToolsMenuEditListFilterItem_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim frm As New EditListFilterModify
-        frm.Startup("T4")
-        frm.ShowDialog(Me)
+        frm.Startup(CStr(CType(sender, ToolStripItem).Tag))
     End Sub
 #End Region
 

@@ -380,7 +380,8 @@ Public Class PrintAdjustmentDialog
             Next
             If Not SuppressPrinting Then
                 If Not DXReport.ReportAborted Then
-                    DXReport.MainTable = MainTable
+                    ' GetAdjReportData names its T4 rows T4Adj; the sort and the report's fields read them so.
+                    DXReport.MainTable = "T4Adj"
                     DXReport.SlipOrder = GetOrderByField()
                     ' Only active slips go into the report, and only where a SIN message exists or
                     ' an amount differs from its calculated or adjusted value. Quebec slips are

@@ -268,15 +268,38 @@ Namespace OleDb
 
         Function Query(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object), ByVal behavior As CommandBehavior) As OleDbDataReader
             Dim n As Integer = 0
-            Dim sql As String = Emit(Tokenize(commandText), n)
+            Dim toks As List(Of Tok) = Tokenize(commandText)
+            Dim sql As String = Emit(toks, n)
             Dim cmd As SqliteCommand = MakeCommand(conn, txn, sql, values, n)
             Try
                 Dim r As SqliteDataReader = cmd.ExecuteReader(behavior And Not CommandBehavior.CloseConnection)
-                Return New OleDbDataReader(cmd, r, conn, (behavior And CommandBehavior.CloseConnection) <> 0)
+                Return New OleDbDataReader(cmd, r, conn, (behavior And CommandBehavior.CloseConnection) <> 0, Qualifiers(Sig(toks), r.FieldCount))
             Catch ex As SqliteException
                 cmd.Dispose()
                 Throw Fail(ex)
             End Try
+        End Function
+
+        ''' <summary>
+        ''' The table or alias that each field of a select comes from, where its list names it ("Q.*",
+        ''' "Q.Field"), else Nothing; Nothing for the whole where more than one "*" leaves it unknown.
+        ''' </summary>
+        Private Function Qualifiers(ByVal s As List(Of Tok), ByVal fieldCount As Integer) As List(Of String)
+            Dim fromAt As Integer = FindTop(s, "FROM")
+            If s.Count = 0 OrElse Not s(0).Is_("SELECT") OrElse fromAt < 2 Then Return Nothing
+            Dim items As List(Of List(Of Tok)) = SplitTop(s.GetRange(1, fromAt - 1))
+            Dim stars As Integer = items.Where(Function(item) item.Count > 0 AndAlso item(item.Count - 1).Is_("*")).Count
+            If stars > 1 Then Return Nothing
+            Dim result As New List(Of String)
+            For Each item As List(Of Tok) In items
+                Dim qualifier As String = If(item.Count = 3 AndAlso item(1).Is_("."), item(0).Name, Nothing)
+                If item.Count > 0 AndAlso item(item.Count - 1).Is_("*") Then
+                    result.AddRange(Enumerable.Repeat(qualifier, fieldCount - items.Count + 1))
+                Else
+                    result.Add(qualifier)
+                End If
+            Next
+            Return result
         End Function
 
         Function Execute(ByVal conn As OleDbConnection, ByVal txn As OleDbTransaction, ByVal commandText As String, ByVal values As IList(Of Object)) As Integer

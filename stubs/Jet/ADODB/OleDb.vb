@@ -599,17 +599,28 @@ Namespace OleDb
         Private ReadOnly m_Conn As OleDbConnection
         Private ReadOnly m_CloseConnection As Boolean
         Private ReadOnly m_Types As Type()
+        Private ReadOnly m_Names As String()
         Private m_Closed As Boolean
 
-        Friend Sub New(ByVal command As SqliteCommand, ByVal reader As SqliteDataReader, ByVal conn As OleDbConnection, ByVal closeConnection As Boolean)
+        Friend Sub New(ByVal command As SqliteCommand, ByVal reader As SqliteDataReader, ByVal conn As OleDbConnection, ByVal closeConnection As Boolean, Optional ByVal qualifiers As IList(Of String) = Nothing)
             m_Command = command
             m_Reader = reader
             m_Conn = conn
             m_CloseConnection = closeConnection
             ReDim m_Types(reader.FieldCount - 1)
+            ReDim m_Names(reader.FieldCount - 1)
             For i As Integer = 0 To reader.FieldCount - 1
                 m_Types(i) = JetTypes.ClrType(reader.GetDataTypeName(i), reader.GetFieldType(i))
+                m_Names(i) = reader.GetName(i)
             Next
+            ' As Jet does, fields that share a name are named after their table or alias too.
+            If qualifiers IsNot Nothing AndAlso qualifiers.Count = m_Names.Length Then
+                Dim bare() As String = CType(m_Names.Clone(), String())
+                For i As Integer = 0 To bare.Length - 1
+                    Dim name As String = bare(i)
+                    If qualifiers(i) IsNot Nothing AndAlso bare.Count(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase)) > 1 Then m_Names(i) = qualifiers(i) & "." & name
+                Next
+            End If
         End Sub
 
         Public Overrides ReadOnly Property Depth As Integer
@@ -671,12 +682,12 @@ Namespace OleDb
         End Sub
 
         Public Overrides Function GetName(ByVal ordinal As Integer) As String
-            Return m_Reader.GetName(ordinal)
+            Return m_Names(ordinal)
         End Function
 
         Public Overrides Function GetOrdinal(ByVal name As String) As Integer
             For i As Integer = 0 To m_Types.Length - 1
-                If String.Equals(m_Reader.GetName(i), name, StringComparison.OrdinalIgnoreCase) Then Return i
+                If String.Equals(m_Names(i), name, StringComparison.OrdinalIgnoreCase) Then Return i
             Next
             Throw New IndexOutOfRangeException(name)
         End Function
