@@ -71,7 +71,7 @@ Partial Class MDIParent
         Me.ReportsMenuCompanyStatistics = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuCompanySummary = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuGroupException = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ReportsMenuGroupList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReportsMenuCompanyGroupList = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuEventViewer = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuR1Errors = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReportsMenuXmlHistory = New System.Windows.Forms.ToolStripMenuItem()
@@ -240,15 +240,15 @@ Partial Class MDIParent
         Me.ReportsMenuCompanySummary.Text = "Company s&ummary"
         Me.ReportsMenuGroupException.Name = "ReportsMenuGroupException"
         Me.ReportsMenuGroupException.Text = "&Group exceptions"
-        Me.ReportsMenuGroupList.Name = "ReportsMenuGroupList"
-        Me.ReportsMenuGroupList.Text = "Group &list"
+        Me.ReportsMenuCompanyGroupList.Name = "ReportsMenuCompanyGroupList"
+        Me.ReportsMenuCompanyGroupList.Text = "Company group &list"
         Me.ReportsMenuEventViewer.Name = "ReportsMenuEventViewer"
         Me.ReportsMenuEventViewer.Text = "&Event viewer"
         Me.ReportsMenuR1Errors.Name = "ReportsMenuR1Errors"
         Me.ReportsMenuR1Errors.Text = "&RL-1 errors"
         Me.ReportsMenuXmlHistory.Name = "ReportsMenuXmlHistory"
         Me.ReportsMenuXmlHistory.Text = "&XML history"
-        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuPrintForms, Me.ReportsMenuT5013Package, Me.ToolStripSeparator7, Me.ReportsMenuEditList, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics, Me.ReportsMenuCompanySummary, Me.ReportsMenuGroupException, Me.ReportsMenuGroupList, Me.ReportsMenuEventViewer, Me.ReportsMenuR1Errors, Me.ReportsMenuXmlHistory})
+        Me.ReportsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReportsMenuPrintForms, Me.ReportsMenuT5013Package, Me.ToolStripSeparator7, Me.ReportsMenuEditList, Me.ReportsMenuCompanyFilingStatus, Me.ReportsMenuCompanyStatistics, Me.ReportsMenuCompanySummary, Me.ReportsMenuGroupException, Me.ReportsMenuCompanyGroupList, Me.ReportsMenuEventViewer, Me.ReportsMenuR1Errors, Me.ReportsMenuXmlHistory})
         Me.WindowsMenu.Name = "WindowsMenu"
         Me.WindowsMenu.Text = "&Windows"
         Me.WindowsMenuCloseAll.Name = "WindowsMenuCloseAll"
@@ -480,7 +480,7 @@ Partial Class MDIParent
     Friend WithEvents ReportsMenuCompanyStatistics As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuCompanySummary As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuGroupException As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ReportsMenuGroupList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportsMenuCompanyGroupList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuEventViewer As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuR1Errors As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportsMenuXmlHistory As System.Windows.Forms.ToolStripMenuItem

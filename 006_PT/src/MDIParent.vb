@@ -641,12 +641,12 @@ Public Class MDIParent
     ''' <summary>
     ''' Each report item previews its report of the data file, for every company: company
     ''' statistics shows its own preview; the others get their layout (ReportInfo, which must be
-    ''' there) and data first. Statistics and summary count the slips of each company first; the
-    ''' filing status fills CompanySummaryTemp with each company's returns. An Edit list item lists
-    ''' the slips of its return type that pass the filter saved by Tools > Edit list filter.
+    ''' there) and data first. Statistics, summary and filing status count each company's slips
+    ''' first. An Edit list item lists the slips of its return type that pass the filter saved by
+    ''' Tools > Edit list filter.
     ''' </summary>
     Private Sub ReportsMenuReport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReportsMenuCompanyFilingStatus.Click,
-        ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuGroupList.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
+        ReportsMenuCompanyStatistics.Click, ReportsMenuCompanySummary.Click, ReportsMenuGroupException.Click, ReportsMenuCompanyGroupList.Click, ReportsMenuEventViewer.Click, ReportsMenuR1Errors.Click, ReportsMenuXmlHistory.Click
         Dim item As ToolStripItem = CType(sender, ToolStripItem)
         Dim report As New PrintReportsDX
         Dim name As String = item.Name
@@ -660,8 +660,8 @@ Public Class MDIParent
             report.MainTable = "T4"
             reportName = name.Substring("ReportsMenu".Length)
         End If
-        If name = "ReportsMenuCompanyStatistics" Or name = "ReportsMenuCompanySummary" Then Company.SetAllIsActive()
         If name = "ReportsMenuCompanyStatistics" Then
+            Company.SetAllIsActive()
             report.CreateCompanyStatistics()
             Exit Sub
         End If
@@ -678,17 +678,21 @@ Public Class MDIParent
                 If filter > "" Then report.SlipFilter = filter
                 BTObjects.PopulatePrintFields(report.MainTable)
                 report.DataToPrint = report.GetEditListData() : report.CreateEditList()
-            Case "ReportsMenuCompanyFilingStatus"
+            Case "ReportsMenuCompanyFilingStatus", "ReportsMenuCompanySummary"
+                ' The slips are counted, and CompanySummaryTemp, which GetCompanyData joins to each
+                ' company, gets a row for each of its returns for the filing status, none for the
+                ' summary (one line a company).
                 Dim companies As New List(Of String)
                 For Each row As DataRow In ReportData("Company", "Select CompanyNumber From Company").Tables(0).Rows
                     companies.Add(CStr(row("CompanyNumber")))
                 Next
-                BTObjects.PopulatePrintTables("COMPANYSUMMARYTEMP", String.Join(",", companies), False, "", New With {.CheckedItems = ReturnTypes})
-                report.CompanyOrder = "Company.Name1, CST.ReturnType"
-                report.DataToPrint = report.GetCompanyData() : report.CreateCompanyFilingStatus()
-            Case "ReportsMenuCompanySummary" : report.DataToPrint = report.GetCompanyData() : report.CreateCompanySummary()
+                Dim filingStatus As Boolean = name = "ReportsMenuCompanyFilingStatus"
+                BTObjects.PopulatePrintTables("COMPANYSUMMARYTEMP", String.Join(",", companies), False, "", New With {.CheckedItems = If(filingStatus, ReturnTypes, New ArrayList)})
+                If filingStatus Then report.CompanyOrder = "Company.Name1, CST.ReturnType"
+                report.DataToPrint = report.GetCompanyData()
+                If filingStatus Then report.CreateCompanyFilingStatus() Else report.CreateCompanySummary()
             Case "ReportsMenuGroupException" : report.DataToPrint = ReportData("UserData", "Select * From Company Order By Name1") : report.CreateCompanyGroupExceptionReport()
-            Case "ReportsMenuGroupList" : report.DataToPrint = ReportData("Company", "Select * From Company Order By Name1") : report.CreateCompanyGroupList(EF("All companies", "Toutes les entreprises"))
+            Case "ReportsMenuCompanyGroupList" : report.DataToPrint = ReportData("Company", "Select * From Company Order By Name1") : report.CreateCompanyGroupList(EF("All companies", "Toutes les entreprises"))
             Case "ReportsMenuEventViewer" : report.DataToPrint = ReportData("Company", "Select * From Event Order By EventDate") : report.CreateEventViewerReport()
             Case "ReportsMenuR1Errors"
                 ' The errors of R1Slip.SlipErrors: no last name, or a Box O amount without its code.
