@@ -235,8 +235,8 @@ Namespace Global.PT_Common
 
         Private Sub btnFilingStatus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFilingStatus.Click
             Dim dlg As New SYRIVO.FilingStatusUpdateDialog
+            ' Startup shows the dialog itself.
             dlg.Startup(Globals.CurrentCompanyNumber, "T4")
-            dlg.ShowDialog(Me)
         End Sub
 
         ''' <summary>
