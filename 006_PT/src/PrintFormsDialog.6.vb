@@ -46,7 +46,7 @@ Partial Public Class PrintFormsDialog
                 Else
                     Forms = Letter3SheetsPerPage
                 End If
-            Case "T4SLIP", "T4ASLIP", "T4PSSLIP"
+            Case "T4SLIP", "T4ASLIP", "T4PSSLIP", "TFSASLIP"
                 If PaperType.SelectedItem.ToString = TextPreprintedForms Then
                     Forms = FormsPreprinted
                 Else
@@ -74,7 +74,7 @@ Partial Public Class PrintFormsDialog
                     Forms = Letter3SheetsPerPage
                 End If
             Case "T4SUM", "T4ASUM", "T5SUM", "T4ARCASUM", "NR4SUM", "T4ANRSUM", "T4PSSUM", "T1204SUM", "T5018SUM", "T2202ASUM" _
-            ,"T4RIFSUM", "T4RSPSUM", "T5007SUM", "T5008SUM", "TFSASUM", "RRSPSUM"
+            ,"T4RIFSUM", "T4RSPSUM", "T5007SUM", "T5008SUM", "TFSASUM", "RRSPSUM", "T2200SUM"
                 If PaperType.SelectedItem.ToString = TextPreprintedForms Then
                     Forms = FormsPreprinted
                 Else
@@ -166,7 +166,7 @@ Partial Public Class PrintFormsDialog
                 End If
             ' This is also a string range. "R15SB" through "R15SE" match, and so does "R15SA2".
             ' "R15SF1" sorts after "R15SF" and does not match.
-            Case "R15SA" To "R15SF", "R15SUM"
+            Case "R15SA" To "R15SF", "R15SUM", "R15SLIP"
                 If PaperType.SelectedItem.ToString = TextPreprintedForms Then
                     Forms = RQPreprinted
                 Else
