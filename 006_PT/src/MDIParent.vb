@@ -879,7 +879,18 @@ Public Class MDIParent
                 Exit Sub
             End If
             Dim sheets As ArrayList = importer.GetWorksheetNames()
-            If sheets.Count = 0 OrElse Not importer.GetSelectedSheet(sheets(0)) Then
+            Dim sheet As Object = If(sheets.Count > 0, sheets(0), Nothing)
+            ' A workbook of several sheets (as the import template) imports the sheet the user picks.
+            If Not isCsv AndAlso sheets.Count > 1 Then
+                Dim choice As New ComboBox
+                choice.Items.AddRange(sheets.ToArray)
+                Dim pick As New PickList
+                pick.Setup(choice)
+                pick.ShowDialog(Me)
+                sheet = pick.GetResult()
+                If sheet Is Nothing Then Exit Sub
+            End If
+            If sheet Is Nothing OrElse Not importer.GetSelectedSheet(sheet) Then
                 RemoteShowMessageBox(EF("The file holds no sheet to import.", "Le fichier ne contient aucune feuille à importer."), caption)
                 Exit Sub
             End If
@@ -893,7 +904,7 @@ Public Class MDIParent
                 RemoteShowMessageBox(EF("Required fields are missing: ", "Champs obligatoires manquants : ") & msg, caption)
                 Exit Sub
             End If
-            If importer.ExportXlsToText(fileName, IIf(isCsv, Path.GetFileName(fileName), CStr(sheets(0)))) = "" Then Exit Sub
+            If importer.ExportXlsToText(fileName, IIf(isCsv, Path.GetFileName(fileName), CStr(sheet))) = "" Then Exit Sub
             msg = importer.ValidateFieldNames() & importer.ValidateNoDuplicateFieldNames()
             If msg > "" Then
                 RemoteShowMessageBox(EF("These columns cannot be imported: ", "Ces colonnes ne peuvent être importées : ") & msg, caption)
