@@ -141,6 +141,49 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub UntickedSlipIsNotPrintedAndSummariesSkipCompaniesWithoutSlips()
+        OnMainWindow(AddressOf UntickedSlip)
+    End Sub
+
+    Private Shared Sub UntickedSlip(ByVal main As PT.MDIParent)
+        Dim alpha As String = AddCompany(main, "Alpha Ltd")
+        Dim beta As String = AddCompany(main, "Beta Inc")
+        main.ChangeCurrentCompany(alpha)
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, Name1ToPrint, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', 'SMITH, JOHN', '046454286', 52000, True, 2024)")
+        Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, Name1ToPrint, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'JONES', 'MARY', 'JONES, MARY', '046454286', 48500.5, True, 2024)")
+        Sql("Insert Into NR4 (CompanyNumber, LastName1, FirstName1, IncomeCode1, Income1, Tax1, IsActive, TaxYear) Values ('" & beta & "', 'MULLER', 'HANS', '02', 1000, 250, True, 2024)")
+
+        Dim dialog As New PT.PrintFormsDialog
+        Assert.True(dialog.Startup("T4", "SLIP", 0, ""))
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        Dim slips As CheckedListBox = CType(Member(dialog, "ctlAllSlips"), CheckedListBox)
+        ' All active slips ticked (the filter the dialog last used is kept in the user's settings).
+        CType(Member(dialog, "cboSlipFilter"), ComboBox).SelectedIndex = 0
+        slips.SetItemChecked(slips.Items.Cast(Of Object).ToList.FindIndex(Function(item) item.ToString.StartsWith("JONES")), False)
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
+        Dim text As String = PdfText(dialog.LastPdf)
+        Assert.Contains("SMITH", text)
+        Assert.DoesNotContain("JONES", text)
+        ' Unticking chose "Selected slips", which the dialog would keep for the other tests.
+        CType(Member(dialog, "cboSlipFilter"), ComboBox).SelectedIndex = 0
+        dialog.Close()
+
+        ' An NR4 summary for both companies: Alpha, which has no NR4 slips, is unticked.
+        dialog = New PT.PrintFormsDialog
+        Assert.True(dialog.Startup("NR4", "SUM", 0, ""))
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        Dim companies As Object = Member(dialog, "CompanySelection1")
+        CType(Member(companies, "cboGroupList"), ComboBox).SelectedIndex = PT_Common.CompanySelection.GroupAll
+        CType(Member(dialog, "btnPreview"), Button).PerformClick()
+        text = PdfText(dialog.LastPdf)
+        Assert.Contains("Beta Inc", text)
+        Assert.DoesNotContain("Alpha Ltd", text)
+        dialog.Close()
+    End Sub
+
+    <Fact>
     Public Sub RL1SlipsPrintWithTheirReleveNumbers()
         OnMainWindow(AddressOf RL1Slips)
     End Sub

@@ -299,7 +299,7 @@ Partial Public Class PrintFormsDialog
 
         Dim companyNumberField As String = "IsActive"
         Dim table As String = ReturnType
-        For Each myIndex As Integer In CompanySelection1.ctlAllCompanies.CheckedIndices
+        For Each myIndex As Integer In New ArrayList(CompanySelection1.ctlAllCompanies.CheckedIndices)
             Dim myCompanyNumber As String = CStr(CompanySelection1.ctlAllCompanies.Items(myIndex).CompanyNumber)
             ' Quotes in the company number are doubled before it is placed in the SQL literal.
             Dim myCount As Long = CLng(IfNull(DT.DataAccessInterface.DCount("*", table, "CompanyNumber='" & myCompanyNumber.Replace("'", "''") & "' And " & companyNumberField, "MAINP"), 0))

@@ -218,6 +218,8 @@ Partial Public Class PrintFormsDialog
     Private Sub btnCreate_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim startCreating As DateTime = Now
         Dim orgCursor As Cursor = Cursor.Current
+        ' Read before ConfigureControls disables the slips box, and the list with it.
+        Dim slipListApplies As Boolean = ctlAllSlips.Enabled
         Try
             ConfigureControls(True)
             CreatingPDFs = True
@@ -262,7 +264,7 @@ Partial Public Class PrintFormsDialog
                 .CompanyFilter = "Company.CompanyNumber In (" & selected & ")"
                 .SlipFilter = GetSlipFilter()
                 ' With one company the list shows its slips and the checked ones are printed.
-                If ReportType = "SLIP" And ctlAllSlips.Enabled Then
+                If ReportType = "SLIP" And slipListApplies Then
                     Dim ids As String = GetSelectedSlips()
                     .SlipFilter &= " AND " & IIf(ids = "", "False", MainTable & "_ID In (" & IfZLS(ids, "0") & ")")
                 End If
