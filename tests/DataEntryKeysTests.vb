@@ -159,6 +159,38 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>From the T5013 forms list, the summary's row and then the slips' row: the slip in front has the Edit menu's Add and Next.</summary>
+    <Fact>
+    Public Sub TheSlipOpenedFromTheFormsListAfterTheSummaryHasTheEditMenu()
+        OnMainWindow(
+            Sub(main)
+                Dim slip As Object = Open(main, "T5013")
+                Enter(slip, "_Name1", "FIRST")
+                Tool(Of ToolStripItem)(main, "tbNewSlip").PerformClick()
+                Enter(slip, "_Name1", "SECOND")
+                CType(slip.VBForm, Form).Close()
+                Application.DoEvents()
+                Tool(Of ToolStripMenuItem)(main, "FormsMenu").DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "T5013 forms list").PerformClick()
+                Application.DoEvents()
+                Dim list As PT.T5013FormsList = Application.OpenForms.OfType(Of PT.T5013FormsList).First
+                Dim grid As DataGridView = CType(list.GetType.GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list), DataGridView)
+                For Each row As Integer In {0, 1}
+                    grid.Focus()
+                    grid.CurrentCell = grid.Rows(row).Cells(2)
+                    Call0(grid, "OnDoubleClick", EventArgs.Empty)
+                    Application.DoEvents()
+                Next
+                slip = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Single(Function(de) de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = "T5013").TaxSlipClass
+                Dim edit As ToolStripMenuItem = Tool(Of ToolStripMenuItem)(main, "EditMenu")
+                Assert.True(edit.DropDownItems("EditMenuNextSlip").Enabled)
+                Assert.True(edit.DropDownItems("EditMenuAddSlip").Enabled)
+                edit.DropDownItems("EditMenuNextSlip").PerformClick()
+                Assert.Equal("SECOND", slip.GControl("_Name1").Text)
+                edit.DropDownItems("EditMenuAddSlip").PerformClick()
+                Assert.Equal(3, CInt(slip.RecordCount))
+            End Sub)
+    End Sub
+
 End Class
 
 ''' <summary>The slip tools in a process of their own: the main window's shared message handlers stay joined after it closes.</summary>

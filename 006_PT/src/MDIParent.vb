@@ -1122,6 +1122,9 @@ Public Class MDIParent
     ''' An open screen for formName comes to the front; otherwise the data-entry driver opens it.
     ''' </summary>
     Private Sub RemoteOpenFormRequest(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
+        ' Mono deactivates the form in front before it activates another only while that form has the focus; asked from a docked
+        ' list (the T5013 forms list), it would leave after, and take the Edit menu and navigation from the form brought up.
+        If ActiveMdiChild IsNot Nothing Then ActiveMdiChild.Activate()
         For Each de As DataEntryDriver.DataEntryScreenInformation In DataEntryScreens.DECollection
             If CStr(de.TaxSlipClass.TableName).ToUpper = formName.ToUpper AndAlso de.DataEntryVBForm IsNot Nothing AndAlso de.DataEntryVBForm.Visible Then
                 de.DataEntryVBForm.Activate()
