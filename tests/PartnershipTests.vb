@@ -75,4 +75,56 @@ Public Class PartnershipTests
         Assert.Empty(errs)
     End Sub
 
+    ''' <summary>Forms > T5013 forms list: rows typed one after another into the Schedule 9 grid it opens (name, Tab, country, Enter) are there, countries in capitals, when the grid is opened again.</summary>
+    <Fact>
+    Public Sub T5013FormsListKeepsARowTypedInSchedule9()
+        Dim kept As New List(Of String)
+        DataEntryKeysTests.OnMainWindow(
+            Sub(main)
+                Dim formsMenu As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "F&orms")
+                formsMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "T5013 forms list").PerformClick()
+                Application.DoEvents()
+                Dim list As PT.T5013FormsList = Application.OpenForms.OfType(Of PT.T5013FormsList).First
+                Dim grid As DataGridView = CType(list.GetType.GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list), DataGridView)
+                ' The grid is a modal dialog: the steps run on it once it is idle, then it is closed.
+                Dim openSchedule9 As Action(Of Action(Of DataGridView)) =
+                    Sub(steps)
+                        Dim failure As Exception = Nothing
+                        Dim onIdle As EventHandler = Nothing
+                        onIdle = Sub()
+                                     Dim s9 As Form = Application.OpenForms.OfType(Of SYRIVO.DataGridViewForm).FirstOrDefault
+                                     If s9 Is Nothing Then Exit Sub
+                                     RemoveHandler Application.Idle, onIdle
+                                     Try
+                                         steps(s9.Controls.OfType(Of DataGridView).First)
+                                     Catch ex As Exception
+                                         failure = ex
+                                     End Try
+                                     s9.Close()
+                                 End Sub
+                        AddHandler Application.Idle, onIdle
+                        grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "T5013S9").Cells(2)
+                        DataEntryKeysTests.Call0(grid, "OnDoubleClick", EventArgs.Empty)
+                        If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
+                    End Sub
+                Dim typeRow As Action(Of DataGridView, String, String) =
+                    Sub(s9, name, country)
+                        s9.CurrentCell = s9.Rows(s9.RowCount - 1).Cells(0)
+                        s9.BeginEdit(True)
+                        CType(s9.EditingControl, TextBox).SelectedText = name
+                        DataEntryKeysTests.Call0(s9, "ProcessTabKey", Keys.Tab)
+                        s9.BeginEdit(True)
+                        CType(s9.EditingControl, TextBox).SelectedText = country
+                        DataEntryKeysTests.Call0(s9, "ProcessEnterKey", Keys.Enter)
+                    End Sub
+                openSchedule9(
+                    Sub(s9)
+                        typeRow(s9, "Pine", "usa")
+                        typeRow(s9, "Oak", "can")
+                    End Sub)
+                openSchedule9(Sub(s9) kept.AddRange(s9.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).FormattedValue) & "/" & CStr(r.Cells(1).FormattedValue))))
+            End Sub)
+        Assert.Equal(New String() {"Pine/USA", "Oak/CAN", "/"}, kept.ToArray())
+    End Sub
+
 End Class

@@ -79,13 +79,18 @@ Namespace Global.SYRIVO
             Using cmd As IDbCommand = CompanyCommand("Select * From " & TableName)
                 Rows.Tables(0).Load(cmd.ExecuteReader())
             End Using
-            ' A row that the grid adds is taken into the table before DefaultValuesNeeded runs: it
-            ' gets the company's number now and may leave the other fields empty (the closing
+            ' Rows are typed into a blank row that the table keeps last, not into the grid's own new
+            ' row (Mono's grid loses or doubles the rows that it adds to a DataView): it takes the
+            ' company's (and section's) number and may leave the other fields empty (the closing
             ' insert leaves them to the file's defaults).
             For Each col As DataColumn In Rows.Tables(0).Columns
                 If Not Rows.Tables(0).PrimaryKey.Contains(col) Then col.AllowDBNull = True
             Next
             Rows.Tables(0).Columns("CompanyNumber").DefaultValue = Common.Globals.CurrentCompanyNumber
+            If SectionCode > "" Then Rows.Tables(0).Columns("SectionCode").DefaultValue = SectionCode
+            Rows.Tables(0).Rows.Add()
+            Rows.Tables(0).AcceptChanges()
+            Grid.AllowUserToAddRows = False
             Grid.AutoGenerateColumns = False
             For Each c As DGVColumn In DGVColumns
                 Dim col As New DataGridViewTextBoxColumn
@@ -100,15 +105,14 @@ Namespace Global.SYRIVO
             Grid.DataSource = Rows.Tables(0)
         End Sub
 
-        Private Sub Grid_CellParsing(ByVal sender As Object, ByVal e As DataGridViewCellParsingEventArgs) Handles Grid.CellParsing
-            If DGVColumns(e.ColumnIndex).Casing = "Upper" AndAlso e.Value IsNot Nothing Then e.Value = e.Value.ToString.ToUpper
+        Private Sub Grid_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles Grid.EditingControlShowing
+            ' An "Upper" column is typed in upper case (Mono's grid raises no CellParsing).
+            CType(e.Control, TextBox).CharacterCasing = If(DGVColumns(Grid.CurrentCell.ColumnIndex).Casing = "Upper", CharacterCasing.Upper, CharacterCasing.Normal)
         End Sub
 
-        Private Sub Grid_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles Grid.DefaultValuesNeeded
-            Dim row As DataRowView = TryCast(e.Row.DataBoundItem, DataRowView)
-            If row Is Nothing Then Exit Sub
-            row("CompanyNumber") = Common.Globals.CurrentCompanyNumber
-            If SectionCode > "" Then row("SectionCode") = SectionCode
+        Private Sub Grid_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles Grid.CellBeginEdit
+            ' Typing in the blank last row puts a new blank row below it.
+            If e.RowIndex = Grid.RowCount - 1 Then Rows.Tables(0).Rows.Add()
         End Sub
 
         ''' <summary>
@@ -116,7 +120,7 @@ Namespace Global.SYRIVO
         ''' </summary>
         Private Sub DataGridViewForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
             Grid.EndEdit()
-            ' The row being typed is still the view's new row until its edit ends.
+            ' The row being typed keeps its edit until it ends.
             BindingContext(Grid.DataSource).EndCurrentEdit()
             Dim table As DataTable = Rows.Tables(0).GetChanges()
             If table Is Nothing Then Exit Sub
@@ -126,7 +130,7 @@ Namespace Global.SYRIVO
             Dim connection As IDbConnection = DT.DataAccessInterface.DTMain.DbConnection
             For Each row As DataRow In Rows.Tables(0).Rows
                 If row.RowState = DataRowState.Deleted Then Continue For
-                ' A row left empty (Mono's grid adds one when its new row is clicked) is not kept.
+                ' A row left empty (the blank last row) is not kept.
                 If DGVColumns.All(Function(c) row.IsNull(c.FieldName) OrElse CStr(row(c.FieldName)).Trim = "") Then Continue For
                 Dim fields As New List(Of String)
                 Using cmd As IDbCommand = connection.CreateCommand()
