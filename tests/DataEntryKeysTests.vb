@@ -159,6 +159,24 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>After the question on leaving QC (answered Yes, the RL-1 removed), a changed income recalculates the T4's earnings.</summary>
+    <Fact>
+    Public Sub AfterTheRL1QuestionTheT4StillCalculates()
+        OnMainWindow(
+            Sub(main)
+                Dim t4 As Object = Open(main, "T4")
+                Enter(t4, "_LastName", "FIRST")
+                Enter(t4, "_ProvEmp", "QC")
+                Enter(t4, "_Income", "47000")
+                Enter(t4, "_ProvEmp", "ON")
+                ' The message loop, held by these steps, would raise Idle once the box is gone.
+                Application.RaiseIdle(EventArgs.Empty)
+                Enter(t4, "_Income", "30000")
+                Assert.Equal(30000D, CDec(t4._CPPEarn))
+                Assert.Equal(30000D, CDec(t4._EIEarn))
+            End Sub)
+    End Sub
+
     ''' <summary>From the T5013 forms list, the summary's row and then the slips' row: the slip in front has the Edit menu's Add and Next.</summary>
     <Fact>
     Public Sub TheSlipOpenedFromTheFormsListAfterTheSummaryHasTheEditMenu()

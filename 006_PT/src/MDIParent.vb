@@ -52,6 +52,7 @@ Public Class MDIParent
         AddHandler RemoteClass.SpecialFunctionEventHandler, AddressOf RemoteSpecialFunction
         AddHandler RemoteClass.ShowPleaseWaitFormEventHandler, AddressOf RemoteShowPleaseWait
         AddHandler RemoteClass.PrintThisFormEventHandler, AddressOf RemotePrintThisForm
+        AddHandler Application.Idle, AddressOf ReactivateAfterBox
 
         If UILanguage = "F" Then RatesConstants.SetTextToFrench() Else RatesConstants.SetTextToEnglish()
         Me.Text = InformalAppName & " " & RatesConstants.ThisYear
@@ -112,6 +113,7 @@ Public Class MDIParent
     End Sub
 
     Private Sub MDIParent_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        RemoveHandler Application.Idle, AddressOf ReactivateAfterBox
         SaveUserIniSetting("Settings", "CurrentDataFile", CurrentDataFile)
         SaveUserIniSetting("Settings", "CurrentCompany", CurrentCompanyNumber)
         Try
@@ -1116,6 +1118,25 @@ Public Class MDIParent
 
     Private Sub RemoteShowConfirmBox(ByVal message As Object, ByVal caption As String, ByRef returnValue As Boolean, ByVal defaultButton As MessageBoxDefaultButton)
         returnValue = MessageBox.Show(Me, CStr(message), IIf(caption = "", InformalAppName, caption), MessageBoxButtons.YesNo, MessageBoxIcon.Question, defaultButton) = DialogResult.Yes
+    End Sub
+
+    ''' <summary>
+    ''' A slip class sets IgnoreLoseFocus before it opens a box, and the screen's Activated after the box clears it. Mono
+    ''' gives the screen in front neither Deactivate nor Activated around a modal box, so once no box is open the screen
+    ''' whose class still has it set gets that pair here.
+    ''' </summary>
+    Private Sub ReactivateAfterBox(ByVal sender As Object, ByVal e As EventArgs)
+        If ActiveMdiChild Is Nothing Then Exit Sub
+        For Each frm As Form In Application.OpenForms
+            If frm.Modal Then Exit Sub
+        Next
+        For Each de As DataEntryDriver.DataEntryScreenInformation In DataEntryScreens.DECollection
+            If de.DataEntryVBForm Is ActiveMdiChild AndAlso de.TaxSlipClass.IgnoreLoseFocus Then
+                de.DataEntryScreen.Form_Deactivate(ActiveMdiChild, e)
+                de.DataEntryScreen.Form_Activated(ActiveMdiChild, e)
+                Exit Sub
+            End If
+        Next
     End Sub
 
     ''' <summary>
