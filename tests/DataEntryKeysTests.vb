@@ -19,6 +19,10 @@ Public Class DataEntryKeysTests
             Sub()
                 PT.SetupClass.SetupApp()
                 RatesConstants.SetDefaultRates()
+                ' Each main window adds its handlers to RemoteClass's shared events; those of an earlier test's window, now closed, go.
+                For Each handlers As FieldInfo In GetType(RemoteClass).GetFields(BindingFlags.NonPublic Or BindingFlags.Static)
+                    If GetType([Delegate]).IsAssignableFrom(handlers.FieldType) Then handlers.SetValue(Nothing, Nothing)
+                Next
                 GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
                 Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
                 Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
