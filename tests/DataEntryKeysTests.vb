@@ -181,6 +181,29 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>Moving onto a T5 without an RL-3 and closing the screen leaves the last T5's RL-3 linked to it: no second RL-3 on the way back.</summary>
+    <Fact>
+    Public Sub AT5WithoutAnRL3LeavesTheOtherRL3Linked()
+        OnMainWindow(
+            Sub(main)
+                Dim t5 As Object = Open(main, "T5")
+                For Each name As String In {"LUC", "SOPHIE", "ANNE"}
+                    If name <> "LUC" Then Tool(Of ToolStripItem)(main, "tbNewSlip").PerformClick()
+                    Enter(t5, "_LastName1", name)
+                    CType(t5.GControl("_NeedR3"), CheckBox).Checked = (name <> "LUC")
+                Next
+                Tool(Of ToolStripItem)(main, "tbMoveFirstSlip").PerformClick()
+                Enter(t5, "_Actual", "210")
+                CType(t5.VBForm, Form).Close()
+                Application.DoEvents()
+                t5 = Open(main, "T5")
+                Tool(Of ToolStripItem)(main, "tbMoveLastSlip").PerformClick()
+                Dim r3 As Object = t5.GetAssociatedDeClass("R3")
+                Assert.Equal(2, CInt(r3.RecordCount))
+                Assert.Equal(CStr(t5._SlipGuid), CStr(r3._T5SlipGuid))
+            End Sub)
+    End Sub
+
     ''' <summary>From the T5013 forms list, the summary's row and then the slips' row: the slip in front has the Edit menu's Add and Next.</summary>
     <Fact>
     Public Sub TheSlipOpenedFromTheFormsListAfterTheSummaryHasTheEditMenu()

@@ -837,7 +837,7 @@ isFillOperation:
                                     ClosedRelatedForm = True
                                     E1.dataentryscreen.SilentDelete = True
                                     E1.dataentryscreen.deleteslip(Nothing, Nothing)
-                                    _T5SlipGuid = ""
+                                    If _T5SlipGuid = declass._SlipGuid Then _T5SlipGuid = ""
                                     LinkedT5Slip = Nothing
                                     declass.linkedR3slip = Nothing
                                     declass._R3SlipGuid = ""
@@ -857,7 +857,7 @@ isFillOperation:
                     ElseIf declass._needR3 = False Then
                         LinkedT5Slip = Nothing
                         declass.linkedR3slip = Nothing
-                        _T5SlipGuid = ""
+                        If _T5SlipGuid = declass._SlipGuid Then _T5SlipGuid = ""
                         declass._R3slipguid = ""
                     End If
                     If declass._needR3 = False Then
