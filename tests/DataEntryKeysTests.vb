@@ -127,6 +127,22 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>A company renamed on its screen is renamed at once in the toolbar's company list and, sorted, in the docked one; the other keeps its name.</summary>
+    <Fact>
+    Public Sub ARenameOnTheCompanyScreenReachesBothCompanyLists()
+        OnMainWindow(
+            Sub(main)
+                main.AddCompany("Other Co")
+                main.LoadCompanyList()
+                Dim co As Object = Open(main, "COMPANY")
+                Enter(co, "_Name1", "A Test Co")
+                Dim picker As Form = CType(GetType(PT.MDIParent).GetProperty("CompanyPicker", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), Form)
+                Dim docked As ListBox = CType(picker.Controls.Find("ListBox1", True)(0), ListBox)
+                Assert.Equal(New String() {"A Test Co", "Other Co"}, docked.Items.Cast(Of Object).Select(Function(c) c.ToString).ToArray)
+                Assert.Equal(New String() {"Other Co", "A Test Co"}, Tool(Of ToolStripComboBox)(main, "CompanyList").Items.Cast(Of Object).Select(Function(c) c.ToString).ToArray)
+            End Sub)
+    End Sub
+
     ''' <summary>Esc on a slip just added drops it; the slip before it is shown.</summary>
     <Fact>
     Public Sub EscCancelsAnAdd()

@@ -83,6 +83,7 @@ Partial Public Class DataEntryDriver
         screen.Go(frm, deClass)
         JoinEvent(deClass, "MaintainPicklistEvent", screen, "MaintainPicklist", True)
         JoinEvent(deClass, "LoadPicklistEvent", screen, "LoadPickListRequest", True)
+        JoinEvent(deClass, "UpdateCompanyListEvent", My.Forms.MDIParent, "UpdateCompanyList", True)
         TurnOnEventsInternalToDEScreen(deClass.RegisteredControlList)
         If deClass.ProgrammersMode Then TurnOnProgrammersModeEvents(deClass)
         AddHandler frm.Resize, AddressOf resizeForm
@@ -142,6 +143,7 @@ Partial Public Class DataEntryDriver
         JoinEvent(info.TaxSlipClass, "CloseRequestedEvent", Me, "ForceClose", False)
         JoinEvent(info.TaxSlipClass, "MaintainPicklistEvent", info.DataEntryScreen, "MaintainPicklist", False)
         JoinEvent(info.TaxSlipClass, "LoadPicklistEvent", info.DataEntryScreen, "LoadPickListRequest", False)
+        JoinEvent(info.TaxSlipClass, "UpdateCompanyListEvent", My.Forms.MDIParent, "UpdateCompanyList", False)
         RemoveHandler info.DataEntryVBForm.Closed, AddressOf RemoveItem
         RemoveHandler info.DataEntryVBForm.Activated, AddressOf info.DataEntryScreen.Form_Activated
         RemoveHandler info.DataEntryVBForm.Deactivate, AddressOf info.DataEntryScreen.Form_Deactivate

@@ -287,6 +287,22 @@ Public Class MDIParent
         End If
     End Sub
 
+    ''' <summary>
+    ''' The company screen's UpdateCompanyListEvent: the company's entry in the toolbar list takes
+    ''' the new name, and the company list re-adds it sorted.
+    ''' </summary>
+    Private Sub UpdateCompanyList(ByVal mode As String, ByVal companyNumber As String, ByVal companyName As String)
+        LoadingCompanyList = True
+        For i As Integer = 0 To CompanyList.Items.Count - 1
+            Dim comp As CompanyDefinition = CType(CompanyList.Items(i), CompanyDefinition)
+            If comp.CompanyNumber <> companyNumber Then Continue For
+            comp.CompanyName = companyName
+            CompanyList.Items(i) = comp
+            If CompanyPicker IsNot Nothing AndAlso Not CompanyPicker.IsDisposed Then CompanyPicker.MaintainCompanyList(mode, companyNumber, companyName, comp.CompanyTag)
+        Next
+        LoadingCompanyList = False
+    End Sub
+
     Private Sub CompanyList_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CompanyList.SelectedIndexChanged
         If LoadingCompanyList OrElse CompanyList.SelectedItem Is Nothing Then Exit Sub
         ChangeCurrentCompany(CType(CompanyList.SelectedItem, CompanyDefinition).CompanyNumber)
