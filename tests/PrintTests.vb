@@ -264,4 +264,80 @@ Public Class PrintTests
         dialog.Close()
     End Sub
 
+    <Fact>
+    Public Sub PrintFormsEditorEditsTheChosenReportsLayoutAndItsPrintFollows()
+        OnMainWindow(AddressOf PrintFormsEditor)
+    End Sub
+
+    ''' <summary>The REPORTINFO screen that the dialog's Editor (the developers' button) opens.</summary>
+    Private Shared Function OpenEditor(ByVal main As PT.MDIParent, ByVal dialog As PT.PrintFormsDialog) As Object
+        main.ShowContent(dialog)
+        Application.DoEvents()
+        Dim editor As Button = CType(Member(dialog, "cmdEditor"), Button)
+        editor.Visible = True
+        editor.PerformClick()
+        Dim layout As Object = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Last.TaxSlipClass
+        Assert.Equal("REPORTINFO", layout.TableName)
+        Return layout
+    End Function
+
+    Private Shared Sub PrintFormsEditor(ByVal main As PT.MDIParent)
+        ' The layout is edited in copies of the metadata files.
+        Dim shipped As String = MetadataDir
+        Dim copies As String = OutDir & "DB/"
+        Directory.CreateDirectory(copies)
+        For Each mdb As String In Directory.GetFiles(shipped, "MetaData*.mdb")
+            File.Copy(mdb, copies & Path.GetFileName(mdb))
+        Next
+        GetType(Globals).GetField("MetadataDir").SetValue(Nothing, copies)
+        DT.DataAccessInterface.DisposeMetadataRConnection()
+        Try
+            Dim alpha As String = AddCompany(main, "Alpha Ltd")
+            main.ChangeCurrentCompany(alpha)
+            Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, True, 2024)")
+
+            ' T3 slips: the rows of T3SLIP, from MetaDataRTrust.
+            Dim dialog As New PT.PrintFormsDialog
+            Assert.True(dialog.Startup("T3", "SLIP", 0, ""))
+            Dim layout As Object = OpenEditor(main, dialog)
+            Assert.EndsWith("MetaDataRTrust.mdb", CStr(layout.DTCrudx.CurrentDatabasePath))
+            Assert.Equal("T3SLIP", layout.Report)
+            Assert.Equal(CInt(DT.DataAccessInterface.DCount("*", "ReportInfo", "Report='T3SLIP'", "METADATAR")), CInt(layout.RecordCount))
+            layout.VBForm.Close()
+            dialog.Close()
+
+            ' T4 slips: the second row is the title; a long text, X and a Single (Fontsize) are saved whole.
+            dialog = New PT.PrintFormsDialog
+            Assert.True(dialog.Startup("T4", "SLIP", 0, ""))
+            layout = OpenEditor(main, dialog)
+            Dim rows As Integer = CInt(DT.DataAccessInterface.DCount("*", "ReportInfo", "Report='T4SLIP'", "METADATAR"))
+            Assert.Equal(rows, CInt(layout.RecordCount))
+            layout.MoveNext()
+            Assert.Contains("Statement of Remuneration Paid", CStr(layout._Format))
+            Dim title As String = """T4 - Statement of Remuneration Paid - edited layout"""
+            DataEntryKeysTests.Enter(layout, "_Format", title)
+            DataEntryKeysTests.Enter(layout, "_x", "2.5")
+            DataEntryKeysTests.Enter(layout, "_Fontsize", "14.5")
+            layout.RefreshFromDatabase()
+            Assert.Equal(title, CStr(layout._Format))
+            Assert.Equal(14.5F, CSng(layout._Fontsize))
+            ' Edit > Add: a row under T4SLIP.
+            layout.NewSlip()
+            Assert.Equal(rows + 1, CInt(DT.DataAccessInterface.DCount("*", "ReportInfo", "Report='T4SLIP'", "METADATAR")))
+            layout.VBForm.Close()
+
+            ' The print follows: the title starts at 2.5 inches (180 points).
+            CType(Member(dialog, "btnPreview"), Button).PerformClick()
+            Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & dialog.LastPdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim words As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Assert.Contains(">edited<", words)
+            Assert.Equal("180", Text.RegularExpressions.Regex.Match(words, "xMin=""(\d+)[.\d]*""[^>]*>T4<").Groups(1).Value)
+            dialog.Close()
+        Finally
+            DT.DataAccessInterface.DisposeMetadataRConnection()
+            GetType(Globals).GetField("MetadataDir").SetValue(Nothing, shipped)
+        End Try
+    End Sub
+
 End Class

@@ -356,7 +356,7 @@ Public Class DynamicTextBox
         End If
         For Each myPropInfo As PropertyInfo In myPropInfoList
             ' Property names match regardless of case, and only the first match is used. A matched
-            ' property of a type other than String, Decimal, Double, Integer or Date is not
+            ' property of a type other than String, Decimal, Double, Single, Integer or Date is not
             ' written.
             If myPropInfo.Name.ToString.ToUpper = dfUpper Then
                 Dim myType3 As Type = DataEntryClass.GetType()
@@ -404,7 +404,7 @@ Public Class DynamicTextBox
                     myPropInfo3.SetValue(DataEntryClass, out, Nothing)
                     m_DataChanged = True
 
-                ElseIf myPropInfo.PropertyType Is GetType(Double) Then
+                ElseIf myPropInfo.PropertyType Is GetType(Double) Or myPropInfo.PropertyType Is GetType(Single) Then
                     Dim start As Integer = SelectionStart
                     Text = Text.Replace(" ", "")
                     Text = Text.Replace("--", "-")
@@ -430,7 +430,7 @@ Public Class DynamicTextBox
                     Else : out = 0
                     End If
 
-                    myPropInfo3.SetValue(DataEntryClass, out, Nothing)
+                    myPropInfo3.SetValue(DataEntryClass, Convert.ChangeType(out, myPropInfo.PropertyType), Nothing)
                     m_DataChanged = True
                 ElseIf myPropInfo.PropertyType Is GetType(Integer) Then
                     Dim start As Integer = SelectionStart

@@ -64,9 +64,10 @@ Partial Public Class DataEntryDriver
 
     ''' <summary>
     ''' Builds the screen of formName from the screen metadata, shows it and moves to slip id (-1:
-    ''' the first slip; a slip form with none starts a new one).
+    ''' the first slip; a slip form with none starts a new one). The print layout editor (REPORTINFO)
+    ''' takes the rows of report.
     ''' </summary>
-    Public Sub OpenForm(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double)
+    Public Sub OpenForm(ByVal formName As String, ByVal pageNumber As Integer, ByVal id As Double, Optional ByVal report As String = "")
         Dim deClass As Object = NewDEClass(formName)
         If deClass Is Nothing Then Exit Sub
         ' A hidden copy of this form's class would take the linked changes in place of the shown one.
@@ -87,6 +88,7 @@ Partial Public Class DataEntryDriver
         If deClass.ProgrammersMode Then TurnOnProgrammersModeEvents(deClass)
         AddHandler frm.Resize, AddressOf resizeForm
         deClass.SortOrder = Common.Globals.IfZLS(Common.Globals2.GetUserIniSetting(deClass.TableName & "SLIP De_Options", "SortOrder"), deClass.SortOrder)
+        If report <> "" Then OnReport(deClass, report)
         deClass.RefreshMasterDataSet()
         If id >= 0 Then
             deClass.MoveToId(id)
@@ -98,6 +100,18 @@ Partial Public Class DataEntryDriver
         My.Forms.MDIParent.ShowContent(frm)
         screen.GoToPage(Math.Max(pageNumber, 1), "FORM")
         deClass.RefreshDisplay("")
+    End Sub
+
+    ''' <summary>
+    ''' The layout rows of report, read from and saved to the MetaDataR file that its print reads; an
+    ''' added row stays under report (the class's BeforeAdd clears it), and the company box shows
+    ''' the current company.
+    ''' </summary>
+    Private Shared Sub OnReport(ByVal layout As SYRIVO.REPORTINFOSCHEDULE, ByVal report As String)
+        layout.DTCrudx = DataAccessInterface.CreateMetadataRConnection(report, DataAccess.ConnectionStateType.Automatic)
+        layout.CompanyObject = SYRIVO.BTObjects.objCurrentCompany
+        layout.Report = report
+        AddHandler layout.RequestedBeforeAddEvent, Sub() layout.Report = report
     End Sub
 
     ''' <summary>

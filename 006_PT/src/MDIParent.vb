@@ -1160,8 +1160,8 @@ Public Class MDIParent
     ''' <summary>
     ''' Requests by number (RemoteClass.SpecialFunction_*): "1" redraws the open screens, "4"
     ''' reloads the screens of table param1, "5" reports a lost connection (ErrorDialogQuit), "6"
-    ''' asks a question with a check box, "7" makes param1 the current company, "9" loads the
-    ''' screenless class param2.
+    ''' asks a question with a check box, "7" makes param1 the current company, "8" opens the print
+    ''' layout editor on the report of the print dialog in front, "9" loads the screenless class param2.
     ''' </summary>
     Private Sub RemoteSpecialFunction(ByVal specialFunctionNumber As String, ByVal param1 As Object, ByVal param2 As Object, ByVal param3 As Object)
         Select Case specialFunctionNumber
@@ -1191,6 +1191,8 @@ Public Class MDIParent
                 question(2) = dlg.CheckboxAnswer
             Case "7"
                 ChangeCurrentCompany(CStr(param1))
+            Case "8"
+                DataEntryScreens.OpenForm("REPORTINFO", 1, -1, CType(ActiveMdiChild, PrintFormsDialog).LayoutName)
             Case "9"
                 DataEntryScreens.Add(param2)
         End Select

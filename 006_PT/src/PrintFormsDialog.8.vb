@@ -364,6 +364,13 @@ Partial Public Class PrintFormsDialog
         End Try
     End Sub
 
+    ''' <summary>The form's layout in MetaDataR (T4SLIP...), which the Editor opens.</summary>
+    Friend ReadOnly Property LayoutName() As String
+        Get
+            Return ReportName
+        End Get
+    End Property
+
     ''' <summary>The last PDF that Preview made and showed.</summary>
     Public LastPdf As String
 

@@ -1120,7 +1120,7 @@ marker1:
                         sqlUpdateA = sqlUpdateA & fieldsSep & " [" & GetFieldName(prop.Name.ToString) & "] = " & SQLStringValue("")
                         fieldsSep = ","
                     End If
-                ElseIf DataType = "System.Decimal" Or DataType = "System.Double" Or DataType = "System.Int32" Then
+                ElseIf DataType = "System.Decimal" Or DataType = "System.Double" Or DataType = "System.Int32" Or DataType = "System.Single" Then
                     sliceCounter = sliceCounter + 1
                     sqlUpdateA = sqlUpdateA & fieldsSep & " [" & GetFieldName(prop.Name.ToString) & "] = " & " " & prop.GetValue(objDataRow, Nothing) & " "
                     fieldsSep = ","

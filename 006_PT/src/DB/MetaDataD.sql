@@ -78,6 +78,7 @@ update DEELEMENTS set BoxType=7 where FormName='COMPANY' and DataField='_Account
 update DEELEMENTS set BoxType=100 where DataField='_T5FilerId';
 update DEELEMENTS set BoxType=106 where DataField in ('_Serial','_SerialOriginal','_SerialOriginalToPrint','_SerialMM','_SerialMMPrevious','_SerialFirst','_SerialLast');
 update DEELEMENTS set BoxType=267 where BoxType=1 and (DataField like '*Name*' or DataField like '*Address*' or DataField like '*City*' or DataField like '*Street*' or DataField like '*Email*' or DataField like '*Folder*') and DataField not in ('_EmailStatus','_PdfFilename') and FormName not in ('DEELEMENTS','DEFORMS','DEPANELS','DEEDIT','REPORTINFO');
+update DEELEMENTS set BoxType=267 where FormName='REPORTINFO' and BoxType=1 and DataField<>'';
 update DEPANELS set BandHeight=25 where FormName='T4A';
 insert into DEPANELS (FormName,PageNumber,PanelNumber,BandHeight) values ('T4A',1,2,25);
 update DEELEMENTS set PanelNumber=2, BandNumber=1, TabIndex=1 where FormName='T4A' and DataField='_Box16Code';
