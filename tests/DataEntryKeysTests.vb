@@ -220,6 +220,31 @@ Public Class DataEntryKeysTests
             End Sub)
     End Sub
 
+    ''' <summary>A QC T4 leaving QC (Yes, its RL-1 removed) leaves the other T4s' RL-1s linked: no second RL-1 on the way back.</summary>
+    <Fact>
+    Public Sub RemovingOneT4sRL1LeavesTheOtherRL1sLinked()
+        OnMainWindow(
+            Sub(main)
+                Dim t4 As Object = Open(main, "T4")
+                For Each name As String In {"A", "B", "C"}
+                    If name <> "A" Then Tool(Of ToolStripItem)(main, "tbNewSlip").PerformClick()
+                    Enter(t4, "_LastName", name)
+                    Enter(t4, "_ProvEmp", "QC")
+                    Enter(t4, "_Income", "40000")
+                Next
+                Enter(t4, "_ProvEmp", "ON")
+                Application.RaiseIdle(EventArgs.Empty)
+                CType(t4.VBForm, Form).Close()
+                Application.DoEvents()
+                t4 = Open(main, "T4")
+                Tool(Of ToolStripItem)(main, "tbMoveFirstSlip").PerformClick()
+                Tool(Of ToolStripItem)(main, "tbMoveNextSlip").PerformClick()
+                Dim r1 As Object = t4.GetAssociatedDeClass("R1")
+                Assert.Equal(2, CInt(r1.RecordCount))
+                Assert.Equal(CStr(t4._SlipGuid), CStr(r1._T4SlipGuid))
+            End Sub)
+    End Sub
+
     ''' <summary>From the T5013 forms list, the summary's row and then the slips' row: the slip in front has the Edit menu's Add and Next.</summary>
     <Fact>
     Public Sub TheSlipOpenedFromTheFormsListAfterTheSummaryHasTheEditMenu()

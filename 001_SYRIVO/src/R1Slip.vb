@@ -982,7 +982,7 @@ LStart:
                 Me.ClosedRelatedForm = True
                 x.dataentryscreen.SilentDelete = True
                 x.dataentryscreen.deleteslip(Nothing, Nothing)
-                Me._T4SlipGuid = ""
+                If Me._T4SlipGuid = declass._SlipGuid Then Me._T4SlipGuid = ""
                 Me.LinkedT4Slip = Nothing
                 declass.linkedR1slip = Nothing
                 declass._R1SlipGuid = ""
