@@ -65,6 +65,7 @@ Partial Public Class BTObjects
             NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='FI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules4))
             NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='FE' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules5))
             NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='EX' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='OI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
             ' Without printNil, a company with no lines gets 0 copies. The arrays below are
             ' then empty, the loops do not run, and the later updates match no rows.
             If printNil Then
@@ -105,6 +106,7 @@ Partial Public Class BTObjects
 
             ' Rows with field code 9998 are never placed on a schedule line.
             Dim SkipCodes As New ArrayList From {"9998"}
+            Dim LastSection As String = "", SectionCount As Integer = 0
             For Each DR As DataRow In LoopRS.Tables(0).Rows
                 If Not SkipCodes.Contains(IfNull(DR("FieldCode"), "")) Then
                     LineNumber = IfNull(DR("LineNumber"), 0)
@@ -132,6 +134,9 @@ Partial Public Class BTObjects
                     End Select
 
                     If LineNumber >= 1 Then
+                        If SectionCode <> LastSection Then LastSection = SectionCode : SectionCount = 0
+                        SectionCount += 1
+                        LineNumber = SectionCount
                         Dim CP As Integer
                         CP = LineNumber
                         i = CInt(Math.Ceiling(LineNumber / MaxNumSchedules))
@@ -152,9 +157,6 @@ Partial Public Class BTObjects
                         Select Case SectionCode
                             Case "NI"
                                 UpdateFlag1(i - 1) = True
-                                ' Two rows with the same section and line number add the same
-                                ' column twice to one UPDATE. SQL Server rejects that
-                                ' statement.
                                 UpdateStr1(i - 1) += PartStr
                             Case "NC"
                                 UpdateFlag2(i - 1) = True
