@@ -276,7 +276,7 @@ Partial Public Class BTObjects
                   SQLwHERECriteria
                 DTMainP.ExecuteUpdate(SQLExec, Started)
 
-            Case "R25", "T5", "R3", "T16"
+            Case "R25", "T5", "R3", "T16", "R16"
                 SQLExec = "Update " & tableName & " " & _
                   "Set Name1ToPrint=Trim(LastName1) & ', ' & Trim(FirstName1) & ' ' & Initial1  Where (firstindividual = true)" _
                   & SQLaNDCriteria
@@ -321,7 +321,7 @@ Partial Public Class BTObjects
 
             Case "T3"
                 SQLExec = "Update " & tableName & " " & _
-                  "Set Name1ToPrint=Trim(LastName1) & ', ' & Trim(FirstName1) & ' ' & Initial1  Where (RECTYPE = '1')" _
+                  "Set Name1ToPrint=Trim(LastName1) & ', ' & Trim(FirstName1) & ' ' & Initial1  Where (RECTYPE = '1' OR RECTYPE = '2' OR RECTYPE = '6')" _
                   & SQLaNDCriteria
                 DTMainP.ExecuteUpdate(SQLExec, Started)
 
