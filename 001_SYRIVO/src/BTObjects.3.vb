@@ -101,12 +101,15 @@ Partial Public Class BTObjects
         Dim SlipRecordList As Object
         Dim CompanyNumber As String
         Dim Name1 As String
+        Dim allDone As Boolean = True
 
         For Each SlipRecordList In CompanyItems
             CompanyNumber = SlipRecordList.CompanyNumber
             Name1 = SlipRecordList.Name1
-            Return PopulateT4AOtherFields(CompanyNumber, Name1, SlipFilter)
+            If Not PopulateT4AOtherFields(CompanyNumber, Name1, SlipFilter) Then allDone = False
         Next
+
+        Return allDone
 
     End Function
 
@@ -262,10 +265,10 @@ Partial Public Class BTObjects
                 SQL = "UPDATE T4A SET " & SQL & " WHERE T4A_ID=" & CStr(rowSlip("T4A_ID"))
                 DT.DataAccessInterface.DTMainP.ExecuteUpdate(SQL)
             Next
-
-            ' Closes the connection that CreateDataSet left open.
-            DT.DataAccessInterface.DTMainP.CloseConnection()
         End If
+
+        ' Closes the connection that CreateDataSet left open.
+        DT.DataAccessInterface.DTMainP.CloseConnection()
 
         ShowStatusMessage("")
 
