@@ -18,7 +18,7 @@ Partial Public Class BTObjects
         Dim maxNumOfLines As Integer = 0
 
         ' Cicle the printing process for each selectedCompanyNumbers
-        Dim selectedCompanyNumbersArray As Array = ("'" & selectedCompanyNumbers.Replace(",", "','") & "'").Split(",")
+        Dim selectedCompanyNumbersArray As Array = ("'" & selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'").Split(",")
         ' Each entry keeps its quotes from the line above, so "1,2" gives the items '1' and
         ' '2'.
         For Each selectedCompanyNumber As String In selectedCompanyNumbersArray
@@ -68,6 +68,7 @@ Partial Public Class BTObjects
             DTMainP.CreateDataSet(dataSet, tableName, SQLstring, ConnectionAction.None)
 
             ' Fill the R15SE table with the data for ONE particular company number
+            Dim lastSection As String = "", sectionCount As Integer = 0
             For Each datarow As DataRow In dataSet.Tables(0).Rows
                 Dim lineNumber As Integer = IfNull(datarow("LineNumber"), 0)
                 Dim sectionCode As String = IfNull(datarow("SectionCode"), "")
@@ -75,6 +76,9 @@ Partial Public Class BTObjects
                 ' Only these rows were counted above, so other rows never add a copy and are
                 ' skipped outside a debug build.
                 If lineNumber >= 1 And sectionCode >= "A1" And sectionCode <= "A3" Then
+                    If sectionCode <> lastSection Then lastSection = sectionCode : sectionCount = 0
+                    sectionCount += 1
+                    lineNumber = sectionCount
                     Dim intLineNumberDR As Integer = lineNumber
                     Dim rowNumber As Integer = Math.Ceiling(lineNumber / datacolumns)
                     Dim intFracDR As Single = Math.DivRem(intLineNumberDR, datacolumns, lineNumber)
