@@ -65,6 +65,8 @@ Partial Public Class BTObjects
             Dim intNumbPerForm As Integer
             Dim curRecord As DataRow
             Dim newCode As String
+            Dim lastCode As String = ""
+            Dim sectionLine As Integer = 0
             blnData = False
             ds = New DataSet
             strInitSQL = "Select * From " & lookIn & " Where CompanyNumber=" & selectedCompany_Nr & " Order By SectionCode,LineNumber "
@@ -82,8 +84,13 @@ Partial Public Class BTObjects
                 ' Only positive line numbers in sections A1 to A4 are placed. Any other record
                 ' stops a debug build at the assert and is otherwise skipped.
                 If currentLine >= 1 And newCode >= "A1" And newCode <= "A4" Then
-                    Dim line = currentLine
-                    calcCopyNumb = Math.Ceiling(currentLine / intNumbPerForm)
+                    If newCode <> lastCode Then
+                        lastCode = newCode
+                        sectionLine = 0
+                    End If
+                    sectionLine += 1
+                    Dim line = sectionLine
+                    calcCopyNumb = Math.Ceiling(sectionLine / intNumbPerForm)
 
                     Dim quotient As Single = Math.DivRem(line, intNumbPerForm, currentLine)
 
