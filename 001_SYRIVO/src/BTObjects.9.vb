@@ -117,7 +117,7 @@ Partial Public Class BTObjects
                 SectionLines = CInt(IIf(SectionCode = "A" Or SectionCode = "L", 37, IIf(SectionCode = "M" Or SectionCode = "R", 13, 0)))
                 ' Rows with field codes 3580 and 3600 are left out of the slots. Those codes have
                 ' their own Amt columns, which are filled on the last copy.
-                If Not GroupCodes.Contains(IfNull(MyRowX("FieldCode"), "")) Then
+                If Not GroupCodes.Contains(IfNull(MyRowX("FieldCode"), "")) AndAlso CDbl(IfNull(MyRowX("LineNumber"), 0)) > 0 Then
                     If SectionCode = "A" Or SectionCode = "L" Or SectionCode = "M" Or SectionCode = "R" Then
                         Select Case SectionCode
                             Case "A"
