@@ -93,10 +93,10 @@ Partial Public Class BTObjects
         '1. If it is set in the MessagesOff string then use the same confirmation result defined there.
         '2. If not set, then call ConfirmWithOption and if the user checks "Do this always" then record it in the string.
 
-        If objUser._MessagesOff.ToUpper.Contains(messageName.ToUpper & "-YES,") Then
+        If ("," & objUser._MessagesOff.ToUpper).Contains("," & messageName.ToUpper & "-YES,") Then
             ' A stored YES is checked first and wins over a stored NO.
             Return True
-        ElseIf objUser._MessagesOff.ToUpper.Contains(messageName.ToUpper & "-NO,") Then
+        ElseIf ("," & objUser._MessagesOff.ToUpper).Contains("," & messageName.ToUpper & "-NO,") Then
             Return False
         Else
             Dim returnValue As Boolean
