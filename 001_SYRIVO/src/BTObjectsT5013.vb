@@ -139,7 +139,7 @@ Partial Public Class BTObjects
             ds = New DataSet
             ' Ordering by SectionCode and LineNumber makes the per-section counters below number
             ' lines in their stored order.
-            sql = "Select * From T5013S6GB Where CompanyNumber=" + selectedCompanyNumber + " Order By SectionCode,LineNumber"
+            sql = "Select * From T5013S6GB Where CompanyNumber=" + selectedCompanyNumber + " And LineNumber>0 Order By SectionCode,LineNumber"
             DTMainP.CreateDataSet(ds, "T5013S6GB", sql, ConnectionAction.None)
             ' Counters restart for each company, so each company's copies begin at slot 1 of copy
             ' 1.
