@@ -230,7 +230,11 @@ Partial Public Class BTObjects
             filter = ""
         End If
         If additionalFilter.Length > 0 Then
-            filter = filter & " AND " & additionalFilter
+            If filter.Length > 0 Then
+                filter = filter & " AND " & additionalFilter
+            Else
+                filter = additionalFilter
+            End If
         End If
         ' Every case follows the same steps with its own Slip and Summary classes, so a new return
         ' type needs its own case here. An unknown type only shows a message box and totals
