@@ -245,6 +245,9 @@ Partial Public Class Crud
                 ' Turning an override off rewrites the whole list in upper case. IsOverridden
                 ' compares in upper case, so lookups still match.
                 obj._Overrides = obj._Overrides.ToString.ToUpper.Replace("," & fieldName.ToUpper & ",", ",")
+                Do While obj._Overrides.ToString.Contains("," & fieldName.ToUpper & ",")
+                    obj._Overrides = obj._Overrides.ToString.Replace("," & fieldName.ToUpper & ",", ",")
+                Loop
         End Select
     End Sub
 
