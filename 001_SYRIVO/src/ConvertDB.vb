@@ -769,6 +769,11 @@ CleanUp:
             End If
         Catch ex As Exception
             RemoteClass.ShowErrorMessage(ex)
+            ConversionFailed = True
+            If DTSource IsNot Nothing Then DTSource.CloseConnection()
+            DTSource = Nothing
+            If DTTarget IsNot Nothing Then DTTarget.CloseConnection()
+            DTTarget = Nothing
         Finally
             Application.UseWaitCursor = False
         End Try
@@ -1177,7 +1182,7 @@ CleanUp:
             Else
                 ' When no province is found, the city is the original value, with commas and
                 ' spacing kept as they were.
-                City = CStr(CityProv)
+                City = CStr(IfNull(CityProv, ""))
             End If
             ' The city is cut to at most 28 characters.
             GetCityProv = Microsoft.VisualBasic.Left(City, 28)
