@@ -426,9 +426,11 @@ Partial Public Class Crud
 
         Dim key1value, key2value As String
 
-        ' A single-key table has one row, so there is nowhere to move. With an empty list the
-        ' pointer becomes -1 and the row read fails.
+        ' A single-key table has one row, so there is nowhere to move. An empty list leaves the
+        ' pointer and the current row untouched.
         If KeyCount = 1 Then Exit Sub
+
+        If MasterDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
 
         UpdateRow(Me)
         InternalMasterDataSetPointer = MasterDataSet.Tables(0).Rows.Count - 1
@@ -482,6 +484,8 @@ Partial Public Class Crud
             End If
         End If
 
+        If MasterDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
+
         InternalMasterDataSetPointer += 1
         If InternalMasterDataSetPointer > MasterDataSet.Tables(0).Rows.Count - 1 Then
             InternalMasterDataSetPointer = MasterDataSet.Tables(0).Rows.Count - 1
@@ -514,6 +518,8 @@ Partial Public Class Crud
         Dim key1value, key2value As String
 
         If KeyCount = 1 Then Exit Sub
+
+        If MasterDataSet.Tables(0).Rows.Count = 0 Then Exit Sub
 
         UpdateRow(Me)
         InternalMasterDataSetPointer += -1
