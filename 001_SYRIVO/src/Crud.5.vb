@@ -50,7 +50,7 @@ Partial Public Class Crud
                 With CurrentRegisteredControlItem
                     'If are the right page, get the data & refresh, then go on to the next item
                     ' If not, skip to the next ite
-                    If PageNumber = .MetadataPageNumber Or .ShowOnPages.Contains(PageNumber.ToString.Trim & ",") Or .FloatToPages.Contains(PageNumber.ToString.Trim & ",") Or .ShowOnPages.Contains("A") Or .FloatToPages.Contains("A") Then
+                    If PageNumber = .MetadataPageNumber Or ("," & .ShowOnPages.Replace(" ", "")).Contains("," & PageNumber.ToString.Trim & ",") Or ("," & .FloatToPages.Replace(" ", "")).Contains("," & PageNumber.ToString.Trim & ",") Or .ShowOnPages.Contains("A") Or .FloatToPages.Contains("A") Then
                         If Common.ProgrammersModeVariables.ProgrammersMode Then
                             Select Case CurrentRegisteredControlItem.ControlType
                                 Case "DYNTXT"
