@@ -269,9 +269,9 @@ Partial Public Class Crud
         max_color = TA.Count
 
         If max_color > 16 Then max_color = 16
-        ' A bound of max_color gives max_color + 1 entries, so the last one always stays 0. With 3
-        ' distinct colours, CA has 4 entries and CA(3) = 0.
-        Dim CA(max_color) As Integer
+        ' A bound of max_color - 1 gives exactly max_color entries. With 3 distinct colours, CA has
+        ' 3 entries.
+        Dim CA(max_color - 1) As Integer
 
         For i As Integer = 0 To max_color - 1
             Dim c As Color = DecodeColor(CStr(TA.Item(i)))
