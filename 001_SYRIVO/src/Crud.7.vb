@@ -190,8 +190,8 @@ Public Partial Class Crud
 
                ' The bare field name acts as the true test, so this counts active slips.
                IgnoreCriteria = DataAccessInterface.DCount("*", TableName, SQLtext & " and " & nameOfIsActiveField & "", "MAINP")
-               ' When no slip is active, the Slips column keeps its previous value.
-               If IgnoreCriteria <> 0 Then
+               ' When no slip is active, the Slips column is set to 0.
+               If TotalSlips <> 0 Then
                   DataAccessInterface.DTMainP.ExecuteUpdate("Update Company Set " & realFormName & "Slips=" & IgnoreCriteria.ToString & " Where " & SQLtext, 0)
                End If
 
