@@ -97,23 +97,23 @@ Partial Public Class Crud
                 If Common.Globals.T3SchedulesON Then
                     AddProvincialForms_Children(associatedForms_)
                 End If
-                AssociatedForms.Add("T3SUM")
-                AssociatedForms.Add("T3S3")
-                AssociatedForms.Add("T3S4")
-                AssociatedForms.Add("T3S10")
-                AssociatedForms.Add("T3S11")
-                AssociatedForms.Add("T3S12")
+                associatedforms_.Add("T3SUM")
+                associatedforms_.Add("T3S3")
+                associatedforms_.Add("T3S4")
+                associatedforms_.Add("T3S10")
+                associatedforms_.Add("T3S11")
+                associatedforms_.Add("T3S12")
             Case "T3"
-                AssociatedForms.Add("T3SUM")
+                associatedforms_.Add("T3SUM")
             Case "T3SUM"
                 Exit Sub
 
             Case "OURSPARESCH002"
-                AssociatedForms.Add("T3S8")
+                associatedforms_.Add("T3S8")
             Case "OURSPARESCH003"
-                AssociatedForms.Add("T3S8")
+                associatedforms_.Add("T3S8")
             Case "OURSPARESCH004"
-                AssociatedForms.Add("T3S8")
+                associatedforms_.Add("T3S8")
 
         End Select
     End Sub
