@@ -133,8 +133,8 @@ Partial Public Class Crud
                         For Each p In MasterPanel.Controls
                             If p.name.ToString.ToUpper.StartsWith("BF_1".ToUpper) Then
                                 ' A child named BF_13 goes in slot 3. A suffix that is not a
-                                ' number, or an index above 50, throws. The empty Catch then
-                                ' quietly stops all repositioning.
+                                ' number, or an index above 50, throws. The Catch then
+                                ' logs it and stops all repositioning.
                                 Dim i As Integer = CType(p.name.ToString.ToUpper.Replace("BF_1", ""), Integer)
                                 If j < i Then j = i
                                 panelArray(i) = p
@@ -158,7 +158,7 @@ Partial Public Class Crud
                                     Dim minHeight As Integer = 0
                                     With CType(singlePanel, Object)
                                         ' This is late-bound, so every BF_1 panel must expose
-                                        ' minheight or the method ends quietly in the Catch.
+                                        ' minheight or the method ends in the Catch.
                                         minHeight = .minheight
                                     End With
 
@@ -186,7 +186,7 @@ Partial Public Class Crud
                 End If
             Next
         Catch ex As Exception
-
+            myDebugLine("RepositionPanels", "RepositionPanels " & TableName & " failed: " & ex.ToString)
         End Try
     End Sub
 
