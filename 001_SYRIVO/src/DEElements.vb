@@ -1300,7 +1300,7 @@ Public Class DEElements
     Dim x As New System.Windows.Forms.ColorDialog
     If _BackColor <> "" Then x.Color = DecodeColor(_BackColor)
     x.CustomColors = GetCommonColors()
-    x.ShowDialog()
+    If x.ShowDialog() <> DialogResult.OK Then Exit Sub
     _BackColor = EncodeColor(x.Color)
     ' sender is typed Object, so BackColor is resolved at run time and the sender must be a
     ' control that has that property.
@@ -1315,7 +1315,7 @@ Public Class DEElements
     Dim x As New System.Windows.Forms.ColorDialog
     If _ForeColor <> "" Then x.Color = DecodeColor(_ForeColor)
     x.CustomColors = GetCommonColors()
-    x.ShowDialog()
+    If x.ShowDialog() <> DialogResult.OK Then Exit Sub
     _ForeColor = EncodeColor(x.Color)
     ' The fore colour is shown as the button's back colour, because the button acts as a swatch.
     sender.backcolor = x.Color
