@@ -208,7 +208,7 @@ Public Class DEForms
         ' The dialog opens on the stored color when there is one.
         If _BackColor <> "" Then ph.Color = Common.Globals.DecodeColor(_BackColor)
         ph.CustomColors = GetCommonColors()
-        ph.ShowDialog()
+        If ph.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
 
         ' The color is stored in encoded text form, the same form DecodeColor reads back when the
         ' button is painted.
