@@ -101,8 +101,8 @@ Public Class FilingStatusUpdateDialog
                 WriteEvent(RatesConstants.TextStatusUpdate, returnTypeTemp, EF(32, "Status set to ",
                                                                           "L'état a été mise à jour à ") & FilingStatusDescription(value), CompanyNumber)
             End If
-            FilingStatusRefreshNeeded = True
         End If
+        FilingStatusRefreshNeeded = True
 
         'No confirmations needed
         DataAccessInterface.DTMainP.ExecuteSQL("Update ReturnStatus Set StatusTypeCode=" & s & " Where " & where, False)
