@@ -62,13 +62,13 @@ Public Class Ftp
 #End Region
 
     ''' <summary>
-    ''' Only "T4" changes the site; any other name keeps the current settings. This address has no
+    ''' Only "T4" changes the site; any other name keeps the current settings. This address has a
     ''' trailing slash, and names are joined to it by plain concatenation.
     ''' </summary>
     Public Sub ChangeFtpSite(ByVal siteName As String)
         Select Case siteName
             Case "T4"
-                FtpSite = "ftp://files.example"
+                FtpSite = "ftp://files.example/"
                 UserName = "siteuser2"
                 Password = "<T4_FTP_PASSWORD>"
         End Select
@@ -250,8 +250,8 @@ TryFTPAgain:
         Else
             tempFileName = "Error-" & Common.Globals2.GetAuthCode().Substring(0, 6)
         End If
-        ' "hh" is a 12-hour clock, so the name holds no AM/PM marker.
-        tempFileName &= "-" & Now.ToString("yyyyMMdd-hhmmss") & ".txt"
+        ' "HH" is a 24-hour clock, so the name needs no AM/PM marker.
+        tempFileName &= "-" & Now.ToString("yyyyMMdd-HHmmss") & ".txt"
         Dim encryptedPathName As String = ""
         encryptedPathName = tempFileName.Replace(".txt", ".enc")
         If File.Exists(encryptedPathName) Then
