@@ -406,12 +406,14 @@ Public Class Import
             Return ""
         Finally
             RemoteClass.ShowPleaseWaitForm("", "", True)
-            MyDS.Dispose()
+            If Not MyDS Is Nothing Then MyDS.Dispose()
             MyDS = Nothing
-            DA.Dispose()
+            If Not DA Is Nothing Then DA.Dispose()
             DA = Nothing
-            SW.Close()
-            SW.Dispose()
+            If Not SW Is Nothing Then
+                SW.Close()
+                SW.Dispose()
+            End If
             SW = Nothing
         End Try
 
@@ -621,6 +623,7 @@ Public Class Import
         inc = IfNull(DSum("IncomeAllocated", "R15", "CompanyNumber='" & companyNumber1 & "'", "MAIN"), 0)
         sqlx = "Update R15SUM set TotalIncomeToAllocate=" & inc.ToString & " Where CompanyNumber='" & companyNumber1 & "'"
         Globals.SetCultureToUser()
+        DataAccessInterface.DTMainP.ExecuteSQL(sqlx, True)
         DataAccessInterface.CloseAllConnections(False)
     End Sub
     ''' <summary>
@@ -656,6 +659,7 @@ Public Class Import
         inc = IfNull(DSum("IncomeAllocated", "T5013", "CompanyNumber='" & Globals.CurrentCompanyNumber & "'", "MAIN"), 0)
         sqlx = "Update T5013SUM set TotalIncomeToAllocate=" & inc.ToString & " Where CompanyNumber='" & Globals.CurrentCompanyNumber & "'"
         Globals.SetCultureToUser()
+        DataAccessInterface.DTMainP.ExecuteSQL(sqlx, True)
         DataAccessInterface.CloseAllConnections(False)
     End Sub
     ''' <summary>
@@ -1409,10 +1413,10 @@ Public Class Import
 
                 Case EFT.at_Date
                     If IsDate(myData) Then
-                        myTmp = "#" & CDate(myData) & "#"
+                        myTmp = "#" & CDate(myData).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     Else
                         ' A value that is not a date is stored as the fixed date in this literal.
-                        myTmp = "#" & #1/1/1900# & "#"
+                        myTmp = "#" & #1/1/1900#.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     End If
 
                 Case EFT.at_TextScalar
@@ -1779,13 +1783,18 @@ Public Class Import
         Me.DataTable = ""
         If myFileName <> "" Then
             sr = New StreamReader(myFileName)
-            strcode = sr.ReadLine
-            colHeadings = strcode.Split(cd)
-            If colHeadings(0) = "COMPANY" Or Common.Globals.SlipTables.Contains(colHeadings(0)) Then
-                valMsg = colHeadings(0)
-                Me.DataTable = colHeadings(0)
-            End If
-            sr.Close()
+            Try
+                strcode = sr.ReadLine
+                If Not strcode Is Nothing Then
+                    colHeadings = strcode.Split(cd)
+                    If colHeadings(0) = "COMPANY" Or Common.Globals.SlipTables.Contains(colHeadings(0)) Then
+                        valMsg = colHeadings(0)
+                        Me.DataTable = colHeadings(0)
+                    End If
+                End If
+            Finally
+                sr.Close()
+            End Try
         End If
 
         Return valMsg
