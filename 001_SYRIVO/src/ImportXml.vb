@@ -289,17 +289,17 @@ Partial Public Class ImportXml
                 ' count and the missing-element list still run on what was imported.
                 Common.RemoteClass.ShowErrorMessage(ex, "While XmlReader")
             End Try
+            readerx.Close()
             ' Fixups run only after the whole file is read, once every return has been collected.
             For Each myReturn As ImportedRtn In ImportedReturns
                 If myReturn.SlipType = "R15" Then
                     Import.FixupR15(myReturn.CompanyNumber)
                 ElseIf myReturn.SlipType = "R25" And myReturn.BranchNo <> "" Then
-                    Dim sql As String = "Update R25 set Transit = '" & Replace(myReturn.BranchNo, "'", "''") & "' Where CompanyNumber = '" & CompanyNumber & "'"
+                    Dim sql As String = "Update R25 set Transit = '" & Replace(myReturn.BranchNo, "'", "''") & "' Where CompanyNumber = '" & myReturn.CompanyNumber & "'"
                     DTTarget.ExecuteUpdate(sql, 0)
                 End If
             Next
 
-            readerx.Close()
             ConvertDB.FixNullsInDatabase()
             Common.RemoteClass.ShowStatusMessage(RowsImported.ToString & Common.Globals.EF(" rows imported", " rangées ont été importées."))
             Application.DoEvents()
@@ -424,6 +424,7 @@ Partial Public Class ImportXml
 
                 ' No issuer name means there is nothing to import, so the file is rejected.
                 If uniqueElementCounts.Count = 0 Then
+                    readerx.Close()
                     Return False
                 End If
 
@@ -448,6 +449,7 @@ Partial Public Class ImportXml
                     End If
                 End If
             Catch ex As Exception
+                XmlErrorCount += 1
                 Common.RemoteClass.ShowErrorMessage(ex, "While XmlReader; lines read: " & lines.ToString)
             End Try
             readerx.Close()
@@ -481,7 +483,6 @@ Partial Public Class ImportXml
         Dim value As String = ""
         Dim x As Integer = 0
         Dim readerx As XmlReader = XmlReader.Create(FileName)
-        MissingElements.Clear()
 
         Try
             readerx.MoveToContent()
