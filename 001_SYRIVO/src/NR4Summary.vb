@@ -133,7 +133,7 @@ Inherits NR4_Summary_Fields
         Dim z As Long 'counter for inactive slips
 
         Dim SQLFilter2 As String
-        Dim DR As IDataReader
+        Dim DR As IDataReader = Nothing
         Try
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
 
@@ -234,6 +234,7 @@ Inherits NR4_Summary_Fields
         Catch ex As Exception
             Common.RemoteClass.ShowErrorMessage(ex, "NR4Summary.TotalSummary")
         Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
             Common.RemoteClass.ShowPleaseWaitForm("", "", True)
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
         End Try
@@ -557,6 +558,8 @@ Inherits NR4_Summary_Fields
         MyNR4Slip.companyNumber = Me.companyNumber
 
         TotalSummary(MyNR4Slip)
+        MyNR4Slip.Dispose()
+        MyNR4Slip = Nothing
 
         If Me.ToBeDisplayed Then
             Me.RefreshDisplay("")
