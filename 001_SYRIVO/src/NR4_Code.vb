@@ -158,7 +158,7 @@ Public Class NR4_Code
             xmlFilingObj.AddLine("M257", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M258", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
             ' Spaces are removed from the postal code, so "A1B 2C3" is written as "A1B2C3".
-            xmlFilingObj.AddLine("M259", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(CStr(companyRow("Postal")), " ", ""), "")
+            xmlFilingObj.AddLine("M259", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(CStr(Globals.IfNull(companyRow("Postal"), "")), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -235,7 +235,7 @@ Public Class NR4_Code
             xmlFilingObj.AddLine("M256", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "")
             xmlFilingObj.AddLine("M257", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M258", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M259", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(CStr(companyRow("Postal")), " ", ""), "")
+            xmlFilingObj.AddLine("M259", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(CStr(Globals.IfNull(companyRow("Postal"), "")), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -286,7 +286,7 @@ Public Class NR4_Code
 
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
 
-        XMLSlipLine.StartSection(CStr(CompanyRow("Name1")), CStr(CompanyRow("CompanyNumber")), CStr(slipRow("Name1ToPrint")), "NR4Slip", CStr(slipRow("SIN")), CLng(slipRow("NR4_ID")), -1)
+        XMLSlipLine.StartSection(CStr(CompanyRow("Name1")), CStr(CompanyRow("CompanyNumber")), CStr(slipRow("Name1ToPrint")), "NR4Slip", CStr(Globals.IfNull(slipRow("SIN"), "")), CLng(slipRow("NR4_ID")), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "NR4Slip", "", 0, "xxxxx", "")
 
@@ -339,7 +339,7 @@ Public Class NR4_Code
             ' Postal.
             xmlFilingObj.AddLine("S355", "NR4", "Prov", False, "ste_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S356", "NR4", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S357", "NR4", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(CStr(slipRow("Postal")), " ", ""), "")
+            xmlFilingObj.AddLine("S357", "NR4", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(CStr(Globals.IfNull(slipRow("Postal"), "")), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -389,7 +389,7 @@ Public Class NR4_Code
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
 
-        XMLSlipLine.StartSection(CStr(CompanyRow("Name1")), CStr(CompanyRow("CompanyNumber")), CStr(slipRow("Name1ToPrint")), "NR4Slip", CStr(slipRow("SIN")), CLng(slipRow("NR4_ID")), -1)
+        XMLSlipLine.StartSection(CStr(CompanyRow("Name1")), CStr(CompanyRow("CompanyNumber")), CStr(slipRow("Name1ToPrint")), "NR4Slip", CStr(Globals.IfNull(slipRow("SIN"), "")), CLng(slipRow("NR4_ID")), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "NR4Slip", "", 0, "xxxxx", "")
 
@@ -428,7 +428,7 @@ Public Class NR4_Code
             xmlFilingObj.AddLine("S354", "NR4", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S355", "NR4", "Prov", False, "ste_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S356", "NR4", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S357", "NR4", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(CStr(slipRow("Postal")), " ", ""), "")
+            xmlFilingObj.AddLine("S357", "NR4", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(CStr(Globals.IfNull(slipRow("Postal"), "")), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -622,8 +622,8 @@ Public Class NR4_Code
                 ' SqlSummary ends with a comma and a space.
                 MyImportXml.SqlSummary &= "[Year]=" & MyImportXml.ConvertData("Year", Trim(elementValue)) & ", "
             Case "tot_gro_1_incamt"
-                Dim columnName As String = "[TotalIncome]"
-                Dim elementValue2 As String = MyImportXml.ConvertData("TotalIncome", ImportXml.StripLeadingZeroes(Trim(elementValue))) & ", "
+                Dim columnName As String = "[Income1Total]"
+                Dim elementValue2 As String = MyImportXml.ConvertData("Income1Total", ImportXml.StripLeadingZeroes(Trim(elementValue))) & ", "
                 MyImportXml.SqlSummary &= columnName & "=" & elementValue2
             Case "tot_nr_tx_1_amt"
                 Dim columnName As String = "[Tax1Total]"
