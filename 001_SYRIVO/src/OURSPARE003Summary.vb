@@ -337,6 +337,7 @@ Public Class OURSPARE003Summary
             'Always ask if the form was OVERRIDDEN
             If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If ToBeDisplayed Then Me.RefreshDisplay("")
