@@ -251,6 +251,7 @@ Public Class OURSPARE004Slip
         If PickListOn Then
             If PreviousPickListItem <> GetPickListItemName() Then
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE004_ID, PreviousPickListItem)
             End If
         End If
 
