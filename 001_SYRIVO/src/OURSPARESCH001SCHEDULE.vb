@@ -297,6 +297,9 @@ Public Class OURSPARESCH001SCHEDULE
       RefreshFromDatabase()
     End If
     CreateDGV_Populate1(dgv_BEN, "A")
+    If dgv_BEN.ColumnCount > Type1_Col_CompanyNumber Then
+      DGVColumnProperties1(dgv_BEN, "A")
+    End If
 
   End Sub
 
@@ -550,6 +553,8 @@ Public Class OURSPARESCH001SCHEDULE
         thisvalue = Globals.IfNull(thisvalue, 0)
         thisvalueText = thisvalue.ToString
       Case Type1_Col13
+        thisvalue = Globals.IfNull(thisvalue, 0)
+        thisvalueText = thisvalue.ToString
     End Select
 
     Globals.SetCultureToUser()
@@ -937,7 +942,7 @@ Public Class OURSPARESCH001SCHEDULE
     ResizeGridHeight(dgv)
     RepositionPanels(1)
     InternalCalculations()
-    dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
+    If dgv.RowCount > 0 Then dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
 
   End Sub
 
@@ -951,8 +956,8 @@ Public Class OURSPARESCH001SCHEDULE
 
   Private Sub thiscontrol_keypress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ThisControl.KeyPress
 
-    Dim mytype As String = sender.tag.ToString.Substring(0, 1)
-    Dim length As String = sender.tag.ToString.Substring(2)
+    Dim mytype As String = Microsoft.VisualBasic.Left(sender.tag.ToString, 1)
+    Dim length As String = Microsoft.VisualBasic.Mid(sender.tag.ToString, 3)
 
     Select Case mytype
       Case "C"
@@ -964,7 +969,7 @@ Public Class OURSPARESCH001SCHEDULE
         End Select
       Case Else
     End Select
-    If e.KeyChar <> Chr(8) Then
+    If e.KeyChar <> Chr(8) And length <> "" Then
       Dim ctl As New DataGridViewTextBoxEditingControl
       ctl = sender
       If ctl.SelectionLength >= 1 Then length += 1
@@ -978,7 +983,7 @@ Public Class OURSPARESCH001SCHEDULE
   Private Sub thiscontrol_validate(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ThisControl.Validating
 
     'sender.tag is set when the grid shows the editing control
-    Dim mytype As String = sender.tag.ToString.Substring(0, 1)
+    Dim mytype As String = Microsoft.VisualBasic.Left(sender.tag.ToString, 1)
 
     Select Case mytype
       Case "C"
