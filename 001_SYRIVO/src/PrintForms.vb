@@ -153,6 +153,7 @@ Public Class PrintForms
     Public Sub DirectPrint(ByVal fileName As String, ByVal myPrinterName As String, ByVal myPaperSource As System.Drawing.Printing.PaperSource)
         ' Print the PDF file using the O2S.Components.PDFRender4NET printing API.
         Dim renderFile As O2S.Components.PDFRender4NET.PDFFile = O2S.Components.PDFRender4NET.PDFFile.Open(fileName)
+        Try
         renderFile.SerialNumber = "YOUR-PDFRENDER4NET-SERIAL-NUMBER"
         Dim myPaperSize As New System.Drawing.Printing.PaperSize
         ' The page size is in points (1/72 inch) and PaperSize in hundredths of an inch: a 612
@@ -167,7 +168,9 @@ Public Class PrintForms
         aPDFPrintSettings.PageScaling = O2S.Components.PDFRender4NET.Printing.PageScaling.ActualSize
         aPDFPrintSettings.PaperSource = myPaperSource
         renderFile.Print(aPDFPrintSettings)
+        Finally
         renderFile.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -308,6 +311,7 @@ Public Class PrintForms
                 mingleSpecial = CShort(IIf(copyNumber = 1, slipsCopy1, IIf(copyNumber = 2, slipsCopy2, slipsCopy3)))
 
                 If mingleSpecial >= 1 Then
+                    RowsProcessed = 0
                     ' Each copy starts again at the first company, so its slip count starts again too.
                     thisCompanyNumber = ""
 
@@ -346,15 +350,18 @@ Public Class PrintForms
                         ' by its table's index in RelatedTables.
                         For Each rt As String In RelatedTables
                             Dim relatedRow As DataRow = Nothing
+                            Dim matchedRow As DataRow = DataToPrint.Tables(rt).NewRow()
                             For Each relatedRow In DataToPrint.Tables(rt).Rows
                                 If relatedRow("CompanyNumber") = row("CompanyNumber") Then
-                                    If RelatedTableKey2 = "" Then Exit For
+                                    If RelatedTableKey2 = "" Then matchedRow = relatedRow : Exit For
                                     If relatedRow.Table.Columns.Contains(RelatedTableKey2) And row.Table.Columns.Contains(RelatedTableKey2) Then
-                                        If IfNull(relatedRow(RelatedTableKey2), "") = IfNull(row(RelatedTableKey2), "") Then Exit For
+                                        If IfNull(relatedRow(RelatedTableKey2), "") = IfNull(row(RelatedTableKey2), "") Then matchedRow = relatedRow : Exit For
+                                    Else
+                                        matchedRow = relatedRow : Exit For
                                     End If
                                 End If
                             Next
-                            If relatedRow IsNot Nothing Then relatedRows.Add(relatedRow)
+                            relatedRows.Add(matchedRow)
                         Next
                         RowsProcessed += 1
                         companySlipCount += 1
@@ -428,12 +435,12 @@ Public Class PrintForms
                         If SlipsPrintedOnThisPage = RowsPerForm Or SlipsPrintedOnThisPage > 1 And mingleSpecial > 1 Or companySlipCount = rowsForThisCompany Or RowsProcessed = DataToPrint.Tables(0).Rows.Count Then
                             ' Print the constants on the remaining empty slips.
                             Dim slipsOnPage As Integer = SlipsPrintedOnThisPage
-                            ' Positions after the last one used, up to 3 (2 when a
+                            ' Positions after the last one used, up to RowsPerForm (2 when a
                             ' three-position form holds two copies), get only the constant
                             ' text, lines and shading. A part-filled form therefore still
                             ' shows its fixed content. Example: one slip on a three-position
                             ' form leaves positions 2 and 3 with constants only.
-                            Dim blankSlipCount As Short = 3
+                            Dim blankSlipCount As Short = RowsPerForm
                             If RowsPerForm = 3 And mingleSpecial = 1 Then blankSlipCount = 3
                             If RowsPerForm = 3 And mingleSpecial = 2 Then blankSlipCount = 2
 
@@ -726,8 +733,8 @@ Public Class PrintForms
         slipnumbers = ""
         columns = columnList & slipnumbers
         sql = "Select " & columns & " From " & MainTable _
-            & " Where CompanyNumber='" & myCompanyNumber.Replace("'", "''") & "' And " & SlipFilter & " Order By " _
-            & IIf(SlipOrder > "", MainTable & "." & SlipOrder, "")
+            & " Where CompanyNumber='" & myCompanyNumber.Replace("'", "''") & "' And " & SlipFilter _
+            & IIf(SlipOrder > "", " Order By " & MainTable & "." & SlipOrder, "")
         DataToPrint = New DataSet
         DataAccessInterface.CreateTaxslipConnection(DataAccess.ConnectionStateType.Closed)
         DataAccessInterface.DTMain.CreateDataSet(DataToPrint, MainTable, sql, ConnectionAction.None)
@@ -743,8 +750,8 @@ Public Class PrintForms
         slipnumbers = ""
         columns = columnList & slipnumbers
         sql = "Select " & columns & " From " & MainTable _
-            & " Where CompanyNumber='" & myCompanyNumber.Replace("'", "''") & "' And " & SlipFilter & " Order By " _
-            & IIf(SlipOrder > "", MainTable & "." & SlipOrder, "")
+            & " Where CompanyNumber='" & myCompanyNumber.Replace("'", "''") & "' And " & SlipFilter _
+            & IIf(SlipOrder > "", " Order By " & MainTable & "." & SlipOrder, "")
         SetDataToPrintSimpleDR = DataAccessInterface.DTMain.GetDR_(sql)
     End Function
 
@@ -842,7 +849,7 @@ Public Class PrintForms
                         End If
                     Next
                     ' Strips spaces and commas at both ends, as left by empty columns.
-                    While concatString.EndsWith(",") Or concatString.EndsWith(" ")
+                    While concatString.EndsWith(",") Or concatString.EndsWith(" ") Or concatString.StartsWith(",") Or concatString.StartsWith(" ")
                         concatString = concatString.Trim(New Char() {" "c, ","c})
                     End While
                     rowD(firstColumn) = concatString
@@ -1359,8 +1366,8 @@ Public Class PrintForms
 
             ' Set orientation
             orientation = CStr(IfNull(rowD1("Orientation"), ""))
-            ' Compared as strings; an empty Orientation is not rotated.
-            isRotated = orientation >= "0" And orientation <= "360"
+            ' Compared as numbers; an empty Orientation is not rotated.
+            isRotated = IsNumeric(orientation) AndAlso CDbl(orientation) >= 0 AndAlso CDbl(orientation) <= 360
 
             ' Set font size
             dbFont = CSng(IfNull(rowD1("Fontsize"), 0))
@@ -1491,7 +1498,7 @@ Public Class PrintForms
                     textToPrint = textToPrint.Replace(",", "")
                     textToPrint = textToPrint.Replace(" ", "")
                     If negative Then textToPrint = "-" & textToPrint
-                    textToPrint = textToPrint.Substring(0, textToPrint.Length - 2)
+                    If textToPrint.Length >= 2 Then textToPrint = textToPrint.Substring(0, textToPrint.Length - 2)
                     If textToPrint = "0" Then textToPrint = ""
                     Dim charOffset As Single = 5
                     For i As Short = 0 To CShort(textToPrint.Length - 1)
@@ -1555,10 +1562,11 @@ Public Class PrintForms
                         ' inches, read with en-US culture. The rectangle's x is the second
                         ' value plus one YOffset per earlier position, minus the fourth. Its y
                         ' is the first value, its width the third and its height the fourth.
+                        ' The printer offsets are then added to x and y.
                         Dim shadeInfo As String() = special.Split(New Char() {"~"c})
-                        shadeY = CDbl(shadeInfo(1)) * 72
+                        shadeY = CDbl(shadeInfo(1)) * 72 + PPAdjustY * 72
                         Dim ysum As Double = YOffset * (SlipsPrintedOnThisPage - 1)
-                        shadeX = (CDbl(shadeInfo(2)) + ysum) * 72
+                        shadeX = (CDbl(shadeInfo(2)) + ysum) * 72 + PPAdjustX * 72
                         shadeL = CDbl(shadeInfo(3)) * 72
                         shadeH = CDbl(shadeInfo(4)) * 72
                         SetCultureToUser()
