@@ -232,9 +232,9 @@ Partial Public Class PrintReportsDX
       ' The count is formatted inside the text, e.g. 1234 slips prints "Total slips in report:
       ' 1,234".
       SlipCountLabel.Summary.FormatString = EF(507, "{0:Total slips in report: #,##0}", "{0:Feuillets dans le rapport: #,##0}")
-      ' The label sits at the top of the band, at Y = 0. The 2.5-line band height leaves room
-      ' below it.
-      SlipCountLabel.Location = New Point(CInt(LabelColumn), 0)
+      ' The label sits at VertLocation, below a blank line. The 2.5-line band height leaves room
+      ' for it.
+      SlipCountLabel.Location = New Point(CInt(LabelColumn), CInt(VertLocation))
       Band2.Controls.Add(SlipCountLabel)
 
 
