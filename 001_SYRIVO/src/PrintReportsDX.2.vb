@@ -92,6 +92,7 @@ Partial Public Class PrintReportsDX
         WidthInChars = CSng(UseablePageWidth / ReportWidthInChars)
 
         FontSize = GetFontSize()
+        PageHeaderBand.Height = Math.Max(PageHeaderBand.Height, CInt(XmlFileNameLabel.Location.Y + XmlFileNameLabel.Height + LineHeight * 2))
 
         ' Exiting here leaves the header and footer bands already added, but no detail band.
         If ReportAborted Then Exit Sub
@@ -166,8 +167,7 @@ Partial Public Class PrintReportsDX
                     .WordWrap = False
                     .Size = New Size(fieldWidthInChars, LineHeight)
                     ' The heading sits two line heights above the bottom of the page header. The
-                    ' taller header used for the table layout leaves room for it under the file
-                    ' name labels.
+                    ' header is kept tall enough to leave room for it under the file name labels.
                     .Location = New Point(XCoordinate, PageHeaderBand.Height - (LineHeight * 2))
                     .TextAlignment = XrLabelAlignment
                     .Borders = CType(DevExpress.XtraPrinting.BorderSide.Bottom, DevExpress.XtraPrinting.BorderSide)
