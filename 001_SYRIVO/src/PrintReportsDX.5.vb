@@ -30,7 +30,10 @@ Partial Public Class PrintReportsDX
                 BoxLbl.Location = New Point(CurrX, 0 + HeightOfSpacingLabel)
                 BoxLbl.TextAlignment = TextAlignment.BottomRight
             Else
-                Dim measured As SizeF = Graphics.FromHwnd(IntPtr.Zero).MeasureString("Box XXX-X ZZZ", myFont)
+                Dim measured As SizeF
+                Using measureGraphics As Graphics = Graphics.FromHwnd(IntPtr.Zero)
+                    measured = measureGraphics.MeasureString("Box XXX-X ZZZ", myFont)
+                End Using
                 ' The memo value fills the column share left after room for the caption sample, so
                 ' it can sit flush against the column's right edge.
                 Dim lineWidtth As Single = ((UseablePageWidth / slipDetail.MultiColumn.ColumnCount) - 15 - measured.Width)
