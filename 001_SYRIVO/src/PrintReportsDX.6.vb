@@ -323,6 +323,7 @@ Partial Public Class PrintReportsDX
                     Dim sColumnName As String = IIf(IfNull(row(HeaderTextField), "") > "", row(HeaderTextField), row("FieldName")) & ":  "
                     Dim oGraphics As Graphics = Graphics.FromHwnd(IntPtr.Zero)
                     Dim oSize As SizeF = oGraphics.MeasureString(sColumnName, DetailFont)
+                    oGraphics.Dispose()
                     labelMargin = CShort(Ceiling(oSize.Width))
 
                     ' Memo values fill the column width less 15 and less the label. For
