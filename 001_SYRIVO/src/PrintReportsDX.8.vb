@@ -171,7 +171,7 @@ Partial Public Class PrintReportsDX
                     sLabel.DataBindings.Add(dLabel.DataBindings("Text"))
 
                     sLabel.Summary.Func = SummaryFunc.Sum
-                    sLabel.Summary.Running = SummaryRunning.Page
+                    sLabel.Summary.Running = SummaryRunning.Report
                     sLabel.Summary.IgnoreNullValues = True
                     sLabel.Summary.FormatString = dLabel.DataBindings("Text").FormatString
                     sLabel.Size = dLabel.Size
@@ -198,7 +198,7 @@ Partial Public Class PrintReportsDX
         ' every row counts. A count of 12 prints as "Totals for 12 submission files".
         totalsLabel.DataBindings.Add("Text", Report.DataSource, DataToPrint.Tables(0).Columns(0).ColumnName)
         totalsLabel.Summary.Func = SummaryFunc.Count
-        totalsLabel.Summary.Running = SummaryRunning.Page
+        totalsLabel.Summary.Running = SummaryRunning.Report
         totalsLabel.Summary.IgnoreNullValues = False
         totalsLabel.Size = New Size(300, LineHeight)
         totalsLabel.Font = fnt
@@ -343,7 +343,7 @@ Partial Public Class PrintReportsDX
         ' The inner join returns only companies that have history rows, ordered by creation date,
         ' then company name, then return type.
         sqlstring = DataAccess.FixSql("Select * From Company INNER JOIN XMLHistory X ON X.CompanyNumber=Company.CompanyNumber Where " _
-                                        & CompanyFilter & " And " & SlipFilter & " Order By DateXMLCreated,Company.Name1,ReturnType", "")
+                                        & CompanyFilter & " And (" & SlipFilter & ") Order By DateXMLCreated,Company.Name1,ReturnType", "")
         DataAccessInterface.DTMain.CreateDataSet(ds, "XmlHistory", sqlstring, Globals.ConnectionAction.None)
         Return ds
     End Function
