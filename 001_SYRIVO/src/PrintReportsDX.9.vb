@@ -44,7 +44,7 @@ Partial Public Class PrintReportsDX
             DT.Tables.LoadTable(table, fieldList, typeList, groupList, typeTextList)
 
             For Each dr As DataRow In ds.Tables(0).Rows
-                If dr("TableName").ToString.ToUpper = table Then
+                If dr("TableName").ToString.Trim.ToUpper = table Then
                     If dr("Section").ToString = "FormInfo" Then   'check formInfo part
                         ' Spaces are removed and names upper-cased to match the upper-cased field
                         ' names. Empty entries are dropped, so a trailing comma is not counted.
