@@ -261,13 +261,13 @@ Partial Public Class PrintReportsDX
 
     Private Shared Function GetLineHeight(fontSize As Single, Optional ByVal fontFamily As String = "Arial") As Single
         ' Returns "default" height of a label/textbox in a given font family/size
-        Dim font As New System.Drawing.Font(fontFamily, fontSize)
-        Dim gfx As System.Drawing.Graphics
-
-        gfx = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
-        ' The height comes from the screen graphics context, so it depends on the display DPI and
-        ' not on the printer.
-        Return gfx.MeasureString("A", font).Height
+        Using font As New System.Drawing.Font(fontFamily, fontSize)
+            Using gfx As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+                ' The height comes from the screen graphics context, so it depends on the display DPI and
+                ' not on the printer.
+                Return gfx.MeasureString("A", font).Height
+            End Using
+        End Using
     End Function
 
     ''' <summary>
@@ -286,6 +286,8 @@ Partial Public Class PrintReportsDX
                 ' In the table layout, a run of ReportWidthInChars capital A's must fit the whole
                 ' usable width.
                 Dim textSize As SizeF = textFormatCtrl.MeasureString(StrDup(ReportWidthInChars, "A"), testFont)
+                textFormatCtrl.Dispose()
+                testFont.Dispose()
                 If textSize.Width <= UseablePageWidth Then
                     fontSize = testFont.Size
 
@@ -299,6 +301,8 @@ Partial Public Class PrintReportsDX
                 testFont = New Font("Arial", fontSizeFloat)
                 Dim textFormatCtrl = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
                 Dim textSize As SizeF = textFormatCtrl.MeasureString(StrDup(reportLength, "A"), testFont)
+                textFormatCtrl.Dispose()
+                testFont.Dispose()
                 ' In the memo layout, the text only has to fit a third of the width in landscape
                 ' or half of it in portrait.
                 If textSize.Width <= UseablePageWidth / (IIf(Report.Landscape, 3, 2)) Then
@@ -359,6 +363,8 @@ Partial Public Class PrintReportsDX
             ' Only the top and bottom borders are set here. A row whose ReturnType contains TOTALS
             ' is framed as a totals line.
             xrCheckBox.Borders = BorderSide.Top Or BorderSide.Bottom
+        Else
+            xrCheckBox.Borders = BorderSide.None
         End If
 
     End Sub
