@@ -257,9 +257,9 @@ Public Class R15SASchedule
         ' later passes reuse the same grid.
         If Loading Then
             If Not ToBeDisplayed Then
-                ' A hidden instance has no visible form, so a plain Form is created to give the
-                ' grid a parent.
-                VBForm = New Form
+                ' A hidden instance has no visible form, so a plain Form is created once to give
+                ' the grid a parent.
+                If VBForm Is Nothing Then VBForm = New Form
             End If
 
             CreateDGV()
@@ -611,7 +611,7 @@ Public Class R15SASchedule
             dgv.DataSource = table
 
         Catch ex As Exception
-
+            Throw
 
         End Try
 
@@ -727,7 +727,7 @@ Public Class R15SASchedule
                 Next
             Else
                 For counter As Integer = 0 To table.Rows.Count - 1
-                    If table.Rows(counter).Item("NAME1") = "" Then
+                    If table.Rows(counter).Item("NAME1") = "" OrElse table.Rows(counter).Item("NAME1") = ", " Then
                         table.Rows(counter).Item("NAME1") = "New Slip"
                     End If
                 Next
