@@ -146,8 +146,8 @@ Public Class R15SBSchedule
             If dgv.CurrentCell.ColumnIndex <> Col9 Then dgv.CurrentRow.Cells(Col9).Value = 0
             If dgv.CurrentCell.ColumnIndex <> Col10 Then dgv.CurrentRow.Cells(Col10).Value = 0
             If dgv.CurrentCell.ColumnIndex <> Col11 Then dgv.CurrentRow.Cells(Col11).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Col11 Then dgv.CurrentRow.Cells(Col12).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Col11 Then dgv.CurrentRow.Cells(Col13).Value = 0
+            If dgv.CurrentCell.ColumnIndex <> Col12 Then dgv.CurrentRow.Cells(Col12).Value = 0
+            If dgv.CurrentCell.ColumnIndex <> Col13 Then dgv.CurrentRow.Cells(Col13).Value = 0
             ' Only the key columns are inserted. The update further down then writes the edited
             ' column into this new row, so the insert must run first.
             str = "insert into R15SBGB (CompanyNumber,SectionCode,LineNumber) values ('" & SqlText(CompanyNumber) & "', " & _
@@ -367,7 +367,7 @@ Public Class R15SBSchedule
         AddHandler DGV_A.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler DGV_A.EditingControlShowing, AddressOf EditingControlShowing
         AddHandler DGV_A.KeyDown, AddressOf KeyPress
-        AddHandler DGV_A.KeyUp, AddressOf KeyUp
+        AddHandler DGV_A.KeyDown, AddressOf KeyUp
         AddHandler DGV_A.ColumnWidthChanged, AddressOf ColumnWidthChanged
 
         StyleOverridden.BackColor = Color.Aqua
@@ -587,6 +587,7 @@ Public Class R15SBSchedule
 
     Private Sub UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs)
         If Loading Then Exit Sub
+        InternalCalculations()
         ResizeGridHeight()
         RepositionPanels(PageNumber)
     End Sub
@@ -905,7 +906,7 @@ Public Class R15SBSchedule
         ' first gets its own form to host the grid.
         If Loading Then
             If Not ToBeDisplayed Then
-                VBForm = New Form
+                If VBForm Is Nothing Then VBForm = New Form
             End If
             CreateGrid()
         End If
@@ -1030,6 +1031,7 @@ Public Class R15SBSchedule
                             cellStyle.SelectionBackColor = Color.Blue
                             cellStyle.BackColor = Color.White
                             cell.Style = cellStyle
+                            cell.ReadOnly = True
                         End If
                     Next
                 Next
