@@ -352,7 +352,7 @@ Partial Public Class R15SDSchedule
         DGVColumnProperties1(dgv, section)
         dgv.AutoResizeColumnHeadersHeight()
         ResizeGridHeight(dgv)
-        RepositionPanels(1)
+        RepositionPanels(2)
 
     End Sub
     Private Sub RecreateDGV2(ByVal dgv As DataGridView, ByVal section As String)
@@ -367,7 +367,7 @@ Partial Public Class R15SDSchedule
         DGVColumnProperties2(dgv, section)
         dgv.AutoResizeColumnHeadersHeight()
         ResizeGridHeight(dgv)
-        RepositionPanels(1)
+        RepositionPanels(2)
 
     End Sub
 
@@ -385,7 +385,7 @@ Partial Public Class R15SDSchedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         If (ToBeDisplayed) Then
             For Each c In VBForm.controls
@@ -541,7 +541,7 @@ Partial Public Class R15SDSchedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
         AddHandler dgv.KeyDown, AddressOf KeyPress
 
         StyleOverridden.BackColor = Color.Aqua
@@ -887,6 +887,7 @@ Partial Public Class R15SDSchedule
         If Loading Then Exit Sub
 
         Dim dgv As DataGridView = CType(sender, DataGridView)
+        InternalCalculations()
         ResizeGridHeight(dgv)
 
         RepositionPanels(PageNumber)
@@ -948,6 +949,16 @@ Partial Public Class R15SDSchedule
 
         If Not Confirm(String.Format(RatesConstants.TextDeleteCurrentRowFromSection, If(DGVName = "A1", "qualified property", "member corporation")), RatesConstants.TextDeleteCurrentRow) Then
             Exit Sub
+        End If
+
+        If DGVName = "A2" Then
+            Dim ThisCellName As String
+            ThisCellName = GetCellName(dgv.CurrentRow, Type2_Col3)
+            If IsOverridden(ThisCellName) Then Override("OFF", ThisCellName)
+            ThisCellName = GetCellName(dgv.CurrentRow, Type2_Col4)
+            If IsOverridden(ThisCellName) Then Override("OFF", ThisCellName)
+            ThisCellName = GetCellName(dgv.CurrentRow, Type2_Col5)
+            If IsOverridden(ThisCellName) Then Override("OFF", ThisCellName)
         End If
 
         sql = "delete from R15SDGB where companynumber = '" & SqlText(CompanyNumber) & "' and sectioncode = '" & SqlText(dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value.ToString) & "' and linenumber = " & dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
