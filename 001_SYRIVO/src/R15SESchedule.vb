@@ -528,7 +528,7 @@ Public Class R15SESchedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim bk_ As Color = Color.White
 
@@ -714,7 +714,7 @@ Public Class R15SESchedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim bk_ As Color = Color.White
 
@@ -999,6 +999,7 @@ Public Class R15SESchedule
         End If
 
         Dim DGV = CType(sender, DataGridView)
+        Me.InternalCalculations()
         Me.ResizeGridHeight(DGV)
         Me.RepositionPanels(Me.PageNumber)
         DGV.FirstDisplayedCell = DGV.Rows(0).Cells(4)
@@ -1296,7 +1297,7 @@ Public Class R15SESchedule
         ' because the grids need a parent control.
         If Me.Loading Then
             If Not Me.ToBeDisplayed Then
-                Me.VBForm = New Form
+                If Me.VBForm Is Nothing Then Me.VBForm = New Form
             End If
             Call CreateAllDGVs()
         End If
