@@ -686,7 +686,7 @@ Public Class R15Slip
 
 
         Common.ProgrammersModeVariables.myDebugLine("UpDepend", "Exit UpdateDependentData " & TableName & " ( " & tmr.ElapsedTimeAsString & ")")
-        UpdadeDependStackCount_1 -= 1
+        If whichForm = "SYRIVO.R15SUMMARY".ToUpper Then UpdadeDependStackCount_1 -= 1
     End Sub
 
     Public Sub Activated(ByVal Declass As Object)
