@@ -423,6 +423,7 @@ Public Class R15Summary
 			' full pass still runs later.
 			_NeedTotals = (sqlFilter.ToUpper <> "TRUE")
 			Dim dr As IDataReader = DTCrudx.GetDR("Select * from R15 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'" & sqlFilter1)
+			Try
 			While dr.Read
 				countslips += 1
 				ShowCalcStatus(countslips, 25)
@@ -484,12 +485,14 @@ Public Class R15Summary
 				_Box50 += SlipScanning._Box50
 
 			End While
+			Finally
+				DTCrudx.CloseDR(dr)
+			End Try
 			' The init method is cleared only after an unfiltered pass. A filtered pass leaves it
 			' set, so the remaining slips are still initialized next time.
 			If sqlFilter.ToUpper = "TRUE" And _InitRecordMethod.Length <> 0 Then
 				_InitRecordMethod = ""
 			End If
-			DTCrudx.CloseDR(dr)
 
 
 			CompanyObject._R15Slips = _R15Slips
@@ -895,11 +898,9 @@ Public Class R15Summary
 		ElseIf classname = "SYRIVO.R15SCSchedule".ToUpper Then
 			TotalReturnSchC(CompanyNumber, deClass)
 		ElseIf classname = "SYRIVO.R15SLIP".ToUpper Then
-			' A second call arriving while one is already running resets the counter to 0 and
-			' returns at once. This keeps a nested update from applying the same slip change
-			' twice.
+			' A second call arriving while one is already running returns at once. This keeps a
+			' nested update from applying the same slip change twice.
 			If UpdadeDependStackCount_1 >= 1 Then
-				UpdadeDependStackCount_1 = 0
 				Exit Sub
 			End If
 			UpdadeDependStackCount_1 += 1
@@ -911,12 +912,12 @@ Public Class R15Summary
 			Dim newActive As Boolean = thisSlip._IsActive
 
 			' Under Modify, the count goes up by one when a slip turns active and down by one when
-			' it turns inactive. A Delete leaves the count unchanged here.
+			' it turns inactive. An added active slip adds one and a deleted active slip takes one off.
 			If Not IsOverridden("_R15Slips") Then
 				Select Case e
 					Case Common.Globals3.ActionType.Add
-						If oldActive Then
-							_R15Slips -= 1
+						If newActive Then
+							_R15Slips += 1
 						End If
 
 					Case Common.Globals3.ActionType.Modify
@@ -932,14 +933,14 @@ Public Class R15Summary
 						End If
 
 					Case Common.Globals3.ActionType.Delete
-
+						If oldActive Then _R15Slips -= 1
 				End Select
 			End If
 
 			' Summary totals move by a delta instead of being recounted: the slip's new value
-			' minus its original value. For Add the new-value term is 0. For example, a slip whose
-			' capital end goes from 500 to 800 raises the summary by 300.
-			If e = Common.Globals3.ActionType.Add Or e = Common.Globals3.ActionType.Modify Then
+			' minus its original value. For Add the original term is 0 and for Delete the new one. For
+			' example, a slip whose capital end goes from 500 to 800 raises the summary by 300.
+			If e = Common.Globals3.ActionType.Add Or e = Common.Globals3.ActionType.Modify Or e = Common.Globals3.ActionType.Delete Then
 
 
 				Dim slipScanning As R15Slip
@@ -969,27 +970,27 @@ Public Class R15Summary
 					End If
 
 				Next
-				_UnitsOwned = _UnitsOwned + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._UnitsOwned) - CDbl(GetOrigValue("_UnitsOwned", thisSlip.OrigValues))
+				_UnitsOwned = _UnitsOwned + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._UnitsOwned) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_UnitsOwned", thisSlip.OrigValues)))
 				' Partners' share is adjusted only under allocation method "P" or when the slip
 				' overrides it.
 				If _AllocationMethod = "P" Or thisSlip.IsOverridden("_PartnersShare") Then
-					_PartnersShare = _PartnersShare + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._PartnersShare) - CDbl(GetOrigValue("_PartnersShare", thisSlip.OrigValues))
+					_PartnersShare = _PartnersShare + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._PartnersShare) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_PartnersShare", thisSlip.OrigValues)))
 				End If
 
-				_CapitalStart = _CapitalStart + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._CapitalStart) - CDbl(GetOrigValue("_CapitalStart", thisSlip.OrigValues))
-				_CapitalContributed = _CapitalContributed + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._CapitalContributed) - CDbl(GetOrigValue("_CapitalContributed", thisSlip.OrigValues))
-				_OtherAdjustments = _OtherAdjustments + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._OtherAdjustments) - CDbl(GetOrigValue("_OtherAdjustments", thisSlip.OrigValues))
-				_Drawings = _Drawings + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._Drawings) - CDbl(GetOrigValue("_Drawings", thisSlip.OrigValues))
-				_CapitalEnd = _CapitalEnd + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._CapitalEnd) - CDbl(GetOrigValue("_CapitalEnd", thisSlip.OrigValues))
+				_CapitalStart = _CapitalStart + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._CapitalStart) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_CapitalStart", thisSlip.OrigValues)))
+				_CapitalContributed = _CapitalContributed + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._CapitalContributed) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_CapitalContributed", thisSlip.OrigValues)))
+				_OtherAdjustments = _OtherAdjustments + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._OtherAdjustments) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_OtherAdjustments", thisSlip.OrigValues)))
+				_Drawings = _Drawings + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._Drawings) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_Drawings", thisSlip.OrigValues)))
+				_CapitalEnd = _CapitalEnd + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._CapitalEnd) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_CapitalEnd", thisSlip.OrigValues)))
 				' Income allocated is adjusted only under method "A" or when the slip overrides
 				' it. Under "A", the amount to allocate then follows it.
 				If _AllocationMethod = "A" Or thisSlip.IsOverridden("_IncomeAllocated") Then
-					_IncomeAllocated = _IncomeAllocated + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._IncomeAllocated) - CDbl(GetOrigValue("_IncomeAllocated", thisSlip.OrigValues))
+					_IncomeAllocated = _IncomeAllocated + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._IncomeAllocated) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_IncomeAllocated", thisSlip.OrigValues)))
 				End If
 
 				If _AllocationMethod = "A" Then _TotalIncomeToAllocate = _IncomeAllocated
 
-				_Box50 = _Box50 + IIf(e = Common.Globals3.ActionType.Add, 0, thisSlip._Box50) - CDbl(GetOrigValue("_Box50", thisSlip.OrigValues))
+				_Box50 = _Box50 + IIf(e = Common.Globals3.ActionType.Delete, 0, thisSlip._Box50) - IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue("_Box50", thisSlip.OrigValues)))
 			End If
 			UpdadeDependStackCount_1 = UpdadeDependStackCount_1 - 1
 		End If
@@ -1017,8 +1018,8 @@ Public Class R15Summary
 			If Not sumObj.IsOverridden(sumField) Then
 				Dim v1 As Double
 				v1 = Globals.IfNull(sumObj.GetValueByProperty(sumField), 0)
-				v1 += IIf(e = Common.Globals3.ActionType.Add, 0, slipObj.GetValueByProperty(slipField))
-				v1 -= CDbl(GetOrigValue(slipField, slipObj.OrigValues))
+				v1 += IIf(e = Common.Globals3.ActionType.Delete, 0, slipObj.GetValueByProperty(slipField))
+				v1 -= IIf(e = Common.Globals3.ActionType.Add, 0, CDbl(GetOrigValue(slipField, slipObj.OrigValues)))
 				sumObj.SetValueByProperty(sumField, v1)
 			End If
 
