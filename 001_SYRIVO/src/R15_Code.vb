@@ -88,7 +88,7 @@ Public Class R15_Code
 
             Case "R15SUM"
                 Select Case UCase(field)
-                    Case "TAXSHELTERID_NoWarnings"                         'Alphanumeric Uppercase Positive integer or NDDDDDDDD
+                    Case "TAXSHELTERID"                         'Alphanumeric Uppercase Positive integer or NDDDDDDDD
                         result = "MRQ_TaxShelterId"
                     Case "BUSINESSCODE"
                         result = "R15_BUSINESSCODE"                              ' Integer and leading 0
@@ -158,7 +158,7 @@ Public Class R15_Code
         xmlFilingObj.AddLine("", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
         ' Spaces are removed so that a postal code such as "A1A 1A1" fits the 6-character field as
         ' "A1A1A1".
-        xmlFilingObj.AddLine("", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "/Societe", "", 0, "xxxxx", "")
         ' YearEnd is written as yyyyMMdd only when it passes the IfNotDate check and is not
@@ -208,7 +208,7 @@ Public Class R15_Code
         xmlFilingObj.AddLine("", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow.Item("Address2"), "")
         xmlFilingObj.AddLine("", "COMPANY", "City", False, "Ville", "C", 30, companyRow.Item("City"), "")
         xmlFilingObj.AddLine("", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
-        xmlFilingObj.AddLine("", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "/Societe", "", 0, "xxxxx", "")
         If Common.Globals.IfNotDate(summaryRow.Item("YearEnd"), "X") <> "X" Then
@@ -334,7 +334,7 @@ Public Class R15_Code
             xmlFilingObj.AddLine("S153", "R15", "Street", True, "Ligne1", "C", 30, sAddress, "")
             xmlFilingObj.AddLine("", "R15", "City", False, "Ville", "C", 30, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S154", "R15", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "")
-            xmlFilingObj.AddLine("", "R15", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "R15", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S161", "R15", "PartnerId", False, "NoReference", "C", 16, slipRow.Item("PartnerId"), "")
 
@@ -591,7 +591,7 @@ Public Class R15_Code
             xmlFilingObj.AddLine("S153", "R15", "Street", True, "Ligne1", "C", 30, sAddress, "")
             xmlFilingObj.AddLine("", "R15", "City", False, "Ville", "C", 30, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S154", "R15", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "")
-            xmlFilingObj.AddLine("", "R15", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "R15", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S161", "R15", "PartnerId", False, "NoReference", "C", 16, slipRow.Item("PartnerId"), "")
 
