@@ -126,6 +126,7 @@ Public Class R16RETSCHEDULE
             _Line103 = 0D
             _Line105 = 0D
             _Line107 = 0D
+            _Line120 = 0D
         End If
 
         If _SecondTaxCalculation Then
@@ -457,7 +458,8 @@ Public Class R16RETSCHEDULE
                 If Not IsOverridden("_TrusteeProvince") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _TrusteeProvince, trustSetup._TrusteeProvince)
 
                 If Not IsOverridden("_TrusteePostal") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _TrusteePostal, trustSetup._TrusteePostal)
-                If _TrusteePostal.Length > 6 Then _TrusteePostal = _TrusteePostal.Trim.Substring(0, 6) '_TrusteePostal must be 6 chars
+                If _TrusteePostal.Length > 6 Then _TrusteePostal = _TrusteePostal.Replace(" ", "")
+                If _TrusteePostal.Length > 6 Then _TrusteePostal = _TrusteePostal.Substring(0, 6) '_TrusteePostal must be 6 chars
 
                 If Not IsOverridden("_TrusteePhoneAreaCode") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _TrusteePhoneAreaCode, trustSetup._TrusteePhoneAreaCode)
                 If Not IsOverridden("_TrusteePhone") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _TrusteePhone, trustSetup._TrusteePhone)
