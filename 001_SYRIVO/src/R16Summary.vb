@@ -130,7 +130,7 @@ Public Class R16Summary
         '       Typically Dollar amounts of Taxes, Withholdings, and Statistica totals by Province
 
         Dim t As New OurTimer
-        Dim r As System.Data.IDataReader
+        Dim r As System.Data.IDataReader = Nothing
         Dim rc As Long
         Dim rcInactive As Long
         t.StartTimer()
@@ -273,6 +273,7 @@ Public Class R16Summary
             ' unsaved, while the Finally block still restores the cursor and hides the wait form.
             RemoteClass.ShowErrorMessage(ex, "R16Summary.TotalSummary")
         Finally
+            If r IsNot Nothing AndAlso Not r.IsClosed Then DTCrudx.CloseDR(r)
             RemoteClass.ShowPleaseWaitForm("", "", True)
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
@@ -611,6 +612,8 @@ Public Class R16Summary
         '   DESPITE OVERRIDDEN numbers (by ALL records)
 
         TotalSummary(r, "true")  ' this will also call DoNumerics for the slip
+        r.Dispose()
+        r = Nothing
         If ToBeDisplayed Then
             RefreshDisplay("")                '   Screen will have 2 records loaded
         End If
