@@ -94,7 +94,7 @@ Public Class R16_Code
                         sReturn = "MRQ_decimal12Type"
                     Case "ENTITLEMENTCAPITALGAIN"
                         sReturn = "MRQ_decimal12Type"
-                    Case "TAXABLE_E"
+                    Case "TAXABLE_E", "TAXABLE"
                         sReturn = "MRQ_decimal12Type"
                     Case "CREDIT"
                         sReturn = "MRQ_decimal12Type"
@@ -102,7 +102,7 @@ Public Class R16_Code
                         sReturn = "MRQ_decimal12Type"
                     Case "FOREIGNINCOMETAX_NONBUS"
                         sReturn = "MRQ_decimal12Type"
-                    Case "BASEADJUSTMENT"
+                    Case "BASEADJUSTMENT", "COSTBASEADJUSTMENT"
                         sReturn = "MRQ_SignedDecimal12Type"
                     Case "CURRENCYCODE"
                         sReturn = "CHAR3TYPE_0"
@@ -302,7 +302,7 @@ Public Class R16_Code
     Public Sub MMSupRL10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
 
         XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), _
-                         slipRow.Item("Name1ToPrint"), "R16Slip", slipRow.Item("SIN"), slipRow.Item("R16_ID"), -1)
+                         slipRow.Item("Name1ToPrint"), "R16Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("R16_ID"), -1)
         Dim recType As String
         ' RecType "7" is narrowed to "8" when the first beneficiary is an individual. Type 8 then
         ' takes the Personne block, and both 7 and 8 get a SecondTitulaire. This local value only
@@ -394,7 +394,7 @@ Public Class R16_Code
             xmlFilingObj.AddLine("S155", "R16", "Address2", False, "Ligne2", "C", 30, slipRow.Item("Address2"), "")
             xmlFilingObj.AddLine("S156", "R16", "City", False, "Ville", "C", 30, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S157", "R16", "Prov", False, "Province", "C", 20, GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "")
-            xmlFilingObj.AddLine("S158", "R16", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "R16", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
@@ -467,7 +467,7 @@ Public Class R16_Code
     Public Sub MMSupRL11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
 
         XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), _
-                         slipRow.Item("Name1ToPrint"), "R16Slip", slipRow.Item("SIN"), slipRow.Item("R16_ID"), -1)
+                         slipRow.Item("Name1ToPrint"), "R16Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("R16_ID"), -1)
         Dim recType As String
         If IfNull(slipRow.Item("RecType"), "") = "7" Then
             If CBool(slipRow.Item("firstindividual")) Then
@@ -545,7 +545,7 @@ Public Class R16_Code
             xmlFilingObj.AddLine("S155", "R16", "Address2", False, "Ligne2", "C", 30, slipRow.Item("Address2"), "")
             xmlFilingObj.AddLine("S156", "R16", "City", False, "Ville", "C", 30, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S157", "R16", "Prov", False, "Province", "C", 20, GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "")
-            xmlFilingObj.AddLine("S158", "R16", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "R16", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
