@@ -190,6 +190,7 @@ Public Class R17Summary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections()
 
         Catch ex As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
             RemoteClass.ShowErrorMessage(ex, "R17Summary.TotalSummary")
         Finally
             RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -446,6 +447,8 @@ Public Class R17Summary
         R17Slip.USEDTMAINP()
         R17Slip.CompanyNumber = CompanyNumber
         TotalSummary(R17Slip)
+        R17Slip.Dispose()
+        R17Slip = Nothing
         If ToBeDisplayed Then RefreshDisplay()
         RemoteClass.ShowMessageBox(TextCalculationsComplete)
     End Sub
