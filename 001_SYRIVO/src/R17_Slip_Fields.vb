@@ -1088,6 +1088,7 @@ Public Class R17_Slip_Fields
     Friend Sub InitFields()
 
         m_CompanyNumber = ""
+        m_R17_ID = 0
         m_SlipNum = 0
         m_Overrides = ""
         m_FirstName1 = ""
