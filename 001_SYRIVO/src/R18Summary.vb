@@ -180,6 +180,7 @@ Public Class R18Summary
             If sqlFilter.ToUpper = "TRUE" And _InitRecordMethod.Length <> 0 Then _InitRecordMethod = ""
 
             DTCrudx.CloseDR(dr)
+            dr = Nothing
 
             ' The company record takes the slip counts before the summary is saved. With
             ' DeferCommitt, both rows are updated inside the caller's transaction and not
@@ -206,6 +207,7 @@ Public Class R18Summary
 
 
         Catch ex As Exception
+            If dr IsNot Nothing Then DTCrudx.CloseDR(dr)
             ShowErrorMessage(ex, "R18Summary.TotalSummary")
         Finally
             ' This runs even on error so the wait form and cursor are always restored.
@@ -469,6 +471,8 @@ Public Class R18Summary
         R18Slip.USEDTMAINP() 'can't be inside below because then all the updates won't be part of the bg transaction
         R18Slip.CompanyNumber = CompanyNumber
         TotalSummary(R18Slip, "true")
+        R18Slip.Dispose()
+        R18Slip = Nothing
 
         If ToBeDisplayed Then RefreshDisplay("")
 
