@@ -179,7 +179,7 @@ Public Class R18_Code
         xmlFilingObj.AddLine("R055", "R18SUM", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R056", "R18SUM", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(CStr(companyRow("Prov")), CStr(companyRow("Country"))))
         ' Same space removal as on the slip, so "A1A 1A1" fits the length of 6.
-        xmlFilingObj.AddLine("R057", "R18SUM", "POSTAL", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R057", "R18SUM", "POSTAL", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/Payeur", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/T", "", 0, "xxxxx")
@@ -211,7 +211,7 @@ Public Class R18_Code
         xmlFilingObj.AddLine("R054", "R18SUM", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"))
         xmlFilingObj.AddLine("R055", "R18SUM", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R056", "R18SUM", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(CStr(companyRow("Prov")), CStr(companyRow("Country"))))
-        xmlFilingObj.AddLine("R057", "R18SUM", "POSTAL", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R057", "R18SUM", "POSTAL", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/Payeur", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/T", "", 0, "xxxxx")
@@ -235,7 +235,7 @@ Public Class R18_Code
     Sub MMSupRL10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
         ' Every AddLine for this slip falls between StartSection and EndSection; keep EndSection
         ' as the last call.
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R18Slip", slipRow("SIN"), slipRow("R18_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R18Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R18_ID"))
 
         ' Like with a bracket class matches exactly one character, so only "6" or "7" selects this
         ' branch; "16" or an empty value does not. This short D group carries just the serial
@@ -298,7 +298,7 @@ Public Class R18_Code
             xmlFilingObj.AddLine("L060", "R18", "Prov", False, R18_Code.Prov, "C", 20, Common.Globals.GetProvRLMM(CStr(slipRow("Prov")), CStr(slipRow("Country"))))
             ' Spaces are removed so a postal code typed as "A1A 1A1" (7 characters) becomes
             ' "A1A1A1" and fits the length of 6.
-            xmlFilingObj.AddLine("L061", "R18", "Postal", False, R18_Code.Postal, "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L061", "R18", "Postal", False, R18_Code.Postal, "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
 
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx")
@@ -355,7 +355,7 @@ Public Class R18_Code
     ''' Writes the same lines as MMSupRL10; a layout change must be made in both.
     ''' </summary>
     Sub MMSupRL11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R18Slip", slipRow("SIN"), slipRow("R18_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R18Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R18_ID"))
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx")
@@ -408,7 +408,7 @@ Public Class R18_Code
             xmlFilingObj.AddLine("L058", "R18", "Address2", False, R18_Code.Address2, "C", 30, slipRow("Address2"))
             xmlFilingObj.AddLine("L059", "R18", "City", False, R18_Code.City, "C", 30, slipRow("City"))
             xmlFilingObj.AddLine("L060", "R18", "Prov", False, R18_Code.Prov, "C", 20, Common.Globals.GetProvRLMM(CStr(slipRow("Prov")), CStr(slipRow("Country"))))
-            xmlFilingObj.AddLine("L061", "R18", "Postal", False, R18_Code.Postal, "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L061", "R18", "Postal", False, R18_Code.Postal, "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
 
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx")
