@@ -139,13 +139,13 @@ Public Class R1Slip
     Dim safeCompanyNumber As String = Replace(companyNumber, "'", "''")
     Dim sql As String
     ' With no transfer SIN, no slip uses adjusted income. Otherwise only an adjusted slip whose
-    ' sin equals AdjXfrSIN takes incomeadj in place of incomer1 + OtherInc.
+    ' sin, dashes removed, equals AdjXfrSIN takes incomeadj in place of incomer1 + OtherInc.
     If CompanyObject._AdjXfrSIN = "" Then
       sql = "update R1 set NetPayCalcR1 = incomer1 + OtherInc where CompanyNumber = '" & safeCompanyNumber & "'"
       DT.DataAccessInterface.DTMainP.ExecuteSQL(sql, False)
       DT.DataAccessInterface.CloseTaxslipConnectionP()
     Else
-      sql = "update R1 set NetPayCalcR1 = iif(adjusted and sin = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,incomer1 + OtherInc) where CompanyNumber = '" & safeCompanyNumber & "'"
+      sql = "update R1 set NetPayCalcR1 = iif(adjusted and replace(sin,'-','') = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,incomer1 + OtherInc) where CompanyNumber = '" & safeCompanyNumber & "'"
       DT.DataAccessInterface.DTMainP.ExecuteSQL(sql, False)
       DT.DataAccessInterface.CloseTaxslipConnectionP()
     End If
@@ -801,7 +801,7 @@ Public Class R1Slip
 
 
     If ToBeDisplayed = True Then
-      GControl("_IncomeR1Adj").Visible = (_Adjusted And CompanyObject._AdjXfrSIN = _SIN)
+      GControl("_IncomeR1Adj").Visible = (_Adjusted And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", ""))
       GControl("_TaxR1Adj").Visible = _Adjusted
 
       UControlByElmName("QPPAdjR1", "Visible", _Adjusted, -1)
@@ -820,7 +820,7 @@ Public Class R1Slip
       Dim ppipEarnIndicator = GControlByElmName("PPIPEarnR1AdjIndicator", False, -1)
 
       ' "**" marks a box whose adjusted value differs from the value entered.
-      incomeIndicator.Text = IIf(_Adjusted And CompanyObject._AdjXfrSIN = _SIN And _IncomeR1 <> _IncomeR1Adj, "**", "")
+      incomeIndicator.Text = IIf(_Adjusted And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", "") And _IncomeR1 <> _IncomeR1Adj, "**", "")
       qppIndicator.Text = IIf(_Adjusted And _QPP <> _QPPAdj, "**", "")
       eiIndicator.Text = IIf(_Adjusted And _EI <> _EIAdj, "**", "")
       taxIndicator.Text = IIf(_Adjusted And _TaxR1 <> _TaxR1Adj, "**", "")
