@@ -192,7 +192,7 @@ Public Class R1Summary
 
 	Public Sub PostImport(ByVal R1 As R1Slip, ByVal CreationMode As String)
 		Dim count As Long = 0
-		Dim dr As System.Data.IDataReader
+		Dim dr As System.Data.IDataReader = Nothing
 		Dim t4 As T4Slip
 		Dim tslipCount As Long
 		Try
@@ -264,6 +264,7 @@ NextR1:
 		Catch ex As Exception
 			ShowErrorMessage(ex, "R1Summary.PostImport")
 		Finally
+			If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
 		End Try
 	End Sub
 
@@ -283,7 +284,7 @@ NextR1:
 
 		_R1TaxR1_R25 = 0
 
-		_R1Slips = 0
+		If Not IsOverridden("R1Slips") Then _R1Slips = 0
 
 		If Not IsOverridden("R1BOXESAQ") Then _R1BoxesAQ = 0
 		If Not IsOverridden("R1FNFPayroll") Then _R1FNFPayroll = 0
@@ -367,7 +368,7 @@ NextR1:
 		Dim slipCount As Long
 		Dim swhere As String
         Dim adjusted As Boolean
-        Dim dr As System.Data.IDataReader
+        Dim dr As System.Data.IDataReader = Nothing
 		Dim ourTimer As New OurTimer
 		ourTimer.StartTimer()
 		ourTimer.RestartTimer()
@@ -520,6 +521,7 @@ NextR1:
 		Catch ex As Exception
 			ShowErrorMessage(ex, "R1_Summary.TotalSummary")
 		Finally
+			If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
 			Cursor.Current = Cursors.Default
 			Common.RemoteClass.ShowPleaseWaitForm("", "", True)
 			Application.DoEvents()
@@ -836,7 +838,7 @@ NextR1:
                         Case "INA_WNA"
                             _R1SlipsAdjusted += 0
                         Case "IA_WNA"
-                            If beforeNotActive Then _R1SlipsAdjusted = _R1SlipsAdjusted + 1
+                            _R1SlipsAdjusted = _R1SlipsAdjusted + 1
                     End Select
 
                 End If
@@ -971,6 +973,8 @@ NextR1:
 
         r1.CompanyNumber = CompanyNumber
         TotalSummary(r1)
+        r1.Dispose()
+        r1 = Nothing
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
