@@ -290,7 +290,7 @@ Public Class R25Slip
         Select Case x._RecType
             Case "1"
                 x._FirstIndividual = True
-            Case "2"
+            Case "2", "6", "7"
                 Select Case x._RecType
                     Case "2" : x._FirstIndividual = True
                     Case "6" : x._FirstIndividual = True
