@@ -225,6 +225,7 @@ Public Class R25Summary
             If Not DeferCommitt Then DataAccessInterface.CloseAllConnections(True)
 
         Catch exp As Exception
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
             ShowErrorMessage(exp, "R25Summary.TotalSummary")
 
         Finally
@@ -538,6 +539,8 @@ Public Class R25Summary
         R25Slip.CompanyNumber = CompanyNumber
         ' The default filter makes this a full pass over every slip of the company.
         TotalSummary(R25Slip)
+        R25Slip.Dispose()
+        R25Slip = Nothing
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(TextCalculationsComplete, "")
 
