@@ -113,7 +113,7 @@ Public Class R25_Code
 
         xmlFilingObj.AddLine("R156", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
 
-        xmlFilingObj.AddLine("R157", "COMPANY", "POSTAL", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R157", "COMPANY", "POSTAL", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
 
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
@@ -165,7 +165,7 @@ Public Class R25_Code
 
         xmlFilingObj.AddLine("R156", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
 
-        xmlFilingObj.AddLine("R157", "COMPANY", "POSTAL", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R157", "COMPANY", "POSTAL", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
 
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
@@ -193,7 +193,7 @@ Public Class R25_Code
 
     Public Sub MMSupRL10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
 
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow("Name1ToPrint"), "R25Slip", slipRow("SIN"), slipRow("R25_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow("Name1ToPrint"), "R25Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R25_ID"), -1)
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx", "")
@@ -289,7 +289,7 @@ Public Class R25_Code
 
             xmlFilingObj.AddLine("L160", "R25", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")), "")
 
-            xmlFilingObj.AddLine("L161", "R25", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L161", "R25", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
@@ -375,7 +375,7 @@ Public Class R25_Code
 
     Public Sub MMSupRL11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
 
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow("Name1ToPrint"), "R25Slip", slipRow("SIN"), slipRow("R25_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow("Name1ToPrint"), "R25Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R25_ID"), -1)
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx", "")
@@ -471,7 +471,7 @@ Public Class R25_Code
 
             xmlFilingObj.AddLine("L160", "R25", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")), "")
 
-            xmlFilingObj.AddLine("L161", "R25", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L161", "R25", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
@@ -479,24 +479,37 @@ Public Class R25_Code
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx", "")
 
             'Second titulaire
-            If Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "2" Then
+            If Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "2" Or Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "6" Then
 
-                xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
+                If slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("LastName2"), "")) = "" Then
+                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
 
-                xmlFilingObj.AddLine("", "", "", True, "Personne", "", 0, "xxxxx", "")
+                    xmlFilingObj.AddLine("", "", "", True, "Personne", "", 0, "xxxxx", "")
 
-                xmlFilingObj.AddLine("L168", "R25", "Sin2", True, "NAS", "N", 9, slipRow("Sin2"), "")
+                    xmlFilingObj.AddLine("L168", "R25", "Sin2", True, "NAS", "N", 9, slipRow("Sin2"), "")
 
-                xmlFilingObj.AddLine("L163", "R25", "Name2", True, "NomFamille", "C", 30, slipRow("LastName2"), "")
+                    xmlFilingObj.AddLine("L163", "R25", "Name2", True, "NomFamille", "C", 30, slipRow("LastName2"), "")
 
-                xmlFilingObj.AddLine("L164", "R25", "Name2", True, "Prenom", "C", 30, slipRow("FirstName2"), "")
+                    xmlFilingObj.AddLine("L164", "R25", "Name2", True, "Prenom", "C", 30, slipRow("FirstName2"), "")
 
-                xmlFilingObj.AddLine("", "", "", False, "Initiale", "C", 1, slipRow("Initial2"), "")
+                    xmlFilingObj.AddLine("", "", "", False, "Initiale", "C", 1, slipRow("Initial2"), "")
 
-                xmlFilingObj.AddLine("", "", "", True, "/Personne", "", 0, "xxxxx", "")
+                    xmlFilingObj.AddLine("", "", "", True, "/Personne", "", 0, "xxxxx", "")
 
-                xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
+                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
+                ElseIf Not slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("Name2"), "")) = "" Then
+                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
 
+                    xmlFilingObj.AddLine("", "", "", True, "RaisonSociale", "", 0, "xxxxx", "")
+
+                    xmlFilingObj.AddLine("L165", "R25", "Name2", True, "Nom1", "C", 30, slipRow("Name2"), "")
+
+                    xmlFilingObj.AddLine("", "", "", False, "Nom2", "C", 30, slipRow("Name2Line2"), "")
+
+                    xmlFilingObj.AddLine("", "", "", True, "/RaisonSociale", "", 0, "xxxxx", "")
+
+                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
+                End If
             End If
 
             'End Titulaire
