@@ -150,9 +150,9 @@ Public Class R2Slip
             End If
         End If
 
-        ' Any status other than D or A clears the status text.
+        ' Any status other than C, D or A clears the status text.
         Select Case _SlipStatus
-            Case "D"
+            Case "C", "D"
                 _SlipStatusText = "CANCELLED"
             Case "A"
                 _SlipStatusText = "AMENDED"
