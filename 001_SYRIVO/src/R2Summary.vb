@@ -138,7 +138,7 @@ Public Class R2Summary
         ourtimer.RestartTimer()
         Common.ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary Start" & TableName)
 
-        Dim DR As System.Data.IDataReader
+        Dim DR As System.Data.IDataReader = Nothing
         Dim whereClause As String
 
         Try
@@ -231,6 +231,7 @@ Public Class R2Summary
         Catch ex As Exception
             Common.RemoteClass.ShowErrorMessage(ex, "R2Summary.TotalSummary")
         Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCRUDx.CloseDR(DR)
             ' The Finally closes the please-wait form and restores the cursor even when the read
             ' fails.
             Common.RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -603,6 +604,8 @@ Public Class R2Summary
         R2Slip.USEDTMAINP()
         R2Slip.CompanyNumber = Me.CompanyNumber
         TotalSummary(R2Slip)
+        R2Slip.Dispose()
+        R2Slip = Nothing
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
