@@ -76,7 +76,7 @@ Public Class R2_Code
                         GetPattern = "MRQ_decimal9Type"
                     Case "OTHERINCOME"
                         GetPattern = "MRQ_decimal9Type"
-                    Case "DEDUCATION"
+                    Case "DEDUCTION"
                         GetPattern = "MRQ_decimal9Type"
                     Case "TAX"
                         GetPattern = "MRQ_decimal9Type"
@@ -128,7 +128,7 @@ Public Class R2_Code
         xmlFilingObj.AddLine("R104", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"))
         xmlFilingObj.AddLine("R105", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R106", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow("Prov"), companyRow("Country")))
-        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/PayeurEmetteur", "", 0, "xxxxx")
 
@@ -159,7 +159,7 @@ Public Class R2_Code
         xmlFilingObj.AddLine("R104", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"))
         xmlFilingObj.AddLine("R105", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R106", "COMPANY", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(companyRow("Prov"), companyRow("Country")))
-        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/PayeurEmetteur", "", 0, "xxxxx")
 
@@ -178,7 +178,7 @@ Public Class R2_Code
         End Select
     End Sub
     Sub MMSupRL10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R2Slip", slipRow("SIN"), slipRow("R2_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R2Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R2_ID"))
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx")
@@ -215,7 +215,7 @@ Public Class R2_Code
             xmlFilingObj.AddLine("L106", "R2", "Address2", False, "Ligne2", "C", 30, slipRow("Address2"))
             xmlFilingObj.AddLine("L107", "R2", "City", False, "Ville", "C", 30, slipRow("City"))
             xmlFilingObj.AddLine("L108", "R2", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")))
-            xmlFilingObj.AddLine("L109", "R2", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L109", "R2", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx")
 
@@ -253,7 +253,7 @@ Public Class R2_Code
         XMLSlipLine.EndSection()
     End Sub
     Sub MMSupRL11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R2Slip", slipRow("SIN"), slipRow("R2_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R2Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R2_ID"))
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx")
@@ -288,7 +288,7 @@ Public Class R2_Code
             xmlFilingObj.AddLine("L106", "R2", "Address2", False, "Ligne2", "C", 30, slipRow("Address2"))
             xmlFilingObj.AddLine("L107", "R2", "City", False, "Ville", "C", 30, slipRow("City"))
             xmlFilingObj.AddLine("L108", "R2", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")))
-            xmlFilingObj.AddLine("L109", "R2", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L109", "R2", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx")
 
