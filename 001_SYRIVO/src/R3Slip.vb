@@ -880,7 +880,8 @@ ExitUpdate:
             ProgrammersModeVariables.myDebugLine("UpDepend", "Exit UpdateDependentData " & TableName & " ( " & t1.ElapsedTimeAsString() & ")")
             UpdadeDependStackCount_1 = 0
         Catch ex As Exception
-            Debug.Print("JI")
+            UpdadeDependStackCount_1 = 0
+            ProgrammersModeVariables.myDebugLine("UpDepend", "Error UpdateDependentData " & TableName & " " & ex.Message)
         End Try
     End Sub
 
