@@ -92,7 +92,7 @@ Public Class R3Summary
 
   Public Sub TotalSummary(ByVal r3Slip As R3Slip, Optional ByVal sqlFilter As String = "true")
     Dim timer As New Common.OurTimer
-    Dim dr As IDataReader
+    Dim dr As IDataReader = Nothing
     Dim tableFilter As String
     Dim i As Long
     Dim notActive As Long
@@ -193,6 +193,7 @@ Public Class R3Summary
     Catch ex As Exception
       Common.RemoteClass.ShowErrorMessage(ex, "R3Summary.TotalSummary")
     Finally
+      If dr IsNot Nothing AndAlso Not dr.IsClosed Then Me.DTCrudx.CloseDR(dr)
       ' This runs on error too, so the cursor and the please-wait form never stay up.
       System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
       Common.RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -214,7 +215,7 @@ Public Class R3Summary
     Return True
   End Function
   Public Sub PostImport(ByVal R3 As R3Slip, ByVal CreationMode As String)
-    Dim dr As IDataReader
+    Dim dr As IDataReader = Nothing
     Dim L As Long
     Dim myT5 As T5Slip
 
@@ -275,7 +276,7 @@ NextRecord:
     Catch ex As Exception
       Common.RemoteClass.ShowErrorMessage(ex, "R3Summary.PostImport")
     Finally
-
+      If dr IsNot Nothing AndAlso Not dr.IsClosed Then Me.DTCrudx.CloseDR(dr)
     End Try
   End Sub
   Public Sub ZeroTotals()
@@ -452,11 +453,12 @@ NextRecord:
     SlipClass = CType(deClass, SYRIVO.R3Slip)
     origSlipActive = CBool(GetOrigValue("_ISACTIVE", deClass.OrigValues))
     ' The slip count only moves when the active flag changes between the original and current
-    ' values. On Inserted it drops by one if the original was active, and Deleted leaves it as is.
+    ' values. On Inserted it rises by one if the new slip is active, and on Deleted it drops by one
+    ' if the original was active.
     If Not IsOverridden("_R3Slips") Then
       Select Case e
         Case Common.Globals3.ActionType.Inserted
-          If origSlipActive Then _R3Slips -= 1
+          If deClass._isactive Then _R3Slips += 1
         Case Common.Globals3.ActionType.Updated
           If origSlipActive And deClass._isactive Then                         '   Both True nothing to add or subtract.
             'kill warning
@@ -468,26 +470,30 @@ NextRecord:
             'kill warning
           End If
         Case Common.Globals3.ActionType.Deleted
+          If origSlipActive Then _R3Slips -= 1
       End Select
     End If
 
-    If e = Common.Globals3.ActionType.Inserted Or e = Common.Globals3.ActionType.Updated Then
-      ' For Inserted the new amount counts as 0, so the total drops by the slip's original value;
-      ' for Updated it moves by new minus original. Example: original 100, new 140 adds 40 on
-      ' Updated, but subtracts 100 on Inserted. Deleted changes no amount here.
-      If Not IsOverridden("_R3Actual_E") Then _R3Actual_E = CDec(_R3Actual_E + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._ActualR3_E) - CDbl(GetOrigValue("_ActualR3_E", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3Actual") Then _R3Actual = CDec(_R3Actual + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._ActualR3) - CDbl(GetOrigValue("_ActualR3", SlipClass.OrigValues)))
+    If e = Common.Globals3.ActionType.Inserted Or e = Common.Globals3.ActionType.Updated Or e = Common.Globals3.ActionType.Deleted Then
+      ' For Inserted the original amount counts as 0, so the total rises by the slip's new value;
+      ' for Deleted the new amount counts as 0, so the total drops by the original value; for
+      ' Updated it moves by new minus original. Example: original 100, new 140 adds 40 on
+      ' Updated, adds 140 on Inserted, and subtracts 100 on Deleted.
+      Dim isInsert As Boolean = (e = Common.Globals3.ActionType.Inserted)
+      Dim isDelete As Boolean = (e = Common.Globals3.ActionType.Deleted)
+      If Not IsOverridden("_R3Actual_E") Then _R3Actual_E = CDec(_R3Actual_E + IIf(isDelete, 0, SlipClass._ActualR3_E) - IIf(isInsert, 0, CDbl(GetOrigValue("_ActualR3_E", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3Actual") Then _R3Actual = CDec(_R3Actual + IIf(isDelete, 0, SlipClass._ActualR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_ActualR3", SlipClass.OrigValues))))
 
 
       ' Taxable and credit come from the slip's actual amounts, so both old and new are recomputed
       ' and the difference is applied instead of reading stored values.
       Dim TaxableNew As Double = CDbl(SlipClass.CalcR3Taxable(SlipClass._ActualR3, SlipClass._ActualR3_E, False))
       Dim TaxableOld As Double = CDbl(SlipClass.CalcR3Taxable(GetOrigValue("_ActualR3", SlipClass.OrigValues), GetOrigValue("_ActualR3_E", SlipClass.OrigValues), False))
-      If Not IsOverridden("_R3TAXABLE") Then _R3Taxable = CDec(_R3Taxable + IIf(e = Common.Globals3.ActionType.Inserted, 0, TaxableNew) - TaxableOld)
+      If Not IsOverridden("_R3TAXABLE") Then _R3Taxable = CDec(_R3Taxable + IIf(isDelete, 0, TaxableNew) - IIf(isInsert, 0, TaxableOld))
 
       Dim TaxCreditNew As Double = CDbl(SlipClass.CalcR3TaxCredit(SlipClass._ActualR3, SlipClass._ActualR3_E, False))
       Dim TaxCreditOld As Double = CDbl(SlipClass.CalcR3TaxCredit(GetOrigValue("_ActualR3", SlipClass.OrigValues), GetOrigValue("_ActualR3_E", SlipClass.OrigValues), False))
-      If Not IsOverridden("_R3CREDIT") Then _R3Credit = CDec(_R3Credit + IIf(e = Common.Globals3.ActionType.Inserted, 0, TaxCreditNew) - TaxCreditOld)
+      If Not IsOverridden("_R3CREDIT") Then _R3Credit = CDec(_R3Credit + IIf(isDelete, 0, TaxCreditNew) - IIf(isInsert, 0, TaxCreditOld))
 
 
       Dim isSavingsBonds As Boolean = SlipClass._IsInterestSavingsBonds
@@ -496,27 +502,27 @@ NextRecord:
       ' original was 200 not in bonds and the new value is 250 in bonds, so savings bonds gains
       ' 250 and not-savings-bonds loses 200.
       If isSavingsBonds And Yes_WasSavingsBonds Then
-        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._InterestR3) - CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues)))
+        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + IIf(isDelete, 0, SlipClass._InterestR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues))))
       End If
       If isSavingsBonds And Not Yes_WasSavingsBonds Then
-        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._InterestR3) - 0)
-        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + 0 - CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues)))
+        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + IIf(isDelete, 0, SlipClass._InterestR3) - 0)
+        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + 0 - IIf(isInsert, 0, CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues))))
       End If
       If Not isSavingsBonds And Yes_WasSavingsBonds Then
-        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._InterestR3) - 0)
-        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + 0 - CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues)))
+        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + IIf(isDelete, 0, SlipClass._InterestR3) - 0)
+        If Not IsOverridden("_R3InterestSavingsBonds") Then _R3InterestSavingsBonds = CDec(_R3InterestSavingsBonds + 0 - IIf(isInsert, 0, CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues))))
       End If
       If Not isSavingsBonds And Not Yes_WasSavingsBonds Then
-        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._InterestR3) - CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues)))
+        If Not IsOverridden("_R3InterestNotSavingsBonds") Then _R3InterestNotSavingsBonds = CDec(_R3InterestNotSavingsBonds + IIf(isDelete, 0, SlipClass._InterestR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_INTERESTR3", SlipClass.OrigValues))))
       End If
 
 
-      If Not IsOverridden("_R3OTHER") Then _R3Other = CDec(_R3Other + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._OtherR3) - CDbl(GetOrigValue("_OTHERR3", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3FORINC") Then _R3ForInc = CDec(_R3ForInc + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._ForIncR3) - CDbl(GetOrigValue("_FORINCR3", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3FORTAX") Then _R3ForTax = CDec(_R3ForTax + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._ForTaxR3) - CDbl(GetOrigValue("_FORTAXR3", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3ROYALTIES") Then _R3Royalties = CDec(_R3Royalties + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._RoyaltiesR3) - CDbl(GetOrigValue("_ROYALTIESR3", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3CAPGAINS") Then _R3CapGains = CDec(_R3CapGains + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._CapGainsR3) - CDbl(GetOrigValue("_CAPGAINSR3", SlipClass.OrigValues)))
-      If Not IsOverridden("_R3ACCRUED") Then _R3Accrued = CDec(_R3Accrued + IIf(e = Common.Globals3.ActionType.Inserted, 0, SlipClass._AccruedR3) - CDbl(GetOrigValue("_ACCRUEDR3", SlipClass.OrigValues)))
+      If Not IsOverridden("_R3OTHER") Then _R3Other = CDec(_R3Other + IIf(isDelete, 0, SlipClass._OtherR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_OTHERR3", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3FORINC") Then _R3ForInc = CDec(_R3ForInc + IIf(isDelete, 0, SlipClass._ForIncR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_FORINCR3", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3FORTAX") Then _R3ForTax = CDec(_R3ForTax + IIf(isDelete, 0, SlipClass._ForTaxR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_FORTAXR3", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3ROYALTIES") Then _R3Royalties = CDec(_R3Royalties + IIf(isDelete, 0, SlipClass._RoyaltiesR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_ROYALTIESR3", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3CAPGAINS") Then _R3CapGains = CDec(_R3CapGains + IIf(isDelete, 0, SlipClass._CapGainsR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_CAPGAINSR3", SlipClass.OrigValues))))
+      If Not IsOverridden("_R3ACCRUED") Then _R3Accrued = CDec(_R3Accrued + IIf(isDelete, 0, SlipClass._AccruedR3) - IIf(isInsert, 0, CDbl(GetOrigValue("_ACCRUEDR3", SlipClass.OrigValues))))
     End If
     ' The summary-level subtotal, total income and filing split are rebuilt from the adjusted
     ' totals, and the row is saved.
@@ -581,6 +587,8 @@ NextRecord:
     tmpR3.USEDTMAINP()
     tmpR3.CompanyNumber = CompanyNumber
     TotalSummary(tmpR3, "true")                          '   You Must Pass the current Year here
+    tmpR3.Dispose()
+    tmpR3 = Nothing
     If ToBeDisplayed Then RefreshDisplay("")
     Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
   End Sub
