@@ -67,7 +67,7 @@ Public Class R3_Code
         xmlFilingObj.AddLine("R054", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"))
         xmlFilingObj.AddLine("R055", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R056", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"))
-        xmlFilingObj.AddLine("R057", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R057", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/PayeurMandataire", "", 0, "xxxxx")
 
@@ -95,7 +95,7 @@ Public Class R3_Code
         xmlFilingObj.AddLine("R054", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"))
         xmlFilingObj.AddLine("R055", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"))
         xmlFilingObj.AddLine("R056", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"))
-        xmlFilingObj.AddLine("R057", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""))
+        xmlFilingObj.AddLine("R057", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
         xmlFilingObj.AddLine("", "", "", True, "/PayeurMandataire", "", 0, "xxxxx")
 
@@ -116,7 +116,7 @@ Public Class R3_Code
         'Slip RL
         Dim RT As String
 
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R3Slip", slipRow("SIN"), slipRow("R3_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R3Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R3_ID"))
         If Common.Globals.IfNull(slipRow("RecTyper3"), "") = "7" Then
             If slipRow("firstindividual") Then
                 RT = "8"
@@ -204,7 +204,7 @@ Public Class R3_Code
             xmlFilingObj.AddLine("L058", "R3", "Address2", False, "Ligne2", "C", 30, slipRow("Address2"))
             xmlFilingObj.AddLine("L059", "R3", "City", False, "Ville", "C", 30, slipRow("City"))
             xmlFilingObj.AddLine("L060", "R3", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")))
-            xmlFilingObj.AddLine("L061", "R3", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L061", "R3", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
 
@@ -274,7 +274,7 @@ Public Class R3_Code
         'Slip RL
         Dim RT As String
 
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R3Slip", slipRow("SIN"), slipRow("R3_ID"))
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "R3Slip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("R3_ID"))
         If Common.Globals.IfNull(slipRow("RecTyper3"), "") = "7" Then
             If slipRow("firstindividual") Then
                 RT = "8"
@@ -358,7 +358,7 @@ Public Class R3_Code
             xmlFilingObj.AddLine("L058", "R3", "Address2", False, "Ligne2", "C", 30, slipRow("Address2"))
             xmlFilingObj.AddLine("L059", "R3", "City", False, "Ville", "C", 30, slipRow("City"))
             xmlFilingObj.AddLine("L060", "R3", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(slipRow("Prov"), slipRow("Country")))
-            xmlFilingObj.AddLine("L061", "R3", "Postal", False, "CodePostal", "C", 6, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("L061", "R3", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
 
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx")
 
@@ -451,6 +451,9 @@ Public Class R3_Code
                 If MyImportXml.SectionLabel = "Beneficiaire" Then
                     MyImportXml.SqlColumnsSlip &= "[AccountNoR3],"
                     MyImportXml.SqlValuesSlip &= MyImportXml.ConvertData("AccountNoR3", Trim(elementValue)) & ","
+                ElseIf MyImportXml.SectionLabel = "SecondTitulaire" Then
+                    MyImportXml.SqlColumnsSlip &= "[SIN2],"
+                    MyImportXml.SqlValuesSlip &= MyImportXml.ConvertData("SIN2", Trim(elementValue)) & ","
 
                 End If
             Case "Nom1"
