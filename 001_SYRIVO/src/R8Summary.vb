@@ -114,8 +114,8 @@ Public Class R8Summary
   Sub TotalSummary(R8Slip As R8Slip, Optional sqlFilter As String = "true")
     Dim sw As OurTimer : sw = New OurTimer : sw.StartTimer() : sw.RestartTimer()
     myDebugLine("TotalSummaries", "Total Summary Start" & TableName)
+    Dim dr As IDataReader = Nothing
     Try
-      Dim dr As IDataReader
       'find the count for each value
       Dim ctr As Long
       Dim countOfClosedAccounts As Long
@@ -186,8 +186,10 @@ Public Class R8Summary
       If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
     Catch ex As Exception
-      ' Errors are shown, not rethrown. Totals may then hold a partial sum.
+      ' Errors are shown, not rethrown. Partial totals are marked for a full recount.
+      _NeedTotals = True
       Common.RemoteClass.ShowErrorMessage(ex, "R8Summary.TotalSummary")
+      If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
     Finally
       RemoteClass.ShowPleaseWaitForm("", "", True)
       Cursor.Current = Cursors.Default
@@ -440,6 +442,8 @@ Public Class R8Summary
     t.USEDTMAINP()
     t.CompanyNumber = CompanyNumber
     TotalSummary(t)
+    t.Dispose()
+    t = Nothing
     If ToBeDisplayed Then RefreshDisplay("")
     RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
   End Sub
