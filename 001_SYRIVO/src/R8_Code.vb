@@ -141,7 +141,7 @@ Public Class R8_Code
         xmlFilingObj.AddLine("R106", "COMPANY", "Prov", False, "Province", "C", 20, GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
         ' Spaces are stripped so a stored "H2X 1Y4" becomes "H2X1Y4", which fits the 6-character
         ' field.
-        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "") '2/4
         xmlFilingObj.AddLine("", "", "", True, "/EtablissementEnseignement", "", 0, "xxxxx", "") '2/4
         xmlFilingObj.AddLine("", "", "", True, "/T", "", 0, "xxxxx", "") '2/4
@@ -174,7 +174,7 @@ Public Class R8_Code
         xmlFilingObj.AddLine("R104", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow.Item("Address2"), "")
         xmlFilingObj.AddLine("R105", "COMPANY", "City", False, "Ville", "C", 30, companyRow.Item("City"), "")
         xmlFilingObj.AddLine("R106", "COMPANY", "Prov", False, "Province", "C", 20, GetProvRLMM(companyRow.Item("Prov"), companyRow.Item("Country")), "")
-        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow.Item("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R107", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "") '2/4
         xmlFilingObj.AddLine("", "", "", True, "/EtablissementEnseignement", "", 0, "xxxxx", "") '2/4
         xmlFilingObj.AddLine("", "", "", True, "/T", "", 0, "xxxxx", "") '2/4
@@ -202,7 +202,7 @@ Public Class R8_Code
     ''' after whichever record type was written.
     ''' </summary>
     Public Sub MMSupRL10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "R8Slip", slipRow.Item("SIN"), slipRow.Item("R8_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "R8Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("R8_ID"), -1)
 
         ' _MagDataTypeRL is matched as a single character: 6 or 7 writes a correction (D) record,
         ' 1 to 3 an original (R) record, 4 or 5 a cancellation (A) record. A two-character value
@@ -248,7 +248,7 @@ Public Class R8_Code
             xmlFilingObj.AddLine("L106", "R8", "Address2", False, "Ligne2", "C", 30, slipRow.Item("Address2"), "") '7.2
             xmlFilingObj.AddLine("L107", "R8", "City", False, "Ville", "C", 30, slipRow.Item("City"), "") '7.2
             xmlFilingObj.AddLine("L108", "R8", "Prov", False, "Province", "C", 20, GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "") '7.2
-            xmlFilingObj.AddLine("L109", "R8", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "") '7.2
+            xmlFilingObj.AddLine("L109", "R8", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "") '7.2
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "") '6.2
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "") '6.2
 
@@ -277,7 +277,7 @@ Public Class R8_Code
     ''' other.
     ''' </summary>
     Public Sub MMSupRL11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "R8Slip", slipRow.Item("SIN"), slipRow.Item("R8_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "R8Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("R8_ID"), -1)
 
         If BTObjects.objUser._MagDataTypeRL Like "[6-7]" Then  'Correction
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx", "") '0
@@ -311,7 +311,7 @@ Public Class R8_Code
             xmlFilingObj.AddLine("L106", "R8", "Address2", False, "Ligne2", "C", 30, slipRow.Item("Address2"), "") '7.2
             xmlFilingObj.AddLine("L107", "R8", "City", False, "Ville", "C", 30, slipRow.Item("City"), "") '7.2
             xmlFilingObj.AddLine("L108", "R8", "Prov", False, "Province", "C", 20, GetProvRLMM(slipRow.Item("Prov"), slipRow.Item("Country")), "") '7.2
-            xmlFilingObj.AddLine("L109", "R8", "Postal", False, "CodePostal", "C", 6, Replace(slipRow.Item("Postal"), " ", ""), "") '7.2
+            xmlFilingObj.AddLine("L109", "R8", "Postal", False, "CodePostal", "C", 6, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "") '7.2
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "") '6.2
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "") '6.2
 
