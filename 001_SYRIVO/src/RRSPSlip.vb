@@ -159,6 +159,8 @@ Public Class RRSPSlip
                 ' becomes O''Brien. SortOrder is appended as is, so it must be one of the
                 ' column names offered by LoadSlipSortOptions.
                 Return "Select Name1ToPrint,RRSP_ID  from " & TableName & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "' order by  " & SortOrder
+            Case "SIN1"
+                Return "Select Name1ToPrint,SIN1,RRSP_ID  from " & TableName & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "' order by  " & SortOrder
             Case Else
                 RemoteClass.ShowMessageBox("Invalid GetPicklistSql - " & TableName, "")
                 Return "Select Name1ToPrint,RRSP_ID  from " & TableName & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "' order by  " & SortOrder
