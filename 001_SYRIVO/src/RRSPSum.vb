@@ -87,6 +87,7 @@ Public Class RRSPSummary
     Dim OurTimer As New Common.OurTimer
     Dim ReversedCount As Long
     Dim SlipcountNotArchived As Long
+    Dim DR As Data.IDataReader = Nothing
 
     OurTimer.StartTimer()
     OurTimer.RestartTimer()
@@ -112,7 +113,7 @@ Public Class RRSPSummary
 
         ' Single quotes are doubled so a company number holding an apostrophe stays inside the SQL
         ' string literal.
-        Dim DR As Data.IDataReader = Me.DTCrudx.GetDR("Select * from  Rrsp  where companynumber = '" & CStr(Me.CompanyNumber).Replace("'", "''") & "'" & filt)
+        DR = Me.DTCrudx.GetDR("Select * from  Rrsp  where companynumber = '" & CStr(Me.CompanyNumber).Replace("'", "''") & "'" & filt)
 
         ' A filtered pass leaves this flag set, so the next displayed calculation runs a full
         ' unfiltered total. The unfiltered pass clears it.
@@ -165,6 +166,7 @@ Public Class RRSPSummary
         End If
 
         Me.DTCrudx.CloseDR(DR)
+        DR = Nothing
 
         ' update the company object
         CompanyObject._RRSPSlips = Me._Slips
@@ -190,8 +192,10 @@ Public Class RRSPSummary
       End With
 
     Catch ex As Exception
+      _NeedTotals = True
       Common.RemoteClass.ShowErrorMessage(ex, "RrspSummary.TotalSummary")
     Finally
+      If DR IsNot Nothing Then Me.DTCrudx.CloseDR(DR)
 
       'close this window and clean up
       Common.RemoteClass.ShowPleaseWaitForm("", "", True)                'turn off request
@@ -284,6 +288,7 @@ Public Sub CodeBlock11(ByVal sender As System.Object, ByVal e As System.EventArg
   RrspSlip.CompanyNumber = Me.CompanyNumber
   ' Uses the default filter, so every slip of the company is totalled.
   TotalSummary(RrspSlip)
+  RrspSlip.Dispose()
 
   If Me.ToBeDisplayed Then
     Me.RefreshDisplay("")
