@@ -82,7 +82,7 @@ Public Class RRSP_Code
     Sub MMAccountNO(ByVal xmlFilingObj As XmlFiling, ByVal companyrow As DataRow, ByVal summaryrow As DataRow)
         ' A blank account number is replaced with a fixed 15-character filler, so the required
         ' element is never written empty and always fills its declared length of 15.
-        If companyrow("AccountNoRZ") <> "" Then
+        If IfNull(companyrow("AccountNoRZ"), "") <> "" Then
             xmlFilingObj.AddLine("M001", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, companyrow("AccountNoRZ").ToString.Trim, "")
         Else
             xmlFilingObj.AddLine("M001", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, "000000000RZ0000", "")
@@ -148,7 +148,7 @@ Public Class RRSP_Code
 
         ' The postal code is required and has its spaces removed before writing, so "A1A 1A1"
         ' becomes "A1A1A1", which fits within the 10-character limit.
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/RRSP_ISU_ADDR", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -218,7 +218,7 @@ Public Class RRSP_Code
         xmlFilingObj.AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
 
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/RRSP_ISU_ADDR", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -266,7 +266,7 @@ Public Class RRSP_Code
 
         ' The section is keyed by recipient name, SIN and slip ID, so any messages raised while
         ' writing this slip can be traced back to the record.
-        XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "RRSP_CNTRB_SLP", slipRow("SIN1"), CLng(slipRow("RRSP_ID")), -1)
+        XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "RRSP_CNTRB_SLP", IfNull(slipRow("SIN1"), ""), CLng(slipRow("RRSP_ID")), -1)
         xmlFilingObj.AddLine("", "", "", True, "RRSP_CNTRB_SLP", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")
@@ -299,7 +299,7 @@ Public Class RRSP_Code
             xmlFilingObj.AddLine("S257", "RRSP", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S258", "RRSP", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
 
-            xmlFilingObj.AddLine("S259", "RRSP", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S259", "RRSP", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
@@ -309,7 +309,7 @@ Public Class RRSP_Code
         If Not slipRow("SameIndividual") Then
             xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S260", "RRSP", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"), "")
-            xmlFilingObj.AddLine("S261", "RRSP", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+            xmlFilingObj.AddLine("S261", "RRSP", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
             xmlFilingObj.AddLine("S263", "RRSP", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
             xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S263", "RRSP", "SIN2", True, "annuit_sin", "N", 9, Left(IfNull(slipRow("SIN2"), ""), 9), "")
@@ -344,7 +344,7 @@ Public Class RRSP_Code
         XMLSlipLine.EndSection()
     End Sub
     Sub MMSUP11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
-        XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "RRSP_CNTRB_SLP", slipRow("SIN1"), CLng(slipRow("RRSP_ID")), -1)
+        XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "RRSP_CNTRB_SLP", IfNull(slipRow("SIN1"), ""), CLng(slipRow("RRSP_ID")), -1)
         xmlFilingObj.AddLine("", "", "", True, "RRSP_CNTRB_SLP", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")
@@ -373,7 +373,7 @@ Public Class RRSP_Code
             xmlFilingObj.AddLine("S257", "RRSP", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S258", "RRSP", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
 
-            xmlFilingObj.AddLine("S259", "RRSP", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S259", "RRSP", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
@@ -381,7 +381,7 @@ Public Class RRSP_Code
         If Not slipRow("SameIndividual") Then
             xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S260", "RRSP", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"), "")
-            xmlFilingObj.AddLine("S261", "RRSP", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+            xmlFilingObj.AddLine("S261", "RRSP", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
             xmlFilingObj.AddLine("S263", "RRSP", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
             xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("S263", "RRSP", "SIN2", True, "annuit_sin", "N", 9, Left(IfNull(slipRow("SIN2"), ""), 9), "")
