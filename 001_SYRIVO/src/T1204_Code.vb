@@ -138,7 +138,7 @@ Public Class T1204_Code
             xmlFilingObj.AddLine("M058", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
             ' Spaces are removed from the postal code before writing, so "K1A 0B1" goes out as
             ' "K1A0B1".
-            xmlFilingObj.AddLine("M059", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M059", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "COMPANY", "", True, "/PAYR_ADDR", "", 0, "xxxxx")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx")
@@ -190,7 +190,7 @@ Public Class T1204_Code
             xmlFilingObj.AddLine("M056", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"))
             xmlFilingObj.AddLine("M057", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"))
             xmlFilingObj.AddLine("M058", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
-            xmlFilingObj.AddLine("M059", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M059", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "COMPANY", "", True, "/PAYR_ADDR", "", 0, "xxxxx")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx")
@@ -230,7 +230,7 @@ Public Class T1204_Code
     ''' name and SIN.
     ''' </summary>
     Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T1204Slip", slipRow("SIN"), slipRow("T1204_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T1204Slip", Globals.IfNull(slipRow("SIN"), ""), slipRow("T1204_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T1204Slip", "", 0, "xxxxx")
 
         ' The recipient name block is written only when the last or first name has text; the empty
@@ -275,7 +275,7 @@ Public Class T1204_Code
             xmlFilingObj.AddLine("S107", "T1204", "City", False, "cty_nm", "C", 28, slipRow("City"))
             xmlFilingObj.AddLine("S108", "T1204", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"))
             xmlFilingObj.AddLine("S109", "T1204", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
-            xmlFilingObj.AddLine("S110", "T1204", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S110", "T1204", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_BUS_ADDR", "", 0, "xxxxx")
         End If
         ' The payer BN on each slip goes through the same UnFormatSIN call as the summary's bn
@@ -298,7 +298,7 @@ Public Class T1204_Code
     ''' Writes the same lines as MMSup10; a change to one is not carried over to the other.
     ''' </summary>
     Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T1204Slip", slipRow("SIN"), slipRow("T1204_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T1204Slip", Globals.IfNull(slipRow("SIN"), ""), slipRow("T1204_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T1204Slip", "", 0, "xxxxx")
 
         If Trim(Globals.IfNull(slipRow("LastName"), "")) = "" And Trim(Globals.IfNull(slipRow("FirstName"), "")) = "" Then
@@ -333,7 +333,7 @@ Public Class T1204_Code
             xmlFilingObj.AddLine("S107", "T1204", "City", False, "cty_nm", "C", 28, slipRow("City"))
             xmlFilingObj.AddLine("S108", "T1204", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"))
             xmlFilingObj.AddLine("S109", "T1204", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
-            xmlFilingObj.AddLine("S110", "T1204", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S110", "T1204", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_BUS_ADDR", "", 0, "xxxxx")
         End If
         xmlFilingObj.AddLine("S111", "COMPANY", "AccountNo", True, "payr_bn", "C", 15, Globals.UnFormatSIN(companyRow("accountno")))
