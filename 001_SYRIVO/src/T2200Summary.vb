@@ -91,6 +91,7 @@ Public Class T2200Summary
 
         Dim InactiveCount As Long
         Dim count As Long
+        Dim dr As IDataReader = Nothing
         Common.ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary Start" + TableName)
         Try
 
@@ -104,7 +105,6 @@ Public Class T2200Summary
             DT.DataAccessInterface.DTMainP_NeedsCommit = True
             If Not DeferCommitt Then DT.DataAccessInterface.CommitTaxSlipConnectionP(False)
 
-            Dim dr As IDataReader
 
             'run query to find all companies with specified status
             ZeroTotals()
@@ -155,7 +155,7 @@ Public Class T2200Summary
             ' stop the next full run from applying it.
             If sqlFilter.ToUpper = "TRUE" And _InitRecordMethod.Length <> 0 Then _InitRecordMethod = ""
 
-            DTCrudx.CloseDR(dr)
+            DTCrudx.CloseDR(dr) : dr = Nothing
 
 
             CompanyObject._T2200Slips = _Slips
@@ -172,8 +172,10 @@ Public Class T2200Summary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            _NeedTotals = True
             Common.RemoteClass.ShowErrorMessage(ex, "T2200Summary.TotalSummary")
         Finally
+            If dr IsNot Nothing Then DTCrudx.CloseDR(dr)
             Common.RemoteClass.ShowPleaseWaitForm("", "", True)
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
@@ -415,6 +417,7 @@ Public Class T2200Summary
         f.CompanyNumber = CompanyNumber
 
         TotalSummary(f, "true")
+        f.Dispose()
 
         If ToBeDisplayed Then
             RefreshDisplay("")
