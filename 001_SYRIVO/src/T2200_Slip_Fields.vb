@@ -1304,6 +1304,7 @@ Public Class T2200_Slip_Fields : Inherits Crud
 	Friend Sub InitFields()
 		'init all fields
 		m_CompanyNumber = ""
+		m_T2200_ID = Nothing
 		' Text fields are reset to "", not Nothing. After InitFields, callers can read any string
 		' property without a null check, and a NULL column loaded afterwards keeps that "".
 		m_SlipGuid = ""
