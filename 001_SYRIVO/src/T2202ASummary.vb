@@ -167,8 +167,10 @@ Public Class T2202ASummary
             ' Errors are shown and not rethrown. The finally block still hides the wait form and
             ' restores the cursor.
             RemoteClass.ShowErrorMessage(ex, "T2202ASummary.TotalSummary")
+            _NeedTotals = True
 
         Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
             RemoteClass.ShowPleaseWaitForm("", "", True)
             Cursor.Current = Cursors.Default
         End Try
@@ -420,6 +422,7 @@ Public Class T2202ASummary
         tx110.USEDTMAINP()
         tx110.CompanyNumber = CompanyNumber
         TotalSummary(tx110, "true")
+        tx110.Dispose()
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
