@@ -220,9 +220,9 @@ Public Class T3ABSCHEDULE
 
         _P2LineC = Common.Globals.RoundCur(CDbl(_P2LineCx) * 0.1)
         _Line16 = _P2LineA
-        _Line17 = aLine7c1 + aLine7c2 + aLine7c3
+        _Line17 = aLine7c1 + aLine7c2 + aLine7c3 + aOver
         _Line18 = _P2LineB
-        _Line19 = bLine7c1 + bLine7c2 + bLine7c3
+        _Line19 = bLine7c1 + bLine7c2 + bLine7c3 + bOver
         _Line20 = _Line17 + _Line19
         _Line21 = _P2LineC
         _Line22 = _Line15 + _Line20 + _Line21
@@ -385,7 +385,7 @@ Public Class T3ABSCHEDULE
                 With CType(declass, T3RETSchedule)
 
                     SomeThingWasChangedInUDD = HasTrustTypeChanged(CType(declass, T3RETSchedule))
-                    SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule))
+                    SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule)) Or SomeThingWasChangedInUDD
                     ' An overridden field keeps the user's value and is never replaced from the
                     ' source schedule.
                     If Not IsOverridden("_Line1") Then
@@ -520,6 +520,8 @@ Public Class T3ABSCHEDULE
                 _Overrides = ""
             End If
         End If
+
+        Me.DoCalculationsOnThisDataEntryForm("")
 
         If ToBeDisplayed Then
             RefreshDisplay("")
