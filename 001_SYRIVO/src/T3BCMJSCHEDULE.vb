@@ -193,11 +193,11 @@ Public Class T3BCMJSCHEDULE
         End If
 
         _Line20 = _Line18 + _Line19
-        _Line22 = Common.Globals.RoundCur(_Line20 * _Line21)
+        _Line22 = Common.Globals.RoundCur(_Line20 * _Line21 / 100)
         _Line23 = _Line14 + _Line15
         ' Line24 is the complement of Line21 to 100.
         _Line24 = 100 - _Line21
-        _Line25 = Common.Globals.RoundCur(_Line23 * _Line24)
+        _Line25 = Common.Globals.RoundCur(_Line23 * _Line24 / 100)
 
         If _Line25 < _Line22 Then
             _Line26 = _Line22 - _Line25
@@ -504,6 +504,7 @@ Public Class T3BCMJSCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If (ToBeDisplayed) Then RefreshDisplay("")
 
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
