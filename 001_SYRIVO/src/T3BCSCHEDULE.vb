@@ -148,11 +148,11 @@ Public Class T3BCSCHEDULE
         _Line12 = _Line10 + _Line11
         Select Case currentTrustType
             Case Crud.TrustType.InterVivos
-                _Line13 = _Line9
-            Case Crud.TrustType.Testamentary
                 ' At most one _Line8 column is nonzero after the bracket step, so this sum equals
                 ' that one column.
                 _Line13 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4 + _Line8c5
+            Case Crud.TrustType.Testamentary
+                _Line13 = _Line9
             Case Crud.TrustType.unknown
                 _Line13 = 0
         End Select
@@ -429,6 +429,7 @@ Public Class T3BCSCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
