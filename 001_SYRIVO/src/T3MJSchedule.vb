@@ -147,7 +147,7 @@ Public Class T3MJSCHEDULE
 
         _Line5 = _Line4
         _Line6 = _OtherCol5
-        _Line7 = Common.Globals.RoundCur(_Line5 * _Line6)
+        _Line7 = Common.Globals.RoundCur(_Line5 * _Line6 / 100)
         _Line9 = Common.Globals.RoundCur(_Line7 * 0.48)
 
         'PG4
@@ -156,7 +156,7 @@ Public Class T3MJSCHEDULE
         Else
         End If
         _Line11 = _QCCol5
-        _Line12 = _Line11 * _Line10
+        _Line12 = _Line11 * _Line10 / 100
         _Line14 = Common.Globals.RoundCur(_Line12 * 0.165)
         _Pg4Line13 = _Pg4Line1 + _Pg4Line2 + _Pg4Line3 + _Pg4Line4 + _Pg4Line5 + _Pg4Line6 + _Pg4Line7 + _Pg4Line8 + _Pg4Line9 + _Pg4Line10 + _Pg4Line11 + _Pg4Line12
 
@@ -400,6 +400,7 @@ Public Class T3MJSCHEDULE
         Else
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay()
         Else
