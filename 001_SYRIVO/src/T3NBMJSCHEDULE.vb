@@ -133,7 +133,7 @@ Public Class T3NBMJSCHEDULE
         Select Case GetTrustType(getT3ReturnClass)
             Case TrustType.Testamentary
 
-                _Line10 = _Line8c1 + _Line8c2 + _Line8c3
+                _Line10 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4
 
             Case TrustType.InterVivos
 
@@ -440,6 +440,7 @@ Public Class T3NBMJSCHEDULE
         End If
 
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
 
             RefreshDisplay("")
