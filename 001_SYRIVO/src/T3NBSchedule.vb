@@ -275,7 +275,7 @@ Public Class T3NBSCHEDULE
             Case CType(GetType(T3RETSchedule), Type).ToString.ToUpper
                 T3RET = CType(declass, T3RETSchedule)
                 SomeThingWasChangedInUDD = Me.HasTrustTypeChanged(CType(declass, T3RETSchedule))
-                SomeThingWasChangedInUDD = Me.HasTrustLocationChanged(CType(declass, T3RETSchedule))
+                SomeThingWasChangedInUDD = Me.HasTrustLocationChanged(CType(declass, T3RETSchedule)) Or SomeThingWasChangedInUDD
                 ' Overridden fields keep the user's value and are never pulled from the source
                 ' schedule.
                 If Not IsOverridden("_Line1") Then
@@ -375,6 +375,7 @@ Public Class T3NBSCHEDULE
             If Confirm(RatesConstants.TextConfirmClearOverride,
                  RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                Me.DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If ToBeDisplayed Then
