@@ -131,11 +131,11 @@ Public Class T3NLMJSCHEDULE
         ' Credits larger than the tax give zero, never a negative Line18.
         If Me._Line17 < Me._Line10 Then Me._Line18 = Me._Line10 - Me._Line17 Else Me._Line18 = 0
         Me._Line20 = Me._Line18 + Me._Line19
-        Me._Line22 = RoundCur(Me._Line20 * Me._Line21)
+        Me._Line22 = RoundCur(Me._Line20 * Me._Line21 / 100)
         Me._Line23 = Me._Line14 + Me._Line15
         ' Line24 is the complement of Line21 out of 100, so a Line21 above 100 makes it negative.
         Me._Line24 = 100 - Me._Line21
-        Me._Line25 = RoundCur(Me._Line23 * Me._Line24)
+        Me._Line25 = RoundCur(Me._Line23 * Me._Line24 / 100)
         If Me._Line25 < Me._Line22 Then Me._Line26 = Me._Line22 - Me._Line25 Else Me._Line26 = 0
         If Me._Line27 < Me._Line26 Then Me._Line28 = Me._Line26 - Me._Line27 Else Me._Line28 = 0
     End Sub
@@ -299,6 +299,8 @@ Public Class T3NLMJSCHEDULE
                 Me._Overrides = ""
             End If
         End If
+        Me.InternalCalcuations()
+        UpdateRow(Me)
         If ToBeDisplayed Then RefreshDisplay("")
         Common.RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
