@@ -304,7 +304,7 @@ Public Class T3NLSCHEDULE
             Case GetType(T3RETSchedule).ToString.ToUpper
                 NewObject = declass
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(NewObject)
-                SomeThingWasChangedInUDD = HasTrustLocationChanged(NewObject)
+                SomeThingWasChangedInUDD = HasTrustLocationChanged(NewObject) Or SomeThingWasChangedInUDD
                 If Not (IsOverridden("_Line1")) Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, NewObject._Line56)
             Case GetType(T3S8SCHEDULE).ToString.ToUpper
                 Schedule8 = declass
@@ -404,6 +404,7 @@ Public Class T3NLSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
