@@ -126,7 +126,7 @@ Public Class T3NSMJSCHEDULE
         Dim currentTrustType As TrustType = GetTrustType(getT3ReturnClass())
         If currentTrustType = TrustType.Testamentary Then
             ' Only one of these columns can be non-zero after the bracket step above.
-            _Line10 = _Line8c1 + _Line8c2 + _Line8c3
+            _Line10 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4
         End If
         If currentTrustType = TrustType.InterVivos Then
             _Line10 = _Line9
@@ -161,10 +161,10 @@ Public Class T3NSMJSCHEDULE
         End If
 
         _Line20 = _Line18 + _Line19
-        _Line22 = RoundCur(_Line20 * _Line21)
+        _Line22 = RoundCur(_Line20 * _Line21 / 100)
         _Line23 = _Line14 + _Line15
         _Line24 = 100 - _Line21
-        _Line25 = RoundCur(_Line23 * _Line24)
+        _Line25 = RoundCur(_Line23 * _Line24 / 100)
         If _Line25 < _Line22 Then
             _Line26 = _Line22 - _Line25
         Else
@@ -384,9 +384,10 @@ Public Class T3NSMJSCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
-        ' Clearing overrides does not recalculate here; it only redisplays.
+        ' Clearing overrides recalculates and saves the row; the display is then refreshed.
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
