@@ -275,7 +275,7 @@ Public Class T3NSSCHEDULE
             Case "SYRIVO.T3RETSCHEDULE".ToUpper
                 Dim t3RetClass = CType(declass, T3RETSchedule)
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(CType(declass, T3RETSchedule))
-                SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule))
+                SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule)) Or SomeThingWasChangedInUDD
                 If Not IsOverridden("_Line1") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, t3RetClass._Line56)
                 End If
@@ -368,6 +368,7 @@ Public Class T3NSSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
