@@ -185,18 +185,6 @@ Public Class T3NTMJSCHEDULE
 
         Me._Line22 = RoundCur(Me._Line20 * Me._Line21)
 
-        Me._Line25 = Me._Line25c2
-
-        Me._Line26 = Me._Line23 + Me._Line24 + Me._Line25
-
-
-        ' Line27 is floored at zero the same way.
-        If Me._Line26 < Me._Line22 Then
-            Me._Line27 = Me._Line22 - Me._Line26
-        Else
-            Me._Line27 = 0
-        End If
-
         ' Example: Line28 = 500 gives (500 - 100) * 0.5 + 100 = 300. Line28 = 900 gives 500, which
         ' is also the fixed result above 900, so there is no jump at the limit.
         If Me._Line28 <= 100 Then
@@ -223,6 +211,18 @@ Public Class T3NTMJSCHEDULE
             Me._Line25c2 = 30000
         End If
         Me._Line25c3 = Me._Line25c1 - Me._Line25c2
+
+        Me._Line25 = Me._Line25c2
+
+        Me._Line26 = Me._Line23 + Me._Line24 + Me._Line25
+
+
+        ' Line27 is floored at zero the same way.
+        If Me._Line26 < Me._Line22 Then
+            Me._Line27 = Me._Line22 - Me._Line26
+        Else
+            Me._Line27 = 0
+        End If
 
     End Sub
     Public Sub ZeroTotals()
@@ -398,6 +398,7 @@ Public Class T3NTMJSCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
 
