@@ -131,7 +131,7 @@ Public Class T3ONMJSCHEDULE
 
 
         _Line20 = _Line18 + _Line19
-        _Line22 = _Line21 * _Line20
+        _Line22 = _Line21 * _Line20 / 100
         _Line23 = _Line14 + _Line15
         ' The share left over from _Line21 on a 100 scale.
         _Line24 = 100 - _Line21
@@ -377,6 +377,7 @@ Public Class T3ONMJSCHEDULE
 
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
     End Sub
