@@ -563,10 +563,10 @@ Public Class T3RETSchedule
             tAdd2 = source1._TrusteeAddress2
             tAdd3 = (source1._TrusteeCity & " " & source1._TrusteeProvince & "  " & source1._TrusteePostal & " " + IIf(source1._TrusteeCountry.ToUpper = "CAN", "", source1._TrusteeCountry.ToUpper)).Trim
             tPostal = source1._TrusteePostal
-            If tAdd1.Length > 30 Then tAdd1 = tAdd1.Trim.Substring(0, 30)
-            If tAdd2.Length > 30 Then tAdd2 = tAdd2.Trim.Substring(0, 30)
+            If tAdd1.Length > 30 Then tAdd1 = tAdd1.Trim.Substring(0, Math.Min(30, tAdd1.Trim.Length))
+            If tAdd2.Length > 30 Then tAdd2 = tAdd2.Trim.Substring(0, Math.Min(30, tAdd2.Trim.Length))
             If tAdd3.Length > 48 Then tAdd3 = tAdd3.Trim.Substring(0, 48)
-            If tPostal.Length > 10 Then tPostal = tPostal.Trim.Substring(0, 10)
+            If tPostal.Length > 10 Then tPostal = tPostal.Trim.Substring(0, Math.Min(10, tPostal.Trim.Length))
 
             If Not IsOverridden("_TrusteeAddress1") Then
                 SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _TrusteeAddress1, tAdd1)
