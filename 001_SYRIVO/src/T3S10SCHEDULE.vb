@@ -343,6 +343,7 @@ Public Class T3S10SCHEDULE
     End If
 
 
+    DoCalculationsOnThisDataEntryForm("")
     If ToBeDisplayed Then RefreshDisplay("")
     ShowMessageBox(TextCalculationsComplete, "")
   End Sub
