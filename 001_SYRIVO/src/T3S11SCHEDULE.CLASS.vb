@@ -419,7 +419,7 @@ Public Class T3S11SCHEDULE
             Case Is = "SYRIVO.T3RETSCHEDULE".ToUpper
                 With DirectCast(declass, T3RETSchedule)
                     If Not Me.IsOverridden("_Line1") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line1, ._Line56)     'sets a flag if there is a change, assigns values
-                    If Not Me.IsOverridden("_Line13") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line13, ._Line50)     'sets a flag if there is a change, assigns values
+                    If Not Me.IsOverridden("_Line50T3Return") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line50T3Return, ._Line50)     'sets a flag if there is a change, assigns values
                 End With
 
             Case Is = "SYRIVO.T3S1SCHEDULE".ToUpper
@@ -433,8 +433,8 @@ Public Class T3S11SCHEDULE
 
             Case Is = "SYRIVO.T3S8SCHEDULE".ToUpper
                 With DirectCast(declass, T3S8SCHEDULE)
-                    If Not Me.IsOverridden("_Line24") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line24, ._Line24)     'sets a flag if there is a change, assigns values
-                    If Not Me.IsOverridden("_Line25") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line25, ._Line31)     'sets a flag if there is a change, assigns values
+                    If Not Me.IsOverridden("_Line24S8") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line24S8, ._Line24)     'sets a flag if there is a change, assigns values
+                    If Not Me.IsOverridden("_Line31S8") Then Me.SomeThingWasChangedInUDD = Me.PerformChangeInUDD(Me.SomeThingWasChangedInUDD, Me._Line31S8, ._Line31)     'sets a flag if there is a change, assigns values
                 End With
 
             Case Is = "SYRIVO.T3S9SCHEDULE".ToUpper
@@ -558,6 +558,7 @@ Public Class T3S11SCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
 
