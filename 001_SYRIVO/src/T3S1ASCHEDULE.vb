@@ -409,6 +409,8 @@ Public Class T3S1ASCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
+
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
