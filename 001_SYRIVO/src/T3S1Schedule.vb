@@ -332,7 +332,7 @@ Public Class T3S1Schedule
 
             Case "SYRIVO.T3S2SCHEDULE".ToUpper
                 With CType(declass, T3S2SCHEDULE)
-                    If Not IsOverridden("_Line9") Then
+                    If Not IsOverridden("_Line15") Then
                         SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line15, ._Line9)
                     End If
 
