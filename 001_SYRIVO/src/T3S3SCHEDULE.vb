@@ -124,39 +124,6 @@ Public Class T3S3SCHEDULE
         _Line18 = _Line10
         _Line19 = _Line17 + _Line18
 
-        ' _Total is only recomputed at the end of this method, so Line21 takes the total left by
-        ' the previous run or by the loaded row. Moving this line below the reserves block changes
-        ' which total Line21 sees.
-        _Line21 = _Total
-        _Line22 = _Line20 - _Line21
-        _Line23 = _Line15
-        _Line24 = _Line22 + _Line23
-        _Line26 = _Line24 + _Line25
-
-        ' Line27 is the amount by which Line19 exceeds Line26, floored at zero.
-        If _Line26 < _Line19 Then
-            _Line27 = _Line19 - _Line26
-        Else
-            _Line27 = 0
-        End If
-
-        _Line28 = _Line16
-        _Line29 = _Line27
-
-        _Line32 = _Line30 + _Line31
-        If _Line32 < _Line29 Then
-            _Line33 = _Line29 - _Line32
-        Else
-            _Line33 = 0
-        End If
-
-        ' Line34 is the lesser of Line28 and Line33. For example, 400 and 250 give 250.
-        If _Line28 < _Line33 Then
-            _Line34 = _Line28
-        Else
-            _Line34 = _Line33
-        End If
-
         ' Each year's reserve is scaled by its own fraction: one half for 1985 to 1987, two thirds
         ' for 1988 and 1989, three quarters for 1990 and 1991. For example, a 1988 reserve of 900
         ' gives 600, and a 1990 reserve of 1000 gives 750.
@@ -213,10 +180,40 @@ Public Class T3S3SCHEDULE
             _LesserAmountOf1991 = _NetCapitalLossesOf1991
         End If
 
-        ' This sums the taxable reserves, not the lesser amounts. Line21 reads this value, so it
-        ' must stay the last assignment here.
-        _Total = _TaxableReservesOf1985 + _TaxableReservesOf1986 + _
-       _TaxableReservesOf1987 + _TaxableReservesOf1988 + _TaxableReservesOf1989 + _TaxableReservesOf1990 + _TaxableReservesOf1991
+        ' This sums the lesser amounts. Line21 reads this value, so it is computed before Line21.
+        _Total = _LesserAmountOf1985 + _LesserAmountOf1986 + _
+       _LesserAmountOf1987 + _LesserAmountOf1988 + _LesserAmountOf1989 + _LesserAmountOf1990 + _LesserAmountOf1991
+
+        ' Line21 takes the total computed above in this same run.
+        _Line21 = _Total
+        _Line22 = _Line20 - _Line21
+        _Line23 = _Line15
+        _Line24 = _Line22 + _Line23
+        _Line26 = _Line24 + _Line25
+
+        ' Line27 is the amount by which Line19 exceeds Line26, floored at zero.
+        If _Line26 < _Line19 Then
+            _Line27 = _Line19 - _Line26
+        Else
+            _Line27 = 0
+        End If
+
+        _Line28 = _Line16
+        _Line29 = _Line27
+
+        _Line32 = _Line30 + _Line31
+        If _Line32 < _Line29 Then
+            _Line33 = _Line29 - _Line32
+        Else
+            _Line33 = 0
+        End If
+
+        ' Line34 is the lesser of Line28 and Line33. For example, 400 and 250 give 250.
+        If _Line28 < _Line33 Then
+            _Line34 = _Line28
+        Else
+            _Line34 = _Line33
+        End If
 
     End Sub
 #End Region
@@ -515,6 +512,7 @@ Public Class T3S3SCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(TextCalculationsComplete, "")
     End Sub
