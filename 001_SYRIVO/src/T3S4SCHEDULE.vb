@@ -372,6 +372,7 @@ Public Class T3S4SCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
