@@ -419,6 +419,8 @@ Public Class T3S7SCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
+
         If ToBeDisplayed = True Then
             RefreshDisplay("")
         End If
