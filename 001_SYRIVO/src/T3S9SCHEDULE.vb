@@ -328,6 +328,7 @@ Public Class T3S9SCHEDULE
                 Me._Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay()
         End If
