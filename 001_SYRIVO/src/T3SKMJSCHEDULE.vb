@@ -191,7 +191,7 @@ Public Class T3SKMJSCHEDULE
             _Line43c3 = _Line41c3 + 475
             _Line31 = _Line43c3
         Else
-            _Line31 = 850
+            _Line31 = 650
 
         End If
 
