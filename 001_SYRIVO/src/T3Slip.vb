@@ -367,7 +367,7 @@ Public Class T3Slip : Inherits T3_Slip_Fields
                 Dim NewPercent As Double = 100 / RecordCount()
                 If _PercentShare <> NewPercent Then
                     _PercentShare = NewPercent
-                    Dim sql As String = "update T3 set percentshare = " & NewPercent.ToString & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'"
+                    Dim sql As String = "update T3 set percentshare = " & NewPercent.ToString(System.Globalization.CultureInfo.InvariantCulture) & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'"
                     DTCrudx.ExecuteSQL(sql, False)
                     CloseAllConnections(False)
                 End If
@@ -532,7 +532,7 @@ Public Class T3Slip : Inherits T3_Slip_Fields
                                 ' We must first set the dist amounts for all the slips, and then set
                                 ' the amounts for the first n slips based on the excess dist
                                 '*********************************************************************
-                                RawSql = "Update T3 set " & fieldPair(0).Substring(1) & " = int(" & sumobj.GetValueByProperty(fieldPair(1)) & " * percentshare / " & "100*100 )/100 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'"
+                                RawSql = "Update T3 set " & fieldPair(0).Substring(1) & " = int(" & Convert.ToString(sumobj.GetValueByProperty(fieldPair(1)), System.Globalization.CultureInfo.InvariantCulture) & " * percentshare / " & "100*100 )/100 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'"
                                 DTCrudx.ExecuteSQL(RawSql, False)
                                 CloseAllConnections(False)
                             End If
@@ -976,7 +976,7 @@ Public Class T3Slip : Inherits T3_Slip_Fields
                 If t3.getAmountFromSummary(sumobj, T3BoxFieldName) <> 0 Then
                     Dim OtherCode As Object = t3.getSlipOtherBox(t3, T3BoxFieldName)
                     If OtherCode <> "0" Then
-                        fieldsToUpdate.Add("OtherAmount" & OtherCode & " = Round(" & t3.getAmountFromSummary(sumobj, T3BoxFieldName).ToString & " * percentshare/100,2)")
+                        If Not t3.IsOverridden("_OtherAmount" & OtherCode) Then fieldsToUpdate.Add("OtherAmount" & OtherCode & " = Round(" & t3.getAmountFromSummary(sumobj, T3BoxFieldName).ToString & " * percentshare/100,2)")
                         fieldsToUpdate.Add("OtherCode" & OtherCode & " = '" & T3BoxFieldName & "'")
                         t3.SetValueByProperty("_OtherCode" & OtherCode, T3BoxFieldName)
                     End If
