@@ -223,7 +223,7 @@ Public Class T3_Code
         ret.CompanyNumber = companyRow("companynumber")
         ret.RefreshMasterDataSet(False)
         Call ret.MoveFirst(False)
-        Call XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T3Slip", slipRow("SIN"), slipRow("T3_ID"), -1)
+        Call XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T3Slip", IfNull(slipRow("SIN"), ""), slipRow("T3_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T3Slip", "", 0, "xxxxx", "")
         ' rectype picks the name block. 3, 4 or 5 write the two entity name lines, 1 and 2
         ' write the individual name, and 2 also adds the second recipient. Any other value,
@@ -274,7 +274,7 @@ DONE:
             xmlFilingObj.AddLine("S157", "T3", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S159", "T3", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
             ' Spaces are removed from the postal code, so "A1B 2C3" becomes "A1B2C3".
-            xmlFilingObj.AddLine("S158", "T3", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "T3", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/BNFY_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -406,7 +406,7 @@ DONE:
         ret.CompanyNumber = companyRow("companynumber")
         ret.RefreshMasterDataSet(False)
         Call ret.MoveFirst(False)
-        Call XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T3Slip", slipRow("SIN"), slipRow("T3_ID"), -1)
+        Call XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T3Slip", IfNull(slipRow("SIN"), ""), slipRow("T3_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T3Slip", "", 0, "xxxxx", "")
         ' Name block choice by rectype is the same as for year 10. Values other than 1 to 5
         ' write no name block.
@@ -452,7 +452,7 @@ DONE:
             xmlFilingObj.AddLine("S156", "T3", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S157", "T3", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S159", "T3", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S158", "T3", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "T3", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/BNFY_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -1142,10 +1142,10 @@ DONE:
                 ' trust column, then set back to T3Sum. T3Sum is therefore the state between
                 ' tags.
                 MyImportXml.DataTable = "TrustSetup"
-                ' Substring(1) drops the first character, undoing the "T" the export adds, so
+                ' Mid(elementValue, 2) drops the first character, undoing the "T" the export adds, so
                 ' "T12345678" is stored as "12345678". The first character is dropped whatever
-                ' it is.
-                MyImportXml.SqlTrust &= "[TrustAccountNumber]=" & MyImportXml.ConvertData("TrustAccountNumber", Trim(elementValue.Substring(1))) & ", "
+                ' it is, and an empty value stays empty.
+                MyImportXml.SqlTrust &= "[TrustAccountNumber]=" & MyImportXml.ConvertData("TrustAccountNumber", Trim(Mid(elementValue, 2))) & ", "
                 MyImportXml.DataTable = "T3Sum"
             Case "cntc_nm"
                 'split the name.. Trustee First Name here
