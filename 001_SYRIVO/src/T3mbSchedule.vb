@@ -301,21 +301,21 @@ Public Class T3MBSCHEDULE
         If TypeChange = "SYRIVO.T3RETSCHEDULE".ToUpper Then
             DEPart1 = declass
             SomeThingWasChangedInUDD = HasTrustTypeChanged(declass)
-            SomeThingWasChangedInUDD = HasTrustLocationChanged(declass)
+            SomeThingWasChangedInUDD = HasTrustLocationChanged(declass) Or SomeThingWasChangedInUDD
             ' A field named in _Overrides keeps the value the user entered and is not pulled from
             ' the linked schedule.
-            If Not IsOverridden("_Line1") Then _Line1 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, DEPart1._Line56)
+            If Not IsOverridden("_Line1") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, DEPart1._Line56)
         ElseIf TypeChange = "SYRIVO.T3S8SCHEDULE".ToUpper Then
             DEPart11 = declass
-            If Not IsOverridden("_Line24S8") Then _Line24S8 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line24S8, DEPart11._Line24)
-            If Not IsOverridden("_Line31S8") Then _Line31S8 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, DEPart11._Line31)
+            If Not IsOverridden("_Line24S8") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line24S8, DEPart11._Line24)
+            If Not IsOverridden("_Line31S8") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line31S8, DEPart11._Line31)
         ElseIf TypeChange = "SYRIVO.T3S11SCHEDULE".ToUpper Then
             DEPart111 = declass
-            If Not IsOverridden("_Line17AS1") Then _Line17AS1 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line17AS1, DEPart111._Line17A)
-            If Not IsOverridden("_Line30S11") Then _Line30S11 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, DEPart111._Line30)
+            If Not IsOverridden("_Line17AS1") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line17AS1, DEPart111._Line17A)
+            If Not IsOverridden("_Line30S11") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line30S11, DEPart111._Line30)
         ElseIf TypeChange = "SYRIVO.T3S12SCHEDULE".ToUpper Then
             DEPart12 = declass
-            If Not IsOverridden("_Line22") Then _Line22 = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line22, DEPart12._P6LineG)
+            If Not IsOverridden("_Line22") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line22, DEPart12._P6LineG)
 
         End If
 
