@@ -377,7 +377,7 @@ Public Class T3NTSCHEDULE
                 typed_ = CType(declass, T3RETSchedule)
                 'OWNER OF DATA NOT US
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(CType(declass, T3RETSchedule))
-                SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule))
+                SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule)) Or SomeThingWasChangedInUDD
 
                 ' A field the user has overridden keeps its own value and is not replaced by the
                 ' incoming schedule's value.
