@@ -309,6 +309,7 @@ Public Class T3ONSchedule
         If (Me._Overrides.Replace(",", "") <> "") Then
             If (Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields)) Then
                 Me._Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If (Me.ToBeDisplayed) Then Me.RefreshDisplay("")
