@@ -557,12 +557,14 @@ Public Class T3S5SCHEDULE
     End Sub
     Public Sub CodeBlock11(ByVal sender As Object, ByVal e As EventArgs)
         ' Overrides is a comma-separated list. It counts as empty when nothing but commas remains.
-        ' The values stay as they are until the next calculation.
+        ' The values are then recalculated.
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
             End If
         End If
+
+        DoCalculationsOnThisDataEntryForm("")
 
         If ToBeDisplayed Then RefreshDisplay()
 
