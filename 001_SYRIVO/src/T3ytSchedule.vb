@@ -514,7 +514,7 @@ Public Class T3YTSCHEDULE
         If name = "SYRIVO.T3RETSCHEDULE".ToUpper Then
             Dim d As T3RETSchedule = (CType(declass, T3RETSchedule))
             SomeThingWasChangedInUDD = HasTrustTypeChanged(CType(declass, T3RETSchedule))
-            SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule))
+            SomeThingWasChangedInUDD = HasTrustLocationChanged(CType(declass, T3RETSchedule)) Or SomeThingWasChangedInUDD
             ' Fields named in the override list keep their entered value instead of being pulled
             ' from the source schedule.
             If Not IsOverridden("_Line1") Then SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, d._Line56)
@@ -623,6 +623,7 @@ Public Class T3YTSCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                Me.DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If Me.ToBeDisplayed Then 'Do Only if the form is Active
