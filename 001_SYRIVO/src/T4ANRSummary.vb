@@ -201,6 +201,7 @@ Public Class T4ANRSummary
             End If
 
             DTCrudx.CloseDR(dr)
+            dr = Nothing
 
             'Always done...
 
@@ -226,6 +227,8 @@ Public Class T4ANRSummary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If dr IsNot Nothing Then DTCrudx.CloseDR(dr)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "T4ANRSummary.TotalSummary")
         Finally
             ' Runs even after an error, so the wait form and cursor are always reset.
@@ -598,6 +601,9 @@ Public Class T4ANRSummary
         ' Full recount with the "true" filter. If the user cleared the overrides, every field is
         ' rebuilt.
         TotalSummary(T4ANRSlip, "true")
+
+        T4ANRSlip.Dispose()
+        T4ANRSlip = Nothing
 
         If ToBeDisplayed Then
             RefreshDisplay("")
