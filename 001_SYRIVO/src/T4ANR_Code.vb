@@ -163,7 +163,7 @@ Public Class T4ANR_Code
             xmlFilingObj.AddLine("M207", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M208", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
             ' Spaces are removed, so "K1A 0B1" is written as "K1A0B1".
-            xmlFilingObj.AddLine("M209", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M209", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -234,7 +234,7 @@ Public Class T4ANR_Code
             xmlFilingObj.AddLine("M206", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "")
             xmlFilingObj.AddLine("M207", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M208", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M209", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M209", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -294,7 +294,7 @@ Public Class T4ANR_Code
     ''' -----------------------------------------------------------------------------
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As System.Data.DataRow, ByVal companyRow As System.Data.DataRow)
         'output the start of new section
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4A_NRSlip", slipRow("SIN"), slipRow("T4ANR_ID"), -1L)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4A_NRSlip", IfNull(slipRow("SIN"), ""), slipRow("T4ANR_ID"), -1L)
         xmlFilingObj.AddLine("", "", "", True, "T4A_NRSlip", "", 0, "xxxxx", "")
         ' RecType "1" writes the individual name group; "3", "4" and "5" write the entity name
         ' group. Any other value goes to the message box, including "2" and a null (which IfNull
@@ -333,7 +333,7 @@ Public Class T4ANR_Code
             ' countryRes. On import cntry_cd goes to the Country column and tx_cntry_cd to
             ' countryRes, so an exported slip read back fills both columns from this one value.
             xmlFilingObj.AddLine("S302", "T4ANR", "countryRes", False, "cntry_cd", "C", 3, slipRow("countryRes"), "")
-            xmlFilingObj.AddLine("S303", "T4ANR", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S303", "T4ANR", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
@@ -398,7 +398,7 @@ Public Class T4ANR_Code
     ''' -----------------------------------------------------------------------------
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As System.Data.DataRow, ByVal companyRow As System.Data.DataRow)
         'output the start of new section
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4A_NRSlip", slipRow("SIN"), slipRow("T4ANR_ID"), -1L)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4A_NRSlip", IfNull(slipRow("SIN"), ""), slipRow("T4ANR_ID"), -1L)
         ' From here the 2011 slip matches MMSup10 line for line; keep the two in step.
         xmlFilingObj.AddLine("", "", "", True, "T4A_NRSlip", "", 0, "xxxxx", "")
         If IfNull(slipRow("RecType"), "") = "1" Then
@@ -424,7 +424,7 @@ Public Class T4ANR_Code
             xmlFilingObj.AddLine("S300", "T4ANR", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S301", "T4ANR", "Prov", False, "ste_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S302", "T4ANR", "countryRes", False, "cntry_cd", "C", 3, slipRow("countryRes"), "")
-            xmlFilingObj.AddLine("S303", "T4ANR", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S303", "T4ANR", "Postal", False, "fgn_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
 
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
