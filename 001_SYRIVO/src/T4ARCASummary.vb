@@ -112,7 +112,7 @@ Public Class T4ARCASummary
     Sub TotalSummary(ByVal T4ARCASlip As T4ARCASlip _
                   , Optional ByVal sqlFilter As String = "true")
 
-        Dim readerX As IDataReader
+        Dim readerX As IDataReader = Nothing
         Dim SomeUpdating As String
         Dim SL_INACTIVE As Long
         Dim RecordsSeen As Long
@@ -216,12 +216,14 @@ Public Class T4ARCASummary
                 DT.DataAccessInterface.CloseAllConnections(True)
             End If
         Catch ex As Exception
+            _NeedTotals = True
             Global.Common.RemoteClass.ShowErrorMessage(ex, "T4ARCASummary.TotalSummary")
         Finally
             ' Runs even after an error, so the wait form and cursor are always reset. Errors are
             ' shown, not rethrown.
             RemoteClass.ShowPleaseWaitForm("", "", True)
             Cursor.Current = Cursors.Default
+            If readerX IsNot Nothing AndAlso Not readerX.IsClosed Then DTCrudx.CloseDR(readerX)
 
         End Try
         ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary End" + TableName + " ( " & tt.ElapsedTimeAsString & ")")
@@ -597,6 +599,8 @@ Public Class T4ARCASummary
         T4ARCASlip.USEDTMAINP()
         T4ARCASlip.CompanyNumber = CompanyNumber
         TotalSummary(T4ARCASlip)
+        T4ARCASlip.Dispose()
+        T4ARCASlip = Nothing
 
         If ToBeDisplayed Then RefreshDisplay("")
 
