@@ -249,8 +249,8 @@ Public Class T4ASlip
         Dim isTabStop As Boolean
         s = objUser._T4ATabStops
         If s.Length < 52 Then
-            isTabStop = True
-        Else
+            s = New String("Y"c, 52)
+        End If
             Select Case propertyNameToUpper
                 ' The three name fields share position 0 and both corporate names share 29, so
                 ' they always switch together. Position 23 is the slip status.
@@ -323,7 +323,6 @@ Public Class T4ASlip
                 Case Else
                     Return "X"
             End Select
-        End If
         If isTabStop Then
             Return "T"
         Else
