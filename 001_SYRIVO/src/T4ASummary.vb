@@ -135,6 +135,7 @@ Public Class T4ASummary
         MyTimer2.RestartTimer()
         myDebugLine("TotalSummaries", "Total Summary Start" & TableName)
 
+        Dim DR As IDataReader = Nothing
         Try
             Cursor.Current = Cursors.WaitCursor
             ' An empty filter becomes "true" so the appended " and true" still leaves a valid
@@ -156,7 +157,7 @@ Public Class T4ASummary
             CheckCompanyObjectDR()
             Dim extraSqlFilter As String = " and " & sqlFilter
 
-            Dim DR As IDataReader = DTCrudx.GetDR("Select * from  T4A " _
+            DR = DTCrudx.GetDR("Select * from  T4A " _
                              & " where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'" _
                              & extraSqlFilter)
 
@@ -290,6 +291,8 @@ Public Class T4ASummary
                 DT.DataAccessInterface.CloseAllConnections(True)
             End If
         Catch exc As Exception
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(exc, "T4ASummary.TotalSummary")
         Finally
 
@@ -601,6 +604,10 @@ Public Class T4ASummary
                  _T4ASelf = _T4ASelf + IIf(e = ActionType.delete, 0, ._Self) - GetOrigValue("_SELF", .OrigValues)
                 If Not IsOverridden("_T4AANNUITIES") Then _
                  _T4AAnnuities = _T4AAnnuities + IIf(e = ActionType.delete, 0, ._Annuities) - GetOrigValue("_ANNUITIES", .OrigValues)
+                If Not IsOverridden("_T4ARETIRING") Then _
+                 _T4ARetiring = _T4ARetiring + IIf(e = ActionType.delete, 0, ._Retiring) - GetOrigValue("_RETIRING", .OrigValues)
+                If Not IsOverridden("_T4ARETIRINGNON") Then _
+                 _T4ARetiringNon = _T4ARetiringNon + IIf(e = ActionType.delete, 0, ._RetiringNon) - GetOrigValue("_RETIRINGNON", .OrigValues)
                 If Not IsOverridden("_T4AOTHER") Then _
                  _T4AOther = _T4AOther + IIf(e = ActionType.delete, 0, ._Other) - GetOrigValue("_OTHER", .OrigValues)
                 If Not IsOverridden("_T4APATRONAGE") Then _
@@ -793,6 +800,8 @@ Public Class T4ASummary
 		TS.USEDTMAINP()
 		TS.CompanyNumber = CompanyNumber
         TotalSummary(TS, "true")
+        TS.Dispose()
+        TS = Nothing
 
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
