@@ -225,7 +225,7 @@ Public Class T4A_Code
         ' StartSection is paired with the EndSection at the end of this method. CLng throws on a
         ' null or non-numeric T4A_ID, so slipRow must carry a numeric T4A_ID before anything is
         ' written.
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4ASlip", slipRow("SIN"), CLng(slipRow("T4A_ID")), -1L)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4ASlip", IfNull(slipRow("SIN"), ""), CLng(slipRow("T4A_ID")), -1L)
         ' Tag lines carry length 0 and the value "xxxxx", and a tag name with a leading slash
         ' closes the element. Every opening tag in this method has a matching closing line further
         ' down.
@@ -284,7 +284,7 @@ Public Class T4A_Code
             xmlFilingObj.AddLine("S209", "T4A", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
             ' Spaces are removed from the postal code before it is passed, so "A1A 1A1" becomes
             ' "A1A1A1". Other characters are left as they are.
-            xmlFilingObj.AddLine("S158", "T4A", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "T4A", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
 
         End If
@@ -372,7 +372,7 @@ Public Class T4A_Code
     Public Sub MMSUP11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
         ' The section is paired with EndSection at the end of the method. CLng requires a numeric,
         ' non-null T4A_ID.
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4ASlip", slipRow("SIN"), CLng(slipRow("T4A_ID")), -1L)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4ASlip", IfNull(slipRow("SIN"), ""), CLng(slipRow("T4A_ID")), -1L)
         ' Tag lines use length 0 and "xxxxx"; a leading slash closes the element opened here.
         xmlFilingObj.AddLine("", "", "", True, "T4ASlip", "", 0, "xxxxx", "")
         Dim showCorpName As Boolean = False
@@ -422,7 +422,7 @@ Public Class T4A_Code
             xmlFilingObj.AddLine("S157", "T4A", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("S209", "T4A", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
             ' Spaces are removed from the postal code, so "A1A 1A1" becomes "A1A1A1".
-            xmlFilingObj.AddLine("S158", "T4A", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S158", "T4A", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
 
         End If
@@ -540,7 +540,7 @@ Public Class T4A_Code
             xmlFilingObj.AddLine("M108", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
             ' The company postal code loses its spaces the same way as a recipient's, so "A1A 1A1"
             ' becomes "A1A1A1".
-            xmlFilingObj.AddLine("M109", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M109", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "COMPANY", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -642,7 +642,7 @@ Public Class T4A_Code
             xmlFilingObj.AddLine("M107", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M108", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
             ' Spaces are removed from the company postal code before it is passed.
-            xmlFilingObj.AddLine("M109", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M109", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "COMPANY", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
