@@ -237,6 +237,8 @@ Inherits T4PS_Summary_Fields
                 DataAccessInterface.CloseAllConnections(True)
             End If
         Catch ex As Exception
+            If LoadedSlipsDR IsNot Nothing AndAlso Not LoadedSlipsDR.IsClosed Then DTCrudx.CloseDR(LoadedSlipsDR)
+            _NeedTotals = True
             ShowErrorMessage(ex, "T4PSSummary.TotalSummary")
         Finally
             ' Runs even after an error, so the wait form is always hidden and the cursor restored.
@@ -608,6 +610,8 @@ Inherits T4PS_Summary_Fields
         T4PSSlip.CompanyNumber = CompanyNumber
         ' An explicit "true" filter forces an unfiltered recount, which also clears _NeedTotals.
         Me.TotalSummary(T4PSSlip, "true")
+        T4PSSlip.Dispose()
+        T4PSSlip = Nothing
         If ToBeDisplayed Then RefreshDisplay("")
 
         ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
