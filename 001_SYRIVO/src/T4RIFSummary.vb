@@ -128,7 +128,7 @@ Public Class T4RIFSummary
         timer.RestartTimer()
         Common.ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary Start" & TableName)
 
-        Dim dr As System.Data.IDataReader
+        Dim dr As System.Data.IDataReader = Nothing
         Dim whereCondition As String
         Dim total As Long
         Dim inactive As Long
@@ -251,6 +251,8 @@ Public Class T4RIFSummary
                 DT.DataAccessInterface.CloseAllConnections(True)
             End If
         Catch ex As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
+            _NeedTotals = True
             Common.RemoteClass.ShowErrorMessage(ex, "T4RIFSummary.TotalSummary")
         Finally
             Common.RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -439,6 +441,7 @@ Public Class T4RIFSummary
                 If Not IsOverridden("_Excess") Then _Excess = _Excess + IIf(e = Common.Globals3.ActionType.DeleteAction, 0, slip._Excess) - CDbl(GetOrigValue("_Excess", slip.OrigValues))
                 If Not IsOverridden("_Transfers") Then _Transfers = _Transfers + IIf(e = Common.Globals3.ActionType.DeleteAction, 0, slip._Transfers) - CDbl(GetOrigValue("_Transfers", slip.OrigValues))
                 If Not IsOverridden("_IncomeTax") Then _IncomeTax = _IncomeTax + IIf(e = Common.Globals3.ActionType.DeleteAction, 0, slip._IncomeTax) - CDbl(GetOrigValue("_IncomeTax", slip.OrigValues))
+                If Not IsOverridden("_TaxPaid") Then _TaxPaid = _TaxPaid + IIf(e = Common.Globals3.ActionType.DeleteAction, 0, slip._TaxPaid) - CDbl(GetOrigValue("_TaxPaid", slip.OrigValues))
             End If
 
             ' This recomputes the balance or overpayment from the adjusted totals before saving.
@@ -531,6 +534,9 @@ Public Class T4RIFSummary
         T4RIFSlip.CompanyNumber = CompanyNumber
 
         TotalSummary(T4RIFSlip)
+
+        T4RIFSlip.Dispose()
+        T4RIFSlip = Nothing
 
         If ToBeDisplayed Then RefreshDisplay("")
 
