@@ -428,6 +428,7 @@ End Property
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_T4RIF_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""
