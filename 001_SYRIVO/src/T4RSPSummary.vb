@@ -123,7 +123,7 @@ Public Sub TotalSummary(T4RSPSlip As T4RSPSlip, Optional ByVal sqlFilter As Stri
 Dim filingStatusCount As Long
 Dim numberOfSlips As Long
 Dim sTotalSQL As String
-Dim drCalc As IDataReader
+Dim drCalc As IDataReader = Nothing
 Dim MyTimer As New ourTimer
 MyTimer.StartTimer()
 MyTimer.RestartTimer()
@@ -193,6 +193,7 @@ Loop
 If sqlFilter.ToUpper = "TRUE"  And _InitRecordMethod.Length <> 0 Then _InitRecordMethod = ""
 
 DTCrudx.CloseDR(drCalc)
+drCalc = Nothing
 
 ' The company record stores the active and inactive slip counts from this pass.
 CompanyObject._T4RSPSlips = _Slips
@@ -216,6 +217,8 @@ End If
 If NOT DeferCommitt Then CloseAllConnections(True)
 
 Catch Ex As Exception
+	    If drCalc IsNot Nothing Then DTCrudx.CloseDR(drCalc)
+	    _NeedTotals = True
 	    RemoteClass.ShowErrorMessage(ex, "T4RSPSummary.TotalSummary")
 Finally
 	' The please-wait form is hidden and the cursor restored even when totalling fails.
@@ -533,6 +536,8 @@ TempSlip = New T4RSPSlip(True)
 TempSlip.USEDTMAINP()
 TempSlip.CompanyNumber = CompanyNumber
 TotalSummary(TempSlip, "true")
+TempSlip.Dispose()
+TempSlip = Nothing
 If ToBeDisplayed Then RefreshDisplay("")
 RemoteClass.ShowMessageBox(TextCalculationsComplete, "")
 
