@@ -73,11 +73,15 @@ Partial Public Class BTObjects
             Dim LineNbr As Integer
             Dim LinesPerPage As Integer
             Dim SectionCode As String
+            Dim LastSection As String = "", SectionCount As Integer = 0
             For Each row As DataRow In S2.Tables(0).Rows
                 LineNbr = CInt(IfNull(row.Item("LineNumber"), 0))
                 SectionCode = CStr(IfNull(row.Item("SectionCode"), ""))
                 LinesPerPage = CInt(IIf(SectionCode = "A" Or SectionCode = "B", 4, 3))
                 If LineNbr >= 1 And SectionCode >= "A" And SectionCode <= "F" Then
+                    If SectionCode <> LastSection Then LastSection = SectionCode : SectionCount = 0
+                    SectionCount += 1
+                    LineNbr = SectionCount
                     Dim LineNumberX As Integer = LineNbr
                     Dim [CopyNumber] As Integer = CInt(Math.Ceiling(LineNbr / LinesPerPage))
                     Dim PagesBreakNumber As Single = Math.DivRem(LineNumberX, LinesPerPage, LineNbr)
