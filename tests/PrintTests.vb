@@ -340,4 +340,71 @@ Public Class PrintTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A line deleted from a schedule leaves a gap in the stored line numbers: the lines after it
+    ''' still go one after another on the copies counted for them.
+    ''' </summary>
+    <Fact>
+    Public Sub SchedulesPrintTheirLinesAfterADeletedLine()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Partners")
+                Dim c As String = "'" & alpha & "'"
+                Sql("Insert Into T5013S52GB (CompanyNumber, SectionCode, LineNumber, Identification) Values (" & c & ", 'A1', 1, 'FIRST'), (" & c & ", 'A1', 5, 'SECOND')")
+                Sql("Insert Into T5013S125GB (CompanyNumber, SectionCode, LineNumber, FieldCode, Amount) Values (" & c & ", 'FI', 1, '8230', 10), (" & c & ", 'FI', 10, '8231', 20)")
+                Sql("Insert Into R15SEGB (CompanyNumber, SectionCode, LineNumber, Identification) Values (" & c & ", 'A1', 1, 'FIRST'), (" & c & ", 'A1', 5, 'SECOND')")
+                Sql("Insert Into T5013S2GB (CompanyNumber, SectionCode, LineNumber, COL2_Text) Values (" & c & ", 'C', 1, 'FIRST'), (" & c & ", 'C', 4, 'SECOND')")
+                For Each table As String In {"T5013S52TEMP", "T5013S125TEMP1", "R15SETEMP", "T5013S2TEMP"}
+                    SYRIVO.BTObjects.PopulatePrintTables(table, alpha, False)
+                Next
+                Dim where As String = "CompanyNumber=" & c & " And CopyNumber=1"
+                Assert.Equal("SECOND", CStr(DT.DataAccessInterface.DLookup("A1Identification02", "T5013S52TEMP", where, "MAIN")))
+                Assert.Equal("8231", CStr(DT.DataAccessInterface.DLookup("FIFieldCode02", "T5013S125TEMP2", where, "MAIN")))
+                Assert.Equal("SECOND", CStr(DT.DataAccessInterface.DLookup("A1Identification02", "R15SETEMP", where, "MAIN")))
+                Assert.Equal("SECOND", CStr(DT.DataAccessInterface.DLookup("CCol2Line2", "T5013S2TEMP", where, "MAIN")))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Rows that the copy count leaves out (a line number 0, or a section it does not count) take
+    ''' no slot on the copies: the first line fills the first slot.
+    ''' </summary>
+    <Fact>
+    Public Sub SchedulesPlaceOnlyTheLinesTheyCount()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Partners")
+                Dim c As String = "'" & alpha & "'"
+                Sql("Insert Into T5013S6GB (CompanyNumber, SectionCode, LineNumber, TextA) Values (" & c & ", 'A', 0, 'ZERO'), (" & c & ", 'A', 1, 'FIRST')")
+                Sql("Insert Into T5013S100GB (CompanyNumber, SectionCode, LineNumber, FieldCode, Amount) Values (" & c & ", 'A', 0, '1000', 5), (" & c & ", 'A', 1, '1001', 7)")
+                Sql("Insert Into T5013S125GB (CompanyNumber, SectionCode, LineNumber, FieldCode, Amount) Values (" & c & ", 'OI', 1, '8299', 30)")
+                For Each table As String In {"T5013S6TEMP1", "T5013S100TEMP", "T5013S125TEMP1"}
+                    SYRIVO.BTObjects.PopulatePrintTables(table, alpha, False)
+                Next
+                Dim where As String = "CompanyNumber=" & c & " And CopyNumber=1"
+                Assert.Equal("FIRST", CStr(DT.DataAccessInterface.DLookup("ATextA1", "T5013S6TEMP1", where, "MAIN")))
+                Assert.Equal("1001", CStr(DT.DataAccessInterface.DLookup("AFieldCode01", "T5013S100TEMP", where, "MAIN")))
+                Assert.Equal("8299", CStr(DT.DataAccessInterface.DLookup("OIFieldCode01", "T5013S125TEMP2", where, "MAIN")))
+            End Sub)
+    End Sub
+
+    ''' <summary>The print names of an R-16 individual and of a T3 joint beneficiary are built from their name parts.</summary>
+    <Fact>
+    Public Sub R16AndT3JointSlipsGetTheirFirstPrintName()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Trust")
+                Dim c As String = "'" & alpha & "'"
+                For Each summary As String In {"R16SUM", "T3SUM"}
+                    If DT.DataAccessInterface.DCount("*", summary, "CompanyNumber=" & c, "MAIN") = 0 Then Sql("Insert Into " & summary & " (CompanyNumber) Values (" & c & ")")
+                Next
+                Sql("Insert Into R16 (CompanyNumber, RecType, FirstIndividual, LastName1, FirstName1, Initial1, IsActive) Values (" & c & ", '1', True, 'SMITH', 'ANN', 'B', True)")
+                Sql("Insert Into T3 (CompanyNumber, RecType, LastName1, FirstName1, Initial1, LastName2, FirstName2, Initial2, IsActive) Values (" & c & ", '2', 'JONES', 'MARY', 'C', 'JONES', 'PAUL', 'D', True)")
+                SYRIVO.BTObjects.PopulatePrintFields("R16", "CompanyNumber=" & c)
+                SYRIVO.BTObjects.PopulatePrintFields("T3", "CompanyNumber=" & c)
+                Assert.Equal("SMITH, ANN B", CStr(DT.DataAccessInterface.DLookup("Name1ToPrint", "R16", "CompanyNumber=" & c, "MAIN")))
+                Assert.Equal("JONES, MARY C", CStr(DT.DataAccessInterface.DLookup("Name1ToPrint", "T3", "CompanyNumber=" & c, "MAIN")))
+            End Sub)
+    End Sub
+
 End Class
