@@ -177,7 +177,7 @@ Public Class R1_Code
             xmlFilingObj.AddLine("L009", "R1", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(rowslip("Prov"), rowslip("Country")), "")
             ' Spaces are removed so that a postal code such as "H2X 1Y4" (7 characters) fits the
             ' 6-character CodePostal field as "H2X1Y4".
-            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("L014", "R1", "IncomeR1", False, "A_RevenuEmploi", "A", 9, rowslip("IncomeR1Use"), "")
@@ -289,7 +289,7 @@ Public Class R1_Code
             xmlFilingObj.AddLine("L007", "R1", "Address2", False, "Ligne2", "C", 30, rowslip("Address2"), "")
             xmlFilingObj.AddLine("L008", "R1", "City", False, "Ville", "C", 30, rowslip("City"), "")
             xmlFilingObj.AddLine("L009", "R1", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(rowslip("Prov"), rowslip("Country")), "")
-            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "")
@@ -387,7 +387,7 @@ Public Class R1_Code
         ' Unlike the slip address, the employer province is written straight from Prov, without
         ' using Country.
         xmlFilingObj.AddLine("R008", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"), "")
-        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         '</Adresse>
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         '</Employeur>
@@ -429,7 +429,7 @@ Public Class R1_Code
         xmlFilingObj.AddLine("R006", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"), "")
         xmlFilingObj.AddLine("R007", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"), "")
         xmlFilingObj.AddLine("R008", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"), "")
-        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         '</Adresse>
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         '</Employeur>

@@ -104,7 +104,7 @@ Public Class T4RIF_Code
             xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
             xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -150,7 +150,7 @@ Public Class T4RIF_Code
             xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
             xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
@@ -205,7 +205,7 @@ Public Class T4RIF_Code
             xmlFilingObj.AddLine("S050", "T4RIF", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T4RIF", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T4RIF", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T4RIF", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T4RIF", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(Globals.IfNull(slipRow("SIN"), "")) = "" Then
@@ -274,7 +274,7 @@ Public Class T4RIF_Code
             xmlFilingObj.AddLine("S050", "T4RIF", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T4RIF", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T4RIF", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T4RIF", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T4RIF", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(Globals.IfNull(slipRow("SIN"), "")) = "" Then

@@ -154,7 +154,7 @@ Public Class T4RSP_Code
             xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
             xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", , , "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", , , "xxxxx", "")
@@ -203,7 +203,7 @@ Public Class T4RSP_Code
             xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
             xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
             xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M011", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", , , "xxxxx", "")
         End If
         xmlFilingObj.AddLine("", "", "", True, "CNTC", , , "xxxxx", "")
@@ -259,7 +259,7 @@ Public Class T4RSP_Code
             xmlFilingObj.AddLine("S050", "T4RSP", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T4RSP", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T4RSP", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T4RSP", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T4RSP", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", , , "xxxxx", "")
         End If
         If Trim(Common.Globals.IfNull(slipRow("SIN"), "")) = "" Then
@@ -310,7 +310,7 @@ Public Class T4RSP_Code
             xmlFilingObj.AddLine("S050", "T4RSP", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T4RSP", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T4RSP", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T4RSP", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T4RSP", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", , , "xxxxx", "")
         End If
         If Trim(Common.Globals.IfNull(slipRow("SIN"), "")) = "" Then

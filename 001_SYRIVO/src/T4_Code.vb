@@ -286,7 +286,7 @@ Public Class T4_Code
             xmlFilingObj.AddLine("S403", "T4", "Prov", False, "prov_cd", "C", 2, rowslip("Prov"), "")
             xmlFilingObj.AddLine("S404", "T4", "Country", False, "cntry_cd", "C", 3, rowslip("Country"), "")
             ' Spaces are removed, so a postal code such as "A1A 1A1" is sent as "A1A1A1".
-            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/EMPE_ADDR", "", 0, "xxxxx", "")
         End If
         ' A blank or null SIN is sent as nine zeros under S406, and a present SIN is sent as
@@ -454,7 +454,7 @@ Public Class T4_Code
             xmlFilingObj.AddLine("S402", "T4", "City", False, "cty_nm", "C", 28, rowslip("City"), "")
             xmlFilingObj.AddLine("S403", "T4", "Prov", False, "prov_cd", "C", 2, rowslip("Prov"), "")
             xmlFilingObj.AddLine("S404", "T4", "Country", False, "cntry_cd", "C", 3, rowslip("Country"), "")
-            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/EMPE_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(IfNull(rowslip("Sin"), "")) = "" Then

@@ -109,7 +109,7 @@ Public Class T5007_Code
         xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
         xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-        xmlFilingObj.AddLine("M011", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M011", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("M012", "T5007SUM", "ContactNameToPrint", True, "cntc_nm", "C", 22, Trim(Globals.IfNull(summaryRow("ContactNameToPrint"), "")), "")
@@ -147,7 +147,7 @@ Public Class T5007_Code
         xmlFilingObj.AddLine("M008", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"), "x")
         xmlFilingObj.AddLine("M009", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M010", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
-        xmlFilingObj.AddLine("M011", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M011", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("M012", "T5007SUM", "ContactNameToPrint", True, "cntc_nm", "C", 22, Trim(Globals.IfNull(summaryRow("ContactNameToPrint"), "")), "")
@@ -190,7 +190,7 @@ Public Class T5007_Code
             xmlFilingObj.AddLine("S050", "T5007", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T5007", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5007", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T5007", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T5007", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(Globals.IfNull(slipRow("SIN"), "")) = "" Then
@@ -231,7 +231,7 @@ Public Class T5007_Code
             xmlFilingObj.AddLine("S050", "T5007", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("S051", "T5007", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5007", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("S052", "T5007", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S052", "T5007", "Postal", False, "pstl_cd", "C", 10, Replace(Globals.IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(Globals.IfNull(slipRow("SIN"), "")) = "" Then

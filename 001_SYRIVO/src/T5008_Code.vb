@@ -164,7 +164,7 @@ Public Class T5008_Code
         xmlFilingObj.AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
 
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/TRD_DEALR_ADDR", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("M160", "T5008SUM", "ContactNameToPrint", True, "cntc_nm", "C", 22, summaryRow("ContactNameToPrint"), "")
@@ -214,7 +214,7 @@ Public Class T5008_Code
         xmlFilingObj.AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
 
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
 
 
         xmlFilingObj.AddLine("", "", "", True, "/TRD_DEALR_ADDR", "", 0, "xxxxx", "")
@@ -280,7 +280,7 @@ Public Class T5008_Code
 
         MMAccountNo(xmlFilingObj, CompanyRow, summaryRow)
 
-        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.BuildDateAfterValidation("DISPN_DT", slipRow, "S254", "T5008", "Date", True, "", "mo", "dy", False, False)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008_AMT", "", 0, "xxxxx", "")
@@ -339,7 +339,7 @@ Public Class T5008_Code
             xmlFilingObj.AddLine("", "T5008", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("", "T5008", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5008", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -395,7 +395,7 @@ Public Class T5008_Code
 
         MMAccountNo(xmlFilingObj, CompanyRow, summaryRow)
 
-        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.BuildDateAfterValidation("DISPN_DT", slipRow, "S254", "T5008", "Date", True, "", "mo", "dy", False, False)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008_AMT", "", 0, "xxxxx", "")
@@ -454,7 +454,7 @@ Public Class T5008_Code
             xmlFilingObj.AddLine("", "T5008", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("", "T5008", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5008", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 

@@ -115,7 +115,7 @@ Public Class T5018_Code
             xmlFilingObj.AddLine("M354", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow.Item("Prov"), "")
             xmlFilingObj.AddLine("M355", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow.Item("Country"), "")
             ' Spaces are removed from the postal code, so "A1A 1A1" goes out as "A1A1A1".
-            xmlFilingObj.AddLine("M356", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M356", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -189,7 +189,7 @@ Public Class T5018_Code
             xmlFilingObj.AddLine("M353", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow.Item("City"), "")
             xmlFilingObj.AddLine("M354", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow.Item("Prov"), "")
             xmlFilingObj.AddLine("M355", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow.Item("Country"), "")
-            xmlFilingObj.AddLine("M356", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("M356", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(companyRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/PAYR_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -308,7 +308,7 @@ Public Class T5018_Code
             xmlFilingObj.AddLine("S007", "T5018", "City", False, "cty_nm", "C", 28, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S008", "T5018", "Prov", False, "prov_cd", "C", 2, slipRow.Item("Prov"), "")
             xmlFilingObj.AddLine("S012", "T5018", "Country", False, "cntry_cd", "C", 3, slipRow.Item("Country"), "")
-            xmlFilingObj.AddLine("S009", "T5018", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S009", "T5018", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -390,7 +390,7 @@ Public Class T5018_Code
             xmlFilingObj.AddLine("S007", "T5018", "City", False, "cty_nm", "C", 28, slipRow.Item("City"), "")
             xmlFilingObj.AddLine("S008", "T5018", "Prov", False, "prov_cd", "C", 2, slipRow.Item("Prov"), "")
             xmlFilingObj.AddLine("S012", "T5018", "Country", False, "cntry_cd", "C", 3, slipRow.Item("Country"), "")
-            xmlFilingObj.AddLine("S009", "T5018", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow.Item("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S009", "T5018", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow.Item("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
         If Not companyRow.Item("AccountNoRZ_T5018") = "" Then

@@ -197,7 +197,7 @@ Public Class T5_Code
             .AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
             ' Spaces are stripped before the width-10 field is filled, so "A1A 1A1" is written as
             ' "A1A1A1".
-            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""))
 
             .AddLine("", "", "", True, "/FILR_ADDR", "", 0)
 
@@ -293,7 +293,7 @@ Public Class T5_Code
             .AddLine("M156", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"))
             .AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"))
             .AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
-            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""))
 
             .AddLine("", "", "", True, "/FILR_ADDR", "", 0)
 
@@ -482,7 +482,7 @@ Public Class T5_Code
                 'S260
                 .AddLine("S260", "T5", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
                 'S261
-                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""))
                 .AddLine("", "", "", True, "/RCPNT_ADDR", "", 0)
             End If
 
@@ -665,7 +665,7 @@ Public Class T5_Code
                 'S260
                 .AddLine("S260", "T5", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
                 'S261
-                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""))
                 .AddLine("", "", "", True, "/RCPNT_ADDR", "", 0)
             End If
 

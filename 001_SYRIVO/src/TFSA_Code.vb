@@ -212,7 +212,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("M018", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
             ' Spaces are removed from the postal code before the 10-character limit applies. For
             ' example, "K1A 0B1" is written as "K1A0B1".
-            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/FLR_ADDR")
         End If
 
@@ -274,7 +274,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("M016", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"))
             xmlFilingObj.AddLine("M017", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"))
             xmlFilingObj.AddLine("M018", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
-            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/FLR_ADDR")
         End If
 
@@ -384,7 +384,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("S007", "TFSA", "Country", False, Country, "C", 3, slipRow("Country"))
             ' Spaces are removed from the holder's postal code in the same way as the company
             ' postal code.
-            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/HLDR_ADDR")
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_BRTH_DT", slipRow, "S024", "TFSA", "BirthDate", True, BirthDateYear, BirthDateMonth, BirthDateDay, True, True)
             ' The death date is optional. Its validity also controls S030, S036 and the deceased
@@ -522,7 +522,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("S005", "TFSA", "City", True, City, "C", 28, slipRow("City"))
             xmlFilingObj.AddLine("S006", "TFSA", "Prov", True, Prov, "C", 2, slipRow("Prov"))
             xmlFilingObj.AddLine("S007", "TFSA", "Country", False, Country, "C", 3, slipRow("Country"))
-            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/HLDR_ADDR")
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_BRTH_DT", slipRow, "S024", "TFSA", "BirthDate", True, BirthDateYear, BirthDateMonth, BirthDateDay, True, True)
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_DTH_DT", slipRow, "S025", "TFSA", "DeathDate", False, DeathDateYear, DeathDateMonth, DeathDateDay, True, True)
