@@ -187,7 +187,7 @@ Public Class T4RIF_Code
     End Sub
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
         'reporting comment apepars at the top of the slips
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RIFSlip", slipRow("SIN"), CLng(slipRow("T4RIF_ID")), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RIFSlip", Globals.IfNull(slipRow("SIN"), ""), CLng(slipRow("T4RIF_ID")), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4RIFSlip", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")
@@ -256,7 +256,7 @@ Public Class T4RIF_Code
     End Sub
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
         'reporting comment apepars at the top of the slips
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RIFSlip", slipRow("SIN"), CLng(slipRow("T4RIF_ID")), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RIFSlip", Globals.IfNull(slipRow("SIN"), ""), CLng(slipRow("T4RIF_ID")), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4RIFSlip", "", 0, "xxxxx", "")
 
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")

@@ -245,7 +245,7 @@ Public Class T4RSP_Code
     End Sub
 
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RSPSlip", slipRow("SIN"), slipRow("T4RSP_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RSPSlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("T4RSP_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4RSPSlip", , , "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", , , "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "snm", "C", 20, slipRow("LastName"), "Recipient last name")
@@ -296,7 +296,7 @@ Public Class T4RSP_Code
     End Sub
 
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RSPSlip", slipRow("SIN"), slipRow("T4RSP_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T4RSPSlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("T4RSP_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4RSPSlip", , , "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", , , "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "snm", "C", 20, slipRow("LastName"), "Recipient last name")

@@ -264,7 +264,7 @@ Public Class T4_Code
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal rowslip As DataRow, ByVal companyRow As DataRow)
         ' Paired with the EndSection call at the end of this method; every path through the method
         ' reaches it.
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", rowslip("SIN"), rowslip("T4_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", IfNull(rowslip("SIN"), ""), rowslip("T4_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "EMPE_NM", "", 0, "xxxxx", "")
         ' The widths 20, 12 and 1 on the name lines match the char20, char12 and char1 patterns in
@@ -437,7 +437,7 @@ Public Class T4_Code
     ''' True as the fourth argument, and other-income code 87 is mapped.
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal rowslip As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", rowslip("SIN"), rowslip("T4_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", IfNull(rowslip("SIN"), ""), rowslip("T4_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "EMPE_NM", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("S430", "T4", "LastName", True, "snm", "C", 20, rowslip("LastName"), "Employee surname")

@@ -175,7 +175,7 @@ Public Class T5007_Code
         End Select
     End Sub
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5007Slip", slipRow("SIN"), slipRow("T5007_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5007Slip", Globals.IfNull(slipRow("SIN"), ""), slipRow("T5007_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T5007Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "snm", "C", 20, slipRow("LastName"), "Recipient last name")
@@ -216,7 +216,7 @@ Public Class T5007_Code
         XMLSlipLine.EndSection()
     End Sub
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5007Slip", slipRow("SIN"), slipRow("T5007_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5007Slip", Globals.IfNull(slipRow("SIN"), ""), slipRow("T5007_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T5007Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "RCPNT_NM", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "snm", "C", 20, slipRow("LastName"), "Recipient last name")

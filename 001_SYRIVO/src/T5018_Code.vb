@@ -243,7 +243,7 @@ Public Class T5018_Code
     ''' individual name group, and every other value gets the corporation or partnership name group.
     ''' </summary>
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "T5018Slip", slipRow.Item("SIN"), slipRow.Item("T5018_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "T5018Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("T5018_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T5018Slip", "", 0, "xxxxx", "")
 
         ' Type 1 is the individual recipient. Its name group comes before sin, while the corporate
@@ -337,7 +337,7 @@ Public Class T5018_Code
     ''' Slip layout for filing year 11, the same as MMSup10 line for line.
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "T5018Slip", slipRow.Item("SIN"), slipRow.Item("T5018_ID"), -1)
+        XMLSlipLine.StartSection(companyRow.Item("Name1"), companyRow.Item("CompanyNumber"), slipRow.Item("Name1ToPrint"), "T5018Slip", IfNull(slipRow.Item("SIN"), ""), slipRow.Item("T5018_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T5018Slip", "", 0, "xxxxx", "")
 
         If slipRow.Item("Rectype") = 1 Then 'Individual

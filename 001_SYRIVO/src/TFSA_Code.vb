@@ -320,7 +320,7 @@ Public Class TFSA_Code
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
         ' The section is keyed by the slip's TFSA_ID and is paired with EndSection at the end.
         ' That EndSection runs whether or not this row closes the slip.
-        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", slipRow("SIN"), slipRow("TFSA_ID"), -1)
+        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("TFSA_ID"), -1)
 
         ' TFSA_SLP is opened only when the previous row did not leave MultiOccuringLastType
         ' containing "TFSA_TRANS". Transaction rows for one holder therefore share a single open
@@ -475,7 +475,7 @@ Public Class TFSA_Code
     ''' condition for S030, fair market value at death.
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
-        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", slipRow("SIN"), slipRow("TFSA_ID"), -1)
+        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("TFSA_ID"), -1)
 
         If Not xmlFilingObj.MultiOccuringLastType.Contains("TFSA_TRANS") Then xmlFilingObj.AddLine("", "", "", True, "TFSA_SLP")
         'If we do have transactions...
