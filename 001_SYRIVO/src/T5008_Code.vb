@@ -115,7 +115,7 @@ Public Class T5008_Code
                              ByVal summaryrow As DataRow)
 
 
-        If companyrow("AccountNoRZ") <> "" Then
+        If IfNull(companyrow("AccountNoRZ"), "") <> "" Then
             xmlFilingObj.AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, companyrow("AccountNoRZ").ToString.Trim, "")
         Else
             xmlFilingObj.AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, "000000000RZ0000", "")
@@ -313,7 +313,7 @@ Public Class T5008_Code
             If slipRow("RecType") = "2" Then
                 xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
                 xmlFilingObj.AddLine("", "T5008", "LastName2", False, "sec_snm", "C", 20, slipRow("LastName2"), "")
-                xmlFilingObj.AddLine("", "T5008", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+                xmlFilingObj.AddLine("", "T5008", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
                 xmlFilingObj.AddLine("", "T5008", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
                 xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             End If
@@ -428,7 +428,7 @@ Public Class T5008_Code
             If slipRow("RecType") = "2" Then
                 xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
                 xmlFilingObj.AddLine("", "T5008", "LastName2", False, "sec_snm", "C", 20, slipRow("LastName2"), "")
-                xmlFilingObj.AddLine("", "T5008", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+                xmlFilingObj.AddLine("", "T5008", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
                 xmlFilingObj.AddLine("", "T5008", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
                 xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             End If

@@ -135,7 +135,7 @@ Public Class T5_Code
                             , ByVal companyrow As DataRow _
                             , ByVal summaryrow As DataRow)
         With xmlFilingObj
-            If companyrow("AccountNoRZ") <> "" Then
+            If IfNull(companyrow("AccountNoRZ"), "") <> "" Then
                 .AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, companyrow("AccountNoRZ").ToString.Trim)
             Else
                 .AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, "000000000RZ0000")
@@ -413,7 +413,7 @@ Public Class T5_Code
                         'S286
                         .AddLine("S286", "T5", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"))
                         'S287
-                        .AddLine("S287", "T5", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
+                        .AddLine("S287", "T5", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
                         'S288
                         .AddLine("S288", "T5", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"))
                         .AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0)
@@ -607,7 +607,7 @@ Public Class T5_Code
                         'S286
                         .AddLine("S286", "T5", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"))
                         'S287
-                        .AddLine("S287", "T5", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
+                        .AddLine("S287", "T5", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
                         'S288
                         .AddLine("S288", "T5", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"))
                         .AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0)
