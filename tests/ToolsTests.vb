@@ -527,4 +527,43 @@ Public Class ToolsTests
         Assert.False(File.Exists(Globals.ErrorLogPathName.Replace("\", "/")))
     End Sub
 
+    ''' <summary>An XML file cut off part way is refused by the import's check, not taken as valid.</summary>
+    <Fact>
+    Public Sub CraXmlImportRefusesAFileCutOffPartWay()
+        Dim comp As Company = T4FilingCompany("123456782RP0001")
+        Dim messages As New List(Of String)
+        Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+        Dim whole As String = File.ReadAllText(filing.XmlOutputDirTemp.Replace("\", "/") & filing.MMUserFileName)
+        Dim xml As String = Path.Combine(NewTempDir(), "T4.xml")
+        File.WriteAllText(xml, whole.Substring(0, whole.IndexOf("</T4Slip>")))
+
+        NewDataFile("T4", "T4SUM", "R1", "R1SUM")
+        Dim importer As New SYRIVO.ImportXml
+        importer.ImportedReturns = New ArrayList
+        importer.Progress = New Label
+        importer.IsQuebec = False
+        importer.NewCompany = True
+        Dim valid As Boolean = True
+        Answering(Sub() valid = importer.ValidateXmlFile(xml), messages)
+        Assert.False(valid)
+    End Sub
+
+    ''' <summary>A conversion that stops on an error reports itself as failed.</summary>
+    <Fact>
+    Public Sub ConvertingAFileThatIsNotADataFileReportsAFailure()
+        RatesConstants.SetDefaultRates()
+        NewDataFile("T4", "T4SUM")
+        DataAccessInterface.CloseAllConnections(False)
+        Dim source As String = Path.Combine(NewTempDir(), "Taxes.mdb")
+        File.WriteAllText(source, "not a data file")
+        Dim converter As New ConvertDB
+        converter.SourceFileName = source
+        converter.SourceFileNames = {source}
+        converter.SourceFileType = "T4NET"
+        converter.TargetFileName = Path.Combine(NewTempDir(), "Taxes." & RatesConstants.DBExt)
+        Dim messages As New List(Of String)
+        Answering(Sub() converter.ConvertDatabase(1), messages)
+        Assert.True(converter.ConversionFailed, String.Join(" | ", messages))
+    End Sub
+
 End Class
