@@ -117,7 +117,7 @@ Public Class R1_Code
     Sub MMSupRL10(xmlFilingObj As XmlFiling, rowslip As DataRow, companyRow As DataRow)
         ' Slip Section
         XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"),
-                            "R1Slip", rowslip("SIN"), rowslip("R1_ID"), -1)
+                            "R1Slip", Common.Globals.IfNull(rowslip("SIN"), ""), rowslip("R1_ID"), -1)
 
         ' Like with a bracket range matches exactly one character, so only a MagDataType of "6" or
         ' "7" selects this short D record. That record carries only the year, slip number, SIN and
@@ -243,7 +243,7 @@ Public Class R1_Code
 
         ' Slip Section
         XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"),
-                            "R1Slip", rowslip("SIN"), rowslip("R1_ID"), -1)
+                            "R1Slip", Common.Globals.IfNull(rowslip("SIN"), ""), rowslip("R1_ID"), -1)
 
         If xmlFilingObj.MagDataType Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx", "")

@@ -258,7 +258,7 @@ Public Class T5008_Code
                         ByVal CompanyRow As DataRow)
 
         XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5008Slip", _
-                        slipRow("SIN"), slipRow("T5008_ID"), -1)
+                        IfNull(slipRow("SIN"), ""), slipRow("T5008_ID"), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "disp_record", "", 0, "xxxxx", "")
@@ -375,7 +375,7 @@ Public Class T5008_Code
                        ByVal CompanyRow As DataRow)
 
         XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5008Slip", _
-                        slipRow("SIN"), slipRow("T5008_ID"), -1)
+                        IfNull(slipRow("SIN"), ""), slipRow("T5008_ID"), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "disp_record", "", 0, "xxxxx", "")

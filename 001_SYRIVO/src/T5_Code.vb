@@ -371,7 +371,7 @@ Public Class T5_Code
                             , CompanyRow("CompanyNumber") _
                             , slipRow("Name1ToPrint") _
                             , "T5Slip" _
-                            , slipRow("SIN") _
+                            , IfNull(slipRow("SIN"), "") _
                             , slipRow("T5_ID") _
                             , -1)
 
@@ -571,7 +571,7 @@ Public Class T5_Code
                             , CompanyRow("CompanyNumber") _
                             , slipRow("Name1ToPrint") _
                             , "T5Slip" _
-                            , slipRow("SIN") _
+                            , IfNull(slipRow("SIN"), "") _
                             , slipRow("T5_ID") _
                             , -1)
 
