@@ -566,4 +566,66 @@ Public Class ToolsTests
         Assert.True(converter.ConversionFailed, String.Join(" | ", messages))
     End Sub
 
+    ''' <summary>
+    ''' An NR4 return written to CRA XML and imported back into a new data file keeps the
+    ''' summary's total gross income.
+    ''' </summary>
+    <Fact>
+    Public Sub CraXmlOfAnNr4ImportsBackItsTotalGrossIncome()
+        NewDataFile("NR4", "NR4SUM", "ADJUSTMENT_TOTALS")
+        BTObjects.objUser._MagName1 = "Transmitter Inc"
+        Dim comp As Company = NewCompany("Payer Co", Sub(c)
+                                                         c._DefProvEmp = "ON"
+                                                         c._AccountNoNR = "NRA123456"
+                                                     End Sub)
+        Dim slip As New NR4Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip._LastName1 = "Smith"
+        slip._FirstName1 = "John"
+        slip._Country = "USA"
+        slip._CountryCode = "USA"
+        slip._IncomeCode1 = "02"
+        slip._CurrencyCode1 = "CAD"
+        slip._Income1 = 1234.5D
+        slip._Tax1 = 308.63D
+        slip.DoCalculationsOnThisDataEntryForm("")
+        slip.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.ExecuteUpdate("Update NR4SUM Set Income1Total=1234.5, Tax1Total=308.63 Where CompanyNumber='" & comp.CompanyNumber & "'", 0)
+        DataAccessInterface.DTMain.CloseConnection()
+
+        Globals.XmlOutputDir = NewTempDir() & "/"
+        Directory.CreateDirectory(Globals.XmlOutputDir & "Temp")
+        Dim filing As New SYRIVO.XmlFiling
+        filing.ProgressControl = New Label
+        filing.ProgressControl2 = New Label
+        filing.CompanyFilter = "CompanyNumber='" & comp.CompanyNumber & "'"
+        filing.ReturnTypesSelected = "NR4"
+        filing.MagDiskType = "I"
+        filing.MagDataType = "O"
+        filing.ValidationOnly = True
+        Dim messages As New List(Of String)
+        Answering(Sub()
+                      Assert.True(filing.XmlPrepare(), String.Join(" | ", messages))
+                      filing.XmlProcess()
+                  End Sub, messages)
+        Assert.True(filing.MMUserFileName <> "", String.Join(" | ", messages))
+        Dim xml As String = Path.Combine(NewTempDir(), "NR4.xml")
+        File.Copy(filing.XmlOutputDirTemp.Replace("\", "/") & filing.MMUserFileName, xml)
+
+        NewDataFile("NR4", "NR4SUM")
+        Dim importer As New SYRIVO.ImportXml
+        importer.ImportedReturns = New ArrayList
+        importer.Progress = New Label
+        importer.IsQuebec = False
+        importer.NewCompany = True
+        Answering(Sub()
+                      Assert.True(importer.ValidateXmlFile(xml), String.Join(" | ", messages))
+                      importer.ImportData(xml)
+                  End Sub, messages)
+        Dim number As String = CStr(Stored("CompanyNumber", "Company", "Name1='Payer Co'"))
+        Assert.Equal(1234.5D, CDec(Stored("Income1Total", "NR4SUM", "CompanyNumber='" & number & "'")))
+    End Sub
+
 End Class
