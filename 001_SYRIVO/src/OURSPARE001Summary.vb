@@ -389,7 +389,7 @@ Public Class OURSPARE001Summary
         If _Overrides.Replace(",", "") <> "" Then
             ' Overrides are cleared only when the user confirms, but the display refresh and
             ' completion message follow either way.
-            If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then _Overrides = ""
+            If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then _Overrides = "" : DoCalculationsOnThisDataEntryForm("")
         End If
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(TextCalculationsComplete, "")

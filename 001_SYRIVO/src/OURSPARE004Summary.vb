@@ -302,6 +302,7 @@ Public Class OURSPARE004Summary
     If _Overrides.Replace(",", "") <> "" Then
       If Globals.Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then
         _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
       End If
     End If
 

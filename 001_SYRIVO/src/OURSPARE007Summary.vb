@@ -408,6 +408,7 @@ Inherits OURSPARE007_Summary_Fields
             ' If the user declines, the overrides stay as they were.
             If b Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If ToBeDisplayed Then

@@ -457,6 +457,7 @@ Public Class OURSPARE008Summary
             Dim result As Boolean = Confirm(TextConfirmClearOverride, TextClearOveriddenFields)
             If result Then
                 _Overrides = ""
+                Me.DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         ' The completion message shows whether or not the user agreed to clear.

@@ -328,6 +328,7 @@ Public Class OURSPARE009Summary
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If ToBeDisplayed Then RefreshDisplay("")

@@ -285,6 +285,7 @@ Public Class OURSPARE002Summary
             ' confirmation, but the refresh and completion message run either way.
             If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then
                 _Overrides = ""
+                DoCalculationsOnThisDataEntryForm("")
             End If
         End If
         If ToBeDisplayed Then

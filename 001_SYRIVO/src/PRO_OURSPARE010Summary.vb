@@ -364,6 +364,7 @@ Public Class OURSPARE010Summary
     If _Overrides.Replace(",", "") <> "" Then
       If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then
         _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
 
       End If
     End If

@@ -420,7 +420,7 @@ Public Class R11Summary
         ' _Overrides is a comma-separated list, so a value of commas alone counts as nothing
         ' overridden and no prompt appears.
         If _Overrides.Replace(",", "") <> "" Then
-            If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
+            If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = "" : DoCalculationsOnThisDataEntryForm("")
         End If
 
         If ToBeDisplayed Then RefreshDisplay("")
