@@ -251,4 +251,72 @@ Public Class SyrivoTests
         Assert.Equal(0D, slip._Taxable_E)
         Assert.Equal(0D, slip._Credit_E)
     End Sub
+    ''' <summary>RL-3 summary: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
+    <Fact>
+    Public Sub R3SummaryFollowsADeletedSlip()
+        Dim comp As Company = NewCompany("R3SUM", "R3")
+        Dim slip As New R3Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        For Each amount As Decimal In {100D, 300D}
+            slip.BeforeAdd()
+            slip.NewSlip()
+            slip._ActualR3 = amount
+            slip._InterestR3 = amount / 2
+            slip.DoCalculationsOnThisDataEntryForm("")
+            slip.UpdateRow_Commit()
+        Next
+        Dim summary As New R3Summary(True, False)
+        summary.CompanyNumber = comp.CompanyNumber
+        summary.RefreshMasterDataSet(False)
+        summary.MoveFirst(False)
+        summary.TotalSummary(New R3Slip(True))
+        Assert.Equal(2, CInt(summary._R3Slips))
+        Assert.Equal(400D, CDec(summary._R3Actual))
+
+        ' The screen shows the first slip; the data-entry driver passes its events to the summary.
+        slip.RefreshMasterDataSet(False)
+        slip.MoveFirst(False)
+        AddHandler slip.DataChangedEvent, Sub(table, e) summary.UpdateDependentData(slip, e)
+        Assert.True(slip.DeleteSlip(True))
+        Assert.Equal(1, CInt(summary._R3Slips))
+        Assert.Equal(300D, CDec(summary._R3Actual))
+        Assert.Equal(150D, CDec(summary._R3InterestNotSavingsBonds))
+    End Sub
+
+    ''' <summary>RL-1 summary: a slip count the user overrode survives a recount, and a slip that turns active already adjusted counts as adjusted.</summary>
+    <Fact>
+    Public Sub R1SummaryKeepsAnOverriddenCountAndCountsASlipTurningActiveAdjusted()
+        Dim comp As Company = NewCompany()
+        ' An adjusted slip with no amount yet is inactive.
+        Dim slip As New R1Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip.NewSlip()
+        slip._Adjusted = True
+        slip.DoCalculationsOnThisDataEntryForm("")
+        slip.UpdateRow_Commit()
+        Dim summary As New R1Summary(True, False)
+        summary.CompanyNumber = comp.CompanyNumber
+        summary.RefreshMasterDataSet(False)
+        summary.MoveFirst(False)
+        summary._OverRides = ",_R1Slips,"
+        summary._R1Slips = 5
+        summary.TotalSummary(New R1Slip(True))
+        Assert.Equal(5, CInt(summary._R1Slips))
+        summary._OverRides = ""
+        summary.TotalSummary(New R1Slip(True))
+        Assert.Equal(0, CInt(summary._R1Slips))
+
+        ' Keying its income makes it active, and it is already adjusted.
+        slip.RefreshMasterDataSet(False)
+        slip.MoveFirst(False)
+        slip._IncomeR1 = 2000D
+        slip._IsActive = True
+        summary.UpdateDependentData(slip, Globals3.ActionType.Update)
+        Assert.Equal(1, CInt(summary._R1Slips))
+        Assert.Equal(1, CInt(summary._R1SlipsAdjusted))
+        Assert.Equal("A", CStr(summary._R1SlipsAdjustedCode))
+    End Sub
 End Class
