@@ -251,9 +251,9 @@ Public Class SyrivoTests
         Assert.Equal(0D, slip._Taxable_E)
         Assert.Equal(0D, slip._Credit_E)
     End Sub
-    ''' <summary>RL-3 summary: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
+    ''' <summary>RL-3 and RL-15 summaries: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
     <Fact>
-    Public Sub R3SummaryFollowsADeletedSlip()
+    Public Sub R3AndR15SummariesFollowADeletedSlip()
         Dim comp As Company = NewCompany("R3SUM", "R3")
         Dim slip As New R3Slip(True)
         slip.CompanyNumber = comp.CompanyNumber
@@ -282,6 +282,31 @@ Public Class SyrivoTests
         Assert.Equal(1, CInt(summary._R3Slips))
         Assert.Equal(300D, CDec(summary._R3Actual))
         Assert.Equal(150D, CDec(summary._R3InterestNotSavingsBonds))
+
+        comp = NewCompany("R15SUM", "R15", "R15SA", "R15SB", "R15SC", "R15SD", "R15SE")
+        Dim partner As New R15Slip(True)
+        partner.CompanyNumber = comp.CompanyNumber
+        partner.RefreshMasterDataSet(False)
+        For Each amount As Decimal In {100D, 300D}
+            partner.BeforeAdd()
+            partner.NewSlip()
+            partner._LastName = "P" & amount
+            partner._CapitalContributed = amount
+            partner.DoCalculationsOnThisDataEntryForm("")
+            partner.UpdateRow_Commit()
+        Next
+        Dim partnership As New R15Summary(True, False)
+        partnership.CompanyNumber = comp.CompanyNumber
+        partnership.RefreshMasterDataSet(False)
+        partnership.MoveFirst(False)
+        partnership.TotalSummary(New R15Slip(True))
+        Assert.Equal(2, CInt(partnership._R15Slips))
+        partner.RefreshMasterDataSet(False)
+        partner.MoveFirst(False)
+        AddHandler partner.DataChangedEvent, Sub(table, e) partnership.UpdateDependentData(partner, e)
+        Assert.True(partner.DeleteSlip(True))
+        Assert.Equal(1, CInt(partnership._R15Slips))
+        Assert.Equal(300D, CDec(partnership._CapitalContributed))
     End Sub
 
     ''' <summary>RL-1 summary: a slip count the user overrode survives a recount, and a slip that turns active already adjusted counts as adjusted.</summary>
