@@ -122,4 +122,25 @@ Public Class SummaryTests
         Assert.Empty(errs)
     End Sub
 
+    ''' <summary>A box changed on a slip moves its summary total by the difference: T4A pension/retiring allowance, T4RIF tax paid.</summary>
+    <Fact>
+    Public Sub SlipEditMovesEveryBoxTotal()
+        Dim errs As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim t4a As Object = DataEntryFamiliesTests.Open(main, "T4A")
+                DataEntryFamiliesTests.Enter(t4a, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(t4a, "_Retiring", "100")
+                DataEntryFamiliesTests.Enter(t4a, "_Retiring", "250")
+                Assert.Equal(250D, CDec(Hidden(main, "T4ASUM")._T4ARetiring))
+                Dim rif As Object = DataEntryFamiliesTests.Open(main, "T4RIF")
+                DataEntryFamiliesTests.Enter(rif, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(rif, "_TaxPaid", "100")
+                DataEntryFamiliesTests.Enter(rif, "_TaxPaid", "250")
+                Assert.Equal(250D, CDec(Hidden(main, "T4RIFSUM")._TaxPaid))
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
 End Class
