@@ -99,6 +99,7 @@ Public Class T1204Summary
         myTime.StartTimer()
         myTime.RestartTimer()
         Common.ProgrammersModeVariables.myDebugLine("TotalSummaries", "Total Summary Start" + TableName)
+        Dim mydr As IDataReader = Nothing
 
         Try
 
@@ -124,7 +125,7 @@ Public Class T1204Summary
 
             Dim mySqlFilter = " and " & sqlFilter
 
-            Dim mydr As IDataReader = DTCrudx.GetDR("Select * from  T1204  where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'" & mySqlFilter)
+            mydr = DTCrudx.GetDR("Select * from  T1204  where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'" & mySqlFilter)
             _NeedTotals = sqlFilter.ToUpper <> "TRUE"
 
             Dim SlipCount As Long
@@ -194,6 +195,8 @@ Public Class T1204Summary
 
 
         Catch ex As Exception
+            If mydr IsNot Nothing AndAlso Not mydr.IsClosed Then DTCrudx.CloseDR(mydr)
+            _NeedTotals = True
             Common.RemoteClass.ShowErrorMessage(ex, "T1204Summary.TotalSummary")
         Finally
             Common.RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -577,6 +580,7 @@ Public Class T1204Summary
         myT1204Slip.CompanyNumber = CompanyNumber
 
         TotalSummary(myT1204Slip)  '  slip_appyear is always passed here.
+        myT1204Slip.Dispose()
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
