@@ -301,6 +301,8 @@ Inherits T3_Summary_Fields
             If Not Me.DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
+            _NeedTotals = True
             Common.RemoteClass.ShowErrorMessage(ex, "T3Summary.TotalSummary")
         Finally
             ' Runs even after an error, so the wait form and wait cursor never stay on screen.
@@ -1279,6 +1281,7 @@ FinishedSettingByPercentAndEqually:
             CrudA.USEDTMAINP()
             CrudA.CompanyNumber = Me.CompanyNumber
             TotalSummary(CrudA, "true")
+            CrudA.Dispose()
             If Me.ToBeDisplayed Then
                 Me.RefreshDisplay("")
             End If
@@ -1301,6 +1304,7 @@ FinishedSettingByPercentAndEqually:
             CrudA.USEDTMAINP()
             CrudA.CompanyNumber = CompanyNumber
             TotalSummary(CrudA, "true")
+            CrudA.Dispose()
             If CrudA2.ToBeDisplayed Then
                 CrudA2.RefreshDisplay("")
             End If
