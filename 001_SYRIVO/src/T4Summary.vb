@@ -494,6 +494,8 @@ Public Class T4Summary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If IDR IsNot Nothing AndAlso Not IDR.IsClosed Then DTCrudx.CloseDR(IDR)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "T4Summary.TotalSummary")
         Finally
             Windows.Forms.Cursor.Current = Cursors.Default
@@ -1079,6 +1081,7 @@ Public Class T4Summary
         T4Slip.USEDTMAINP()
         T4Slip.CompanyNumber = Me.CompanyNumber
         TotalSummary(T4Slip, "true")
+        T4Slip.Dispose()
         'Do this to recalc overridden fields
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
