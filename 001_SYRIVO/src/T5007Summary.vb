@@ -177,6 +177,8 @@ Public Class T5007Summary
             If Not DeferCommitt Then Me.UpdateRow_Commit() Else Me.UpdateRow()
             If Not DeferCommitt Then DataAccessInterface.CloseAllConnections(True)
         Catch e As Exception
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then DTCrudx.CloseDR(dr)
+            _NeedTotals = True
             ShowErrorMessage(e, "T5007Summary.TotalSummary")
         Finally
             ' Runs even after an error so the wait form and cursor are always reset.
@@ -437,6 +439,7 @@ Public Class T5007Summary
 
 
         TotalSummary(T5007Slip, "true")
+        T5007Slip.Dispose()
 
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(TextCalculationsComplete, "")
