@@ -200,6 +200,8 @@ Public Class T5008Summary
 
 
         Catch ex As Exception
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DTCrudx.CloseDR(DR)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "T5008Summary.TotalSummary")
         Finally
             ' Runs on success and on error, so the please-wait form always closes and the cursor
@@ -538,6 +540,7 @@ Public Class T5008Summary
         T5008Slip.USEDTMAINP()
         T5008Slip.CompanyNumber = CompanyNumber
         TotalSummary(T5008Slip, "true")
+        T5008Slip.Dispose()
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(TextCalculationsComplete, "")
 
