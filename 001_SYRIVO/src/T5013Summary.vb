@@ -289,6 +289,7 @@ Public Class T5013Summary
         T5013Slip1.MoveFirst(False)
 
         TotalSummary(T5013Slip1, "true")
+        T5013Slip1.Dispose()
 
     End Sub
     Dim NeedRefreshOtherInfo As Boolean
@@ -1015,6 +1016,7 @@ Public Class T5013Summary
         mytimer.RestartTimer()
 
         myDebugLine("TotalSummaries", "Total Summary Start" & TableName)
+        Dim T5013Slips1 As IDataReader = Nothing
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -1069,7 +1071,7 @@ Public Class T5013Summary
             ' full pass later.
             _NeedTotals = (sqlFilter.ToUpper <> "TRUE")
 
-            Dim T5013Slips1 As IDataReader = DTCrudx.GetDR("Select * from T5013 where companynumber = '" & SqlText(CompanyNumber) & "'" + filterBy)
+            T5013Slips1 = DTCrudx.GetDR("Select * from T5013 where companynumber = '" & SqlText(CompanyNumber) & "'" + filterBy)
             Dim zz As String
             Dim recordsInactive As Int64
 
@@ -1169,6 +1171,8 @@ Public Class T5013Summary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If T5013Slips1 IsNot Nothing AndAlso Not T5013Slips1.IsClosed Then DTCrudx.CloseDR(T5013Slips1)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "T5013Summary.TotalSummary")
 
         Finally
