@@ -157,6 +157,8 @@ Public Sub ZeroTotals()
          If Not DeferCommitt Then UpdateRow_Commit() Else UpdateRow()
          If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
       Catch ex As Exception
+         If scan1 IsNot Nothing AndAlso Not scan1.IsClosed Then Me.DTCrudx.CloseDR(scan1)
+         _NeedTotals = True
          Common.RemoteClass.ShowErrorMessage(ex, "T5018Summary.TotalSummary")
       Finally
          Common.RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -400,6 +402,7 @@ UpdateRow(Me)
 
       IncomeSlip.CompanyNumber = CompanyNumber
       TotalSummary(T5018Slip:=IncomeSlip)
+      IncomeSlip.Dispose()
       If ToBeDisplayed Then RefreshDisplay()
       Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete)
    End Sub
