@@ -313,6 +313,8 @@ SKIP1:
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If deDR IsNot Nothing AndAlso Not deDR.IsClosed Then DTCrudx.CloseDR(deDR)
+            _NeedTotals = True
             ShowErrorMessage(ex, "T5Summary.TotalSummary")
         Finally
             Cursor.Current = Cursors.Default
@@ -668,6 +670,7 @@ SKIP1:
         t5.USEDTMAINP()
         t5.CompanyNumber = CompanyNumber
         TotalSummary(t5, "true")
+        t5.Dispose()
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
