@@ -389,6 +389,7 @@ Public Class T3ABMJSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay()
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete)
     End Sub

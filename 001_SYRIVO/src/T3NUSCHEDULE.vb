@@ -538,6 +538,7 @@ Public Class T3NUSCHEDULE
         End If
 
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
 
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")

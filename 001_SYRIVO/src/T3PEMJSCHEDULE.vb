@@ -470,6 +470,7 @@ Public Class T3PEMJSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
 

@@ -9,6 +9,7 @@ Partial Class T3PESCHEDULE
 				_Overrides = ""
 			End If
 		End If
+		DoCalculationsOnThisDataEntryForm("")
 		If ToBeDisplayed Then RefreshDisplay("")
 		RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
 	End Sub

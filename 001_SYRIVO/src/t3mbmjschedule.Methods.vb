@@ -413,6 +413,7 @@ Public Class T3MBMJSCHEDULE : Inherits T3MBMJ_Schedule_Fields
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed = True Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
 

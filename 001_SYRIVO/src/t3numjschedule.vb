@@ -401,6 +401,7 @@ Public Class T3NUMJSCHEDULE
         ' _Overrides is a comma list. A value of only commas counts as having no overrides, and
         ' the prompt is skipped. The completion message appears even when the user declines.
         If _Overrides.Replace(",", "") <> "" Then If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
