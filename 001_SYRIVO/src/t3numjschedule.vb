@@ -172,15 +172,6 @@ Public Class T3NUMJSCHEDULE
         _Line20 = _Line18 + _Line19
         ' _Line21 is a multiplier, not an amount, so the result is rounded again.
         _Line22 = RoundCur(_Line20 * _Line21)
-        ' _Line24 is read here before the block below recomputes it from _Line28. A change to
-        ' _Line28 reaches _Line26 and _Line27 only on the next run.
-        _Line26 = _Line23 + _Line24 + _Line25  'other to line 24!!!!!! (addback amounts)
-        ' Like _Line18, _Line27 is floored at zero.
-        If _Line26 < _Line22 Then
-            _Line27 = _Line22 - _Line26
-        Else
-            _Line27 = 0
-        End If
         '=======
         If _Line28 <= 100 Then
             ' Up to 100 is added back in full. Between 100 and 900 the excess counts at half.
@@ -198,6 +189,13 @@ Public Class T3NUMJSCHEDULE
             _Line24 = _Line35c2
         Else
             _Line24 = (900)
+        End If
+        _Line26 = _Line23 + _Line24 + _Line25  'other to line 24!!!!!! (addback amounts)
+        ' Like _Line18, _Line27 is floored at zero.
+        If _Line26 < _Line22 Then
+            _Line27 = _Line22 - _Line26
+        Else
+            _Line27 = 0
         End If
         '======
     End Sub
