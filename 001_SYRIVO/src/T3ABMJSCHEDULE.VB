@@ -136,12 +136,12 @@ Public Class T3ABMJSCHEDULE
 
         _Line13 = _Line11 + _Line12
 
-        _Line15 = Common.Globals.RoundCur(_Line13 * _Line14)
+        _Line15 = Common.Globals.RoundCur(_Line13 * _Line14 / 100)
 
         _Line16 = _Line7 + _Line8
 
         _Line17 = 100 - _Line14
-        _Line18 = Common.Globals.RoundCur(_Line16 * _Line17)
+        _Line18 = Common.Globals.RoundCur(_Line16 * _Line17 / 100)
 
         If _Line18 < _Line15 Then
             _Line19 = _Line15 - _Line18

@@ -155,10 +155,10 @@ Public Class T3MBMJSCHEDULE : Inherits T3MBMJ_Schedule_Fields
             _Line19 = 0
         End If
         _Line21 = _Line19 + _Line20
-        _Line23 = RoundCur(_Line21 * _Line22)
+        _Line23 = RoundCur(_Line21 * _Line22 / 100)
         _Line24 = _Line15 + _Line16
         _Line25 = 100 - _Line22
-        _Line26 = RoundCur(_Line24 * _Line25)
+        _Line26 = RoundCur(_Line24 * _Line25 / 100)
         If _Line26 < _Line23 Then
             _Line27 = _Line23 - _Line26
         Else
