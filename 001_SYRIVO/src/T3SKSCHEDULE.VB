@@ -333,7 +333,7 @@ Public Class T3SKSCHEDULE
                 t3Driver = declass
 
                 SomeThingWasChangedInUDD = HasTrustTypeChanged(declass)
-                SomeThingWasChangedInUDD = HasTrustLocationChanged(declass)
+                SomeThingWasChangedInUDD = HasTrustLocationChanged(declass) Or SomeThingWasChangedInUDD
                 'page 2
                 If Not IsOverridden("_Line1") Then
                     SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line1, t3Driver._Line56)
@@ -467,6 +467,7 @@ Public Class T3SKSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If
