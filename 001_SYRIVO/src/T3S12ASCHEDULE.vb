@@ -345,6 +345,7 @@ Public Class T3S12ASCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed = True Then
             RefreshDisplay("")
         End If

@@ -497,6 +497,7 @@ Public Class T3S12Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
 

@@ -500,6 +500,7 @@ Public Class T3S6SCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         ' The display refresh and the completion message run whether or not the user confirmed the
         ' clear.
         If ToBeDisplayed Then
