@@ -142,4 +142,56 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(2, CInt(Stored("T5013Slips", "Company", "True")))
     End Sub
 
+    <Fact>
+    Public Sub T3Schedule3Line21TakesThisRunsTotalOfTheLesserAmounts()
+        Dim s3 As New T3S3SCHEDULE(True)
+        s3._ReservesOf1988 = 900 : s3._NetCapitalLossesOf1988 = 250
+        s3._ReservesOf1990 = 1000 : s3._NetCapitalLossesOf1990 = 5000
+        s3._Line20 = 2000
+        s3.InternalCalcuations()
+        ' 1988: the lesser of 600 and 250; 1990: the lesser of 750 and 5000.
+        Assert.Equal(1000D, CDec(s3._Line21))
+        Assert.Equal(1000D, CDec(s3._Line22))
+    End Sub
+
+    <Fact>
+    Public Sub T3SaskatchewanCreditStopsAt650AboveTheLastBracket()
+        NewCompany("T3RET")
+        Dim sk As New T3SKMJSCHEDULE(True)
+        sk._Line36 = 2000
+        sk.InternalCalcuations()
+        Assert.Equal(650D, CDec(sk._Line31))
+    End Sub
+
+    <Fact>
+    Public Sub T3Schedule11TakesTheReturnAndSchedule8AmountsIntoItsCalculation()
+        NewCompany("T3RET", "T3S8", "T3S11")
+        Dim s11 As T3S11SCHEDULE = Add(New T3S11SCHEDULE(True), Sub(s) s._Line1 = 0)
+        Dim ret As New T3RETSchedule(True) : ret._Line50 = 1000
+        s11.UpdateDependentData(ret, Globals3.ActionType.DataEntryChanged_Calculated)
+        Dim s8 As New T3S8SCHEDULE(True) : s8._Line24 = 1000 : s8._Line31 = 300
+        s11.UpdateDependentData(s8, Globals3.ActionType.DataEntryChanged_Calculated)
+        Assert.Equal(750D, CDec(s11._Line13))
+        Assert.Equal(565.22D, CDec(s11._Line24))
+        Assert.Equal(200D, CDec(s11._Line25))
+    End Sub
+
+    <Fact>
+    Public Sub T3AllocationKeepsAnOverriddenOtherAmount()
+        NewCompany("T3SUM", "T3")
+        Dim sum As T3Summary = Add(New T3Summary(True, False), Sub(s)
+                                                                  s._DistributeToSlips = True
+                                                                  s._DISTForeignBusIncome = 500
+                                                              End Sub)
+        Add(New T3Slip(True), Sub(s)
+                                  s._PercentShare = 100 : s._OtherCode1 = "24" : s._OtherAmount1 = 123 : s._Overrides = ",_OTHERAMOUNT1,"
+                              End Sub)
+        Dim shown As New T3Slip(True)
+        shown.CompanyNumber = sum.CompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(False)
+        T3Slip.redistributeALL(sum, shown)
+        Assert.Equal(123D, CDec(Stored("OtherAmount1", "T3", "PercentShare=100")))
+    End Sub
+
 End Class
