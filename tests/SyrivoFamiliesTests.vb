@@ -194,4 +194,27 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(123D, CDec(Stored("OtherAmount1", "T3", "PercentShare=100")))
     End Sub
 
+    <Fact>
+    Public Sub T3YukonTaxFollowsAChangeOfTrustType()
+        NewCompany("T3RET", "T3YT")
+        Add(New T3RETSchedule(True), Sub(r) r._TOther = False)
+        ' Line 1 is keyed on the schedule itself, so only the trust type changes here.
+        Dim yt As T3YTSCHEDULE = Add(New T3YTSCHEDULE(True), Sub(s)
+                                                                 s._Line1 = 50000 : s._Overrides = ",_LINE1,"
+                                                             End Sub)
+        ' The return on screen is made testamentary; the stored row already says so.
+        Dim shown As New T3RETSchedule(True), saved As New T3RETSchedule(True)
+        For Each r As T3RETSchedule In {shown, saved}
+            r.CompanyNumber = Globals.CurrentCompanyNumber
+            r.RefreshMasterDataSet(False)
+            r.MoveFirst(True)
+        Next
+        saved._TSpousal = True
+        saved.UpdateRow()
+        shown._TSpousal = True
+        yt.UpdateDependentData(shown, Globals3.ActionType.DataEntryChanged_Calculated)
+        ' Testamentary, second bracket: 50000 - 41544 at 9.68% plus the fixed amount.
+        Assert.Equal(3743.54D, CDec(yt._Line8c2))
+    End Sub
+
 End Class
