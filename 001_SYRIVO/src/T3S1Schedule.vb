@@ -454,6 +454,7 @@ Public Class T3S1Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub

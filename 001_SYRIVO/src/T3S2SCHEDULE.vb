@@ -385,9 +385,9 @@ Public Class T3S2SCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
 
-        ' The refresh and the completion message run whether or not the user confirmed. No
-        ' recalculation happens here.
+        ' The refresh and the completion message run whether or not the user confirmed.
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If

@@ -383,6 +383,7 @@ Public Class T3SKMJSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If (ToBeDisplayed) Then
             Me.RefreshDisplay("")
         End If

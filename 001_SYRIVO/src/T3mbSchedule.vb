@@ -394,6 +394,7 @@ Public Class T3MBSCHEDULE
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
 
         ShowMessageBox(TextCalculationsComplete, "")

@@ -500,6 +500,7 @@ Public Class T3NTSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(TextCalculationsComplete, "")
     End Sub
