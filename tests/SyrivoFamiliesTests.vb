@@ -217,4 +217,14 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(3743.54D, CDec(yt._Line8c2))
     End Sub
 
+    <Fact>
+    Public Sub T3ManitobaTakesTheSchedule8AmountsIntoItsCredits()
+        NewCompany("T3RET", "T3S8", "T3MB")
+        Dim mb As T3MBSCHEDULE = Add(New T3MBSCHEDULE(True), Sub(s) s._Line1 = 0)
+        Dim s8 As New T3S8SCHEDULE(True) : s8._Line24 = 1000
+        mb.UpdateDependentData(s8, Globals3.ActionType.DataEntryChanged_Calculated)
+        Assert.Equal(1000D, CDec(mb._Line24S8))
+        Assert.Equal(378.3D, CDec(mb._Line17))
+    End Sub
+
 End Class
