@@ -283,7 +283,7 @@ Public Class T5013S100Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         '
         Dim bsColour As Color = Color.White

@@ -573,7 +573,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim defaultColour As Color = Color.White
         If ToBeDisplayed Then 'False When Deciding whether to load Forms). 
@@ -721,7 +721,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp 'Key press catcher
+        AddHandler dgv.KeyDown, AddressOf KeyUp 'Key press catcher
 
 
         Dim defaultColour As Color = Color.White
@@ -861,7 +861,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim defaultColour As Color = Color.White
 

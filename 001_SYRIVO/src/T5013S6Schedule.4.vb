@@ -208,7 +208,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls
@@ -249,7 +249,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls

@@ -371,7 +371,7 @@ Public Class T5013S8Schedule
         AddHandler DGV_A.EditingControlShowing, AddressOf EditingControlShowing
         AddHandler DGV_A.KeyDown, AddressOf KeyPress
         AddHandler DGV_A.ColumnWidthChanged, AddressOf ColumnWidthChanged
-        AddHandler DGV_A.KeyUp, AddressOf KeyUp
+        AddHandler DGV_A.KeyDown, AddressOf KeyUp
 
         StyleOverridden.BackColor = Color.Aqua
         StyleOverridden.ForeColor = Color.Blue
