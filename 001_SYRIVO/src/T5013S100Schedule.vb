@@ -1072,7 +1072,7 @@ Public Class T5013S100Schedule
         '******************************************************************************
         '
         If Loading Then
-            If Not ToBeDisplayed Then VBForm = New Form
+            If Not ToBeDisplayed AndAlso VBForm Is Nothing Then VBForm = New Form
             CreateAllDGVs() 'there is no recalculate (yet), so use this
         End If
         '

@@ -1068,7 +1068,7 @@ Public Class T5013S125Schedule
         ' the grids have a parent control.
         If Loading Then
             If Not ToBeDisplayed Then
-                VBForm = New Form
+                If VBForm Is Nothing Then VBForm = New Form
             End If
             CreateAllDGVs()
         End If

@@ -940,7 +940,7 @@ Public Class T5013S2Schedule
         ' them, because a grid needs a parent for layout and resizing.
         If Loading Then
             If Not ToBeDisplayed Then
-                VBForm = New Form()
+                If VBForm Is Nothing Then VBForm = New Form()
             End If
             CreateAllDGVs()
         End If

@@ -281,7 +281,7 @@ Public Class T5013S50Schedule
         If Loading Then
             ' A hidden instance gets a bare Form so CreateDGV has a control collection to add the
             ' grid to.
-            If Not ToBeDisplayed Then VBForm = New Form
+            If Not ToBeDisplayed AndAlso VBForm Is Nothing Then VBForm = New Form
             CreateDGV()
         End If
 

@@ -73,7 +73,7 @@ Partial Public Class T5013S6Schedule
         ' A hidden instance gets a blank Form before CreateAllDGVs runs. Grids are created only
         ' while Loading is set, which happens after Opening.
         If Loading Then
-            If Not ToBeDisplayed Then VBForm = New Form
+            If Not ToBeDisplayed AndAlso VBForm Is Nothing Then VBForm = New Form
             CreateAllDGVs()
         End If
 
