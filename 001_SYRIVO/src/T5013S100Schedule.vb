@@ -815,6 +815,7 @@ Public Class T5013S100Schedule
 
         If Loading Then Exit Sub
         Dim dgv As DataGridView = sender
+        InternalCalculations()
         ResizeGridHeight(dgv)
         RepositionPanels(Me.PageNumber)
         '* need to move focus...

@@ -794,6 +794,7 @@ Public Class T5013S125Schedule
 
         DGV = CType(sender, DataGridView)
 
+        InternalCalculations()
         ResizeGridHeight(DGV)
         RepositionPanels(PageNumber)
         ' Rows(0) always exists, because AllowUserToAddRows keeps a placeholder row. Column 4 is

@@ -1097,6 +1097,7 @@ Public Class T5013S52Schedule
         End If
 
         Dim dgv As DataGridView = sender
+        InternalCalculations()
         ResizeGridHeight(dgv)
         RepositionPanels(PageNumber)
         dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)

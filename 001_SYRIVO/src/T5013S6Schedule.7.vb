@@ -15,6 +15,7 @@ Partial Public Class T5013S6Schedule
         If Loading = True Then Exit Sub
 
         Dim Dgv As DataGridView = sender
+        InternalCalculations()
         ResizeGridHeight(Dgv)
         RepositionPanels(PageNumber)
         Dgv.FirstDisplayedCell = Dgv.Rows(0).Cells(4)

@@ -632,6 +632,7 @@ Public Class T5013S8Schedule
 
     Private Sub UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs)
         If Loading Then Exit Sub
+        InternalCalculations()
         ResizeGridHeight()
         RepositionPanels(PageNumber)
     End Sub
