@@ -1094,6 +1094,7 @@ Public Class T5013S8Schedule
                                 dgvStyle.SelectionBackColor = Color.Blue
                                 dgvStyle.BackColor = Color.White
                                 cell.Style = dgvStyle
+                                cell.ReadOnly = True
 
                         End Select
 
