@@ -226,4 +226,40 @@ Public Class IOTests
         Assert.Contains("120 events in report", texts)
         Assert.Contains("Page 1 of " & pages.Count, texts)
     End Sub
+
+    ''' <summary>A no-cents amount left empty prints blank; the rest of the form still prints.</summary>
+    <Fact>
+    Public Sub EmptyNoCentsAmountPrintsBlankAndTheFormStillPrints()
+        Dim dir As String = NewTempDir()
+        WriteBlankPdf(Path.Combine(dir, "ED400.pdf"), 1)
+        Dim forms As New SYRIVO.PrintForms
+        forms.FormPath = dir & Path.DirectorySeparatorChar
+        forms.FormName = "ED400.pdf"
+        forms.OutputFilename = Path.Combine(dir, "filled.pdf")
+        forms.RelatedTables = New ArrayList
+        forms.DataToPrint = New DataSet
+        Dim data As DataTable = forms.DataToPrint.Tables.Add("ED400Temp")
+        data.Columns.Add("MagName1", GetType(String))
+        data.Columns.Add("Amount", GetType(Decimal))
+        data.Rows.Add("Tremblay Payroll", DBNull.Value)
+
+        forms.ReportInfo = New DataSet
+        Dim layout As DataTable = forms.ReportInfo.Tables.Add("Detail")
+        For Each name As String In {"Report", "TableName", "FieldName", "Format", "Special", "Alignment", "Orientation", "SuppressOnSlips", "SuppressOnCopies"}
+            layout.Columns.Add(name, GetType(String))
+        Next
+        For Each name As String In {"Page", "x", "y", "XFr", "YFr", "Length", "Width", "Fontsize"}
+            layout.Columns.Add(name, GetType(Double))
+        Next
+        For Each f As String() In {New String() {"Amount", "$QC_NOCENTS", "1"}, New String() {"MagName1", "", "2"}}
+            Dim field As DataRow = layout.NewRow
+            field("Report") = "ED400" : field("TableName") = "ED400Temp" : field("FieldName") = f(0) : field("Format") = f(1)
+            field("Page") = 1 : field("x") = 1 : field("y") = CDbl(f(2)) : field("Fontsize") = 10
+            layout.Rows.Add(field)
+        Next
+
+        forms.MakePdfSimple(1)
+
+        Assert.Contains("Tremblay Payroll", PdfText(forms.OutputFilename))
+    End Sub
 End Class

@@ -407,4 +407,18 @@ Public Class PrintTests
             End Sub)
     End Sub
 
+    ''' <summary>The print dialog's slip list reads a company's slips when no sort order is chosen.</summary>
+    <Fact>
+    Public Sub SlipListWithNoSortOrderReadsTheCompanysSlips()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Ltd")
+                Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, True, 2024)")
+                Dim forms As New SYRIVO.PrintForms With {.MainTable = "T4", .SlipFilter = "True", .SlipOrder = ""}
+                Assert.Equal(1, forms.SetDataToPrintSimple(alpha).Tables(0).Rows.Count)
+                Dim reader As IDataReader = forms.SetDataToPrintSimpleDR(alpha)
+                Assert.True(reader.Read())
+                reader.Close()
+            End Sub)
+    End Sub
 End Class

@@ -344,4 +344,19 @@ Public Class SyrivoTests
         Assert.Equal(1, CInt(summary._R1SlipsAdjusted))
         Assert.Equal("A", CStr(summary._R1SlipsAdjustedCode))
     End Sub
+
+    ''' <summary>An RL-16 trust return whose tax calculations are all turned off again owes no tax: the tax line computed before does not stay in the totals.</summary>
+    <Fact>
+    Public Sub R16ReturnWithItsTaxCalculationTurnedOffOwesNoTax()
+        NewCompany("R16RET")
+        Dim ret As New R16RETSCHEDULE(True)
+        ret._Line50 = 50000D
+        ret._FirstTaxCalculationA = True
+        ret.InternalCalcuations()
+        Assert.True(ret._Line120 > 0D)
+        ret._FirstTaxCalculationA = False
+        ret.InternalCalcuations()
+        Assert.Equal(0D, ret._Line120)
+        Assert.Equal(0D, ret._Line122)
+    End Sub
 End Class
