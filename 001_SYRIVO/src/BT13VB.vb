@@ -322,6 +322,7 @@ Public Class OURSPARE006Summary
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed = True Then
             RefreshDisplay()
         End If

@@ -302,6 +302,7 @@ Partial Public Class OURSPARE005Summary
             ' Overrides are cleared only when the user confirms; declining keeps them.
             If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ' The completion message is shown whether or not the overrides were cleared.
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")

@@ -351,6 +351,7 @@ Public Class OURSPARESCH007SCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         ' The display refresh and the completion message run whether or not the user agreed to
         ' clear the overrides.
         If ToBeDisplayed Then

@@ -397,6 +397,7 @@ Public Class OURSPARESCH008SCHEDULE
         Then
             _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If

@@ -217,6 +217,7 @@ Public Class OURSPARESCH006SCHEDULE
         ' list of empty entries counts as no overrides. If the user declines, the overrides stay
         ' as they are, but the display still refreshes and the completion message is still shown.
         If _Overrides.Replace(",", "") <> "" Then If Confirm(TextConfirmClearOverride, TextClearOveriddenFields) Then _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(TextCalculationsComplete, "")
     End Sub

@@ -285,6 +285,7 @@ Public Class OURSPARESCH009SCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ' This message is shown whether or not the overrides were cleared.
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")

@@ -288,6 +288,7 @@ Public Class OURSPARESCH010SCHEDULE
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If

@@ -383,6 +383,7 @@ Public Class R15SCSchedule : Inherits R15SC_Schedule_Fields
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then
             RefreshDisplay("")
         End If

@@ -1478,6 +1478,7 @@ Public Class R15SESchedule
                 Me._Overrides = ""
             End If
         End If
+        Me.DoCalculationsOnThisDataEntryForm("")
         If Me.ToBeDisplayed Then
             Me.RefreshDisplay("")
         End If

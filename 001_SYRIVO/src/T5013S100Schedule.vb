@@ -1209,6 +1209,7 @@ Public Class T5013S100Schedule
             If Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
         '
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
 
         RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")

@@ -417,6 +417,7 @@ Public Class T5013S10Schedule
         If _Overrides.Replace(",", "") <> "" Then
             If Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay()
         ShowMessageBox(RatesConstants.TextCalculationsComplete)
     End Sub

@@ -323,6 +323,7 @@ Public Class T5013S19Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(TextCalculationsComplete, "")
     End Sub

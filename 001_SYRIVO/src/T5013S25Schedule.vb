@@ -337,6 +337,7 @@ Public Class T5013S25Schedule
 		' A value made only of commas counts as no overrides. Clearing needs the user's
 		' confirmation, but the refresh and message below run either way.
 		If _Overrides.Replace(",", "") <> "" Then If Common.Globals.Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         Common.RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
 

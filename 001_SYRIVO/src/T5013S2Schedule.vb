@@ -1200,6 +1200,7 @@ Public Class T5013S2Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
     End Sub

@@ -1618,6 +1618,7 @@ Public Class T5013S52Schedule
             End If
         End If
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
 

@@ -219,6 +219,7 @@ Partial Public Class T5013S6Schedule
         ' Commas are stripped before the test, so an override list holding only separators counts
         ' as empty and no prompt appears. Declining the prompt leaves the overrides in place.
         If _Overrides.Replace(",", "") <> "" Then If Globals.Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ' This message is shown whether or not the overrides were cleared.
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")

@@ -733,6 +733,7 @@ Public Class T5013S12Schedule
         End If
 
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then Call RefreshDisplay("")
 
 

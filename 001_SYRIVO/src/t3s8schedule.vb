@@ -457,6 +457,7 @@ Public Class T3S8SCHEDULE
 			End If
 		End If
 		
+		DoCalculationsOnThisDataEntryForm("")
 		If ToBeDisplayed Then
 			RefreshDisplay("")
 		End If

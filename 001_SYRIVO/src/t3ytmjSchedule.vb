@@ -435,6 +435,7 @@ Public Class T3YTMJSCHEDULE
                 Me._Overrides = ""
             End If
         End If
+        Me.DoCalculationsOnThisDataEntryForm("")
         '      Refresh display of the slip
         If Me.ToBeDisplayed Then Me.RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
