@@ -22,7 +22,7 @@ Public NotInheritable Class Dialogs
         ' get list of messages off
         Dim MessagesOff As String = objUser._MessagesOff.ToUpper()
 
-        If MessagesOff.Contains(messageName.ToUpper() & ",") Then Exit Sub
+        If ("," & MessagesOff).Contains("," & messageName.ToUpper() & ",") Then Exit Sub
 
         ErrMessage = New PT_Common.MessageWithCheckbox()
 
