@@ -290,6 +290,8 @@ Public Class TFSASummary
             End If
 
         Catch ex As Exception
+            If TotalDR IsNot Nothing AndAlso Not TotalDR.IsClosed Then DTCrudx.CloseDR(TotalDR)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "TfsaSummary.TotalSummary")
         Finally
             RemoteClass.ShowPleaseWaitForm("", "", True)
@@ -671,6 +673,7 @@ Public Class TFSASummary
         x.USEDTMAINP()
         x.CompanyNumber = CompanyNumber
         TotalSummary(x, "true")
+        x.Dispose()
 
         If ToBeDisplayed Then RefreshDisplay("")
 
