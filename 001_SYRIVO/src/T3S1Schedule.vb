@@ -261,7 +261,7 @@ Public Class T3S1Schedule
             If Not ToBeDisplayed Then 'ie. datacapture is not displaying any tab storing thie class instantiation
                 ' A hidden instance has no data-entry form, so a bare Form is made to host the
                 ' grids. Otherwise CreateDGV_* would have no VBForm to add them to.
-                VBForm = New Form
+                If VBForm Is Nothing Then VBForm = New Form
             End If
 
             ' Grids are built only while Loading is set, that is, once after Opening. Later calls
@@ -561,7 +561,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
 
         CreateDGV_Populate1(dgv, Section)
@@ -820,7 +820,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
 
 
         CreateDGV_Populate2(dgv, Section)
@@ -1063,7 +1063,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
 
 
         CreateDGV_Populate3(dgv, Section)
