@@ -159,7 +159,7 @@ Public Class T4Summary
     End Sub
 
     Public Sub PostImport(ByVal T4 As T4Slip, ByVal CreationMode As String)
-        Dim IDR As IDataReader, LoopCount As Long
+        Dim IDR As IDataReader = Nothing, LoopCount As Long
         Dim R1 As R1Slip
         Dim PrkRet As Long
         Try
@@ -289,6 +289,7 @@ Public Class T4Summary
             ' An error stops the loop, and slips not yet reached get no R1.
             RemoteClass.ShowErrorMessage(ex, "T4Summary.PostImport")
         Finally
+            If IDR IsNot Nothing AndAlso Not IDR.IsClosed Then DTCrudx.CloseDR(IDR)
         End Try
     End Sub
 

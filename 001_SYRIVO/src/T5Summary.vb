@@ -87,6 +87,7 @@ Public Class T5Summary
 
     Sub PostImport(ByVal T5 As T5Slip, ByVal CreationMode As String)
         Dim nbrSlipsCreatedOrUpdated As Int64
+        Dim deDRT5 As IDataReader = Nothing
 
 
         '1. Loop through the T5 slips.
@@ -99,7 +100,7 @@ Public Class T5Summary
 
             ' Single quotes in the company number are doubled so the value stays inside the SQL
             ' string literal.
-            Dim deDRT5 = DTCrudx.GetDR("Select * from  T5 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'")
+            deDRT5 = DTCrudx.GetDR("Select * from  T5 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'")
 
             Dim r3 As New R3Slip(True)
             r3.DTCrudx = DT.DataAccessInterface.DTMainP
@@ -193,6 +194,7 @@ SKIP1:
         Catch ex As Exception
             ShowErrorMessage(ex, "T5Summary.PostImport")
         Finally
+            If deDRT5 IsNot Nothing AndAlso Not deDRT5.IsClosed Then DTCrudx.CloseDR(deDRT5)
         End Try
     End Sub
 
