@@ -264,7 +264,7 @@ Public Class OURSPARE001Slip
 
         ' "!@!" marks that no picklist name has been captured yet.
         If PreviousPickListItem = "!@!" Then PreviousPickListItem = GetPickListItemName()
-        If PickListOn Then If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName()
+        If PickListOn Then If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName() : RaiseEvent MaintainPicklistEvent("U", OURSPARE001_ID, PreviousPickListItem)
         ' Validation fixes the status before the snapshot, the display refresh and UpdateRow, so
         ' the stored row never keeps an invalid status.
         isValid(True)

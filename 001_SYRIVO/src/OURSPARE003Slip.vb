@@ -316,6 +316,7 @@ Public Class OURSPARE003Slip
             If PreviousPickListItem <> GetPickListItemName() Then
                 'if we have skipped over a record
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE003_ID, PreviousPickListItem)
             End If
         End If
         ' Validation runs before the display refresh so a corrected status and its text are what

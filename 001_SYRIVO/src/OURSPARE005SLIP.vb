@@ -238,6 +238,7 @@ Public Class OURSPARE005Slip
         If PickListOn Then
             If PreviousPickListItem <> GetPickListItemName() Then
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE005_ID, PreviousPickListItem)
             End If
         End If
 

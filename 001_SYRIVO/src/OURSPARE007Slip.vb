@@ -227,7 +227,7 @@ Public Class OURSPARE007Slip
         ' slip.
         If PreviousPickListItem = "!@!" Then PreviousPickListItem = GetPickListItemName()
         If PickListOn Then
-            If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName()
+            If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName() : RaiseEvent MaintainPicklistEvent("U", OURSPARE007_ID, PreviousPickListItem)
         End If
         isValid(True)
 

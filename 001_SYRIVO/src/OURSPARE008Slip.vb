@@ -216,6 +216,7 @@ Public Class OURSPARE008Slip
         If PickListOn Then
             If PreviousPickListItem <> GetPickListItemName() Then
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE008_ID, PreviousPickListItem)
             End If
         End If
         isValid(True)

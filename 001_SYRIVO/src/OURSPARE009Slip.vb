@@ -265,7 +265,7 @@ Public Class OURSPARE009Slip
         ' "!@!" marks that no item name has been taken yet, so the first pass always fills it.
         If PreviousPickListItem = "!@!" Then PreviousPickListItem = GetPickListItemName()
         If PickListOn Then
-            If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName()
+            If PreviousPickListItem <> GetPickListItemName() Then PreviousPickListItem = GetPickListItemName() : RaiseEvent MaintainPicklistEvent("U", OURSPARE009_ID, PreviousPickListItem)
         End If
 
 

@@ -283,6 +283,7 @@ Public Class OURSPARE010Slip
         If PickListOn Then
             If PreviousPickListItem <> GetPickListItemName() Then
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE010_ID, PreviousPickListItem)
             End If
         End If
 

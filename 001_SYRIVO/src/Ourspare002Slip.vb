@@ -324,6 +324,7 @@ Public Class OURSPARE002Slip
         If Me.PickListOn Then
             If Me.PreviousPickListItem <> GetPickListItemName() Then
                 Me.PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", OURSPARE002_ID, Me.PreviousPickListItem)
             End If
         End If
 

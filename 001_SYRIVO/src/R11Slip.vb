@@ -237,6 +237,7 @@ Public Class R11Slip
         If PickListOn Then
             If PreviousPickListItem <> GetPickListItemName() Then
                 PreviousPickListItem = GetPickListItemName()
+                RaiseEvent MaintainPicklistEvent("U", R11_ID, PreviousPickListItem)
             End If
         End If
         '===================================================================
