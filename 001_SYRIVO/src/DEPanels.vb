@@ -317,9 +317,8 @@ Public Class DEPanels
         mycolordialog.Color = Common.Globals.DecodeColor(_BackColor)
         mycolordialog.CustomColors = GetCommonColors()
 
-        ' The dialog result is not checked. On Cancel the dialog still holds the preset colour,
-        ' and that colour is written back.
-        mycolordialog.ShowDialog()
+        ' On Cancel nothing is stored or written.
+        If mycolordialog.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         _BackColor = Common.Globals.EncodeColor(mycolordialog.Color)
 
@@ -338,7 +337,7 @@ Public Class DEPanels
         mycolordialog.Color = Common.Globals.DecodeColor(_BandColor)
         mycolordialog.CustomColors = GetCommonColors()
 
-        mycolordialog.ShowDialog()
+        If mycolordialog.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         _BandColor = Common.Globals.EncodeColor(mycolordialog.Color)
 
