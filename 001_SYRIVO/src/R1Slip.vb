@@ -403,8 +403,9 @@ Public Class R1Slip
 
     Dim tabStop As Boolean
     If FieldsPageT4.Length < 52 Then
-      tabStop = True ' tab page prior to 2010 - all fields were enabled
-    Else
+      FieldsPageT4 = New String("Y"c, 52) ' tab page prior to 2010 - all fields were enabled
+      FieldsPageR1 = New String("Y"c, 37)
+    End If
       Select Case propertyNameToUpper
         Case "_FIRSTNAME"
           tabStop = IIf(FieldsPageT4.Substring(0, 1) = "Y", True, False)
@@ -502,7 +503,6 @@ Public Class R1Slip
         Case Else
           Return "X"
       End Select
-    End If
 
     If tabStop Then
       Return "T"

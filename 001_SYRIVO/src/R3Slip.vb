@@ -321,8 +321,9 @@ Public Class R3Slip : Inherits R3_Slip_Fields
         'now Given the name of an element, return its tabstop setting
         '  for this table from the User Class
         If TabStopCodeT5.Length < 52 Then
-            temp1 = True
-        Else
+            TabStopCodeT5 = New String("Y"c, 52)
+            TabStopCodeR3 = New String("Y"c, 21)
+        End If
             Select Case propertyNameToUpper
                 ' The name and address positions come from the T5 code, so both slip types share
                 ' one setting for them.
@@ -393,7 +394,6 @@ Public Class R3Slip : Inherits R3_Slip_Fields
                 Case Else
                     Return "X"
             End Select
-        End If
         If temp1 = True Then Return "T" Else Return "F"
     End Function
 

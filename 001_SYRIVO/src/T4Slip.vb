@@ -1326,7 +1326,7 @@ Public Class T4Slip
     End Function
     ''' <summary>
     ''' Returns "T" or "F" for a known field and "X" for an unknown one. A string shorter than 52
-    ''' characters makes every field a tab stop. Name fields share position 0, each code and amount
+    ''' characters makes every known field a tab stop. Name fields share position 0, each code and amount
     ''' pair shares a position, and position 12 is not read.
     ''' </summary>
     Public Function GetTabStopSetting(ByVal propertyNameToUpper As String) As String
@@ -1339,8 +1339,8 @@ Public Class T4Slip
         Dim tabStop As Boolean
 
         If tabSeq.Length < 52 Then
-            tabStop = True
-        Else
+            tabSeq = New String("Y"c, 52)
+        End If
             Select Case propertyNameToUpper
                 Case "_FIRSTNAME"
                     tabStop = IIf(tabSeq.Substring(0, 1) = "Y", True, False)
@@ -1446,7 +1446,6 @@ Public Class T4Slip
                 Case Else
                     Return "X"
             End Select
-        End If
 
         If tabStop = True Then
             Return "T"

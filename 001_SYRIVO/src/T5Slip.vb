@@ -481,11 +481,11 @@ Public Class T5Slip
       BTObjects.RefreshUserClass()
     End If
     Dim tabStopsSettings As String = BTObjects.objUser._T5TabStops
-    ' A string shorter than 52 characters counts as unset: every field then gets a tab stop, and
-    ' even unknown names return "T" rather than "X".
+    ' A string shorter than 52 characters counts as unset: every listed field then gets a tab
+    ' stop, and unknown names still return "X".
     If tabStopsSettings.Length < 52 Then  ' bad value 
-      doTabStop = True
-    Else
+      tabStopsSettings = New String("Y"c, 52)
+    End If
       Select Case propertyNameToUpper
 
         ' Each character is one flag; first, last name and initial of a recipient share one
@@ -532,7 +532,6 @@ Public Class T5Slip
           Return "X"
       End Select
 
-    End If
 
     If doTabStop Then
       Return "T"
