@@ -169,10 +169,10 @@ Public Class T4Slip
 
             Call DataAccessInterface.CloseTaxslipConnectionP()
         Else
-            ' Only the slip whose SIN equals AdjXfrSIN takes IncomeAdj; every other slip uses
-            ' income.
+            ' Only the slip whose SIN, dashes removed, equals AdjXfrSIN takes IncomeAdj; every other
+            ' slip uses income.
             sql = "update t4 set NetPayCalc = " &
-                  "iif(sin = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,income) " &
+                  "iif(replace(sin,'-','') = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,income) " &
                   "where CompanyNumber = '" & safeCompanyNumber & "'"
             Call DataAccessInterface.DTMainP.ExecuteSQL(sql, False)
 
@@ -1867,7 +1867,7 @@ Public Class T4Slip
         End If
 
         If Me.ToBeDisplayed = True Then
-            Me.GControl("_IncomeAdj").Visible = _Adjusted And CompanyObject._AdjXfrSIN = _SIN
+            Me.GControl("_IncomeAdj").Visible = _Adjusted And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", "")
             Me.GControl("_CPPAdj").Visible = _Adjusted
             Me.GControl("_QPPAdj").Visible = _Adjusted
             Me.GControl("_EIAdj").Visible = _Adjusted
@@ -1895,7 +1895,7 @@ Public Class T4Slip
             adjN84 = GControlByElmName("PPIPAdjIndicator", False, -1)
             adjH39 = GControlByElmName("PPIPEarnAdjIndicator", False, -1)
 
-            adjW4.Text = IIf(_Adjusted = True And CompanyObject._AdjXfrSIN = _SIN And _Income <> _IncomeAdj, "**", "")
+            adjW4.Text = IIf(_Adjusted = True And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", "") And _Income <> _IncomeAdj, "**", "")
             adjH15.Text = IIf(_Adjusted = True And (_CPP <> _CPPAdj), "**", "")
             adjI27.Text = IIf(_Adjusted = True And (_QPP <> _QPPAdj), "**", "")
             adjN63.Text = IIf(_Adjusted = True And (_EI <> _EIAdj), "**", "")
