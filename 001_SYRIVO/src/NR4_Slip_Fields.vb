@@ -483,6 +483,7 @@ Partial Public Class NR4_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_NR4_ID = 0
         m_SlipNum = 0
         m_Overrides = ""
         m_FirstName1 = ""

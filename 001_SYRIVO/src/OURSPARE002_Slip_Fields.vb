@@ -294,12 +294,13 @@ Public Class OURSPARE002_Slip_Fields
 
 
     ''' <summary>
-    ''' Resets every field except m_OURSPARE002_ID, which keeps its current value. Strings become
+    ''' Resets every field, m_OURSPARE002_ID to 0. Strings become
     ''' empty rather than Nothing, numbers become zero and flags become False. Call this before
     ''' reusing an instance, so that null columns in the next load do not inherit old values.
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_OURSPARE002_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

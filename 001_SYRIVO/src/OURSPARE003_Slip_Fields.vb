@@ -303,6 +303,7 @@ End Property
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_OURSPARE003_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

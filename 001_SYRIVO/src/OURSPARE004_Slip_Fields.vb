@@ -305,6 +305,7 @@ End Property
   ''' </summary>
   Friend Overloads Sub InitFields()
     m_CompanyNumber = ""
+    m_OURSPARE004_ID = 0
     m_SlipNum = 0
     m_SlipGuid = ""
     m_EmailAddress = ""

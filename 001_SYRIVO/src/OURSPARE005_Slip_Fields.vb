@@ -274,6 +274,7 @@ Public Class OURSPARE005_Slip_Fields
   ''' </summary>
   Friend Sub InitFields()
     m_CompanyNumber = ""
+    m_OURSPARE005_ID = 0
     m_SlipNum = 0
     m_SlipGuid = ""
     m_EmailAddress = ""

@@ -310,6 +310,7 @@ Public Class OURSPARE006_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_OURSPARE006_ID = 0
         m_SlipNum = Nothing
         m_SlipGuid = ""
         m_EmailAddress = ""

@@ -337,11 +337,11 @@ Public Class OURSPARE007_Slip_Fields
     End Property
 
     ''' <summary>
-    ''' Sets every field except m_OURSPARE007_ID to an empty string, zero or False. m_OURSPARE007_ID
-    ''' keeps whatever value it had before this call.
+    ''' Sets every field to an empty string, zero or False.
     ''' </summary>
     Friend Sub InitFields()
         Me.m_CompanyNumber = ""
+        Me.m_OURSPARE007_ID = 0
         Me.m_SlipNum = 0
         Me.m_SlipGuid = ""
         Me.m_EmailAddress = ""

@@ -317,11 +317,11 @@ End Property
 
 #Region "Methods"
     ''' <summary>
-    ''' Gives every field except m_OURSPARE008_ID a blank value: empty strings, zero numbers and
-    ''' False flags. The ID keeps whatever it already held, which is 0 on a new instance.
+    ''' Gives every field a blank value: empty strings, zero numbers and False flags.
     ''' </summary>
     Friend Sub InitFields()
      m_CompanyNumber = ""
+     m_OURSPARE008_ID = 0
      m_SlipNum = 0
      m_SlipGuid = ""
      m_EmailAddress = ""

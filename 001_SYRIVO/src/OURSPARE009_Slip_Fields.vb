@@ -304,6 +304,7 @@ End Property
 Friend Sub InitFields()
 
 m_CompanyNumber = ""
+m_OURSPARE009_ID = 0
 m_SlipNum = 0
 m_SlipGuid = ""
 m_EmailAddress = ""

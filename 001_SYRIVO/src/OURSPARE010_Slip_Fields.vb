@@ -328,6 +328,7 @@ End Property
   Friend Sub InitFields()
 
     m_CompanyNumber= ""
+    m_OURSPARE010_ID = 0
     m_SlipNum = 0
     m_SlipGuid= ""
     m_EmailAddress= ""

@@ -386,12 +386,12 @@ Public Class R11_Slip_Fields : Inherits Crud
 
 
     ''' <summary>
-    ''' Resets every field except R11_ID to an empty or zero value. R11_ID is not assigned here, so
-    ''' it keeps whatever value it had.
+    ''' Resets every field, R11_ID included, to an empty or zero value.
     ''' </summary>
     Friend Sub InitFields()
 
         m_CompanyNumber = ""
+        m_R11_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""
@@ -456,9 +456,7 @@ Public Class R11_Slip_Fields : Inherits Crud
         ' the raw column. A null CompanyNumber after InitFields is recorded as "".
         origValues.Add(New Common.CommonSpace.ArrayInfoElement(m_CompanyNumber, "CompanyNumber"))
 
-        ' R11_ID keeps its earlier value when the column is null, and InitFields does not clear
-        ' it. Callers relying on it after a null read get the previous row's id or zero from
-        ' construction.
+        ' R11_ID keeps its earlier value when the column is null: 0 after InitFields.
         If Not IsDBNull(dr("R11_ID")) Then
             m_R11_ID = CType(dr("R11_ID"), Integer)
         End If

@@ -1624,6 +1624,7 @@ Public Class R15_Slip_Fields
     Friend Sub InitFields()
 		' Fields
 		m_CompanyNumber = ""
+		m_R15_ID = 0
 		m_SlipNum = 0
 		m_ReportCode = ""
 		m_Serial = 0

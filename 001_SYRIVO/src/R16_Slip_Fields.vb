@@ -732,6 +732,7 @@ Public Class R16_Slip_Fields
 	''' </summary>
 	Friend Sub InitFields()
 		m_CompanyNumber = ""
+		m_R16_ID = 0
 		m_SlipNum = 0
 		m_SlipGuid = ""
 		m_EmailAddress = ""

@@ -24,8 +24,8 @@ Public Class R18_Slip_Fields
     End Property
 
     ''' <summary>
-    ''' InitFields does not touch this field, so it keeps whatever value it had before a reset. Only
-    ''' LoadFromDataReader2 overwrites it, and only when the column is not null.
+    ''' InitFields resets this field to 0. LoadFromDataReader2 overwrites it only when the column is
+    ''' not null.
     ''' </summary>
     Private m_R18_ID As Integer
     Public Property R18_ID() As Integer
@@ -681,13 +681,14 @@ Public Class R18_Slip_Fields
 #End Region
 
     ''' <summary>
-    ''' Sets every field except m_R18_ID to a blank default: "" for text, 0 for numbers, False for
+    ''' Sets every field to a blank default: "" for text, 0 for numbers, False for
     ''' flags and 1900-01-01 for the date. LoadFromDataReader2 leaves a field unchanged when its
     ''' column is null, so call this first. Otherwise a null column keeps the value from the
     ''' previously loaded row, and that stale value is also recorded as the original.
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_R18_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

@@ -18,6 +18,7 @@ Public Class R1_Slip_Fields
     ' reset line. A new field needs a reset line here and a read-and-snapshot pair in the loader,
     ' or it carries a stale value between rows.
     m_CompanyNumber = ""
+    m_R1_ID = 0
     m_SlipNum = 0
     m_SlipGuid = ""
     m_EmailAddress = ""
@@ -161,8 +162,8 @@ Public Class R1_Slip_Fields
     ' not the raw column value. A null column therefore shows up as the field's prior value. With
     ' InitFields run first, that prior value is "".
     origValues.Add(New Common.CommonSpace.ArrayInfoElement(m_CompanyNumber, "CompanyNumber"))
-    ' m_R1_ID is the one guarded integer and the one field InitFields does not reset. A null R1_ID
-    ' keeps whatever the instance held before. On a new instance that is the Integer default of 0.
+    ' m_R1_ID is the one guarded integer. A null R1_ID keeps whatever the instance held before: 0
+    ' after InitFields.
     If Not IsDBNull(dr.Item("R1_ID")) Then m_R1_ID = CType(dr.Item("R1_ID"), Integer)
     ' Only this entry and the CompanyNumber entry carry a tag without a leading underscore. Every
     ' tag equals the name of the matching property on this class, so renaming a property and its
@@ -450,7 +451,7 @@ Public Class R1_Slip_Fields
   ''' </summary>
   Private m_CompanyNumber As String
   ''' <summary>
-  ''' m_R1_ID is the only field that InitFields does not reset, so its value survives a reset.
+  ''' InitFields resets m_R1_ID to 0.
   ''' </summary>
   Private m_R1_ID As Integer
   Private m_SlipNum As Integer

@@ -923,10 +923,11 @@ Public Class R25_Slip_Fields
 	
 	''' <summary>
 	''' Resets the fields to empty values: "" for strings, 0 for numbers and False for Booleans.
-	''' m_R25_ID is not assigned here, so it keeps whatever value it had.
+	''' m_R25_ID becomes 0.
 	''' </summary>
 	Friend Sub InitFields()
 		m_CompanyNumber = ""
+		m_R25_ID = 0
 		m_Year = 0
 		m_Name1 = ""
 		m_Name2 = ""
@@ -1023,7 +1024,7 @@ Public Class R25_Slip_Fields
 			m_R25_ID = CType(dr("R25_ID"), Integer)
 		End If
 		' R25_ID is the only integer column with a DBNull check. A null ID leaves m_R25_ID at its
-		' prior value, and InitFields does not reset that field.
+		' prior value, 0 after InitFields.
 		origValues.Add(New CommonSpace.ArrayInfoElement _
 				(m_R25_ID, "R25_ID"))
 		' Year has no DBNull check, and neither does any numeric or Boolean column below except

@@ -678,11 +678,12 @@ Public Class R2_Slip_Fields
 
     ''' <summary>
     ''' Resets every field to a blank state: "" for text, 0 for counters and amounts, and False
-    ''' for flags. m_R2_ID is not assigned here, so it keeps its current value across a reset.
+    ''' for flags, m_R2_ID included.
     ''' </summary>
     Friend Sub InitFields()
 
         m_CompanyNumber = ""
+        m_R2_ID = 0
         m_Year = 0
 
         m_Address1 = ""

@@ -16,8 +16,7 @@ Public Class R3_Slip_Fields
 
 
     ''' <summary>
-    ''' m_R3_ID is the only field InitFields does not reset. On a new instance it starts at the
-    ''' Integer default of 0; otherwise it keeps the value it last held.
+    ''' InitFields resets m_R3_ID to 0, its value on a new instance.
     ''' </summary>
     Private m_R3_ID As Integer
 
@@ -947,6 +946,7 @@ Public Class R3_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_R3_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

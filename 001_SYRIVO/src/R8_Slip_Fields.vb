@@ -346,14 +346,14 @@ Public Class R8_Slip_Fields
 	End Property
 
 	''' <summary>
-	''' Resets every field to an empty string, zero or False. R8_ID is not in this list, so it
-	''' keeps whatever value it already holds.
+	''' Resets every field, R8_ID included, to an empty string, zero or False.
 	''' </summary>
 	Friend Sub InitFields()
 		' Call this before LoadFromDataReader2. Nullable string columns that come back NULL
 		' are skipped by the loader, so without this reset they stay Nothing or keep the
 		' previous record's value.
 		m_CompanyNumber = ""
+		m_R8_ID = 0
 		m_SlipGuid = ""
 		m_EmailAddress = ""
 		m_OkToEmailSlip = False

@@ -410,10 +410,11 @@ Public Class RRSP_Slip_Fields
 
   ''' <summary>
   ''' Puts the fields back to empty strings, False, 0 and 0.00. Strings become an empty string
-  ''' rather than Nothing. m_RRSP_ID is not assigned here and keeps its current value.
+  ''' rather than Nothing. m_RRSP_ID becomes 0.
   ''' </summary>
   Friend Sub InitFields()
     m_CompanyNumber = ""
+    m_RRSP_ID = 0
     m_SlipNum = 0
     m_SlipGuid = ""
     m_EmailAddress = ""

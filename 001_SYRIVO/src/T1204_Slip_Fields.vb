@@ -345,6 +345,7 @@ Public Class T1204_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_T1204_ID = 0
         m_SlipNum = 0
         m_Overrides = ""
         ' Nothing on a Boolean is False, so a reset slip reads as inactive, not emailable and not

@@ -546,13 +546,14 @@ Public Class T2202A_Slip_Fields
     End Property
 
     ''' <summary>
-    ''' Sets every field except m_T2202A_ID back to an empty state. Strings become "" rather than
+    ''' Sets every field back to an empty state. Strings become "" rather than
     ''' Nothing, so a null text column skipped by LoadFromDataReader2 reads back as "". For a
     ''' Boolean, Decimal or Integer, Nothing means the type's default: m_OkToEmailSlip becomes
     ''' False, m_TuitionFees1 becomes 0D and m_SlipNum becomes 0.
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_T2202A_ID = 0
         m_SlipGuid = ""
         m_EmailAddress = ""
         m_OkToEmailSlip = Nothing
@@ -630,8 +631,7 @@ Public Class T2202A_Slip_Fields
         ' snapshot always matches what the property returns right after loading.
         origValues.Add(New ArrayInfoElement(m_CompanyNumber, "CompanyNumber"))
         ' This is the only numeric column guarded against DBNull. On null, m_T2202A_ID keeps its
-        ' current value. InitFields does not reset it, so a reused instance carries the earlier ID
-        ' forward.
+        ' current value, 0 after InitFields.
         If Not IsDBNull(dr("T2202A_ID")) Then m_T2202A_ID = CInt(dr("T2202A_ID"))
         origValues.Add(New ArrayInfoElement(m_T2202A_ID, "T2202A_ID"))
         If Not IsDBNull(dr("SlipGuid")) Then m_SlipGuid = CStr(dr("SlipGuid"))

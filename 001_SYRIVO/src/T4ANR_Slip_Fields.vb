@@ -393,6 +393,7 @@ Public Class T4ANR_Slip_Fields
         ' column in LoadFromDataReader2 then leaves in place. No string field is left as Nothing
         ' after this runs.
         m_CompanyNumber = ""
+        m_T4ANR_ID = 0
         m_SlipNum = 0
         m_Overrides = ""
         m_FirstName = ""

@@ -344,8 +344,8 @@ Public Class T4ARCA_Slip_Fields
     ''' holds.
     ''' </summary>
     Friend Sub InitFields()
-        ' T4ARCA_ID is not set here, so it keeps its previous value across a reset.
         m_CompanyNumber = ""
+        m_T4ARCA_ID = 0
         m_SlipNum = 0
         m_Overrides = ""
         m_FirstName = ""

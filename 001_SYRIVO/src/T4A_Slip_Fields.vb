@@ -10,9 +10,7 @@ Public Class T4A_Slip_Fields
 
     Public Property T4A_ID() As Integer
         Get
-            ' InitFields never touches m_T4A_ID, so calling it on a loaded object resets every
-            ' other field but leaves the ID in place. On a fresh object the ID stays at the
-            ' Integer default of 0 until it is set or loaded.
+            ' InitFields resets the ID to 0, its value on a fresh object, until it is set or loaded.
             Return m_T4A_ID
         End Get
         Set(Value As Integer)
@@ -1138,7 +1136,7 @@ Public Class T4A_Slip_Fields
 
     '-----*****T4A_Slip_Fields_InitFields_Start*****----- Do not modify this line
     Friend Overloads Sub InitFields()
-        ' m_T4A_ID is an Identity, so no initializing it.
+        m_T4A_ID = 0
         m_CompanyNumber = ""
         ' Text fields reset to "" rather than Nothing, and numbers reset to zero. If this runs
         ' before a load, a NULL text column leaves "" in the field instead of Nothing.

@@ -383,12 +383,13 @@ Public Class T4PS_Slip_Fields
 
 
        ''' <summary>
-       ''' Resets every field except m_T4PS_ID to an empty string, zero or False. Calling this
+       ''' Resets every field to an empty string, zero or False. Calling this
        ''' before LoadFromDataReader2 makes a NULL text column load as an empty string; without it,
        ''' the text from whatever row was loaded before is kept.
        ''' </summary>
        Friend Sub InitFields()
            m_CompanyNumber = ""
+           m_T4PS_ID = 0
            m_SlipNum = 0
            m_Overrides = ""
            m_FirstName = ""

@@ -400,6 +400,7 @@ Public Class T4RSP_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_T4RSP_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

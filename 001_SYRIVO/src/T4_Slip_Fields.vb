@@ -1525,13 +1525,14 @@ Public Class T4_Slip_Fields
   End Property
 
   ''' <summary>
-  ''' Sets every field except m_T4_ID to "", 0 or False, so no string field is Nothing after a
+  ''' Sets every field to "", 0 or False, so no string field is Nothing after a
   ''' reset. It does not touch any origValues list. Run it before LoadFromDataReader2 whenever the
   ''' instance may already hold a slip, since the loader skips NULL text columns rather than
   ''' clearing them.
   ''' </summary>
   Friend Sub InitFields()
     Me.m_CompanyNumber = ""
+    Me.m_T4_ID = 0
     Me.m_SlipNum = 0
     Me.m_OverRides = ""
     Me.m_FirstName = ""
@@ -1696,8 +1697,8 @@ Public Class T4_Slip_Fields
     ' Clearing first makes origValues describe only this row. Without it, a second load would
     ' append another full set of entries after the first.
     origValues.Clear()
-    ' T4_ID is guarded even though it is an Int32, so a NULL id keeps the current m_T4_ID.
-    ' InitFields does not reset this field, so the value from an earlier load stays.
+    ' T4_ID is guarded even though it is an Int32, so a NULL id keeps the current m_T4_ID, 0
+    ' after InitFields.
     If Not IsDBNull(dr("T4_ID")) Then Me.m_T4_ID = CType(dr("T4_ID"), Int32)
     ' The recorded name is the property name, not the column name. T4_ID and CompanyNumber have no
     ' underscore, and every later entry has one, matching the properties. Keep these strings equal

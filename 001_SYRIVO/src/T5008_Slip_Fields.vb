@@ -540,6 +540,7 @@ Public Class T5008_Slip_Fields
     Friend Overloads Sub InitFields()
 
         m_CompanyNumber = ""
+        m_T5008_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""

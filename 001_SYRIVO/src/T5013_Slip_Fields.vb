@@ -336,7 +336,7 @@ Public Class T5013_Slip_Fields
 	End Property
 
 	''' <summary>
-	''' InitFields does not reset this property's field, so it keeps its value across a reset.
+	''' InitFields resets this property's field to 0.
 	''' </summary>
 	Public Property T5013_ID() As Int32
 		Get
@@ -2479,7 +2479,7 @@ Public Class T5013_Slip_Fields
 	End Property
 
 	''' <summary>
-	''' This routine puts every field except m_T5013_ID back to "", 0 or False. It is Friend, so
+	''' This routine puts every field back to "", 0 or False. It is Friend, so
 	''' only code in the same assembly can call it. Call it before LoadFromDataReader2 when an
 	''' instance is reused: the load skips null string columns and leaves those fields as they were.
 	''' Without a reset, a null in the new row shows the old row's text.
@@ -2488,6 +2488,7 @@ Public Class T5013_Slip_Fields
 		' Strings are reset to "" rather than Nothing, so a fresh record can be read with Length
 		' or compared with "" without a null check.
 		m_CompanyNumber = ""
+		m_T5013_ID = 0
 		' SlipNum is reset to 0 here, but the load always overwrites it or throws.
 		m_SlipNum = 0
 		m_IsActive = False
@@ -2757,8 +2758,8 @@ Public Class T5013_Slip_Fields
 		' Nothing.
 		origValues.Add(New Common.CommonSpace.ArrayInfoElement(m_CompanyNumber, "CompanyNumber"))
 
-		' This is guarded like the strings, so a null ID leaves m_T5013_ID unchanged. InitFields
-		' never assigns it, so that is 0 on a new instance or the last loaded ID on a reused one.
+		' This is guarded like the strings, so a null ID leaves m_T5013_ID unchanged: 0 after
+		' InitFields.
 		If Not IsDBNull(dr("T5013_ID")) Then m_T5013_ID = CType(dr("T5013_ID"), Int32)
 		' The recorded names for CompanyNumber and T5013_ID have no underscore, matching their
 		' property names. Every later entry carries the underscore of its property.

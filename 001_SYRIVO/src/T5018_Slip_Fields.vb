@@ -333,6 +333,7 @@ Public Class T5018_Slip_Fields
   ''' </summary>
   Friend Sub InitFields()
     m_CompanyNumber = ""
+    m_T5018_ID = 0
     m_SlipNum = 0
     m_Overrides = ""
     m_FirstName = ""

@@ -968,6 +968,7 @@ Public Class T5_Slip_Fields
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_T5_ID = 0
         m_SlipNum = 0
         m_OverRides = ""
         m_FirstName1 = ""

@@ -1,6 +1,6 @@
 Imports Common
 ''' <summary>
-''' Holds one slip's values for a year. InitFields sets every field except m_TFSA_ID to a default.
+''' Holds one slip's values for a year. InitFields sets every field to a default.
 ''' LoadFromDataReader2 fills the fields from the current row of a reader and records each value,
 ''' tagged with its property name, in a list the caller supplies.
 ''' </summary>
@@ -671,11 +671,11 @@ Inherits Crud
     ''' <summary>
     ''' Gives strings "", numbers 0, flags False and dates 1900-01-01. Call this before
     ''' LoadFromDataReader2 when an instance is reused. A null string column there leaves its field
-    ''' untouched, so without this reset it would keep the earlier row's value. m_TFSA_ID is not
-    ''' assigned here and keeps whatever it held.
+    ''' untouched, so without this reset it would keep the earlier row's value. m_TFSA_ID becomes 0.
     ''' </summary>
     Friend Sub InitFields()
         m_CompanyNumber = ""
+        m_TFSA_ID = 0
         m_SlipNum = 0
         m_SlipGuid = ""
         m_EmailAddress = ""
@@ -760,8 +760,7 @@ Inherits Crud
         ' This tag has no underscore, matching the CompanyNumber property. The same goes for
         ' TFSA_ID below.
         origValues.Add(New CommonSpace.ArrayInfoElement(m_CompanyNumber, "CompanyNumber"))
-        ' m_TFSA_ID is never reset by InitFields. A null column here therefore keeps the id from
-        ' whatever this instance held before.
+        ' A null column here keeps the id this instance held before, 0 after InitFields.
         If Not IsDBNull(dr.Item("TFSA_ID")) Then
             m_TFSA_ID = CType(dr.Item("TFSA_ID"), Integer)
         End If

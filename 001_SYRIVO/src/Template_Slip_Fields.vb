@@ -313,13 +313,14 @@ Public Class Template_Slip_Fields
 
 #Region "InitFields"
     ''' <summary>
-    ''' Gives every field except m_Template_ID an empty default: "" for strings, 0 for numbers and
+    ''' Gives every field an empty default: "" for strings, 0 for numbers and
     ''' False for flags. Call this before LoadFromDataReader2 so that null columns load as these
     ''' defaults instead of leftovers from an earlier row.
     ''' </summary>
     Friend Sub InitFields()
         '<AUTO GENERATED>
         m_CompanyNumber = ""
+        m_Template_ID = 0
         m_SlipNum = 0
         m_OverRides = ""
         m_FirstName = ""
@@ -363,8 +364,8 @@ Public Class Template_Slip_Fields
         '<AUTO GENERATED>
         origValues.Clear()
         ' A DBNull column is skipped rather than assigned, so the field keeps whatever it held
-        ' before the call. InitFields never touches m_Template_ID, so a null Template_ID keeps its
-        ' earlier value, and the snapshot records that value.
+        ' before the call. A null Template_ID keeps its earlier value, 0 after InitFields, and the
+        ' snapshot records that value.
         If Not IsDBNull(dr!Template_ID) Then
             m_Template_ID = dr!Template_ID
         End If
