@@ -359,4 +359,55 @@ Public Class SyrivoTests
         Assert.Equal(0D, ret._Line120)
         Assert.Equal(0D, ret._Line122)
     End Sub
+
+    <Fact>
+    Public Sub MovingThroughAnEmptySlipListKeepsItEmpty()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+        slip.MoveLast()
+        slip.MovePrevious()
+        slip.MoveNext(False)
+        Assert.Equal(0, slip.RecordCount)
+    End Sub
+
+    <Fact>
+    Public Sub RecountingSlipsCountsNoActiveSlipAsZero()
+        Dim comp As Company = NewCompany()
+        AddSlip(CompanySlips(comp), "ON", "046454286", 10000D, 300D, 180D, 1000D).UpdateRow_Commit()
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ALL_3")
+        DataAccessInterface.CloseTaxslipConnectionP()
+        Assert.Equal(1, CInt(DataAccessInterface.DLookup("T4Slips", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+        ' The slip goes inactive: the recount counts no active slip and one inactive one.
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ONE_1")
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ALL_3")
+        DataAccessInterface.CloseTaxslipConnectionP()
+        Assert.Equal(0, CInt(DataAccessInterface.DLookup("T4Slips", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+        Assert.Equal(1, CInt(DataAccessInterface.DLookup("T4SlipsInactive", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+    End Sub
+
+    <Fact>
+    Public Sub AnOverrideSetTwiceIsClearedByOneOff()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = AddSlip(CompanySlips(comp), "ON", "046454286", 10000D, 300D, 180D, 1000D)
+        slip.Override("ON", "_Tax")
+        slip.Override("ON", "_Tax")
+        slip.Override("OFF", "_Tax")
+        Assert.False(slip.IsOverridden("_Tax"))
+    End Sub
+
+    <Fact>
+    Public Sub RrspPickListSortedBySinShowsEachSin()
+        Dim comp As Company = NewCompany("RRSPSUM", "RRSP")
+        Dim rrsp As New RRSPSlip(True)
+        rrsp.BeforeAdd()
+        rrsp._LastName1 = "Tremblay" : rrsp._SIN1 = "046-454-286"
+        rrsp.PopulatePrintFieldsOnSlip()
+        rrsp.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        ' As the data-entry screen fills its pick list.
+        rrsp.SortOrder = "SIN1"
+        Dim ds As New Data.DataSet
+        DataAccessInterface.DTMain.CreateDataSet(ds, {"RRSP"}, {DataAccess.FixSql(rrsp.GetPickListSql(), "")}, Globals.ConnectionAction.None)
+        Assert.Equal("046-454-286: Tremblay,  ", rrsp.GetPickListItemName(ds.Tables(0).Rows(0)))
+    End Sub
 End Class
