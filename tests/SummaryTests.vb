@@ -143,4 +143,26 @@ Public Class SummaryTests
         Assert.Empty(errs)
     End Sub
 
+    ''' <summary>RL-15: each change to the summary's amount reaches the slip, not only the first.</summary>
+    <Fact>
+    Public Sub R15SlipFollowsEverySummaryChange()
+        Dim errs As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "R15SUM")
+                DataEntryFamiliesTests.Enter(sum, "_NetBusiness", "1000")
+                Dim r15 As Object = DataEntryFamiliesTests.Open(main, "R15")
+                DataEntryFamiliesTests.Enter(r15, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "300")
+                Assert.Equal(1000D, CDec(r15._Box1))
+                For Each amount As Decimal In {2000D, 4000D}
+                    DataEntryFamiliesTests.Enter(sum, "_NetBusiness", amount.ToString)
+                    Application.DoEvents()
+                    Assert.Equal(amount, CDec(r15._Box1))
+                Next
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
 End Class
