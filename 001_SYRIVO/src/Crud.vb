@@ -886,6 +886,7 @@ Partial Public Class Crud
                             ' This runs on DTMain, not on DTCrudx where the slip row is written.
                             ' Date() is evaluated by the database.
                             DT.DataAccessInterface.DTMain.ExecuteSQL("Update ReturnStatus Set StatusTypeCode= 'E', DateEntered=Date() Where " & clause, False)
+                            Globals2.FilingStatusRefreshNeeded = True
                         End If
                     End If
                 End If
