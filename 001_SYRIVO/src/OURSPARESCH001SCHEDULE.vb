@@ -454,7 +454,7 @@ Public Class OURSPARESCH001SCHEDULE
     AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
     AddHandler dgv.DataError, AddressOf DataError
 
-    AddHandler dgv.KeyUp, AddressOf KeyUp
+    AddHandler dgv.KeyDown, AddressOf KeyUp
 
     CreateDGV_Populate1(dgv, Section)
 
