@@ -547,7 +547,7 @@ NextR1:
             ' transfer SIN exists in this company. The amount is added to that slip's adjusted
             ' tax.
             If netContrib > slipCompany._AdjMin Then
-                find = r1Slip.FindFirst("SIN = '" & Replace(slipCompany._AdjXfrSIN, "'", "''") & "' and companynumber = '" & Replace(slipCompany.CompanyNumber, "'", "''") & "'")
+                find = r1Slip.FindFirst("replace(SIN,'-','') = '" & Replace(slipCompany._AdjXfrSIN, "'", "''") & "' and companynumber = '" & Replace(slipCompany.CompanyNumber, "'", "''") & "'")
                 If find <> -1 Then
                     r1Slip._TaxR1Adj = r1Slip._TaxR1Adj + netContrib
                     r1Slip._TaxR1Diff = r1Slip._TaxR1Adj - r1Slip._TaxR1

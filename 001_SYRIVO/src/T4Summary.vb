@@ -316,7 +316,7 @@ Public Class T4Summary
             'Values initialized
             If (OverRemittance) > Comp._AdjMin Then
                 'T4 summary tax transfer happens here
-                PrkRet = t4Slip.FindFirst("SIN = '" & SqlText(Comp._AdjXfrSIN) & "' and companynumber = '" & SqlText(Comp.CompanyNumber) & "'")
+                PrkRet = t4Slip.FindFirst("replace(SIN,'-','') = '" & SqlText(Comp._AdjXfrSIN) & "' and companynumber = '" & SqlText(Comp.CompanyNumber) & "'")
 
                 ' FindFirst returns -1 when no slip in the company has that SIN. Then nothing
                 ' moves and the function returns False.
