@@ -122,4 +122,47 @@ Public Class SummaryTests
         Assert.Empty(errs)
     End Sub
 
+    ''' <summary>A box changed on a slip moves its summary total by the difference: T4A pension/retiring allowance, T4RIF tax paid.</summary>
+    <Fact>
+    Public Sub SlipEditMovesEveryBoxTotal()
+        Dim errs As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim t4a As Object = DataEntryFamiliesTests.Open(main, "T4A")
+                DataEntryFamiliesTests.Enter(t4a, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(t4a, "_Retiring", "100")
+                DataEntryFamiliesTests.Enter(t4a, "_Retiring", "250")
+                Assert.Equal(250D, CDec(Hidden(main, "T4ASUM")._T4ARetiring))
+                Dim rif As Object = DataEntryFamiliesTests.Open(main, "T4RIF")
+                DataEntryFamiliesTests.Enter(rif, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(rif, "_TaxPaid", "100")
+                DataEntryFamiliesTests.Enter(rif, "_TaxPaid", "250")
+                Assert.Equal(250D, CDec(Hidden(main, "T4RIFSUM")._TaxPaid))
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
+    ''' <summary>RL-15: each change to the summary's amount reaches the slip, not only the first.</summary>
+    <Fact>
+    Public Sub R15SlipFollowsEverySummaryChange()
+        Dim errs As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim sum As Object = DataEntryFamiliesTests.Open(main, "R15SUM")
+                DataEntryFamiliesTests.Enter(sum, "_NetBusiness", "1000")
+                Dim r15 As Object = DataEntryFamiliesTests.Open(main, "R15")
+                DataEntryFamiliesTests.Enter(r15, "_LastName", "FIRST")
+                DataEntryFamiliesTests.Enter(r15, "_IncomeAllocated", "300")
+                Assert.Equal(1000D, CDec(r15._Box1))
+                For Each amount As Decimal In {2000D, 4000D}
+                    DataEntryFamiliesTests.Enter(sum, "_NetBusiness", amount.ToString)
+                    Application.DoEvents()
+                    Assert.Equal(amount, CDec(r15._Box1))
+                Next
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+    End Sub
+
 End Class

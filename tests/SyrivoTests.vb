@@ -251,4 +251,163 @@ Public Class SyrivoTests
         Assert.Equal(0D, slip._Taxable_E)
         Assert.Equal(0D, slip._Credit_E)
     End Sub
+    ''' <summary>RL-3 and RL-15 summaries: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
+    <Fact>
+    Public Sub R3AndR15SummariesFollowADeletedSlip()
+        Dim comp As Company = NewCompany("R3SUM", "R3")
+        Dim slip As New R3Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        For Each amount As Decimal In {100D, 300D}
+            slip.BeforeAdd()
+            slip.NewSlip()
+            slip._ActualR3 = amount
+            slip._InterestR3 = amount / 2
+            slip.DoCalculationsOnThisDataEntryForm("")
+            slip.UpdateRow_Commit()
+        Next
+        Dim summary As New R3Summary(True, False)
+        summary.CompanyNumber = comp.CompanyNumber
+        summary.RefreshMasterDataSet(False)
+        summary.MoveFirst(False)
+        summary.TotalSummary(New R3Slip(True))
+        Assert.Equal(2, CInt(summary._R3Slips))
+        Assert.Equal(400D, CDec(summary._R3Actual))
+
+        ' The screen shows the first slip; the data-entry driver passes its events to the summary.
+        slip.RefreshMasterDataSet(False)
+        slip.MoveFirst(False)
+        AddHandler slip.DataChangedEvent, Sub(table, e) summary.UpdateDependentData(slip, e)
+        Assert.True(slip.DeleteSlip(True))
+        Assert.Equal(1, CInt(summary._R3Slips))
+        Assert.Equal(300D, CDec(summary._R3Actual))
+        Assert.Equal(150D, CDec(summary._R3InterestNotSavingsBonds))
+
+        comp = NewCompany("R15SUM", "R15", "R15SA", "R15SB", "R15SC", "R15SD", "R15SE")
+        Dim partner As New R15Slip(True)
+        partner.CompanyNumber = comp.CompanyNumber
+        partner.RefreshMasterDataSet(False)
+        For Each amount As Decimal In {100D, 300D}
+            partner.BeforeAdd()
+            partner.NewSlip()
+            partner._LastName = "P" & amount
+            partner._CapitalContributed = amount
+            partner.DoCalculationsOnThisDataEntryForm("")
+            partner.UpdateRow_Commit()
+        Next
+        Dim partnership As New R15Summary(True, False)
+        partnership.CompanyNumber = comp.CompanyNumber
+        partnership.RefreshMasterDataSet(False)
+        partnership.MoveFirst(False)
+        partnership.TotalSummary(New R15Slip(True))
+        Assert.Equal(2, CInt(partnership._R15Slips))
+        partner.RefreshMasterDataSet(False)
+        partner.MoveFirst(False)
+        AddHandler partner.DataChangedEvent, Sub(table, e) partnership.UpdateDependentData(partner, e)
+        Assert.True(partner.DeleteSlip(True))
+        Assert.Equal(1, CInt(partnership._R15Slips))
+        Assert.Equal(300D, CDec(partnership._CapitalContributed))
+    End Sub
+
+    ''' <summary>RL-1 summary: a slip count the user overrode survives a recount, and a slip that turns active already adjusted counts as adjusted.</summary>
+    <Fact>
+    Public Sub R1SummaryKeepsAnOverriddenCountAndCountsASlipTurningActiveAdjusted()
+        Dim comp As Company = NewCompany()
+        ' An adjusted slip with no amount yet is inactive.
+        Dim slip As New R1Slip(True)
+        slip.CompanyNumber = comp.CompanyNumber
+        slip.RefreshMasterDataSet(False)
+        slip.BeforeAdd()
+        slip.NewSlip()
+        slip._Adjusted = True
+        slip.DoCalculationsOnThisDataEntryForm("")
+        slip.UpdateRow_Commit()
+        Dim summary As New R1Summary(True, False)
+        summary.CompanyNumber = comp.CompanyNumber
+        summary.RefreshMasterDataSet(False)
+        summary.MoveFirst(False)
+        summary._OverRides = ",_R1Slips,"
+        summary._R1Slips = 5
+        summary.TotalSummary(New R1Slip(True))
+        Assert.Equal(5, CInt(summary._R1Slips))
+        summary._OverRides = ""
+        summary.TotalSummary(New R1Slip(True))
+        Assert.Equal(0, CInt(summary._R1Slips))
+
+        ' Keying its income makes it active, and it is already adjusted.
+        slip.RefreshMasterDataSet(False)
+        slip.MoveFirst(False)
+        slip._IncomeR1 = 2000D
+        slip._IsActive = True
+        summary.UpdateDependentData(slip, Globals3.ActionType.Update)
+        Assert.Equal(1, CInt(summary._R1Slips))
+        Assert.Equal(1, CInt(summary._R1SlipsAdjusted))
+        Assert.Equal("A", CStr(summary._R1SlipsAdjustedCode))
+    End Sub
+
+    ''' <summary>An RL-16 trust return whose tax calculations are all turned off again owes no tax: the tax line computed before does not stay in the totals.</summary>
+    <Fact>
+    Public Sub R16ReturnWithItsTaxCalculationTurnedOffOwesNoTax()
+        NewCompany("R16RET")
+        Dim ret As New R16RETSCHEDULE(True)
+        ret._Line50 = 50000D
+        ret._FirstTaxCalculationA = True
+        ret.InternalCalcuations()
+        Assert.True(ret._Line120 > 0D)
+        ret._FirstTaxCalculationA = False
+        ret.InternalCalcuations()
+        Assert.Equal(0D, ret._Line120)
+        Assert.Equal(0D, ret._Line122)
+    End Sub
+
+    <Fact>
+    Public Sub MovingThroughAnEmptySlipListKeepsItEmpty()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+        slip.MoveLast()
+        slip.MovePrevious()
+        slip.MoveNext(False)
+        Assert.Equal(0, slip.RecordCount)
+    End Sub
+
+    <Fact>
+    Public Sub RecountingSlipsCountsNoActiveSlipAsZero()
+        Dim comp As Company = NewCompany()
+        AddSlip(CompanySlips(comp), "ON", "046454286", 10000D, 300D, 180D, 1000D).UpdateRow_Commit()
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ALL_3")
+        DataAccessInterface.CloseTaxslipConnectionP()
+        Assert.Equal(1, CInt(DataAccessInterface.DLookup("T4Slips", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+        ' The slip goes inactive: the recount counts no active slip and one inactive one.
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ONE_1")
+        Crud.SetIsActiveForAllSlips_Code("T4", comp.CompanyNumber, "true", "ALL_3")
+        DataAccessInterface.CloseTaxslipConnectionP()
+        Assert.Equal(0, CInt(DataAccessInterface.DLookup("T4Slips", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+        Assert.Equal(1, CInt(DataAccessInterface.DLookup("T4SlipsInactive", "Company", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+    End Sub
+
+    <Fact>
+    Public Sub AnOverrideSetTwiceIsClearedByOneOff()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = AddSlip(CompanySlips(comp), "ON", "046454286", 10000D, 300D, 180D, 1000D)
+        slip.Override("ON", "_Tax")
+        slip.Override("ON", "_Tax")
+        slip.Override("OFF", "_Tax")
+        Assert.False(slip.IsOverridden("_Tax"))
+    End Sub
+
+    <Fact>
+    Public Sub RrspPickListSortedBySinShowsEachSin()
+        Dim comp As Company = NewCompany("RRSPSUM", "RRSP")
+        Dim rrsp As New RRSPSlip(True)
+        rrsp.BeforeAdd()
+        rrsp._LastName1 = "Tremblay" : rrsp._SIN1 = "046-454-286"
+        rrsp.PopulatePrintFieldsOnSlip()
+        rrsp.NewSlipDirect(DataAccessInterface.DTMain)
+        DataAccessInterface.DTMain.CloseConnection()
+        ' As the data-entry screen fills its pick list.
+        rrsp.SortOrder = "SIN1"
+        Dim ds As New Data.DataSet
+        DataAccessInterface.DTMain.CreateDataSet(ds, {"RRSP"}, {DataAccess.FixSql(rrsp.GetPickListSql(), "")}, Globals.ConnectionAction.None)
+        Assert.Equal("046-454-286: Tremblay,  ", rrsp.GetPickListItemName(ds.Tables(0).Rows(0)))
+    End Sub
 End Class

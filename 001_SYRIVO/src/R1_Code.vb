@@ -117,7 +117,7 @@ Public Class R1_Code
     Sub MMSupRL10(xmlFilingObj As XmlFiling, rowslip As DataRow, companyRow As DataRow)
         ' Slip Section
         XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"),
-                            "R1Slip", rowslip("SIN"), rowslip("R1_ID"), -1)
+                            "R1Slip", Common.Globals.IfNull(rowslip("SIN"), ""), rowslip("R1_ID"), -1)
 
         ' Like with a bracket range matches exactly one character, so only a MagDataType of "6" or
         ' "7" selects this short D record. That record carries only the year, slip number, SIN and
@@ -177,7 +177,7 @@ Public Class R1_Code
             xmlFilingObj.AddLine("L009", "R1", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(rowslip("Prov"), rowslip("Country")), "")
             ' Spaces are removed so that a postal code such as "H2X 1Y4" (7 characters) fits the
             ' 6-character CodePostal field as "H2X1Y4".
-            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "")
             xmlFilingObj.AddLine("L014", "R1", "IncomeR1", False, "A_RevenuEmploi", "A", 9, rowslip("IncomeR1Use"), "")
@@ -243,7 +243,7 @@ Public Class R1_Code
 
         ' Slip Section
         XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"),
-                            "R1Slip", rowslip("SIN"), rowslip("R1_ID"), -1)
+                            "R1Slip", Common.Globals.IfNull(rowslip("SIN"), ""), rowslip("R1_ID"), -1)
 
         If xmlFilingObj.MagDataType Like "[6-7]" Then
             xmlFilingObj.AddLine("", "", "", True, "D", "", 0, "xxxxx", "")
@@ -289,7 +289,7 @@ Public Class R1_Code
             xmlFilingObj.AddLine("L007", "R1", "Address2", False, "Ligne2", "C", 30, rowslip("Address2"), "")
             xmlFilingObj.AddLine("L008", "R1", "City", False, "Ville", "C", 30, rowslip("City"), "")
             xmlFilingObj.AddLine("L009", "R1", "Prov", False, "Province", "C", 20, Common.Globals.GetProvRLMM(rowslip("Prov"), rowslip("Country")), "")
-            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("L010", "R1", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
 
             xmlFilingObj.AddLine("", "", "", True, "Montants", "", 0, "xxxxx", "")
@@ -387,7 +387,7 @@ Public Class R1_Code
         ' Unlike the slip address, the employer province is written straight from Prov, without
         ' using Country.
         xmlFilingObj.AddLine("R008", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"), "")
-        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         '</Adresse>
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         '</Employeur>
@@ -429,7 +429,7 @@ Public Class R1_Code
         xmlFilingObj.AddLine("R006", "COMPANY", "Address2", False, "Ligne2", "C", 30, companyRow("Address2"), "")
         xmlFilingObj.AddLine("R007", "COMPANY", "City", False, "Ville", "C", 30, companyRow("City"), "")
         xmlFilingObj.AddLine("R008", "COMPANY", "Prov", False, "Province", "C", 20, companyRow("Prov"), "")
-        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("R009", "COMPANY", "Postal", False, "CodePostal", "C", 6, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""), "")
         '</Adresse>
         xmlFilingObj.AddLine("", "", "", True, "/Adresse", "", 0, "xxxxx", "")
         '</Employeur>

@@ -261,7 +261,7 @@ Public Class T3S1Schedule
             If Not ToBeDisplayed Then 'ie. datacapture is not displaying any tab storing thie class instantiation
                 ' A hidden instance has no data-entry form, so a bare Form is made to host the
                 ' grids. Otherwise CreateDGV_* would have no VBForm to add them to.
-                VBForm = New Form
+                If VBForm Is Nothing Then VBForm = New Form
             End If
 
             ' Grids are built only while Loading is set, that is, once after Opening. Later calls
@@ -332,7 +332,7 @@ Public Class T3S1Schedule
 
             Case "SYRIVO.T3S2SCHEDULE".ToUpper
                 With CType(declass, T3S2SCHEDULE)
-                    If Not IsOverridden("_Line9") Then
+                    If Not IsOverridden("_Line15") Then
                         SomeThingWasChangedInUDD = PerformChangeInUDD(SomeThingWasChangedInUDD, _Line15, ._Line9)
                     End If
 
@@ -454,6 +454,7 @@ Public Class T3S1Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub
@@ -560,7 +561,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
 
         CreateDGV_Populate1(dgv, Section)
@@ -819,7 +820,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
 
 
         CreateDGV_Populate2(dgv, Section)
@@ -1062,7 +1063,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyUp, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
 
 
         CreateDGV_Populate3(dgv, Section)

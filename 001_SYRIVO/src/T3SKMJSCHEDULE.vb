@@ -191,7 +191,7 @@ Public Class T3SKMJSCHEDULE
             _Line43c3 = _Line41c3 + 475
             _Line31 = _Line43c3
         Else
-            _Line31 = 850
+            _Line31 = 650
 
         End If
 
@@ -383,6 +383,7 @@ Public Class T3SKMJSCHEDULE
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If (ToBeDisplayed) Then
             Me.RefreshDisplay("")
         End If

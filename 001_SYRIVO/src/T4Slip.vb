@@ -169,10 +169,10 @@ Public Class T4Slip
 
             Call DataAccessInterface.CloseTaxslipConnectionP()
         Else
-            ' Only the slip whose SIN equals AdjXfrSIN takes IncomeAdj; every other slip uses
-            ' income.
+            ' Only the slip whose SIN, dashes removed, equals AdjXfrSIN takes IncomeAdj; every other
+            ' slip uses income.
             sql = "update t4 set NetPayCalc = " &
-                  "iif(sin = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,income) " &
+                  "iif(replace(sin,'-','') = '" & Replace(CompanyObject._AdjXfrSIN, "'", "''") & "',incomeadj,income) " &
                   "where CompanyNumber = '" & safeCompanyNumber & "'"
             Call DataAccessInterface.DTMainP.ExecuteSQL(sql, False)
 
@@ -1326,7 +1326,7 @@ Public Class T4Slip
     End Function
     ''' <summary>
     ''' Returns "T" or "F" for a known field and "X" for an unknown one. A string shorter than 52
-    ''' characters makes every field a tab stop. Name fields share position 0, each code and amount
+    ''' characters makes every known field a tab stop. Name fields share position 0, each code and amount
     ''' pair shares a position, and position 12 is not read.
     ''' </summary>
     Public Function GetTabStopSetting(ByVal propertyNameToUpper As String) As String
@@ -1339,8 +1339,8 @@ Public Class T4Slip
         Dim tabStop As Boolean
 
         If tabSeq.Length < 52 Then
-            tabStop = True
-        Else
+            tabSeq = New String("Y"c, 52)
+        End If
             Select Case propertyNameToUpper
                 Case "_FIRSTNAME"
                     tabStop = IIf(tabSeq.Substring(0, 1) = "Y", True, False)
@@ -1446,7 +1446,6 @@ Public Class T4Slip
                 Case Else
                     Return "X"
             End Select
-        End If
 
         If tabStop = True Then
             Return "T"
@@ -1868,7 +1867,7 @@ Public Class T4Slip
         End If
 
         If Me.ToBeDisplayed = True Then
-            Me.GControl("_IncomeAdj").Visible = _Adjusted And CompanyObject._AdjXfrSIN = _SIN
+            Me.GControl("_IncomeAdj").Visible = _Adjusted And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", "")
             Me.GControl("_CPPAdj").Visible = _Adjusted
             Me.GControl("_QPPAdj").Visible = _Adjusted
             Me.GControl("_EIAdj").Visible = _Adjusted
@@ -1896,7 +1895,7 @@ Public Class T4Slip
             adjN84 = GControlByElmName("PPIPAdjIndicator", False, -1)
             adjH39 = GControlByElmName("PPIPEarnAdjIndicator", False, -1)
 
-            adjW4.Text = IIf(_Adjusted = True And CompanyObject._AdjXfrSIN = _SIN And _Income <> _IncomeAdj, "**", "")
+            adjW4.Text = IIf(_Adjusted = True And CompanyObject._AdjXfrSIN <> "" And CompanyObject._AdjXfrSIN = Replace(_SIN, "-", "") And _Income <> _IncomeAdj, "**", "")
             adjH15.Text = IIf(_Adjusted = True And (_CPP <> _CPPAdj), "**", "")
             adjI27.Text = IIf(_Adjusted = True And (_QPP <> _QPPAdj), "**", "")
             adjN63.Text = IIf(_Adjusted = True And (_EI <> _EIAdj), "**", "")

@@ -159,7 +159,7 @@ Public Class T4Summary
     End Sub
 
     Public Sub PostImport(ByVal T4 As T4Slip, ByVal CreationMode As String)
-        Dim IDR As IDataReader, LoopCount As Long
+        Dim IDR As IDataReader = Nothing, LoopCount As Long
         Dim R1 As R1Slip
         Dim PrkRet As Long
         Try
@@ -289,6 +289,7 @@ Public Class T4Summary
             ' An error stops the loop, and slips not yet reached get no R1.
             RemoteClass.ShowErrorMessage(ex, "T4Summary.PostImport")
         Finally
+            If IDR IsNot Nothing AndAlso Not IDR.IsClosed Then DTCrudx.CloseDR(IDR)
         End Try
     End Sub
 
@@ -315,7 +316,7 @@ Public Class T4Summary
             'Values initialized
             If (OverRemittance) > Comp._AdjMin Then
                 'T4 summary tax transfer happens here
-                PrkRet = t4Slip.FindFirst("SIN = '" & SqlText(Comp._AdjXfrSIN) & "' and companynumber = '" & SqlText(Comp.CompanyNumber) & "'")
+                PrkRet = t4Slip.FindFirst("replace(SIN,'-','') = '" & SqlText(Comp._AdjXfrSIN) & "' and companynumber = '" & SqlText(Comp.CompanyNumber) & "'")
 
                 ' FindFirst returns -1 when no slip in the company has that SIN. Then nothing
                 ' moves and the function returns False.
@@ -494,6 +495,8 @@ Public Class T4Summary
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If IDR IsNot Nothing AndAlso Not IDR.IsClosed Then DTCrudx.CloseDR(IDR)
+            _NeedTotals = True
             RemoteClass.ShowErrorMessage(ex, "T4Summary.TotalSummary")
         Finally
             Windows.Forms.Cursor.Current = Cursors.Default
@@ -1079,6 +1082,7 @@ Public Class T4Summary
         T4Slip.USEDTMAINP()
         T4Slip.CompanyNumber = Me.CompanyNumber
         TotalSummary(T4Slip, "true")
+        T4Slip.Dispose()
         'Do this to recalc overridden fields
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")

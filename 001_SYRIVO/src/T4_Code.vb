@@ -264,7 +264,7 @@ Public Class T4_Code
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal rowslip As DataRow, ByVal companyRow As DataRow)
         ' Paired with the EndSection call at the end of this method; every path through the method
         ' reaches it.
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", rowslip("SIN"), rowslip("T4_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", IfNull(rowslip("SIN"), ""), rowslip("T4_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "EMPE_NM", "", 0, "xxxxx", "")
         ' The widths 20, 12 and 1 on the name lines match the char20, char12 and char1 patterns in
@@ -286,7 +286,7 @@ Public Class T4_Code
             xmlFilingObj.AddLine("S403", "T4", "Prov", False, "prov_cd", "C", 2, rowslip("Prov"), "")
             xmlFilingObj.AddLine("S404", "T4", "Country", False, "cntry_cd", "C", 3, rowslip("Country"), "")
             ' Spaces are removed, so a postal code such as "A1A 1A1" is sent as "A1A1A1".
-            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/EMPE_ADDR", "", 0, "xxxxx", "")
         End If
         ' A blank or null SIN is sent as nine zeros under S406, and a present SIN is sent as
@@ -437,7 +437,7 @@ Public Class T4_Code
     ''' True as the fourth argument, and other-income code 87 is mapped.
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal rowslip As DataRow, ByVal companyRow As DataRow)
-        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", rowslip("SIN"), rowslip("T4_ID"), -1)
+        XMLSlipLine.StartSection(companyRow("Name1"), companyRow("CompanyNumber"), rowslip("Name1ToPrint"), "T4Slip", IfNull(rowslip("SIN"), ""), rowslip("T4_ID"), -1)
         xmlFilingObj.AddLine("", "", "", True, "T4Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "EMPE_NM", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("S430", "T4", "LastName", True, "snm", "C", 20, rowslip("LastName"), "Employee surname")
@@ -454,7 +454,7 @@ Public Class T4_Code
             xmlFilingObj.AddLine("S402", "T4", "City", False, "cty_nm", "C", 28, rowslip("City"), "")
             xmlFilingObj.AddLine("S403", "T4", "Prov", False, "prov_cd", "C", 2, rowslip("Prov"), "")
             xmlFilingObj.AddLine("S404", "T4", "Country", False, "cntry_cd", "C", 3, rowslip("Country"), "")
-            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(rowslip("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("S405", "T4", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(rowslip("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/EMPE_ADDR", "", 0, "xxxxx", "")
         End If
         If Trim(IfNull(rowslip("Sin"), "")) = "" Then

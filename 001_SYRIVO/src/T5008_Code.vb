@@ -115,7 +115,7 @@ Public Class T5008_Code
                              ByVal summaryrow As DataRow)
 
 
-        If companyrow("AccountNoRZ") <> "" Then
+        If IfNull(companyrow("AccountNoRZ"), "") <> "" Then
             xmlFilingObj.AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, companyrow("AccountNoRZ").ToString.Trim, "")
         Else
             xmlFilingObj.AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, "000000000RZ0000", "")
@@ -164,7 +164,7 @@ Public Class T5008_Code
         xmlFilingObj.AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
 
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.AddLine("", "", "", True, "/TRD_DEALR_ADDR", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "CNTC", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("M160", "T5008SUM", "ContactNameToPrint", True, "cntc_nm", "C", 22, summaryRow("ContactNameToPrint"), "")
@@ -214,7 +214,7 @@ Public Class T5008_Code
         xmlFilingObj.AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"), "")
         xmlFilingObj.AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"), "")
 
-        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""), "")
 
 
         xmlFilingObj.AddLine("", "", "", True, "/TRD_DEALR_ADDR", "", 0, "xxxxx", "")
@@ -258,7 +258,7 @@ Public Class T5008_Code
                         ByVal CompanyRow As DataRow)
 
         XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5008Slip", _
-                        slipRow("SIN"), slipRow("T5008_ID"), -1)
+                        IfNull(slipRow("SIN"), ""), slipRow("T5008_ID"), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "disp_record", "", 0, "xxxxx", "")
@@ -280,7 +280,7 @@ Public Class T5008_Code
 
         MMAccountNo(xmlFilingObj, CompanyRow, summaryRow)
 
-        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.BuildDateAfterValidation("DISPN_DT", slipRow, "S254", "T5008", "Date", True, "", "mo", "dy", False, False)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008_AMT", "", 0, "xxxxx", "")
@@ -313,7 +313,7 @@ Public Class T5008_Code
             If slipRow("RecType") = "2" Then
                 xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
                 xmlFilingObj.AddLine("", "T5008", "LastName2", False, "sec_snm", "C", 20, slipRow("LastName2"), "")
-                xmlFilingObj.AddLine("", "T5008", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+                xmlFilingObj.AddLine("", "T5008", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
                 xmlFilingObj.AddLine("", "T5008", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
                 xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             End If
@@ -339,7 +339,7 @@ Public Class T5008_Code
             xmlFilingObj.AddLine("", "T5008", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("", "T5008", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5008", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 
@@ -375,7 +375,7 @@ Public Class T5008_Code
                        ByVal CompanyRow As DataRow)
 
         XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "T5008Slip", _
-                        slipRow("SIN"), slipRow("T5008_ID"), -1)
+                        IfNull(slipRow("SIN"), ""), slipRow("T5008_ID"), -1)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008Slip", "", 0, "xxxxx", "")
         xmlFilingObj.AddLine("", "", "", True, "disp_record", "", 0, "xxxxx", "")
@@ -395,7 +395,7 @@ Public Class T5008_Code
 
         MMAccountNo(xmlFilingObj, CompanyRow, summaryRow)
 
-        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+        xmlFilingObj.AddLine("", "T5008", "Postal", False, "rcpnt_pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
         xmlFilingObj.BuildDateAfterValidation("DISPN_DT", slipRow, "S254", "T5008", "Date", True, "", "mo", "dy", False, False)
 
         xmlFilingObj.AddLine("", "", "", True, "T5008_AMT", "", 0, "xxxxx", "")
@@ -428,7 +428,7 @@ Public Class T5008_Code
             If slipRow("RecType") = "2" Then
                 xmlFilingObj.AddLine("", "", "", True, "SEC_RCPNT_NM", "", 0, "xxxxx", "")
                 xmlFilingObj.AddLine("", "T5008", "LastName2", False, "sec_snm", "C", 20, slipRow("LastName2"), "")
-                xmlFilingObj.AddLine("", "T5008", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
+                xmlFilingObj.AddLine("", "T5008", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"), "")
                 xmlFilingObj.AddLine("", "T5008", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"), "")
                 xmlFilingObj.AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0, "xxxxx", "")
             End If
@@ -454,7 +454,7 @@ Public Class T5008_Code
             xmlFilingObj.AddLine("", "T5008", "City", False, "cty_nm", "C", 28, slipRow("City"), "")
             xmlFilingObj.AddLine("", "T5008", "Prov", False, "prov_cd", "C", 2, slipRow("Prov"), "")
             xmlFilingObj.AddLine("", "T5008", "Country", False, "cntry_cd", "C", 3, slipRow("Country"), "")
-            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""), "")
+            xmlFilingObj.AddLine("", "T5008", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""), "")
             xmlFilingObj.AddLine("", "", "", True, "/RCPNT_ADDR", "", 0, "xxxxx", "")
         End If
 

@@ -283,7 +283,7 @@ Public Class T5013S100Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         '
         Dim bsColour As Color = Color.White
@@ -815,6 +815,7 @@ Public Class T5013S100Schedule
 
         If Loading Then Exit Sub
         Dim dgv As DataGridView = sender
+        InternalCalculations()
         ResizeGridHeight(dgv)
         RepositionPanels(Me.PageNumber)
         '* need to move focus...
@@ -1072,7 +1073,7 @@ Public Class T5013S100Schedule
         '******************************************************************************
         '
         If Loading Then
-            If Not ToBeDisplayed Then VBForm = New Form
+            If Not ToBeDisplayed AndAlso VBForm Is Nothing Then VBForm = New Form
             CreateAllDGVs() 'there is no recalculate (yet), so use this
         End If
         '
@@ -1208,6 +1209,7 @@ Public Class T5013S100Schedule
             If Confirm(Common.RatesConstants.TextConfirmClearOverride, Common.RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
         '
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
 
         RemoteClass.ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")

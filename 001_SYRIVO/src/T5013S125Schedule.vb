@@ -280,7 +280,7 @@ Public Class T5013S125Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim backgroundColor As Color = Color.White
         If ToBeDisplayed Then
@@ -794,6 +794,7 @@ Public Class T5013S125Schedule
 
         DGV = CType(sender, DataGridView)
 
+        InternalCalculations()
         ResizeGridHeight(DGV)
         RepositionPanels(PageNumber)
         ' Rows(0) always exists, because AllowUserToAddRows keeps a placeholder row. Column 4 is
@@ -1068,7 +1069,7 @@ Public Class T5013S125Schedule
         ' the grids have a parent control.
         If Loading Then
             If Not ToBeDisplayed Then
-                VBForm = New Form
+                If VBForm Is Nothing Then VBForm = New Form
             End If
             CreateAllDGVs()
         End If
@@ -1181,6 +1182,7 @@ Public Class T5013S125Schedule
         If _Overrides.Replace(",", "") <> "" Then
             If Globals.Confirm(RatesConstants.TextConfirmClearOverride, RatesConstants.TextClearOveriddenFields) Then _Overrides = ""
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub

@@ -451,7 +451,7 @@ Public Class T5013S2Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
@@ -623,7 +623,7 @@ Public Class T5013S2Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf KeyUp
 
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
@@ -940,7 +940,7 @@ Public Class T5013S2Schedule
         ' them, because a grid needs a parent for layout and resizing.
         If Loading Then
             If Not ToBeDisplayed Then
-                VBForm = New Form()
+                If VBForm Is Nothing Then VBForm = New Form()
             End If
             CreateAllDGVs()
         End If
@@ -1200,6 +1200,7 @@ Public Class T5013S2Schedule
                 _Overrides = ""
             End If
         End If
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(Common.RatesConstants.TextCalculationsComplete, "")
     End Sub

@@ -371,7 +371,7 @@ Public Class T5013S8Schedule
         AddHandler DGV_A.EditingControlShowing, AddressOf EditingControlShowing
         AddHandler DGV_A.KeyDown, AddressOf KeyPress
         AddHandler DGV_A.ColumnWidthChanged, AddressOf ColumnWidthChanged
-        AddHandler DGV_A.KeyUp, AddressOf KeyUp
+        AddHandler DGV_A.KeyDown, AddressOf KeyUp
 
         StyleOverridden.BackColor = Color.Aqua
         StyleOverridden.ForeColor = Color.Blue
@@ -632,6 +632,7 @@ Public Class T5013S8Schedule
 
     Private Sub UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs)
         If Loading Then Exit Sub
+        InternalCalculations()
         ResizeGridHeight()
         RepositionPanels(PageNumber)
     End Sub
@@ -1093,6 +1094,7 @@ Public Class T5013S8Schedule
                                 dgvStyle.SelectionBackColor = Color.Blue
                                 dgvStyle.BackColor = Color.White
                                 cell.Style = dgvStyle
+                                cell.ReadOnly = True
 
                         End Select
 

@@ -87,6 +87,7 @@ Public Class T5Summary
 
     Sub PostImport(ByVal T5 As T5Slip, ByVal CreationMode As String)
         Dim nbrSlipsCreatedOrUpdated As Int64
+        Dim deDRT5 As IDataReader = Nothing
 
 
         '1. Loop through the T5 slips.
@@ -99,7 +100,7 @@ Public Class T5Summary
 
             ' Single quotes in the company number are doubled so the value stays inside the SQL
             ' string literal.
-            Dim deDRT5 = DTCrudx.GetDR("Select * from  T5 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'")
+            deDRT5 = DTCrudx.GetDR("Select * from  T5 where companynumber = '" & Replace(CompanyNumber, "'", "''") & "'")
 
             Dim r3 As New R3Slip(True)
             r3.DTCrudx = DT.DataAccessInterface.DTMainP
@@ -193,6 +194,7 @@ SKIP1:
         Catch ex As Exception
             ShowErrorMessage(ex, "T5Summary.PostImport")
         Finally
+            If deDRT5 IsNot Nothing AndAlso Not deDRT5.IsClosed Then DTCrudx.CloseDR(deDRT5)
         End Try
     End Sub
 
@@ -313,6 +315,8 @@ SKIP1:
             If Not DeferCommitt Then DT.DataAccessInterface.CloseAllConnections(True)
 
         Catch ex As Exception
+            If deDR IsNot Nothing AndAlso Not deDR.IsClosed Then DTCrudx.CloseDR(deDR)
+            _NeedTotals = True
             ShowErrorMessage(ex, "T5Summary.TotalSummary")
         Finally
             Cursor.Current = Cursors.Default
@@ -668,6 +672,7 @@ SKIP1:
         t5.USEDTMAINP()
         t5.CompanyNumber = CompanyNumber
         TotalSummary(t5, "true")
+        t5.Dispose()
         If ToBeDisplayed Then RefreshDisplay("")
         ShowMessageBox(RatesConstants.TextCalculationsComplete, "")
     End Sub

@@ -135,7 +135,7 @@ Public Class T5_Code
                             , ByVal companyrow As DataRow _
                             , ByVal summaryrow As DataRow)
         With xmlFilingObj
-            If companyrow("AccountNoRZ") <> "" Then
+            If IfNull(companyrow("AccountNoRZ"), "") <> "" Then
                 .AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, companyrow("AccountNoRZ").ToString.Trim)
             Else
                 .AddLine("M177", "COMPANY", "AccountNoRZ", True, "bn", "C", 15, "000000000RZ0000")
@@ -197,7 +197,7 @@ Public Class T5_Code
             .AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
             ' Spaces are stripped before the width-10 field is filled, so "A1A 1A1" is written as
             ' "A1A1A1".
-            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""))
 
             .AddLine("", "", "", True, "/FILR_ADDR", "", 0)
 
@@ -293,7 +293,7 @@ Public Class T5_Code
             .AddLine("M156", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"))
             .AddLine("M157", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"))
             .AddLine("M158", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
-            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            .AddLine("M159", "COMPANY", "Postal", True, "pstl_cd", "C", 10, Replace(IfNull(companyRow("Postal"), ""), " ", ""))
 
             .AddLine("", "", "", True, "/FILR_ADDR", "", 0)
 
@@ -371,7 +371,7 @@ Public Class T5_Code
                             , CompanyRow("CompanyNumber") _
                             , slipRow("Name1ToPrint") _
                             , "T5Slip" _
-                            , slipRow("SIN") _
+                            , IfNull(slipRow("SIN"), "") _
                             , slipRow("T5_ID") _
                             , -1)
 
@@ -413,7 +413,7 @@ Public Class T5_Code
                         'S286
                         .AddLine("S286", "T5", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"))
                         'S287
-                        .AddLine("S287", "T5", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
+                        .AddLine("S287", "T5", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
                         'S288
                         .AddLine("S288", "T5", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"))
                         .AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0)
@@ -482,7 +482,7 @@ Public Class T5_Code
                 'S260
                 .AddLine("S260", "T5", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
                 'S261
-                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""))
                 .AddLine("", "", "", True, "/RCPNT_ADDR", "", 0)
             End If
 
@@ -571,7 +571,7 @@ Public Class T5_Code
                             , CompanyRow("CompanyNumber") _
                             , slipRow("Name1ToPrint") _
                             , "T5Slip" _
-                            , slipRow("SIN") _
+                            , IfNull(slipRow("SIN"), "") _
                             , slipRow("T5_ID") _
                             , -1)
 
@@ -607,7 +607,7 @@ Public Class T5_Code
                         'S286
                         .AddLine("S286", "T5", "LastName2", True, "sec_snm", "C", 20, slipRow("LastName2"))
                         'S287
-                        .AddLine("S287", "T5", "FistName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
+                        .AddLine("S287", "T5", "FirstName2", False, "sec_gvn_nm", "C", 12, slipRow("FirstName2"))
                         'S288
                         .AddLine("S288", "T5", "Initial2", False, "sec_init", "C", 1, slipRow("Initial2"))
                         .AddLine("", "", "", True, "/SEC_RCPNT_NM", "", 0)
@@ -665,7 +665,7 @@ Public Class T5_Code
                 'S260
                 .AddLine("S260", "T5", "Country", False, "cntry_cd", "C", 3, slipRow("Country"))
                 'S261
-                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(slipRow("Postal"), " ", ""))
+                .AddLine("S261", "T5", "Postal", False, "pstl_cd", "C", 10, Replace(IfNull(slipRow("Postal"), ""), " ", ""))
                 .AddLine("", "", "", True, "/RCPNT_ADDR", "", 0)
             End If
 

@@ -212,7 +212,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("M018", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
             ' Spaces are removed from the postal code before the 10-character limit applies. For
             ' example, "K1A 0B1" is written as "K1A0B1".
-            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/FLR_ADDR")
         End If
 
@@ -274,7 +274,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("M016", "COMPANY", "City", False, "cty_nm", "C", 28, companyRow("City"))
             xmlFilingObj.AddLine("M017", "COMPANY", "Prov", False, "prov_cd", "C", 2, companyRow("Prov"))
             xmlFilingObj.AddLine("M018", "COMPANY", "Country", False, "cntry_cd", "C", 3, companyRow("Country"))
-            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(companyRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("M019", "COMPANY", "Postal", False, "pstl_cd", "C", 10, Replace(Common.Globals.IfNull(companyRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/FLR_ADDR")
         End If
 
@@ -320,7 +320,7 @@ Public Class TFSA_Code
     Public Sub MMSup10(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
         ' The section is keyed by the slip's TFSA_ID and is paired with EndSection at the end.
         ' That EndSection runs whether or not this row closes the slip.
-        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", slipRow("SIN"), slipRow("TFSA_ID"), -1)
+        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("TFSA_ID"), -1)
 
         ' TFSA_SLP is opened only when the previous row did not leave MultiOccuringLastType
         ' containing "TFSA_TRANS". Transaction rows for one holder therefore share a single open
@@ -384,7 +384,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("S007", "TFSA", "Country", False, Country, "C", 3, slipRow("Country"))
             ' Spaces are removed from the holder's postal code in the same way as the company
             ' postal code.
-            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/HLDR_ADDR")
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_BRTH_DT", slipRow, "S024", "TFSA", "BirthDate", True, BirthDateYear, BirthDateMonth, BirthDateDay, True, True)
             ' The death date is optional. Its validity also controls S030, S036 and the deceased
@@ -475,7 +475,7 @@ Public Class TFSA_Code
     ''' condition for S030, fair market value at death.
     ''' </summary>
     Public Sub MMSup11(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow, ByVal summaryRow As DataRow, ByVal CompanyRow As DataRow)
-        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", slipRow("SIN"), slipRow("TFSA_ID"), -1)
+        Call XMLSlipLine.StartSection(CompanyRow("Name1"), CompanyRow("CompanyNumber"), slipRow("Name1ToPrint"), "TFSASlip", Common.Globals.IfNull(slipRow("SIN"), ""), slipRow("TFSA_ID"), -1)
 
         If Not xmlFilingObj.MultiOccuringLastType.Contains("TFSA_TRANS") Then xmlFilingObj.AddLine("", "", "", True, "TFSA_SLP")
         'If we do have transactions...
@@ -522,7 +522,7 @@ Public Class TFSA_Code
             xmlFilingObj.AddLine("S005", "TFSA", "City", True, City, "C", 28, slipRow("City"))
             xmlFilingObj.AddLine("S006", "TFSA", "Prov", True, Prov, "C", 2, slipRow("Prov"))
             xmlFilingObj.AddLine("S007", "TFSA", "Country", False, Country, "C", 3, slipRow("Country"))
-            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(slipRow("Postal"), " ", ""))
+            xmlFilingObj.AddLine("S008", "TFSA", "Postal", True, Postal, "C", 10, Replace(Common.Globals.IfNull(slipRow("Postal"), ""), " ", ""))
             xmlFilingObj.AddLine("", "", "", True, "/HLDR_ADDR")
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_BRTH_DT", slipRow, "S024", "TFSA", "BirthDate", True, BirthDateYear, BirthDateMonth, BirthDateDay, True, True)
             xmlFilingObj.BuildDateAfterValidation("TFSA_HLDR_DTH_DT", slipRow, "S025", "TFSA", "DeathDate", False, DeathDateYear, DeathDateMonth, DeathDateDay, True, True)
