@@ -297,38 +297,7 @@ Public Class R25_Code
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx", "")
 
             'Second titulaire
-            If Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "2" Or Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "6" Then
-
-                If slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("LastName2"), "")) = "" Then
-                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "Personne", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("L168", "R25", "Sin2", True, "NAS", "N", 9, slipRow("Sin2"), "")
-
-                    xmlFilingObj.AddLine("L163", "R25", "Name2", True, "NomFamille", "C", 30, slipRow("LastName2"), "")
-
-                    xmlFilingObj.AddLine("L164", "R25", "Name2", True, "Prenom", "C", 30, slipRow("FirstName2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", False, "Initiale", "C", 1, slipRow("Initial2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/Personne", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
-                ElseIf Not slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("Name2"), "")) = "" Then
-                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "RaisonSociale", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("L165", "R25", "Name2", True, "Nom1", "C", 30, slipRow("Name2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", False, "Nom2", "C", 30, slipRow("Name2Line2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/RaisonSociale", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
-                End If
-            End If
+            AddSecondTitulaire(xmlFilingObj, slipRow)
 
             'End Titulaire
 
@@ -479,38 +448,7 @@ Public Class R25_Code
             xmlFilingObj.AddLine("", "", "", True, "/Beneficiaire", "", 0, "xxxxx", "")
 
             'Second titulaire
-            If Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "2" Or Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "6" Then
-
-                If slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("LastName2"), "")) = "" Then
-                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "Personne", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("L168", "R25", "Sin2", True, "NAS", "N", 9, slipRow("Sin2"), "")
-
-                    xmlFilingObj.AddLine("L163", "R25", "Name2", True, "NomFamille", "C", 30, slipRow("LastName2"), "")
-
-                    xmlFilingObj.AddLine("L164", "R25", "Name2", True, "Prenom", "C", 30, slipRow("FirstName2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", False, "Initiale", "C", 1, slipRow("Initial2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/Personne", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
-                ElseIf Not slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("Name2"), "")) = "" Then
-                    xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "RaisonSociale", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("L165", "R25", "Name2", True, "Nom1", "C", 30, slipRow("Name2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", False, "Nom2", "C", 30, slipRow("Name2Line2"), "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/RaisonSociale", "", 0, "xxxxx", "")
-
-                    xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
-                End If
-            End If
+            AddSecondTitulaire(xmlFilingObj, slipRow)
 
             'End Titulaire
 
@@ -553,6 +491,42 @@ Public Class R25_Code
         End If
         XMLSlipLine.EndSection()
 
+    End Sub
+
+    ''' <summary>Writes the second holder of a type 2 or 6 slip: a person when secondindividual is set, else a company.</summary>
+    Private Sub AddSecondTitulaire(ByVal xmlFilingObj As XmlFiling, ByVal slipRow As DataRow)
+        If Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "2" Or Trim(Common.Globals.IfNull(slipRow.Item("RecType"), "")) = "6" Then
+
+            If slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("LastName2"), "")) = "" Then
+                xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("", "", "", True, "Personne", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("L168", "R25", "Sin2", True, "NAS", "N", 9, slipRow("Sin2"), "")
+
+                xmlFilingObj.AddLine("L163", "R25", "Name2", True, "NomFamille", "C", 30, slipRow("LastName2"), "")
+
+                xmlFilingObj.AddLine("L164", "R25", "Name2", True, "Prenom", "C", 30, slipRow("FirstName2"), "")
+
+                xmlFilingObj.AddLine("", "", "", False, "Initiale", "C", 1, slipRow("Initial2"), "")
+
+                xmlFilingObj.AddLine("", "", "", True, "/Personne", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
+            ElseIf Not slipRow("secondindividual") And Not Trim(Common.Globals.IfNull(slipRow.Item("Name2"), "")) = "" Then
+                xmlFilingObj.AddLine("", "", "", True, "SecondTitulaire", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("", "", "", True, "RaisonSociale", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("L165", "R25", "Name2", True, "Nom1", "C", 30, slipRow("Name2"), "")
+
+                xmlFilingObj.AddLine("", "", "", False, "Nom2", "C", 30, slipRow("Name2Line2"), "")
+
+                xmlFilingObj.AddLine("", "", "", True, "/RaisonSociale", "", 0, "xxxxx", "")
+
+                xmlFilingObj.AddLine("", "", "", True, "/SecondTitulaire", "", 0, "xxxxx", "")
+            End If
+        End If
     End Sub
 
 #End Region
