@@ -237,7 +237,7 @@ Public Class T5008Summary
             Case "SLIPIDENTIFICATIONRECORDS"
                 ' Asking for this mapping sets _needTotals as a side effect.
                 _needTotals = True
-                Return New Common.Globals2.CalculationMappings("TFSA", "_INTERNAL_", "")
+                Return New Common.Globals2.CalculationMappings("T5008", "_INTERNAL_", "")
             Case Else
                 Return New Common.Globals2.CalculationMappings("T5008", "_INTERNAL_", "")
         End Select
