@@ -171,7 +171,7 @@ Public Class T5013S19Schedule
             If Not ToBeDisplayed Then
                 VBForm = New Form
             End If
-
+            Loading = False
         End If
 
         CheckCompanyObject(True)
