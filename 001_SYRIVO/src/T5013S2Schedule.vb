@@ -269,7 +269,6 @@ Public Class T5013S2Schedule
 
             .Columns(Type2_Col1).Width = StdColWidth * 2
             If section = "E" Then
-                .Columns(Type1_Col0).HeaderText = IIf((section = "C") Or (section = "D"), "104", "103") & vbCrLf & EF("Eligible Amount", "Montant admissible")
                 .Columns(Type2_Col1).HeaderText = "105-1" & vbCrLf & EF("Name of the registered party, or of the provincial or territorial division of the registered party", "Nom du parti enregistré ou de la division provinciale ou territoriale du parti enregistré")
             Else
                 .Columns(Type2_Col1).HeaderText = "106-1" & vbCrLf & EF("Name of the provincial or territorial registered party", "Nom du parti provincial ou territorial enregistré")
@@ -672,7 +671,7 @@ Public Class T5013S2Schedule
             dgv.CurrentRow.Cells(Type2_Col_SectionCode).Value = dgv.Tag
             dgv.CurrentRow.Cells(Type2_Col_LineNumber).Value = GetNewLineNumber(dgv)
             If dgv.CurrentCell.ColumnIndex <> Type2_Col0 Then dgv.CurrentRow.Cells(Type2_Col0).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Type2_Col1 Then dgv.CurrentRow.Cells(Type2_Col1).Value = 0
+            If dgv.CurrentCell.ColumnIndex <> Type2_Col1 Then dgv.CurrentRow.Cells(Type2_Col1).Value = DBNull.Value
             sqlstr = "insert into t5013S2GB (CompanyNumber,SectionCode,LineNumber)" &
                 " values ('" & Replace(CompanyNumber, "'", "''") & "', " & "'" & dgv.CurrentRow.Cells(Type2_Col_SectionCode).Value & "', " &
                 dgv.CurrentRow.Cells(Type2_Col_LineNumber).Value.ToString & ")"
