@@ -339,10 +339,10 @@ Public Class T5013S50Schedule
                                 row.Cells(xPartnerID).Value = slip._PartnerID
                                 row.Cells(xMemberCode).Value = slip._MemberCode
                                 row.Cells(xTypeOfSlip).Value = slip._RecType
-                                Dim x As Decimal = CDec(GControlByElmName("UnitsOwned", False, -1).text) - row.Cells(xCapitalStart).Value + slip._UnitsOwned
+                                Dim x As Decimal = CDec(GControlByElmName("UnitsOwned", False, -1).text) - row.Cells(Me.xUnitsOwned).Value + slip._UnitsOwned
                                 UControlByElmName("UnitsOwned", "TEXT", x.ToString, -1)
                                 row.Cells(Me.xUnitsOwned).Value = slip._UnitsOwned
-                                x = CDec(GControlByElmName("Partnersshare", False, -1).text) - row.Cells(xCapitalStart).Value + slip._PartnersShare
+                                x = CDec(GControlByElmName("Partnersshare", False, -1).text) - row.Cells(Me.xPartnersshare).Value + slip._PartnersShare
                                 UControlByElmName("Partnersshare", "TEXT", x.ToString, -1)
                                 row.Cells(Me.xPartnersshare).Value = slip._PartnersShare
                                 ' The footer text and the row's old cell are read before the cell
@@ -351,16 +351,16 @@ Public Class T5013S50Schedule
                                 x = CDec(GControlByElmName("CAPITALSTART", False, -1).text) - row.Cells(xCapitalStart).Value + slip._CapitalStart
                                 UControlByElmName("CAPITALSTART", "TEXT", FormatMaster(x.ToString, 9, "DE"), -1)
                                 row.Cells(Me.xCapitalStart).Value = slip._CapitalStart
-                                x = CDec(GControlByElmName("CapitalContributed", False, -1).text) - row.Cells(xCapitalStart).Value + slip._CapitalContributed
+                                x = CDec(GControlByElmName("CapitalContributed", False, -1).text) - row.Cells(Me.xCapitalContributed).Value + slip._CapitalContributed
                                 UControlByElmName("CapitalContributed", "TEXT", FormatMaster(x.ToString, 9, "DE"), -1)
                                 row.Cells(Me.xCapitalContributed).Value = slip._CapitalContributed
-                                x = CDec(GControlByElmName("OtherAdjustments", False, -1).text) - row.Cells(xCapitalStart).Value + slip._OtherAdjustments
+                                x = CDec(GControlByElmName("OtherAdjustments", False, -1).text) - row.Cells(Me.xOtherAdjustments).Value + slip._OtherAdjustments
                                 UControlByElmName("OtherAdjustments", "TEXT", FormatMaster(x.ToString, 9, "DE"), -1)
                                 row.Cells(Me.xOtherAdjustments).Value = slip._OtherAdjustments
-                                x = CDec(GControlByElmName("IncomeAllocated", False, -1).text) - row.Cells(xCapitalStart).Value + slip._IncomeAllocated
+                                x = CDec(GControlByElmName("IncomeAllocated", False, -1).text) - row.Cells(Me.xIncomeAllocated).Value + slip._IncomeAllocated
                                 UControlByElmName("IncomeAllocated", "TEXT", FormatMaster(x.ToString, 9, "DE"), -1)
                                 row.Cells(Me.xIncomeAllocated).Value = slip._IncomeAllocated
-                                x = CDec(GControlByElmName("Drawings", False, -1).text) - row.Cells(xCapitalStart).Value + slip._Drawings
+                                x = CDec(GControlByElmName("Drawings", False, -1).text) - row.Cells(Me.xDrawings).Value + slip._Drawings
                                 UControlByElmName("Drawings", "TEXT", FormatMaster(x.ToString, 9, "DE"), -1)
                                 row.Cells(Me.xDrawings).Value = slip._Drawings
                                 ' Recomputes CapitalEnd for this row and then the CapitalEnd
