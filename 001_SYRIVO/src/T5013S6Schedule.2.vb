@@ -84,7 +84,7 @@ Partial Public Class T5013S6Schedule
                 ' always total four standard widths: 1+1+2 for shares and bonds, 4 for addresses,
                 ' 2+2 for repossessions. With StdColWidth 100 this gives 400.
                 .Columns(0).Width = IIf(pageNumber = 4, StdColWidthPg4, StdColWidth) * 4
-                .Columns.Add("2", "2" & vbCrLf & EF("Date of acquisition YYYY/MM/DD", "Produit de disposition YYYY/MM/DD"))
+                .Columns.Add("2", "2" & vbCrLf & EF("Date of acquisition YYYY/MM/DD", "Date d'acquisition YYYY/MM/DD"))
                 .Columns(1).Width = IIf(pageNumber = 4, StdColWidthPg4, StdColWidth)
                 .Columns.Add("3", "3" & vbCrLf & EF("Proceeds of disposition", "Produit du disposition"))
                 .Columns(2).Width = IIf(pageNumber = 4, StdColWidthPg4, StdColWidth)
