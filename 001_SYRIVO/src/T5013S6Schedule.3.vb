@@ -51,6 +51,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     'Create tables with 1 set of qualifier columns (typeB,typeE,typeG,typeH,typeI )
@@ -84,6 +85,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     'Create tables with 1 set of qualifier columns (typeC)
@@ -117,6 +119,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     'Create tables with 1 set of qualifier columns (typeF)
@@ -152,6 +155,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -193,6 +197,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -231,6 +236,7 @@ Partial Public Class T5013S6Schedule
             dgv.DataSource = aTable
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
