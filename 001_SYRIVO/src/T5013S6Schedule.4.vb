@@ -82,6 +82,8 @@ Partial Public Class T5013S6Schedule
             Call DTCrudx.ExecuteSQL(sql, False)
             If Calculating = False Then Call DoCalculationsOnThisDataEntryForm("")
         Catch ex As Exception
+            AddingLineToDGV = False
+            Globals.SetCultureToUser()
             ShowMessageBox(ex.Message, "CellChanged_Type1")
         End Try
     End Sub
@@ -117,65 +119,70 @@ Partial Public Class T5013S6Schedule
     Private Sub CellChanged_Type2(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         If AddingLineToDGV Then Exit Sub
         If Loading Then Exit Sub
+        Try
+            Dim dgv As DataGridView
+            dgv = CType(sender, DataGridView)
 
-        Dim dgv As DataGridView
-        dgv = CType(sender, DataGridView)
+            Dim sql As String = ""
+            If IfNull(dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
+                AddingLineToDGV = True
+                dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
+                dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
+                dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = dgv.Tag
+                dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(dgv, TypeX_Col_LineNumber)
 
-        Dim sql As String = ""
-        If IfNull(dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
-            AddingLineToDGV = True
-            dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
-            dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
-            dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = dgv.Tag
-            dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(dgv, TypeX_Col_LineNumber)
+                If dgv.CurrentCell.ColumnIndex <> Type2_Col3 Then dgv.CurrentRow.Cells(Type2_Col3).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type2_Col4 Then dgv.CurrentRow.Cells(Type2_Col4).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type2_Col5 Then dgv.CurrentRow.Cells(Type2_Col5).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type2_Col6 Then dgv.CurrentRow.Cells(Type2_Col6).Value = 0
 
-            If dgv.CurrentCell.ColumnIndex <> Type2_Col3 Then dgv.CurrentRow.Cells(Type2_Col3).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Type2_Col4 Then dgv.CurrentRow.Cells(Type2_Col4).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Type2_Col5 Then dgv.CurrentRow.Cells(Type2_Col5).Value = 0
-            If dgv.CurrentCell.ColumnIndex <> Type2_Col6 Then dgv.CurrentRow.Cells(Type2_Col6).Value = 0
+                sql = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber + "', " + "'" + dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
+                ResizeGridHeight(dgv)
+                RepositionPanels(PageNumber)
+                dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
+                Call DTCrudx.ExecuteSQL(sql, False)
+                DTCrudx.CloseConnection()
+                AddingLineToDGV = False
+            End If
 
-            sql = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber + "', " + "'" + dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
-            ResizeGridHeight(dgv)
-            RepositionPanels(PageNumber)
-            dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
+            Dim thisCell As DataGridViewCell = dgv.CurrentCell
+            Dim SelectedRow As DataGridViewRow = dgv.CurrentRow
+            Dim col As DataGridViewColumn = dgv.Columns(0)
+            Dim newcolno As Integer = thisCell.ColumnIndex
+
+            Dim ColumnName As String = CStr(ColumnList_Type2(newcolno))
+
+            Dim saveValue As Object
+            Dim NewValue As Object
+            Dim SaveMe As String
+            NewValue = dgv.CurrentCell.Value
+            SaveMe = ""
+
+            Globals.SetCultureToEnglishUS()
+
+            Select Case thisCell.ColumnIndex
+                Case Type2_Col3, Type2_Col4, Type2_Col5, Type2_Col6
+                    NewValue = IfNull(NewValue, 0)
+                    SaveMe = CDec(NewValue).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                Case Type2_Col1
+                    NewValue = IfNull(NewValue, "")
+                    SaveMe = "'" + NewValue.Replace("'", "''") + "'"
+                Case Type2_Col2
+                    If IsDate(NewValue) = False Then
+                        SaveMe = "null"
+                    Else
+                        SaveMe = "#" + NewValue + "#"
+                    End If
+            End Select
+            sql = "update t5013S6GB set " + ColumnName + "= " + SaveMe + " where companynumber = '" + CompanyNumber + "' and sectioncode = '" + dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "' and linenumber = " + dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
+            Globals.SetCultureToUser()
             Call DTCrudx.ExecuteSQL(sql, False)
-            DTCrudx.CloseConnection()
+            If Calculating = False Then Call DoCalculationsOnThisDataEntryForm("")
+        Catch ex As Exception
             AddingLineToDGV = False
-        End If
-
-        Dim thisCell As DataGridViewCell = dgv.CurrentCell
-        Dim SelectedRow As DataGridViewRow = dgv.CurrentRow
-        Dim col As DataGridViewColumn = dgv.Columns(0)
-        Dim newcolno As Integer = thisCell.ColumnIndex
-
-        Dim ColumnName As String = CStr(ColumnList_Type2(newcolno))
-
-        Dim saveValue As Object
-        Dim NewValue As Object
-        Dim SaveMe As String
-        NewValue = dgv.CurrentCell.Value
-        SaveMe = ""
-
-        Globals.SetCultureToEnglishUS()
-
-        Select Case thisCell.ColumnIndex
-            Case Type2_Col3, Type2_Col4, Type2_Col5, Type2_Col6
-                NewValue = IfNull(NewValue, 0)
-                SaveMe = CDec(NewValue).ToString(System.Globalization.CultureInfo.InvariantCulture)
-            Case Type2_Col1
-                NewValue = IfNull(NewValue, "")
-                SaveMe = "'" + NewValue.Replace("'", "''") + "'"
-            Case Type2_Col2
-                If IsDate(NewValue) = False Then
-                    SaveMe = "null"
-                Else
-                    SaveMe = "#" + NewValue + "#"
-                End If
-        End Select
-        sql = "update t5013S6GB set " + ColumnName + "= " + SaveMe + " where companynumber = '" + CompanyNumber + "' and sectioncode = '" + dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "' and linenumber = " + dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
-        Globals.SetCultureToUser()
-        Call DTCrudx.ExecuteSQL(sql, False)
-        If Calculating = False Then Call DoCalculationsOnThisDataEntryForm("")
+            Globals.SetCultureToUser()
+            ShowMessageBox(ex.Message, "CellChanged_Type2")
+        End Try
     End Sub
     Private Sub dgv_EditingControlShowing_Type2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
         Dim dgv As DataGridView = CType(sender, DataGridView)
