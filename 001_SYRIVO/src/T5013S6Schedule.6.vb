@@ -144,7 +144,7 @@ Partial Public Class T5013S6Schedule
                 ThisControl = DirectCast(e.Control, TextBox)
                 OldText = ThisControl.Text
 
-            Case Type5_Col5, Type5_Col6, Type5_Col7, Type5_Col8, Type5_Col10, Type5_Col11
+            Case Type5_Col5, Type5_Col6, Type5_Col7, Type5_Col8, Type5_Col9, Type5_Col10, Type5_Col11
                 e.Control.Tag = "C-14"
                 ThisControl = DirectCast(e.Control, TextBox)
                 OldText = ThisControl.Text
@@ -412,8 +412,8 @@ Partial Public Class T5013S6Schedule
 
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.TopCenter
 
-        For i = 0 To dgv_A.ColumnCount - 1
-            dgv_A.Columns.Item(i).SortMode = DataGridViewColumnSortMode.NotSortable
+        For i = 0 To dgv.ColumnCount - 1
+            dgv.Columns.Item(i).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
 
     End Sub
