@@ -41,8 +41,8 @@ Partial Public Class T5013S6Schedule
             ' with a "." decimal separator.
             type_x_delete = "delete from T5013S6GB " _
                 & "where companynumber = '" & Replace(CompanyNumber, "'", "''") & "' " _
-                & "and sectioncode = '" & Replace(Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value.ToString, "'", "''") & "' " _
-                & "and linenumber = " & Val(Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString).ToString(Globalization.CultureInfo.InvariantCulture)
+                & "and sectioncode = '" & Replace(e.Row.Cells(TypeX_Col_SectionCode).Value.ToString, "'", "''") & "' " _
+                & "and linenumber = " & Val(e.Row.Cells(TypeX_Col_LineNumber).Value.ToString).ToString(Globalization.CultureInfo.InvariantCulture)
             DTCrudx.ExecuteSQL(type_x_delete, False)
             DTCrudx.CloseConnection()
             InternalCalculations()
