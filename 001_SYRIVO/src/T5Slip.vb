@@ -204,7 +204,7 @@ Public Class T5Slip
         R3Slip.LinkingMethod = "A"
       End If
     Else
-      If T5Slip.LinkingMethod = "P" Then
+      If R3Slip.LinkingMethod = "P" Then
         NotLinkingOnValues = True
       End If
     End If
@@ -1222,6 +1222,9 @@ ExitPoint:
       Exit Sub
     End If
     Dim TMP As R3Slip = GetLinkedSlip(True)
+    If TMP Is Nothing Then
+      Exit Sub
+    End If
     IgnoreNextACC = True
     RemoteClass.OpenFormRequest("R3", 1, TMP.R3_ID)    ' 2011.12.12.02
     DataEntryScreensPointer.ConfigureNavigationToolBar("R3")
