@@ -319,6 +319,7 @@ Public Class TEMPLATESummary
         End If
 
 
+        DoCalculationsOnThisDataEntryForm("")
         If ToBeDisplayed Then RefreshDisplay("")
         RemoteClass.ShowMessageBox(TextCalculationsComplete, "")
     End Sub
