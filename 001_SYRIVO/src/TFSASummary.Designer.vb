@@ -188,7 +188,7 @@ Public Class TFSASummary
     ''' <param name="sqlFilter">    Optional filter for which slips to total. </param>
     Public Sub TotalSummary(ByVal TfsaSlip As TFSASlip, _
                             Optional ByVal sqlFilter As String = "true")
-        Dim TotalDR As IDataReader
+        Dim TotalDR As IDataReader = Nothing
         Dim MySqlCmd As String
         Dim Contractno As String
         Dim MyTimer As New OurTimer
@@ -486,17 +486,17 @@ Public Class TFSASummary
 
     Private Sub AddSubtractSlipTotals(ByVal Condition As String, ByVal x As TFSASlip)
 
-        If Not Me.IsOverridden("_TotalContributions") Then If Condition = "Add" Then Me._TotalContributions += x._TotalHolderContributions _
-        Else Me._TotalContributions = Me._TotalContributions - CDbl(Me.GetOrigValue("_TotalHolderContributions", x.OrigValues))
+        If Not Me.IsOverridden("_TotalContributions") Then If Condition = "Add" Then Me._TotalContributions += x._ContributionAmount _
+        Else Me._TotalContributions = Me._TotalContributions - CDbl(Me.GetOrigValue("_ContributionAmount", x.OrigValues))
 
-        If Not Me.IsOverridden("_TotalWithdrawals") Then If Condition = "Add" Then Me._TotalWithdrawals += x._TotalHolderWithdrawals _
-        Else Me._TotalWithdrawals = Me._TotalWithdrawals - CDbl(Me.GetOrigValue("_TotalHolderWithdrawals", x.OrigValues))
+        If Not Me.IsOverridden("_TotalWithdrawals") Then If Condition = "Add" Then Me._TotalWithdrawals += x._WithdrawalAmount _
+        Else Me._TotalWithdrawals = Me._TotalWithdrawals - CDbl(Me.GetOrigValue("_WithdrawalAmount", x.OrigValues))
 
-        If Not Me.IsOverridden("_TotalTransfersOut") Then If Condition = "Add" Then Me._TotalTransfersOut += x._TotalHolderTransferOut _
-        Else Me._TotalTransfersOut = Me._TotalTransfersOut - CDbl(Me.GetOrigValue("_TotalHolderTransferOut", x.OrigValues))
+        If Not Me.IsOverridden("_TotalTransfersOut") Then If Condition = "Add" Then Me._TotalTransfersOut += x._MarriageBreakdownTransferOut _
+        Else Me._TotalTransfersOut = Me._TotalTransfersOut - CDbl(Me.GetOrigValue("_MarriageBreakdownTransferOut", x.OrigValues))
 
-        If Not Me.IsOverridden("_TotalTransfersIn") Then If Condition = "Add" Then Me._TotalTransfersIn += x._TotalHolderTransferIn _
-        Else Me._TotalTransfersIn = Me._TotalTransfersIn - CDbl(Me.GetOrigValue("_TotalHolderTransferIn", x.OrigValues))
+        If Not Me.IsOverridden("_TotalTransfersIn") Then If Condition = "Add" Then Me._TotalTransfersIn += x._MarriageBreakdownTransferIn _
+        Else Me._TotalTransfersIn = Me._TotalTransfersIn - CDbl(Me.GetOrigValue("_MarriageBreakdownTransferIn", x.OrigValues))
 
     End Sub
 
@@ -549,15 +549,15 @@ Public Class TFSASummary
                 AddSubtractSlipTotals("Subtract", slipx)
             Else
 
-                If Not Me.IsOverridden("_TotalContributions") Then Me._TotalContributions += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._ContributionAmount) _
+                If Not _IdentInactiveOrig AndAlso Not Me.IsOverridden("_TotalContributions") Then Me._TotalContributions += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._ContributionAmount) _
                 - CDbl(Me.GetOrigValue("_ContributionAmount", slipx.OrigValues))
-                If Not Me.IsOverridden("_TotalWithdrawals") Then Me._TotalWithdrawals += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._WithdrawalAmount) _
+                If Not _IdentInactiveOrig AndAlso Not Me.IsOverridden("_TotalWithdrawals") Then Me._TotalWithdrawals += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._WithdrawalAmount) _
                 - CDbl(Me.GetOrigValue("_WithdrawalAmount", slipx.OrigValues))
                 If Not Me.IsOverridden("_TotalCalendarYear") Then Me._TotalCalendarYear += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._CalendarYearEndFairMarketValue) _
                 - CDbl(Me.GetOrigValue("_CalendarYearEndFairMarketValue", slipx.OrigValues))
-                If Not Me.IsOverridden("_TotalTransfersOut") Then _TotalTransfersOut += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._MarriageBreakdownTransferOut) _
+                If Not _IdentInactiveOrig AndAlso Not Me.IsOverridden("_TotalTransfersOut") Then _TotalTransfersOut += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._MarriageBreakdownTransferOut) _
                 - CDbl(Me.GetOrigValue("_MarriageBreakdownTransferOut", slipx.OrigValues))
-                If Not Me.IsOverridden("_TotalTransfersIn") Then _TotalTransfersIn += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._MarriageBreakdownTransferIn) _
+                If Not _IdentInactiveOrig AndAlso Not Me.IsOverridden("_TotalTransfersIn") Then _TotalTransfersIn += IIf(e = Common.Globals3.ActionType.Delete, 0, slipx._MarriageBreakdownTransferIn) _
                 - CDbl(Me.GetOrigValue("_MarriageBreakdownTransferIn", slipx.OrigValues))
             End If
 
