@@ -155,10 +155,15 @@ Public Class TRUSTSETUPSCHEDULE
 
                     RDR2 = t3sch.DTCrudx.GetDR("Select * from T3RET where companynumber = '" + C.Tables(0).Rows(i)("companynumber").ToString().Replace("'", "''") + "'")
 
-
-                    If RDR2.Read() Then
-                        t3sch.LoadFromDataReader(RDR2)
+                    Dim t3Loaded As Boolean = False
+                    Try
+                        t3Loaded = RDR2.Read()
+                        If t3Loaded Then t3sch.LoadFromDataReader(RDR2)
+                    Finally
                         RDR2.Close()
+                    End Try
+
+                    If t3Loaded Then
                         ' TR is another name for TS2, so these writes go into the row that is
                         ' saved at the end of this company's pass.
                         Dim TR = TS2
@@ -254,10 +259,15 @@ Public Class TRUSTSETUPSCHEDULE
 
                     RDR = r16.DTCrudx.GetDR("Select * from  R16RET where companynumber = '" + C.Tables(0).Rows(i)("companynumber").ToString().Replace("'", "''") + "'")
 
-
-                    If RDR.Read() Then
-                        r16.LoadFromDataReader(RDR)
+                    Dim r16Loaded As Boolean = False
+                    Try
+                        r16Loaded = RDR.Read()
+                        If r16Loaded Then r16.LoadFromDataReader(RDR)
+                    Finally
                         RDR.Close()
+                    End Try
+
+                    If r16Loaded Then
                         Dim TR = TS2
                         TR._NameOFTrustQC1 = C.Tables(0).Rows(i)("name1")
                         TR._NameOFTrustQC2 = C.Tables(0).Rows(i)("name2")
