@@ -52,6 +52,7 @@ Public Class TrustPackage
         ' RecordCount is read once. With zero slips the loop does not run and no address messages
         ' are added.
         Dim total As Integer = T3Slip.RecordCount
+        T3Slip.MoveFirst()
         For i = 1 To total
             If T3Slip._Address1 = "" Then
                 ' The last argument keys the message to the slip, so a slip with T3_ID 42 gives
@@ -62,7 +63,7 @@ Public Class TrustPackage
             End If
 
 
-            ' The walk begins at the slip's current record. No MoveFirst is done in this method.
+            ' The walk begins at the slip's first record, set by the MoveFirst before the loop.
             T3Slip.MoveNext(True)
         Next
 
@@ -634,18 +635,18 @@ Public Class TrustPackage
         T3S10.UpdateRow_NoCommit()
         T3S11.UpdateRow_NoCommit()
         T3S12.UpdateRow_NoCommit()
-        T3BC.UpdateRow_NoCommit()
-        T3AB.UpdateRow_NoCommit()
-        T3SK.UpdateRow_NoCommit()
-        T3MB.UpdateRow_NoCommit()
-        T3ON.UpdateRow_NoCommit()
-        T3NL.UpdateRow_NoCommit()
-        T3NS.UpdateRow_NoCommit()
-        T3NB.UpdateRow_NoCommit()
-        T3PE.UpdateRow_NoCommit()
-        T3NT.UpdateRow_NoCommit()
-        T3YT.UpdateRow_NoCommit()
-        T3NU.UpdateRow_NoCommit()
+        If T3BC IsNot Nothing Then T3BC.UpdateRow_NoCommit()
+        If T3AB IsNot Nothing Then T3AB.UpdateRow_NoCommit()
+        If T3SK IsNot Nothing Then T3SK.UpdateRow_NoCommit()
+        If T3MB IsNot Nothing Then T3MB.UpdateRow_NoCommit()
+        If T3ON IsNot Nothing Then T3ON.UpdateRow_NoCommit()
+        If T3NL IsNot Nothing Then T3NL.UpdateRow_NoCommit()
+        If T3NS IsNot Nothing Then T3NS.UpdateRow_NoCommit()
+        If T3NB IsNot Nothing Then T3NB.UpdateRow_NoCommit()
+        If T3PE IsNot Nothing Then T3PE.UpdateRow_NoCommit()
+        If T3NT IsNot Nothing Then T3NT.UpdateRow_NoCommit()
+        If T3YT IsNot Nothing Then T3YT.UpdateRow_NoCommit()
+        If T3NU IsNot Nothing Then T3NU.UpdateRow_NoCommit()
         T3Ret.UpdateRow_NoCommit()
     End Sub
 
@@ -653,10 +654,12 @@ Public Class TrustPackage
         ' Calls run strictly in this order, so each schedule reads whatever the other held at that
         ' moment. Moving a call changes which values it sees, so keep the sequence when adding a
         ' schedule.
-        T3ON.UpdateDependentData(T3S8, Global.Common.Globals3.ActionType.DuringCopy)
-        T3ON.UpdateDependentData(T3S11, Global.Common.Globals3.ActionType.DuringCopy)
-        T3ON.UpdateDependentData(T3Ret, Global.Common.Globals3.ActionType.DuringCopy)
-        T3Ret.UpdateDependentData(T3ON, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3ON IsNot Nothing Then
+            T3ON.UpdateDependentData(T3S8, Global.Common.Globals3.ActionType.DuringCopy)
+            T3ON.UpdateDependentData(T3S11, Global.Common.Globals3.ActionType.DuringCopy)
+            T3ON.UpdateDependentData(T3Ret, Global.Common.Globals3.ActionType.DuringCopy)
+            T3Ret.UpdateDependentData(T3ON, Global.Common.Globals3.ActionType.DuringCopy)
+        End If
         T3S1.UpdateDependentData(T3S1A, Global.Common.Globals3.ActionType.DuringCopy)
         T3S1.UpdateDependentData(T3S2, Global.Common.Globals3.ActionType.DuringCopy) 'this is probably redundant
         T3Ret.UpdateDependentData(T3S1, Global.Common.Globals3.ActionType.DuringCopy)
@@ -706,18 +709,18 @@ Public Class TrustPackage
 
         ' Every provincial schedule reads T3S12 last, after T3S12 has been updated from T3S1,
         ' T3S11 and T3S9 above.
-        T3NL.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3NS.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3NB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3PE.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3ON.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3MB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3SK.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3AB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3BC.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3NU.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3NT.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
-        T3YT.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3NL IsNot Nothing Then T3NL.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3NS IsNot Nothing Then T3NS.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3NB IsNot Nothing Then T3NB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3PE IsNot Nothing Then T3PE.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3ON IsNot Nothing Then T3ON.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3MB IsNot Nothing Then T3MB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3SK IsNot Nothing Then T3SK.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3AB IsNot Nothing Then T3AB.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3BC IsNot Nothing Then T3BC.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3NU IsNot Nothing Then T3NU.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3NT IsNot Nothing Then T3NT.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
+        If T3YT IsNot Nothing Then T3YT.UpdateDependentData(T3S12, Global.Common.Globals3.ActionType.DuringCopy)
 
     End Sub
 
