@@ -202,14 +202,14 @@ Partial Public Class XmlFiling
                     ' not match.
                     pattern = "^\d{0,2}(\.\d{1,4})?$|^100$" : fixup = "" : messageX = EF(" must be 0 and 100", " doit se trouver entre 0 et 100")
                 Case "decimal9fraction4Type".ToUpper
-                    ' These three A4 types share one pattern: up to nine integer digits and
-                    ' exactly four decimals, with a dot only. Only the limit quoted in the message
-                    ' differs.
+                    ' These three A4 types require exactly four decimals, with a dot only. The
+                    ' number of integer digits allowed (nine, eleven, eight) and the limit quoted
+                    ' in the message differ.
                     pattern = "\d{0,9}\.\d{4}" : fixup = "A4" : messageX = String.Format(sErrMaxExceeded, 999999999.99)
                 Case "decimal15_4Type".ToUpper
-                    pattern = "\d{0,9}\.\d{4}" : fixup = "A4" : messageX = String.Format(sErrMaxExceeded, 99999999999.99)
+                    pattern = "\d{0,11}\.\d{4}" : fixup = "A4" : messageX = String.Format(sErrMaxExceeded, 99999999999.99)
                 Case "decimal12_4Type".ToUpper
-                    pattern = "\d{0,9}\.\d{4}" : fixup = "A4" : messageX = String.Format(sErrMaxExceeded, 99999999.99)
+                    pattern = "\d{0,8}\.\d{4}" : fixup = "A4" : messageX = String.Format(sErrMaxExceeded, 99999999.99)
                 Case "signedDecimal15Type".ToUpper
                     pattern = "(-\d{0,13}\.\d{2}|\d{0,13}\.\d{2})|(-\d{0,13},\d{2}|\d{0,13},\d{2})" : fixup = "A" : messageX = String.Format(sErrMaxExceeded, 9999999999999.99)
                 Case "signedDecimal11Type".ToUpper
@@ -243,11 +243,11 @@ Partial Public Class XmlFiling
                 Case "indicator0-1Type".ToUpper
                     ' The message lists Yes, No, Y and N, while the pattern tests a single
                     ' character.
-                    pattern = "[0|1]{1}" : fixup = "B" : messageX = EF(2231, " invalid.  Use Yes, No, Y, N.", " non valide. Utiliser Yes, No, Y, N")
+                    pattern = "[01]{1}" : fixup = "B" : messageX = EF(2231, " invalid.  Use Yes, No, Y, N.", " non valide. Utiliser Yes, No, Y, N")
                 Case "indicator1-2Type".ToUpper
                     pattern = "[1-2]{1}" : messageX = EF(2232, " invalid.  Use 1 or 2", " non valide. Utiliser 1 ou 2")
                 Case "indicator1-3-4Type".ToUpper
-                    pattern = "[1|3|4]" : messageX = EF(2233, " invalid.  Use 1, 3 or 4", " non valide. Utiliser 1,3 or 4")
+                    pattern = "[134]" : messageX = EF(2233, " invalid.  Use 1, 3 or 4", " non valide. Utiliser 1,3 or 4")
                 Case "MRQ_NasType".ToUpper
                     pattern = "\d{9}" : messageX = EF(2234, " invalid NAS", " NAS non valide")
                 Case "MRQ_decimal9Type".ToUpper
