@@ -535,7 +535,7 @@ StartProcessing:
                     If Not Trim(invalidCharacterMessage) = "" Then
                         message = invalidCharacterMessage
                     Else
-                        message = invalidCharacterMessage
+                        message = EF(" invalid", " non valide")
                     End If
                 End If
             End If
