@@ -135,8 +135,8 @@ Partial Public Class XmlFiling
                 End If
                 If GetMessage = "" Then
                     'error message not found
-                    GetMessage = "data"
                     If IsDeveloper() Then Debug.Assert(GetMessage > "", "Missing message in MetaDataR for " & form & ", Message# " & key)
+                    GetMessage = "data"
                 End If
         End Select
 
