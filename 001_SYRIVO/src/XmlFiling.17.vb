@@ -171,11 +171,11 @@ Partial Public Class XmlFiling
     End Function
 
     Private Shared Function UnHtmlify(ByVal toClean As String) As String
-        toClean = toClean.Replace("&amp;", "&")
         toClean = toClean.Replace("&lt;", "<")
         toClean = toClean.Replace("&quot;", """")
         toClean = toClean.Replace("&gt;", ">")
         toClean = toClean.Replace("&apos;", "'")
+        toClean = toClean.Replace("&amp;", "&")
         Return toClean
     End Function
 
