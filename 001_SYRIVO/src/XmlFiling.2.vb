@@ -18,8 +18,8 @@ Partial Public Class XmlFiling
         Try
             ' Only the first return type sets the authorization number. Mid drops the first
             ' character and CInt parses the rest, so "R16" becomes 16. A non-numeric remainder
-            ' throws, and the empty Catch below then skips the whole transmitter record without
-            ' any message.
+            ' throws, and the Catch below then skips the whole transmitter record, shows the error
+            ' and aborts the run.
             Dim slipType As String = ReturnTypeList(0).Trim
 
             ' Slip types 15 and 25 share "001". Any other number falls to "??", which then ends up
@@ -137,10 +137,12 @@ Partial Public Class XmlFiling
 
             XMLSlipLine.EndSection()
 
-            ' The record is written only if every step above succeeded. Any exception discards it
-            ' silently, unlike WriteMMSup and WriteMMSum, which show the error.
+            ' The record is written only if every step above succeeded. Any exception discards it,
+            ' shows the error and aborts the run, as WriteMMCompanyXmlRL does.
             WriteToDisk(MMRecord)
         Catch ex As Exception
+            RemoteClass.ShowErrorMessage(ex, "")
+            Aborted = True
         End Try
 
     End Sub
