@@ -485,19 +485,20 @@ Partial Public Class XmlFiling
             'The 'AS Status' does not work if the parameter is used.
             If ReturnType = "T5018" Then
                 SQL &= "Select '" & statusString & "'" & " As Status, SortSequence, Name1, AccountNoRZ_T5018 as AccountNo, Webcode, '" & ReturnType & "' as ReturnType," & _
-                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0 Order By SortSequence,Name1"
+                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0"
             ElseIf ReturnType = "T5" Or ReturnType = "T5007" Or ReturnType = "T5008" Or ReturnType = "RRSP" Then
                 SQL &= "Select '" & statusString & "'" & " As Status, SortSequence, Name1, AccountNoRZ as AccountNo, Webcode, '" & ReturnType & "' as ReturnType," & _
-                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0 Order By SortSequence,Name1"
+                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0"
             ElseIf ReturnType = "TFSA" Then
                 SQL &= "Select '" & statusString & "'" & " As Status, SortSequence, Name1, AccountNoRZ_TFSA as AccountNo, Webcode, '" & ReturnType & "' as ReturnType," & _
-                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0 Order By SortSequence,Name1"
+                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0"
             Else
                 SQL &= "Select '" & statusString & "'" & " As Status, SortSequence, Name1, AccountNo, Webcode, '" & ReturnType & "' as ReturnType," & _
-                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0 Order By SortSequence,Name1"
+                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0"
             End If
             i += 1
         Next
+        SQL &= " Order By SortSequence,Name1"
 
         rptDirect.MainTable = "Company"
 
@@ -553,9 +554,10 @@ Partial Public Class XmlFiling
             End If
             'The 'AS Status' does not work if the parameter is used.
             SQL &= "Select '" & statusString & "'" & " As Status, SortSequence, Name1, IdNoQ, NEQ, '" & ReturnType & "' as ReturnType," & _
-                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0 Order By SortSequence,Name1"
+                    ReturnType & "Slips as Slips From Company Where " & CompanyFilter & " And " & ReturnType & "Slips >0"
             i += 1
         Next
+        SQL &= " Order By SortSequence,Name1"
 
         rptDirect.MainTable = "Company"
 
