@@ -60,7 +60,7 @@ Partial Public Class XmlFiling
             PrintForms.GetReportInfoDataset(PrintForms.ReportName, "Detail")
 
             PrintForms.RelatedTables = New ArrayList
-            PrintForms.OutputFilename = PDFOutputDir & "ED400 - " & Date.Now.ToString("yyyyMMdd-hhmmss") & ".pdf"
+            PrintForms.OutputFilename = PDFOutputDir & "ED400 - " & Date.Now.ToString("yyyyMMdd-HHmmss") & ".pdf"
             PrintForms.DataToPrint = New DataSet
 
             'Create ED400Temp table
