@@ -242,7 +242,7 @@ Partial Public Class XmlFiling
                 End If
 
                 If InStr(1, UCase(sCleanMessage), UCase("D_SourceCdn")) > 0 Or InStr(1, UCase(sCleanMessage), UCase("D_InteretObligation")) > 0 Then
-                    If sSectionType = "R3SUM" Then
+                    If UCase(CStr(ds.Tables(0).Rows(0).Item("SectionType"))) = "R3SUMMARY" Then
                         kMsg = Replace(kMsg, "[3]", EF(2140, "There is a mixture of savings bond and non-savings bond interest on the RL-3 slips for this company. This is NOT permitted when filing electronically, but IS permitted when filing paper returns.", "Une combinaison d'intérêts provenant d'obligations d'épargne et d'intérêts provenant d'autres sources apparaît sur les relevés 3 pour cette entreprise. La déclaration par voie électronique ne permet PAS cette combinaison, mais la déclaration produit sur papier le permet."))
                         sCleanMessage = Replace(sCleanMessage, "[D_SourceCdn]", "")
                         sCleanMessage = Replace(sCleanMessage, "[D_InteretObligation]", "")
@@ -260,7 +260,7 @@ Partial Public Class XmlFiling
                 Dim splitLNLink As String
                 Dim split() As String
 
-                If sSourceTable.ToUpper.Contains("COMPANY I") Then
+                If sSourceTable.ToUpper.Contains("COMPANY I") Or sSectionType = "COMPANY" Then
                     ' The anchor is the section name without <, > and _, plus "_" and the slip ID.
                     ' For example, "<T4A_NRSUMMARY>" with SlipID 42 gives "#T4ANRSUMMARY_42", and
                     ' after reassignment it gives "#COMPANY_42".
@@ -275,14 +275,14 @@ Partial Public Class XmlFiling
                 ' Return and trust links use companyID and replace the link built above. Text with
                 ' both words, like the R16 return text, ends up with the trust setup link because
                 ' that check runs last.
-                If sSourceTable.ToUpper.Contains("RETURN") Then
+                If sSourceTable.ToUpper.Contains("RETURN") Or sSectionType = "T3RET" Or sSectionType = "R16RET" Then
                     Dim l3 As String
                     l3 = "Edit Return"
                     split = {" [<A HREF='#", sSectionType.Replace("<", "").Replace("_", "").Replace(">", ""), "_", companyID.ToString, "'>", l3, "</A>]"}
                     splitLNLink = String.Join("", split)
                 End If
 
-                If sSourceTable.ToUpper.Contains("TRUST") Then
+                If sSourceTable.ToUpper.Contains("TRUST") Or sSectionType = "R16RET" Or sSectionType = "TRUSTSETUP" Then
                     Dim l4 As String
                     l4 = "Edit Trust Setup"
                     split = {" [<A HREF='#", sSectionType.Replace("<", "").Replace("_", "").Replace(">", ""), "_", companyID.ToString, "'>", l4, "</A>]"}
@@ -350,7 +350,7 @@ Partial Public Class XmlFiling
                 ' Transmitter links always end in "_0", e.g. "<T619>" gives "#T619_0".
                 sTail = " [<A HREF='#" & sSectionType.Replace("<", "").Replace("_", "").Replace(">", "") & "_0'>" & l1 & "</A>]"
                 kMsg = Replace(kMsg, "[2]", FixEncoding(sCleanMessage))
-                kMsg = Replace(kMsg, "[1]", FixEncoding(PrettyMessage(EF(2148, "Check the " & TranslateTag(sXMLTag, CleanError(sSectionType)) & " in the transmitter information.", "Vérifier " & TranslateTag(sXMLTag, CleanError(sSectionType)) & "dans les renseignements sur le préparateur."))) & sTail)
+                kMsg = Replace(kMsg, "[1]", FixEncoding(PrettyMessage(EF(2148, "Check the " & TranslateTag(sXMLTag, CleanError(sSectionType)) & " in the transmitter information.", "Vérifier " & TranslateTag(sXMLTag, CleanError(sSectionType)) & " dans les renseignements sur le préparateur."))) & sTail)
             End If
         End If
 
@@ -365,7 +365,7 @@ Partial Public Class XmlFiling
 
 ' The fallback keeps the raw validator message and line number so the error can still be traced.
 Oops:
-        kMsg = EF("Validator error message: ", "Message d'erreur : ") & errors & tName & EF("Line: ", "Ligne : ") & Str(lineNumber) & tName & EF("AvanTax eForms is unable to determine the exact source of the error. Please call technical support.", "AvanTax eForms est incapable de déterminer la source exacte de l'erreur. Veuillez communiquer avec le soutien technique.")
+        kMsg = EF("Validator error message: ", "Message d'erreur : ") & errors & "<BR>" & EF("Line: ", "Ligne : ") & Str(lineNumber) & "<BR>" & EF("AvanTax eForms is unable to determine the exact source of the error. Please call technical support.", "AvanTax eForms est incapable de déterminer la source exacte de l'erreur. Veuillez communiquer avec le soutien technique.")
         TranslateError2 = kMsg
         Exit Function
         Resume
