@@ -17,7 +17,7 @@ Partial Public Class XmlFiling
         ' Convert the new byte[] into a char[] and then into a string.
         ' This is a slightly different approach to converting to illustrate
         ' the use of GetCharCount/GetChars.
-        Dim asciiChars(System.Text.Encoding.ASCII.GetCharCount(asciiBytes, 0, asciiBytes.Length)) As _
+        Dim asciiChars(System.Text.Encoding.ASCII.GetCharCount(asciiBytes, 0, asciiBytes.Length) - 1) As _
             Char
         System.Text.Encoding.ASCII.GetChars(asciiBytes, 0, asciiBytes.Length, asciiChars, 0)
         result = New String(asciiChars)
@@ -83,6 +83,8 @@ Partial Public Class XmlFiling
             WriteToDisk("</Return>")
 
         Catch ex As Exception
+            RemoteClass.ShowErrorMessage(ex, "While WriteMMCompanyXml")
+            Aborted = True
         Finally
             CurrentlyProcessing = ""
         End Try
@@ -144,6 +146,8 @@ Partial Public Class XmlFiling
 
 
         Catch ex As Exception
+            RemoteClass.ShowErrorMessage(ex, "While WriteMMCompanyXmlRL")
+            Aborted = True
         Finally
             CurrentlyProcessing = ""
         End Try
@@ -152,6 +156,8 @@ Partial Public Class XmlFiling
     '----------------------------------------------------------
     Private Sub WriteToDisk(ByVal recordToPrint As String)
 
+        ' Once the run is aborted (the file too large, closed and deleted), nothing more is written.
+        If Aborted Then Exit Sub
         If DiskNumber = 0 Then
 
             DiskNumber = DiskNumber + 1
@@ -172,6 +178,7 @@ Partial Public Class XmlFiling
             Catch ex As Exception
 
             End Try
+            Exit Sub
 
 
         End If
@@ -344,6 +351,10 @@ Partial Public Class XmlFiling
                 FileOpen(fFreeFile, XmlOutputDirTemp & MMUserFileName, OpenMode.Input)
                 lno = 0.0R
                 For ib = 0 To MinValue(XmlErrorCount - 1, MaxErrorsToReport)
+                    If ib > 0 AndAlso AXmlErrorLine(ib) = AXmlErrorLine(ib - 1) Then
+                        myXmlValidationErrorLine(ib) = myXmlValidationErrorLine(ib - 1)
+                        Continue For
+                    End If
                     Do While Not EOF(fFreeFile)
                         Dim lline As String = LineInput(fFreeFile)
                         lno = lno + 1
