@@ -80,7 +80,7 @@ Partial Public Class XmlFiling
                         TargetFileName = XmlOutputDir & ZipFileName & Format(RefID, "000") & ".XML"
                     End If
                     ' Declining the overwrite goes back and asks for another sequence number.
-                    If File.Exists(TargetFileName) AndAlso Not Confirm(String.Format(EF("{0} already exists, do you want to overwrite it?", "{0}  existe déjà; souhaitez-vous l'écraser?"), TargetFileName), "") Then Continue While
+                    If Not mrqPreliminaryMode AndAlso File.Exists(TargetFileName) AndAlso Not Confirm(String.Format(EF("{0} already exists, do you want to overwrite it?", "{0}  existe déjà; souhaitez-vous l'écraser?"), TargetFileName), "") Then Continue While
                     Exit While
                 End If
                 ' Submission Ref. Incremental ID
@@ -357,7 +357,7 @@ JustCleanupTempFiles:
                     Application.DoEvents()
                     ' The first-row flag is True only for the first row written.
                     DoATableRow2(IIf(errorsFound = 1, True, False), TranslateTag2(KeyR, "TRANSMITTER") & " " & F1, SummaryF1)
-                ElseIf HaveError Then ' critical - won't validate
+                Else ' critical - won't validate
                     errorsFound += 1
                     Application.DoEvents()
                     DoATableRow2(IIf(errorsFound = 1, True, False), EF(2170, "Critical: ", "Critique : ") & TranslateTag2(KeyR, "TRANSMITTER") & F1, SummaryF1)
