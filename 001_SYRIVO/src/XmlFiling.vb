@@ -285,6 +285,7 @@ Partial Public Class XmlFiling                            ' BUILD XML - TRANSMIT
         Try
             DoEventsCount()
             Dim [nothing] As String = "xxxxx"
+            If IsDBNull(data) Then data = ""
             ' Only fields that carry real data are added to the tag list. Structure tags are not.
             If CStr(data) <> [nothing] Then BuildTagList(tag, dbField, formName, englishField)
             ' A T5 account number field also registers the T5 filer ID as a field used.
@@ -426,10 +427,11 @@ Partial Public Class XmlFiling                            ' BUILD XML - TRANSMIT
 
 
             ' This runs only if every AddLine call above returned normally. An exception earlier
-            ' skips the disk write.
+            ' skips the disk write, shows the error and aborts the run, as the other writers do.
             WriteToDisk(MMRecord)
         Catch Ex As Exception
-
+            RemoteClass.ShowErrorMessage(Ex, "While WriteFederalTransmitterRecord")
+            Aborted = True
         End Try
 
     End Sub
