@@ -293,14 +293,16 @@ Public Class ZIP
 
 
             If TypeOf e.Exception Is Xceed.Zip.InvalidDecryptionPasswordException Then
-                ' While the counter is below 3, a wrong password only sets RestoreCode to
-                ' WrongPassword so the caller can prompt again. After that the entry is just
-                ' logged. Either way the entry is skipped and the copy goes on.
+                ' A wrong password sets RestoreCode to WrongPassword so the caller can prompt again;
+                ' after three, the skipped entry is also logged. Either way the entry is skipped and
+                ' the copy goes on.
                 If m_RetryCounter < 3 Then
                     'Report the wrong password
                     RestoreCode = RestoreCodes.WrongPassword
+                    m_RetryCounter += 1
                     e.Action = Xceed.FileSystem.ItemExceptionAction.Ignore
                 Else
+                    RestoreCode = RestoreCodes.WrongPassword
                     Console.WriteLine(Globals.EF(143, "{0} has been skipped due to an invalid password", "{0} a sautée parce que le mot de passe est non valide."), e.CurrentItem.Name)
                     e.Action = Xceed.FileSystem.ItemExceptionAction.Ignore
                 End If
