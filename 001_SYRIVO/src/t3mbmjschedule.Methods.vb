@@ -105,12 +105,12 @@ Public Class T3MBMJSCHEDULE : Inherits T3MBMJ_Schedule_Fields
             _Line2c2 = _Line1
             _Line4c2 = (_Line2c2 - 31000)
             _Line6c2 = RoundCur((_Line4c2 * 0.1275))
-            _Line8c2 = (_Line6c2 - 3348)
+            _Line8c2 = (_Line6c2 + 3348)
         Else
             _Line2c3 = _Line1
             _Line4c3 = (_Line2c3 - 67000)
             _Line6c3 = RoundCur((_Line4c3 * 0.174))
-            _Line8c3 = (_Line6c3 - 7938)
+            _Line8c3 = (_Line6c3 + 7938)
         End If
 
         ' Flat 17.4% on the full amount. It is used only for inter vivos trusts.
