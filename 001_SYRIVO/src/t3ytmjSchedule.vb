@@ -112,7 +112,7 @@ Public Class T3YTMJSCHEDULE
         ElseIf _Line1 <= 81452 Then
             _Line2c2 = _Line1
             _Line4c2 = _Line2c2 - 40726
-            _Line6c2 = RoundCur(_Line4c2 * 0.0926)
+            _Line6c2 = RoundCur(_Line4c2 * 0.0968)
             _Line8c2 = _Line6c2 + 2867
         ElseIf _Line1 <= 126264 Then
             _Line2c3 = _Line1
@@ -130,7 +130,7 @@ Public Class T3YTMJSCHEDULE
         Select Case GetTrustType(getT3ReturnClass())
             Case TrustType.Testamentary
                 ' The zeroed columns make this sum equal to the single filled Line8 column.
-                _Line10 = _Line8c1 + _Line8c2 + _Line8c3
+                _Line10 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4
             Case TrustType.InterVivos
                 _Line10 = _Line9
             Case TrustType.unknown
@@ -173,15 +173,6 @@ Public Class T3YTMJSCHEDULE
         _Line27 = RoundCur(_Line25 * 0.05)
         _Line28 = _Line22 + _Line27
 
-        'Line 29-32 10% Obsolete
-        _Line31 = _Line29 + _Line30
-        ' Line32 is floored at zero, the same way as Line18.
-        If _Line31 < _Line28 Then
-            _Line32 = _Line28 - _Line31
-        Else
-            _Line32 = 0
-        End If
-
         'Line 33-40 40% Obsolete
         If _Line33 <= 100 Then
             _Line34c1 = _Line33
@@ -203,6 +194,15 @@ Public Class T3YTMJSCHEDULE
             _Line30 = _Line40c3
         Else
             _Line30 = 500
+        End If
+
+        'Line 29-32 10% Obsolete
+        _Line31 = _Line29 + _Line30
+        ' Line32 is floored at zero, the same way as Line18.
+        If _Line31 < _Line28 Then
+            _Line32 = _Line28 - _Line31
+        Else
+            _Line32 = 0
         End If
 
 
