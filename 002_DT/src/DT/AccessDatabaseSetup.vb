@@ -516,9 +516,9 @@ Namespace DT
                     If schemaRow("TABLE_NAME").toupper = tableNameToSetup.ToUpper Then
                         If IsDBNull(schemaRow("CONSTRAINT_NAME")) = False Then
 
-                            ' Constraint names starting with "Index_" or "___" go into the key
+                            ' Constraint names starting with "Index_" go into the key
                             ' list, and their column is flagged IsPrimaryKey in FieldsDataBase.
-                            If schemaRow("CONSTRAINT_NAME").ToString.StartsWith("Index_") Or schemaRow("CONSTRAINT_NAME").ToString.StartsWith("___") Then
+                            If schemaRow("CONSTRAINT_NAME").ToString.StartsWith("Index_") Then
                                 Dim ColumnName As Object
                                 ColumnName = schemaRow("COLUMN_NAME")
 
@@ -951,7 +951,7 @@ Namespace DT
 
                 Dim nullstring As String
                 If fieldDef.AllowsNull Then
-                    nullstring = "Null "
+                    nullstring = " Null "
                 Else
                     nullstring = " Not  NULL "
                 End If
@@ -989,7 +989,7 @@ Namespace DT
 
                 Dim nullstring As String
                 If fieldDef.AllowsNull Then
-                    nullstring = "Null "
+                    nullstring = " Null "
                 Else
                     nullstring = " Not  NULL "
                 End If
@@ -1030,7 +1030,7 @@ Namespace DT
             ' The same column name is used on both sides, so table2Name must have a column named
             ' column1Name. With ON Delete cascade, deleting a row in table2Name deletes the rows
             ' of table1Name that point to it.
-            Dim sql As String = "Alter Table  " & table1Name & " Add constraint  " & constraintName & " foreign key (" & column1Name & ") References " & table2Name & "(" & column1Name & ") ON Delete cascade."
+            Dim sql As String = "Alter Table  " & table1Name & " Add constraint  " & constraintName & " foreign key (" & column1Name & ") References " & table2Name & "(" & column1Name & ") ON Delete cascade"
 
             Call DTFile.ExecuteSQL(sql, False)
         End Sub
@@ -1063,7 +1063,7 @@ Namespace DT
             DTFile.ExecuteSQL(sql, False)
 
 
-            ' Polls DTMain's connection, not DTFile's, until the index is no longer listed. Table
+            ' Polls DTFile's connection until the index is no longer listed. Table
             ' and index names compare exact-case, and there is no pass limit.
             If waitForConfirmation Then
                 Dim ConnOleDb As OleDbConnection
@@ -1071,7 +1071,7 @@ Namespace DT
                 Dim schemaTable As System.Data.DataTable
                 Dim I As Integer
 
-                ConnOleDb = DataAccessInterface.DTMain.DbConnection
+                ConnOleDb = DTFile.DbConnection
 
                 ' keep looping through the index table until it no longer contains the index just deleted.
                 Do
