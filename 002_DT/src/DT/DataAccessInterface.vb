@@ -581,8 +581,10 @@ Public NotInheritable Class DataAccessInterface
         whichDB = whichDB.ToUpper
 
         If whichDB = "METADATAR" Then
-            'This creates DTMetadataR
-            DataAccessInterface.CreateMetadataRConnection(table, DataAccess.ConnectionStateType.Manual)
+            'This creates DTMetadataR when it does not exist yet
+            If DataAccessInterface.DTMetadataR Is Nothing Then
+                DataAccessInterface.CreateMetadataRConnection(table, DataAccess.ConnectionStateType.Manual)
+            End If
             cn = DataAccessInterface.DTMetadataR
         ElseIf whichDB = "METADATAD" Then
             cn = DataAccessInterface.DTMetadataD
@@ -615,8 +617,10 @@ Public NotInheritable Class DataAccessInterface
         whichDB = whichDB.ToUpper
 
         If whichDB = "METADATAR" Then
-            'This creates DTMetadataR
-            DataAccessInterface.CreateMetadataRConnection(table, DataAccess.ConnectionStateType.Manual)
+            'This creates DTMetadataR when it does not exist yet
+            If DataAccessInterface.DTMetadataR Is Nothing Then
+                DataAccessInterface.CreateMetadataRConnection(table, DataAccess.ConnectionStateType.Manual)
+            End If
             cn = DataAccessInterface.DTMetadataR
         ElseIf whichDB = "METADATAD" Then
             cn = DataAccessInterface.DTMetadataD
