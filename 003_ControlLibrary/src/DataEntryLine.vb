@@ -655,8 +655,7 @@ Public Class DataEntryLine
         End With
     End Sub
     ''' <summary>
-    ''' Copies the line field by field into a new instance. Language and ErrorLink are not assigned,
-    ''' so the copy holds Language Nothing and ErrorLink "" whatever the source had. A new property
+    ''' Copies the line field by field into a new instance. A new property
     ''' must be added to this list to be carried over.
     ''' </summary>
     Public Function clone() As DataEntryLine
@@ -725,6 +724,8 @@ Public Class DataEntryLine
             newLine.TitleisMultiLine = .TitleisMultiLine
             newLine.TextAlignment = .TextAlignment
             newLine.CustomInfo = .CustomInfo
+            newLine.Language = .Language
+            newLine.ErrorLink = .ErrorLink
         End With
 
         Return newLine
