@@ -495,7 +495,7 @@ Public Class DataEntryPanel
 
         Else
 
-            Dim myGr As System.Drawing.Graphics = ctrl.CreateGraphics
+            Dim myGr As System.Drawing.Graphics
             myGr = ctrl.CreateGraphics
             Dim fontSize As System.Drawing.Size = myGr.MeasureString(ctrl.Text, ctrl.Font).ToSize()
 
@@ -1047,7 +1047,7 @@ Public Class DataEntryPanel
     ''' </summary>
     Private Sub SetTextBoxLength(ByVal txt As DynamicTextBox)
 
-        Dim myGr As Graphics = txt.CreateGraphics
+        Dim myGr As Graphics
 
         myGr = txt.CreateGraphics
         Dim fontSize As System.Drawing.Size = myGr.MeasureString(txt.Text, txt.Font).ToSize()
@@ -1467,9 +1467,9 @@ Public Class DataEntryPanel
             Dim txts As New DynamicTextBox
             i = newLine.BandNumber
             txts.FromElementCode = "H"
+            txts.FakedForProgrammer = True
             txt_helper_DYN(txts, newLine, i, newLine.L1)
             RegisterControl(txts, "DYNTXT", newLine)
-            txts.FakedForProgrammer = True
             SETFONT(txts, newLine)
             txts.FormatType = Common.Globals.BoxType.txt2Qty
 
@@ -1799,9 +1799,9 @@ Public Class DataEntryPanel
             i = newLine.BandNumber
 
             Dim txts As New DynamicTextBox
+            txts.FakedForProgrammer = True
             txt_helper_DYN(txts, newLine, i, newLine.L1)
             RegisterControl(txts, "DYNTXT", newLine)
-            txts.FakedForProgrammer = True
             SETFONT(txts, newLine)
             txts.FormatType = Common.Globals.BoxType.txt2Qty
             txts.Name = "O_L1_TITLELABLE"
@@ -1814,7 +1814,7 @@ Public Class DataEntryPanel
             txts.Height = newLine.DynamicBoxHeight
 
 
-            Dim myGr As Drawing.Graphics = txts.CreateGraphics
+            Dim myGr As Drawing.Graphics
             myGr = txts.CreateGraphics
             Dim FText As Drawing.SizeF = myGr.MeasureString(txts.Text, txts.Font)
             Dim myNewSize As Size = FText.ToSize
@@ -2083,7 +2083,7 @@ Public Class DataEntryPanel
         button.TabStop = newline.Tabstop
         button.TabIndex = newline.TabIndex
 
-        button.BackColor = Color.FromName(CStr(5))
+        button.BackColor = Color.FromKnownColor(CType(5, KnownColor))
 
         AddTooltip(button, newline.Tooltip)
         button.Tag = newline.LookupDataField
@@ -2433,7 +2433,10 @@ Public Class DataEntryPanel
         RecT.Height = Math.Abs(secondY - firstY)
 
         Picturebox1.Refresh()
-        Picturebox1.CreateGraphics.DrawRectangle(Pen, RecT)
+        Dim rectGr As Graphics = Picturebox1.CreateGraphics
+        rectGr.DrawRectangle(Pen, RecT)
+        rectGr.Dispose()
+        Pen.Dispose()
 
 
     End Sub
@@ -3594,6 +3597,7 @@ Public Class DataEntryPanel
             t = Me.Controls(idx)
             If t.Name.Contains("BandLabel_") Then
                 Me.Controls.Remove(t)
+                t.Dispose()
             End If
 
         Next
