@@ -54,8 +54,8 @@ Public Class DynamicRadioButton
         If m_DataEntryClass Is Nothing Then Return
         Dim PropertiesList() As System.Reflection.PropertyInfo
         PropertiesList = m_DataEntryClass.GetType().GetProperties()
-        Dim FieldName As Object = m_DataField.ToUpper()
-        Dim localElmName = m_ElmName.ToUpper
+        Dim FieldName As Object = If(m_DataField, "").ToUpper()
+        Dim localElmName = If(m_ElmName, "").ToUpper
         ' _INT_ elements are only reported by their upper-cased name; the bound object is not
         ' touched.
         If localElmName.StartsWith("_INT_") Then
