@@ -254,6 +254,9 @@ Partial Public Class DynamicSlidePanel
         DoFlip(b1, Nothing)
     End Sub
     Private Sub DoFlip(ByVal sender As Object, ByVal e As EventArgs)
+        If Me.Strt IsNot Nothing AndAlso Me.Strt.IsAlive Then
+            Return
+        End If
         ' Measured before the thread starts so the slide targets the current children.
         SetOpenHeight()
         Me.Strt = New System.Threading.Thread(AddressOf Me.MyThread1)
@@ -261,9 +264,9 @@ Partial Public Class DynamicSlidePanel
 
         If m_DockSide = AttachSide.AttachTop Then
             If m_IsClosed Then
-                b1.Image = My.Resources.Pictures.bullet_toggle_plus
-            Else
                 b1.Image = My.Resources.Pictures.bullet_toggle_minus
+            Else
+                b1.Image = My.Resources.Pictures.bullet_toggle_plus
             End If
         End If
 
