@@ -25,9 +25,11 @@ Public Class DynamicTextBox
         If ErrorState.ToString.ToUpper.Trim = "" Then
             ' Clearing the child controls removes the marker along with any other child of the
             ' box.
+            If bm IsNot Nothing Then bm.Dispose()
             Me.Controls.Clear()
             bm = Nothing
         ElseIf LastErrorState <> Me.ErrorState Then
+            If bm IsNot Nothing Then bm.Dispose()
             Me.Controls.Clear()
             bm = New PictureBox
             ' The codes are R, Y and O in either case. Any other code gives a marker with no
@@ -442,17 +444,21 @@ Public Class DynamicTextBox
 
                         ' A minus sign anywhere makes the whole number negative. For example
                         ' "12-3" stores -123, and "-" on its own stores 0.
-                        If Text.Contains("-") Then
-                            Dim holderMinusSignStringNumberOfLetters As String = Text.Replace("-", "")
-                            If holderMinusSignStringNumberOfLetters = "" Then
-                                holderMinusSignStringNumberOfLetters = "0"
+                        Try
+                            If Text.Contains("-") Then
+                                Dim holderMinusSignStringNumberOfLetters As String = Text.Replace("-", "")
+                                If holderMinusSignStringNumberOfLetters = "" Then
+                                    holderMinusSignStringNumberOfLetters = "0"
+                                End If
+                                data = -1 * CInt(holderMinusSignStringNumberOfLetters.Replace("-", ""))
+                            Else
+                                ' CInt throws for text beyond the Integer range, for example
+                                ' "3000000000", and the bound property then keeps its old value.
+                                data = CInt(Text)
                             End If
-                            data = -1 * CInt(holderMinusSignStringNumberOfLetters.Replace("-", ""))
-                        Else
-                            ' CInt throws for text beyond the Integer range, for example
-                            ' "3000000000", and nothing here catches it.
-                            data = CInt(Text)
-                        End If
+                        Catch ex As OverflowException
+                            Exit For
+                        End Try
                     Else : data = 0
                     End If
                     myPropInfo3.SetValue(DataEntryClass, data, Nothing)
@@ -578,10 +584,8 @@ Public Class DynamicTextBox
 
 
         'This following code has to be completely different here - not_page settings can be bypassed - not good April 19th, 2010
-        If (SelectionListName.Length <> 0) And (LookupDataField.Length = 0) Then
-            ' The test above reads Length on both SelectionListName and LookupDataField, so both
-            ' must be set, even to an empty string, before the box loses focus. Neither has a
-            ' default.
+        If (Not String.IsNullOrEmpty(SelectionListName)) AndAlso String.IsNullOrEmpty(LookupDataField) Then
+            ' An unset SelectionListName or LookupDataField counts as empty in the test above.
             Dim goodpage As Boolean = False
             Dim data As Integer
             Try
