@@ -140,9 +140,11 @@ Public Class SlipPicklist
         Dim backgroundBrush As Brush
         backgroundBrush = New SolidBrush(backcolor)            'draws the background
         e.Graphics.FillRectangle(backgroundBrush, e.Bounds)
+        backgroundBrush.Dispose()
 
         textBrush = New SolidBrush(forecolor)                   'draws the  text
         e.Graphics.DrawString(ListBox1.Items(e.Index).ToString, theFont, textBrush, New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+        textBrush.Dispose()
 
         e.DrawFocusRectangle()
 
@@ -333,10 +335,12 @@ Err_Renamed:
             Dim intResult As Integer
             If _Ascending Then
                 ' slipid is read late bound, so both items must expose it.
-                intResult = New CaseInsensitiveComparer().Compare(x.ToString & x.slipid.ToString, y.ToString & y.slipid.ToString)
+                intResult = New CaseInsensitiveComparer().Compare(x.ToString, y.ToString)
+                If intResult = 0 Then intResult = New CaseInsensitiveComparer().Compare(x.slipid.ToString, y.slipid.ToString)
                 Return intResult
             Else
-                intResult = New CaseInsensitiveComparer().Compare(y.ToString & y.slipid.ToString, x.ToString & x.slipid.ToString)
+                intResult = New CaseInsensitiveComparer().Compare(y.ToString, x.ToString)
+                If intResult = 0 Then intResult = New CaseInsensitiveComparer().Compare(y.slipid.ToString, x.slipid.ToString)
                 Return intResult
             End If
         End Function
