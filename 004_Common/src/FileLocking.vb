@@ -281,7 +281,7 @@ Public Class FileLocking
         If myFileNameM2.ToUpper = FileName.ToUpper Then Return True
         If myFileNameM3.ToUpper = FileName.ToUpper Then Return True
         If myFileNameT.ToUpper = FileName.ToUpper Then Return True
-        If Globals.CurrentDataFile = FileName.ToUpper Then Return True
+        If UCase(Globals.CurrentDataFile) = FileName.ToUpper Then Return True
         Return False
     End Function
 
@@ -428,24 +428,24 @@ Public Class FileLocking
                 End If
             Next
             RetVal = True
-            ' Both fields get the lock file path here, not the data file name, so
-            ' AlreadyLockedByMe matches this slot only when given that lock path.
+            ' The lock field gets the lock file path and the name field the data file name, so
+            ' AlreadyLockedByMe matches this slot when given the data file name.
             Select Case FileNumber
                 Case FileToLock.Normal
                     myLockFileName = MyLockFile
-                    myFileName = MyLockFile
+                    myFileName = fileName
                 Case FileToLock.Merge1
                     myLockFileNameM1 = MyLockFile
-                    myFileNameM1 = MyLockFile
+                    myFileNameM1 = fileName
                 Case FileToLock.Merge2
                     myLockFileNameM2 = MyLockFile
-                    myFileNameM2 = MyLockFile
+                    myFileNameM2 = fileName
                 Case FileToLock.Merge3
                     myLockFileNameM3 = MyLockFile
-                    myFileNameM3 = MyLockFile
+                    myFileNameM3 = fileName
                 Case FileToLock.Transfer
                     myLockFileNameT = MyLockFile
-                    myFileNameT = MyLockFile
+                    myFileNameT = fileName
             End Select
         Catch exZ As IOException
             ' ignore
