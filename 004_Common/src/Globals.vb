@@ -430,7 +430,7 @@ Public Class Globals
         If Not IsNumeric(X) Then Return 0
         ' Non-numeric input and values above the Int32 maximum both give 0 instead of throwing.
         ' CInt rounds halves to even, so "12.5" gives 12 and "13.5" gives 14.
-        If X > 2147483647.0 Then Return 0 Else Return CInt(X)
+        If X > 2147483647.0 Or X < -2147483648.0 Then Return 0 Else Return CInt(X)
 
     End Function
 
@@ -495,6 +495,7 @@ Public Class Globals
                 Debug.Assert(False, "File does not exist or filename not passed to this function")
                 Return False
             End If
+            Return DoesTableExist(tblName, dbFilePathAndName)
         End If
 
         Dim count As Int16 = 1
@@ -599,11 +600,13 @@ Public Class Globals
 
                     ' Keep any eye on a possible endless loop
                     count += CShort(1)
-                    Continue Do
+                    If count <= 2 Then Continue Do
                 End If
+                Throw
 
             Catch exp As Exception
-                ' Don't know the potential exceptions - do nothing
+                ' Don't know the potential exceptions - pass them on
+                Throw
             End Try
             Exit Do
         Loop
@@ -624,6 +627,7 @@ Public Class Globals
         ' Open the File. Use try to catch when bad, keep 
         Dim cn As New OleDb.OleDbConnection(connectionString)
         cn.Open()
+        Try
 
         Dim tbl As New DataTable
         ' TOP 1 is enough, because Fill builds the column list from the schema even when the table
@@ -641,8 +645,10 @@ Public Class Globals
         End If
 
         tbl.Dispose()
+        Finally
         cn.Close()
         cn.Dispose()
+        End Try
     End Function
 
     Public Shared Function DecodeColor(ByVal colour As String) As Color
@@ -736,6 +742,7 @@ Public Class Globals
                          "Data Source=" & dbPath
             Dim cn As New OleDb.OleDbConnection(connectionString)
             cn.Open()
+            Try
 
             ' The lookup matches on the number and both texts together. Changing either text for
             ' the same number therefore inserts a new row instead of counting up the old one.
@@ -793,8 +800,10 @@ Public Class Globals
             cmd.Parameters.AddWithValue("@French", french)
             cmd.Parameters.AddWithValue("@UserName", IfNull(UserName, ""))
             cmd.ExecuteNonQuery()
+            Finally
             cn.Close()
             cn.Dispose()
+            End Try
 
         End If
     End Sub
@@ -804,7 +813,7 @@ Public Class Globals
         Dim MissingNumbers As New ArrayList
         MissingNumbers = EF_MissingNum()
 
-        Return Not MissingNumbers.IndexOf(checkNumber) <> -1
+        Return MissingNumbers.IndexOf(checkNumber) <> -1
 
     End Function
 
@@ -1531,10 +1540,10 @@ Public Class Globals
     Public Shared Function FormatCurrencyString(ByVal dblValue As Double) As String
         Dim sngTemp As Double
         ' The decimal point is always a literal period, whatever the culture. For 12.346 the
-        ' fraction becomes 34.6+0.5=35.1, giving the digits 3 and 5, so the result is "12.35".
-        FormatCurrencyString = "" & Math.Floor(dblValue).ToString.Trim & "."
-        sngTemp = 100 * (dblValue - Math.Floor(dblValue)) + 0.5
-        FormatCurrencyString = FormatCurrencyString & CStr(Math.Floor(sngTemp / 10))
+        ' amount in cents becomes 1234.6+0.5=1235.1, rounded down to 1235, so the result is "12.35".
+        sngTemp = Math.Floor(Math.Abs(dblValue) * 100 + 0.5)
+        FormatCurrencyString = CStr(IIf(dblValue < 0 And sngTemp > 0, "-", "")) & Math.Floor(sngTemp / 100).ToString.Trim & "."
+        FormatCurrencyString = FormatCurrencyString & CStr(Math.Floor((sngTemp Mod 100) / 10))
         FormatCurrencyString = FormatCurrencyString & CStr(Math.Floor(sngTemp Mod 10))
     End Function
 
@@ -1690,7 +1699,7 @@ Public Class Globals
         ' ReadT4NetPaths must have run first so these fields are set. The checks stop at the first
         ' folder that cannot be made writable. The function then returns its default of False, and
         ' the folders after it are left untested.
-        If SetWritablePath(EF(611, "backups", "copies de sauvegarde"), BackupDir, BaseT4Directory & "User Settings\") = False Then
+        If SetWritablePath(EF(611, "backups", "copies de sauvegarde"), BackupDir, BaseT4Directory & "Backups\") = False Then
             Exit Function
         End If
 
@@ -2498,6 +2507,7 @@ Public Class Globals
         ' Open the file
         Dim fsErrorLog As New System.IO.FileStream(ErrorLogPathName, System.IO.FileMode.Append, System.IO.FileAccess.Write)
         Dim swErrorLog As New System.IO.StreamWriter(fsErrorLog)
+        Try
 
         swErrorLog.Write("Title:       " & title & vbCrLf)
         swErrorLog.Write("Message:     " & message & vbCrLf)
@@ -2533,8 +2543,10 @@ Public Class Globals
 
         swErrorLog.Write("Date/Time:  " & Date.Now.ToString & vbCrLf)
         swErrorLog.Write("================================================" & vbCrLf)
+        Finally
         swErrorLog.Close()
         fsErrorLog.Close()
+        End Try
     End Sub
 
 #End Region
@@ -2603,7 +2615,9 @@ Public Class Globals
         ' Measures with GDI+. CompactString uses TextRenderer, which is GDI, so the two widths can
         ' differ for the same text.
         objGraphic = Graphics.FromHwnd(IntPtr.Zero)
-        Return objGraphic.MeasureString(myText, myFont).Width
+        Using objGraphic
+            Return objGraphic.MeasureString(myText, myFont).Width
+        End Using
     End Function
 
 #End Region
@@ -2967,7 +2981,7 @@ Public Class Globals
         ' therefore be final before this runs, or this list reflects the wrong edition.
         ReturnTypesAllForVersion.AddRange(ReturnTypesAll)
         For k As Integer = 0 To SlipTablesAll.Count - 1
-            If Not IsSlipTableInVersion(CStr(SlipTablesAll.Item(k))) _
+            If Not SlipTablesRequired.Contains(SlipTablesAll.Item(k)) AndAlso Not IsSlipTableInVersion(CStr(SlipTablesAll.Item(k))) _
                 Then ReturnTypesAllForVersion.Remove(SlipTablesAll.Item(k))
         Next
 
