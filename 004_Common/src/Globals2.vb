@@ -56,8 +56,9 @@ Public Class Globals2
     ''' </summary>
     Public Shared Function AdobeExePath() As String
         Try
-            Dim myKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Classes\AcroExch.Document\shell\open\command")
-            AdobeExePath = myKey.GetValue("")
+            Using myKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Classes\AcroExch.Document\shell\open\command")
+                AdobeExePath = myKey.GetValue("")
+            End Using
             AdobeExePath = AdobeExePath.Replace("""%1""", "")
             AdobeExePath = AdobeExePath.Replace("""", "")
         Catch ex As Exception
@@ -319,6 +320,8 @@ Public Class AddressSnapshot
     Public Shared Sub Clear()
         Name1 = ""
         Name2 = ""
+        Name1Line2 = ""
+        Name2Line2 = ""
         Firstname1 = ""
         FirstName2 = ""
         LastName1 = ""
