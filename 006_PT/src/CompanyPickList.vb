@@ -91,7 +91,7 @@ Public Class CompanyPickList
                 found = False
                 ' The entry is removed and re-added rather than edited, so the sorted list places
                 ' a renamed company correctly. An unknown number is added as new. Only ListBox1 is
-                ' updated.
+                ' edited here; a visible filtered list is rebuilt from it afterwards.
                 For ctr = 0 To ListBox1.Items.Count - 1
                     If ListBox1.Items(ctr).CompanyNumber = companyNumber Then
                         ListBox1.Items.RemoveAt(ctr)
@@ -118,6 +118,7 @@ Public Class CompanyPickList
                 Next
             Case Else
         End Select
+        If ListBox2.Visible Then TxtFilterString_TextChanged(TxtFilterString, EventArgs.Empty)
 
     End Sub
 
@@ -263,6 +264,7 @@ Public Class CompanyPickList
                     If Navigationstring.Length > 0 Then
                         Navigationstring = Navigationstring.Substring(0, Navigationstring.Length - 1)
                     End If
+                Case vbCr
                 Case Else
                     Dim tempchar As Char
                     tempchar = e.KeyChar
