@@ -72,7 +72,7 @@ Public Class ConfigureDb
             My.Forms.MDIParent.CompanyList.Items.Clear()
             My.Forms.MDIParent.SetupMenus("")
 
-            Dim bd As New BackupDialog
+            Using bd As New BackupDialog
             bd.FileToBackup = RestoreDatabaseName
             bd.ShowDialog()
 
@@ -85,6 +85,7 @@ Public Class ConfigureDb
             Else
                 Return False
             End If
+            End Using
 
         Catch ex As Exception
             ShowErrorMessage(ex, EF(1759, "Error in Backup", "Erreur dans la copie de sauvegarde"))
@@ -561,6 +562,8 @@ Public Class ConfigureDb
                     ShowMessageBox(EF("The program is unable to configure the database because it is in use. Please have everyone using the database close the program and try again, or click Close to exit.", "La configuration de la base de données a échoué car elles sont en cours d'utilisation. Demandez à tous les utilisateurs de la base de données de quitter le programme et réessayez, ou cliquez sur Fermer pour quitter."), EF("Database In Use", "Base de données en cours d'utilisation"))
 
                     FileLocking.LockFile(Globals.CurrentDataFile)
+                    My.Forms.MDIParent.LoadCompanyList()
+                    Company.LockCurrentCompany(CurrentCompanyNumber)
                     Exit Sub
                 End If
             End If
@@ -733,6 +736,7 @@ Public Class ConfigureDb
 
         Catch ex As Exception
             RemoteClass.ShowErrorMessage(ex, "")
+            bStoredBring = False
         Finally
             RemoteClass.ShowStatusMessage("")
             Cursor.Current = Cursors.Default
