@@ -123,6 +123,7 @@ Partial Public Class DataEntryDriver
         Dim this = New DynamicTextBox
         this = sender
         g = this.CreateGraphics
+        g.Dispose()
         g = this.CreateGraphics
         textSize = g.MeasureString(this.Text, this.Font).ToSize
         g.Dispose()
