@@ -26,9 +26,9 @@ KeepCoordinating:
                         Dim item As DataEntryScreenInformation
                         Dim stoppingindex As Integer
                         Dim recordindex As Integer
-                        Dim AlreadyDone(10) As Boolean
-' Each rescan numbers the matching screens again from 1. AlreadyDone is keyed by that position, so
-' a screen is updated only once for each associated form.
+                        Dim AlreadyDone As New ArrayList
+' Each rescan numbers the matching screens again from 1. AlreadyDone holds the screens already
+' updated, so a screen is updated only once for each associated form.
 ProcessedAlready:
                         recordindex = 0
                         For Each item In DECollection
@@ -42,14 +42,14 @@ ProcessedAlready:
                                     ' below.
                                     stoppingindex = DECollection.Count
                                     recordindex += 1
-                                    If Not AlreadyDone(recordindex) Then
+                                    If Not AlreadyDone.Contains(item) Then
                                         item.TaxSlipClass.ShowTipNumber = 0
                                         item.TaxSlipClass.UpdateDependentData(d.TaxSlipClass, e)
                                         If CurrentCoordinationGroup Is Nothing Then CurrentCoordinationGroup = New ArrayList
                                         ' Each slip class enters the coordination group only once,
                                         ' however many passes or restarts reach it.
                                         If Not CurrentCoordinationGroup.Contains(item.TaxSlipClass) Then CurrentCoordinationGroup.Add(item.TaxSlipClass)
-                                        AlreadyDone(recordindex) = True
+                                        AlreadyDone.Add(item)
                                     Else
                                         Common.ProgrammersModeVariables.myDebugLine("UpDepend", "SKIP UpDepend " + item.TaxSlipClass.tablename)
                                     End If
@@ -62,7 +62,7 @@ ProcessedAlready:
                                     Else
                                         ' A changed count means the collection was altered during
                                         ' the scan, so the scan starts over. AlreadyDone keeps its
-                                        ' flags, so screens already updated are skipped.
+                                        ' entries, so screens already updated are skipped.
                                         If DECollection.Count <> stoppingindex Then 'if we closed part of this form collection (e.g., the link form, then start again
                                             Debug.Print("Restart2")
                                             GoTo ProcessedAlready
