@@ -74,7 +74,7 @@ Partial Public Class DataEntryDriver
 
         If ProgrammersModeVariables.CurrentActionOnSelected = "AL" Then
             '' Get the left edge of the first selected control
-            Dim MinLeftPosition As Short = 0
+            Dim MinLeftPosition As Short = Short.MinValue
             For Each cie As ControlInfoElement In DEClass.registeredcontrollist
                 Try
                     If CType(cie.Control.backcolor, Color) = ProgrammersModeVariables.selectedColour Then
@@ -84,13 +84,20 @@ Partial Public Class DataEntryDriver
                 Catch ex As Exception
                 End Try
             Next
-            ' 0 is taken as no highlighted field found, so nothing is moved.
-            If MinLeftPosition <> 0 Then
+            ' Short.MinValue is taken as no highlighted field found, so nothing is moved.
+            If MinLeftPosition <> Short.MinValue Then
                 For Each cie As ControlInfoElement In DEClass.registeredcontrollist
                     Try
                         If CType(cie.Control.backcolor, Color) = ProgrammersModeVariables.selectedColour Then
+                            Dim elementCode As String = CType(cie.Control, DynamicTextBox).FromElementCode
+                            Dim previousLeft As Object = cie.Control.left
                             cie.Control.left = MinLeftPosition
-                            SavePropertiesOnSelectedControls(CType(cie.Control, DynamicTextBox).FromElementCode, cie.Control, cie)
+                            Try
+                                SavePropertiesOnSelectedControls(elementCode, cie.Control, cie)
+                            Catch
+                                cie.Control.left = previousLeft
+                                Throw
+                            End Try
                         End If
                     Catch ex As Exception
                     End Try
