@@ -138,7 +138,7 @@ Partial Public Class DataEntryScreen
 
            For Each p As Panel In MasterPanels
                p.Left = Divider.Left + 4
-               p.Width = VBForm.Width - PickListPanel.Width - 8
+               p.Width = VBForm.Width - (Divider.Left - 4) - 8
            Next
 
            ' With the divider at 254, the pick list becomes 250 wide.
@@ -234,6 +234,7 @@ Partial Public Class DataEntryScreen
                Divider.BorderStyle = BorderStyle.None
                Divider.Visible = True
 
+               RemoveHandler PickListControl.SlipSelectedEvent, AddressOf SlipSelected
                AddHandler PickListControl.SlipSelectedEvent, AddressOf SlipSelected
 
                VBForm.ResumeLayout()
