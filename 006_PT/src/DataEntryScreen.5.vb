@@ -341,7 +341,9 @@ Partial Public Class DataEntryScreen
         Else
             DEClass.MoveNext(False)
         End If
-        If PickListPanel.Visible Then MaintainPicklist("L", DEClass.GetValueByProperty(DEClass.IdentityField), "")
+        If Not PickListPanel Is Nothing Then
+            If PickListPanel.Visible Then MaintainPicklist("L", DEClass.GetValueByProperty(DEClass.IdentityField), "")
+        End If
 
 
     End Sub
