@@ -158,7 +158,7 @@ Partial Public Class DataEntryScreen
             For Each floater As ControlInfoElement In DEClass.registeredcontrollist
                 ' FloatToPages lists page numbers each followed by a comma, so page 3 matches
                 ' "3,"; the value "A" floats the control to every page.
-                If floater.FloatToPages.Contains(toPageNumber.ToString() + ",") Or _
+                If ("," + floater.FloatToPages.Replace(" ", "")).Contains("," + toPageNumber.ToString() + ",") Or _
                 floater.FloatToPages = "A" Then
                     If floater.PageNumber = fromPageNumber Then
                         ControlsToMove.Add(floater)
@@ -220,7 +220,7 @@ Partial Public Class DataEntryScreen
         If 1 = 1 Then
             Dim ControlsToMove As New ArrayList
             For Each floater As ControlInfoElement In DEClass.registeredcontrollist2
-                If floater.FloatToPages.Contains(toPageNumber.ToString() + ",") Or _
+                If ("," + floater.FloatToPages.Replace(" ", "")).Contains("," + toPageNumber.ToString() + ",") Or _
                  floater.FloatToPages = "A" Then
                     If floater.PageNumber = fromPageNumber Then
                         ControlsToMove.Add(floater)
