@@ -129,6 +129,7 @@ Public Class EditListFilterModify
         ' both places must build it the same way.
         Dim SqlClause As String = EF(UnableToDetermineEn, UnableToDetermineFr)
         Dim FormattedDateForSqlClause As String
+        Dim ParsedDate As Date
 
         ' Only called while Set Filter is enabled, which requires a selected field.
         Dim ThisFieldItem As FieldItem = CType(cboField.SelectedItem, FieldItem)
@@ -163,11 +164,12 @@ Public Class EditListFilterModify
                 If Condition = AnytimeEn Or Condition = AnytimeFr Then
                     ' 1/1/1900 is treated as the nil date here, so Anytime means every row that
                     ' holds a real date.
-                    SqlClause = FieldName & " <> #" & CStr(#1/1/1900#) & "#"
-                ElseIf IsDate(AdjustedString) Then
-                    ' Written month first between # marks, whatever form the user typed. A value
+                    SqlClause = FieldName & " <> #" & #1/1/1900#.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
+                ElseIf Date.TryParse(AdjustedString, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, ParsedDate) OrElse Date.TryParse(AdjustedString, ParsedDate) Then
+                    ' Read month first, as the date boxes show it, else in the regional order;
+                    ' written month first between # marks, whatever form the user typed. A value
                     ' that is not a date leaves the clause undetermined.
-                    FormattedDateForSqlClause = "#" & String.Format("{0:MM/dd/yyyy}", CDate(AdjustedString)) & "#"
+                    FormattedDateForSqlClause = "#" & String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:MM/dd/yyyy}", ParsedDate) & "#"
 
                     If Condition = OnEn Or Condition = OnFr Then
                         SqlClause = FieldName & " = " & FormattedDateForSqlClause
@@ -175,7 +177,7 @@ Public Class EditListFilterModify
                         SqlClause = FieldName & " >= " & FormattedDateForSqlClause
                     ElseIf Condition = OnOrBeforeEn Or Condition = OnOrBeforeFr Then
                         'The report source may complain if the date column contains some rows with nil dates, so don't let nil values in.
-                        SqlClause = FieldName & " <= " & FormattedDateForSqlClause & " AND " & FieldName & " <> #" & CStr(#1/1/1900#) & "#"
+                        SqlClause = FieldName & " <= " & FormattedDateForSqlClause & " AND " & FieldName & " <> #" & #1/1/1900#.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     End If
                 End If
             Case EFT.dtCurrency, EFT.dtNumeric, EFT.dtInteger, EFT.dtAutoincrement
@@ -196,6 +198,7 @@ Public Class EditListFilterModify
                 ' If the value is still not numeric after unformatting, the undetermined text is
                 ' returned.
                 If IsNumeric(AdjustedString) Then
+                    AdjustedString = CDec(AdjustedString).ToString(System.Globalization.CultureInfo.InvariantCulture)
                     If Condition = EqualsEn Or Condition = EqualsFr Then
                         SqlClause = FieldName & " = " & AdjustedString
                     ElseIf Condition = IsNotEqualToEn Or Condition = IsNotEqualToFr Then
