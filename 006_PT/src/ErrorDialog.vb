@@ -6,7 +6,7 @@ Public Class ErrorDialog
 
     ''' <summary>
     ''' Fills the dialog from an exception. Any failure while picking the stack trace apart lands in
-    ''' the Catch, which replaces the whole text with one fixed bilingual message, so the dialog
+    ''' the Catch, which adds one fixed bilingual message after the exception message, so the dialog
     ''' still opens.
     ''' </summary>
     Public Sub Setup(ByVal ex As Exception, Optional ByVal specialMessage As String = "")
@@ -52,7 +52,9 @@ Public Class ErrorDialog
             ' The full trace stays hidden until Show Details is clicked.
             txtDetails.Visible = False
         Catch ex2 As System.Exception
-            txtMain.Text = EF(1778, "Error in Error Handler", "Erreur du sous-programme de traitement d'erreur")
+            txtMain.Text += EF(1778, "Error in Error Handler", "Erreur du sous-programme de traitement d'erreur")
+            If specialMessage <> "" Then txtMain.Text += vbCrLf & vbCrLf & specialMessage
+            txtDetails.Text = ex.StackTrace
         End Try
     End Sub
 
