@@ -42,9 +42,13 @@ Public Class Form2
                 System.IO.File.Delete(filename)
             End If
             proc = System.Diagnostics.Process.Start("C:\t4net\MRQWebService\bin\Debug\webservice.exe", textSend)
-            ' Blocks the UI thread until the helper creates the file.
-            Do While System.IO.File.Exists(filename) = False
+            ' Blocks the UI thread until the helper creates the file or exits.
+            Do While System.IO.File.Exists(filename) = False AndAlso Not proc.HasExited
+                proc.WaitForExit(100)
             Loop
+            If System.IO.File.Exists(filename) = False Then
+                Exit Sub
+            End If
             ' MainWindowHandle is read only after the helper has a window and is idle; before
             ' that, there is nothing to reparent.
             proc.WaitForInputIdle()
@@ -72,8 +76,11 @@ Public Class Form2
 
         ' Errors are ignored here, for example when the helper has already exited.
         Try
-            proc.Kill()
-            proc.Close()
+            Try
+                proc.Kill()
+            Finally
+                proc.Close()
+            End Try
         Catch ex As Exception
 
         End Try
