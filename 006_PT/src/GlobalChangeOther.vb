@@ -507,14 +507,15 @@ Public Class GlobalChangeOther
         Dim slipStatusWhereClause As String = GetSlipStatusWhereClause(RtnType, ss)
         Dim cmdStr As String = "Update " & RtnType & " Set " & slipStatusWhereClause
         cmdStr = cmdStr & " Where " & CompanyCriteria
-        ' A failed update is swallowed, and the remaining return types and companies still run.
-        ' Only a developer sees the message.
+        ' A failed update stops the run and is passed to the caller, which reports the error.
+        ' A developer also sees the table name.
         Try
             DT.DataAccessInterface.DTMain.ExecuteUpdate(cmdStr)
         Catch ex As Exception
             If IsDeveloper() Then
                 MsgBox("SQL Update failed for table " & RtnType)
             End If
+            Throw
         End Try
     End Sub
     Private Sub Apply_ChangeTaxYear(ByVal RtnType As String, ByVal CompanyCriteria As String)
