@@ -27,34 +27,42 @@ Public Class GridCode
                         ' ShowDialog blocks until the grid closes, so OpenGrid returns only after
                         ' the user is done with it.
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "B"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "C"
                         Dim TheGrid As New T3S1GridA
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "D"
                         Dim TheGrid As New T3S1GridC
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "E"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "F"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "G"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "H"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                 End Select
             Case "T3S1055"
                 Select Case GridName
@@ -62,35 +70,43 @@ Public Class GridCode
                         Dim TheGrid As New T3S1GridA
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "J"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "K"
                         Dim TheGrid As New T3S1GridA
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "L"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "M"
                         Dim TheGrid As New T3S1GridC
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "N"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "O"
                         Dim TheGrid As New T3S1GridB
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                     Case "P"
                         ' P is the only code that opens a T1055Grid.
                         Dim TheGrid As New T1055Grid
                         TheGrid.setup(CurrentCompanyNumber, tablename, GridName)
                         TheGrid.ShowDialog()
+                        TheGrid.Dispose()
                 End Select
         End Select
     End Sub
