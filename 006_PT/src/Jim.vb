@@ -27,12 +27,14 @@ Public NotInheritable Class Jim
 
         Dim existingArray As New ArrayList
 
+        Try
         While Not r.EndOfStream
             linedata = r.ReadLine
             Dim l As Integer = linedata.IndexOf("CG.EF")
             If l <> -1 Then
                 Dim op As Integer = linedata.IndexOf("(", l)
                 Dim op2 As Integer = linedata.IndexOf(",", l)
+                If op <> -1 AndAlso op2 > op Then
 
                 ' This takes the text between the first "(" and the first "," after "CG.EF". For
                 ' example, "CG.EF(12, ..." gives "12".
@@ -43,9 +45,12 @@ Public NotInheritable Class Jim
 
                 ' Non-numeric ids are still stored, but they never raise the maximum.
                 existingArray.Add(CG_EF)
+                End If
             End If
         End While
-        r.Close()
+        Finally
+            r.Close()
+        End Try
 
         MsgBox("Highest EF number found: " & curMaxCGEF.ToString)
         outStream = File.CreateText("C:\T4Net\MyData\CGEF_Missing.txt")
