@@ -135,6 +135,7 @@ Partial Public Class PrintFormsDialog
             ctlGroupBoxSlips.Text = EF(1412, "Slips Included In Totals", "Feuillets compris dans les totaux")
             Dim CurrGraphics As Graphics = Graphics.FromHwnd(IntPtr.Zero)
             Dim textSize As SizeF = CurrGraphics.MeasureString(ctlGroupBoxSlips.Text, ctlGroupBoxSlips.Font)
+            CurrGraphics.Dispose()
             ' The width is taken from the measured caption so the longer summary title fits.
             ctlGroupBoxSlips.Width = CInt(textSize.Width * 1.5)
             ctlGroupBoxSlips.Height = chkPrintInactive.Top + chkPrintInactive.Height + 10 + 50
@@ -261,7 +262,7 @@ Partial Public Class PrintFormsDialog
                     If IsDeveloper() Then
                         Dim stime As DateTime = Now
                         Dim diff As TimeSpan = stime.Subtract(Stopwatch)
-                        Dim ms As Integer = diff.Milliseconds
+                        Dim ms As Integer = CInt(diff.TotalMilliseconds)
                         RemoteClass.ShowStatusMessage(ms.ToString() & " milliseconds elapsed to delete temp pdf files")
                     End If
                     PDFsToDelete.Remove(s)
