@@ -157,6 +157,7 @@ Partial Public Class PrintFormsDialog
         PrintFormsDialogAdvanced.ReportName = ReportName
         PrintFormsDialogAdvanced.ReportTitle = TabText
         PrintFormsDialogAdvanced.ShowDialog()
+        PrintFormsDialogAdvanced.Dispose()
 
     End Sub
 
