@@ -10,7 +10,7 @@ Imports Common.Globals2
 Partial Public Class PrintFormsDialog
     Inherits WeifenLuo.WinFormsUI.Docking.DockContent
 
-    Dim Navigationstring As String
+    Dim Navigationstring As String = ""
     Private ShiftClickAnchor As Integer
     Private CreatingPDFs As Boolean
     Private IsLoading As Boolean
