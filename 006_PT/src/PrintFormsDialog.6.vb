@@ -16,7 +16,7 @@ Partial Public Class PrintFormsDialog
         Dim LetterSheetsPerPage As String = EF("1/page on letter-size", "1 relevé par page sur format lettre")
         Dim LetterSheets2PerPage As String = EF("2/page on letter-size", "2 feuillets par page sur format lettre")
         Dim Letter3SheetsPerPage As String = EF("3/page on letter-size", "3 feuillets par page sur format lettre")
-        Dim Legal3SheetsPerPage As String = EF("3/page on legal-size", "2 feuillets par page sur format légal")
+        Dim Legal3SheetsPerPage As String = EF("3/page on legal-size", "3 feuillets par page sur format légal")
         Dim RQPreprinted As String = EF("RQ letter-size", "Formulaires de RQ (format lettre)")
 
         Dim RQLegal As String = EF("RQ legal-size", "Formulaires de RQ (format légal)")
