@@ -41,6 +41,7 @@ Partial Public Class PrintFormsDialogAdvanced
     End Sub
 
     Private Sub txtMaxPages_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtMaxPages.TextChanged
+        If txtMaxPages.Text = "" Then Exit Sub
         Dim l_Value As Integer = CIntX(txtMaxPages.Text)
         If l_Value > 99999 Then l_Value = 99999
         If l_Value < 0 Then l_Value = 0
