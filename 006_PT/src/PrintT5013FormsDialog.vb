@@ -549,6 +549,7 @@ Public Class PrintT5013FormsDialog
             If Not CompanySelection1.HandleCompanyLocking(StartCreating) Then Exit Sub
 
             'Make sure any shared calculations are done before printing
+            MyPrintForms.ReportAborted = False
             RecalculateReturn()
 
             MyPrintForms.PrintTestPattern = chkPrintTestPattern.Checked
@@ -590,7 +591,7 @@ Public Class PrintT5013FormsDialog
                 filename = PDFFolderForCompany & fnbase
 
                 Dim suffixCount As Short = 1
-                While MyPrintForms.OutputFileNames.Contains(filename & ".pdf")
+                While PDFFiles.Contains(filename & ".pdf")
                     filename &= suffixCount.ToString
                     suffixCount += 1S
                 End While
