@@ -127,11 +127,12 @@ Partial Public Class StartPage2
     ''' The StreamReader constructor throws if the file can't be opened.
     ''' </summary>
     Private Function IsVideoEnabled(ByVal fileName As String) As Boolean
-        Dim sr = New System.IO.StreamReader(fileName)
-        While Not sr.EndOfStream
-            Dim Line As String = sr.ReadLine
-            If Line.ToUpper.Contains("VIDEO") Then Return True
-        End While
+        Using sr = New System.IO.StreamReader(fileName)
+            While Not sr.EndOfStream
+                Dim Line As String = sr.ReadLine
+                If Line.ToUpper.Contains("VIDEO") Then Return True
+            End While
+        End Using
         Return False
     End Function
 
