@@ -80,7 +80,7 @@ Public Class T1055Grid
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf KeyUp_
 
         CreateDGV_Populate(dgv, Section)
         Dim colr As Color = Color.White
@@ -88,7 +88,7 @@ Public Class T1055Grid
         DGVProperties(dgv, colr, Section)
         ' Columns are addressed by position, so this runs after the grid is bound and placed on
         ' the form.
-        DGVColumnProperties(dgv, Section)
+        If dgv.ColumnCount > 0 Then DGVColumnProperties(dgv, Section)
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
     End Sub
@@ -238,10 +238,10 @@ Public Class T1055Grid
             DT.DataAccessInterface.CreateTaxslipConnectionP("")
             DataAccessInterface.DTMainP.CreateDataSet(ds, "T3S1GB", SQLstmt, ConnectionAction.None)
             tbl = ds.Tables(0)
-            ' Any error is swallowed and the grid stays unbound.
+            ' On any error a message is shown and the grid stays unbound.
             dgv.DataSource = tbl
         Catch ex As Exception
-
+            RemoteClass.ShowMessageBox(ex.Message, "")
         End Try
     End Sub
 
