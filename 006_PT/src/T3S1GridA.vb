@@ -137,7 +137,9 @@ Public Class T3S1GridA
         DGVProperties(dgv, customBackColor, Section)
 
         ' Needs the columns generated from the bound DataTable, so it runs after population.
-        DGVColumnProperties(dgv, Section)
+        If dgv.ColumnCount > 0 Then
+            DGVColumnProperties(dgv, Section)
+        End If
 
 
         ResizeGridHeight(dgv)
@@ -374,6 +376,7 @@ Public Class T3S1GridA
             dgv.DataSource = table
 
         Catch ex As Exception
+            RemoteClass.ShowMessageBox(ex.Message, "")
         End Try
 
     End Sub
@@ -503,7 +506,7 @@ Public Class T3S1GridA
         dgv.BringToFront()
 
         dgv.AllowUserToAddRows = True
-        dgv.AllowUserToDeleteRows = True
+        dgv.AllowUserToDeleteRows = False
         dgv.AllowUserToOrderColumns = False
         dgv.AllowUserToResizeColumns = Me.AllowUserToResizeColumns
         dgv.AllowUserToResizeRows = True
