@@ -109,11 +109,21 @@ Public Class T3S1GridB
         ResizeGridWidth(dgv)
 
     End Sub
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
+    End Sub
+
     Private Sub internalCalculations(dgv As DataGridView)
         Dim totalrows As Int16 = dgv.Rows.Count
         If loading Then Exit Sub
-        ' Writing Gain raises CellValueChanged, which calls back into this method. The flag stops
-        ' that recursion.
+        ' Writing Gain raises CellValueChanged, and Cellchanged skips the recalculation while this
+        ' flag is set.
         If calculating Then Exit Sub
         calculating = True
         Dim CurrentCell = dgv.CurrentCell
@@ -194,7 +204,8 @@ Public Class T3S1GridB
 
         DT.DataAccessInterface.DTMainP.ExecuteSQL(sql, False)
         ResizeGridHeight(dgv)
-        Me.internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
     End Sub
     Private Sub dgv_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
         Dim dgv As DataGridView = sender
@@ -262,7 +273,7 @@ Public Class T3S1GridB
     Private Sub DGVColumnProperties(dgv As DataGridView, ByVal section As String)
         With dgv
             .Columns(Type_Col1).Width = StdColWidth * 3
-            If section = "B" Or section = "E" Then
+            If section = "B" Or section = "E" Or section = "J" Or section = "L" Then
                 .Columns(Type_Col1).HeaderText = EF("Address or legal description", "")
             Else
                 .Columns(Type_Col1).HeaderText = EF("Full description", "")
