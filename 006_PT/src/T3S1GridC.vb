@@ -82,9 +82,10 @@ Public Class T3S1GridC
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf KeyUp_
 
         CreateDGV_Populate(dgv, Section)
+        If dgv.DataSource Is Nothing Then Exit Sub
         Dim BackgroundColor As Color = Color.White
         Me.Controls.Add(dgv)
         DGVProperties(dgv, BackgroundColor, Section)
@@ -268,7 +269,7 @@ Public Class T3S1GridC
             Dim dt As DataTable = ds.Tables(0)
             dgv.DataSource = dt
         Catch ex As Exception
-
+            ShowMessageBox(ex.Message)
         End Try
     End Sub
 
@@ -378,7 +379,8 @@ Public Class T3S1GridC
     End Sub
 
     Private Sub KeyUp_(ByVal sender As Object, ByVal e As KeyEventArgs)
-        ' Ctrl+D or a plain Delete removes the current row through DeletingRow2.
+        ' Ctrl+D or a plain Delete removes the current row through DeletingRow2. Handled on key
+        ' down, so the grid's own Delete of a selected row does not run as well.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) _
             Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
             e.Handled = True
