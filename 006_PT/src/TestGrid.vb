@@ -41,5 +41,6 @@ Public Class TestGrid
 
         ' ShowDialog is modal and blocks this handler until the grid is closed.
         t5013s9gb.ShowDialog()
+        t5013s9gb.Dispose()
     End Sub
 End Class
