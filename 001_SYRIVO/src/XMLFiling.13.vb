@@ -281,9 +281,9 @@ Partial Public Class XmlFiling
                 Case "MRQ_Indicateur1-6Type".ToUpper
                     pattern = "[1-6]{1}" : messageX = EF(" Accepted values are 1,2,3,4,5 or 6", " Les valeurs reconnues sont 1, 2, 3, 4, 5 ou 6")
                 Case "MRQ_Indicateur0-1Type".ToUpper
-                    pattern = "[1|0]{1}" : messageX = EF(" Accepted values are 0 or 1", " Les valeurs reconnues sont 0 ou 1")
+                    pattern = "[10]{1}" : messageX = EF(" Accepted values are 0 or 1", " Les valeurs reconnues sont 0 ou 1")
                 Case "MRQ_RAD".ToUpper
-                    pattern = "[R|A|D]{1}" : messageX = EF(" Accepted values are R, A, D", " Les valeurs reconnues sont R, A, D")
+                    pattern = "[RAD]{1}" : messageX = EF(" Accepted values are R, A, D", " Les valeurs reconnues sont R, A, D")
                 Case "MRQ_Indicateur1-4Type".ToUpper
                     pattern = "[1-4]{1}" : messageX = EF(" Accepted values are 1,2,3, or 4", " Les valeurs reconnues sont 1, 2, 3, ou 4")
                 Case Else
