@@ -2600,7 +2600,7 @@ Public Class Globals
         ' name are dropped before the timestamp is added.
         filename = System.IO.Path.GetFileName(databaseName)
         filename = filename.Substring(0, filename.Length - 5)
-        Dim dateString As String = Format(Now, "yyyy_MM_dd_hh-mm-ss")
+        Dim dateString As String = Format(Now, "yyyy_MM_dd_HH-mm-ss")
         filename = filename & "_[" & dateString & "]"
 
         Return filename

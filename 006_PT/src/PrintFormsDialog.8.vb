@@ -296,7 +296,7 @@ Partial Public Class PrintFormsDialog
                 If Not SetPdfFolder() Then Exit Sub
             End If
             Dim outputFolder As String = IIf(chkSavePDFs.Checked, PDFOutputDir, Path.GetTempPath)
-            Dim stamp As String = Date.Now.ToString("yyyyMMdd-hhmmss")
+            Dim stamp As String = Date.Now.ToString("yyyyMMdd-HHmmss")
             Dim copies() As Short = {IIf(chkCopy1.Checked, SlipsPerCopy(0), 0S), IIf(chkCopy2.Checked, SlipsPerCopy(1), 0S), IIf(chkCopy3.Checked, SlipsPerCopy(2), 0S)}
             Dim madeFiles As New ArrayList
             MyPrintForms.OutputFilenames.Clear()

@@ -564,7 +564,7 @@ Public Class PrintT5013FormsDialog
             MyPrintForms.DocumentsSent = 0
             ' The combined file is added to the delete list before it exists. It is therefore
             ' removed at the next run or when the dialog closes.
-            Dim bigFilename As String = PDFOutputDir & "T5013 Forms - " & Date.Now.ToString("yyyyMMdd-hhmmss") & ".pdf"
+            Dim bigFilename As String = PDFOutputDir & "T5013 Forms - " & Date.Now.ToString("yyyyMMdd-HHmmss") & ".pdf"
             PDFsToDelete.Add(bigFilename)
             ' This turns "A,B" into "'A','B'" for the IN clause. Single quotes inside company
             ' numbers are doubled first.
@@ -584,7 +584,7 @@ Public Class PrintT5013FormsDialog
                 Dim PDFFolderForCompany As String = IIf(chkSavePDFs.Checked, PDFOutputDir, System.IO.Path.GetTempPath)
                 ' Characters that are invalid in file names, such as "/" in a company name, become
                 ' "_". For example, "A/B Ltd" becomes "A_B Ltd".
-                fnbase = "T5013 - " & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-hhmmss")
+                fnbase = "T5013 - " & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-HHmmss")
                 For Each c As Char In charsToReplace
                     fnbase = fnbase.Replace(c, "_")
                 Next
@@ -596,7 +596,7 @@ Public Class PrintT5013FormsDialog
                     suffixCount += 1S
                 End While
                 For Each FormToPrint As FormToPrint In ctlFormsToPrint.CheckedItems
-                    fnbase = FormToPrint.FormName & "-" & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-hhmmss")
+                    fnbase = FormToPrint.FormName & "-" & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-HHmmss")
                     For Each c As Char In charsToReplace
                         fnbase = fnbase.Replace(c, "_")
                     Next
