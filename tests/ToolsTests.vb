@@ -343,6 +343,28 @@ Public Class ToolsTests
     End Sub
 
     ''' <summary>
+    ''' A transmitter phone extension typed with its letter ("x204") fails the schema, a critical
+    ''' error of the transmitter: the warnings report lists it among the transmitter information as
+    ''' critical.
+    ''' </summary>
+    <Fact>
+    Public Sub CraXmlWithALetterInTheTransmitterExtensionListsItAsCriticalInTheWarnings()
+        Dim comp As Company = T4FilingCompany("123456782RP0001")
+        Dim messages As New List(Of String)
+        ' The run saves the transmitter settings, which the other tests share: put back after.
+        Dim extension As String = BTObjects.objUser._MagTechExt
+        BTObjects.objUser._MagTechExt = "x204"
+        Try
+            Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+            Assert.Contains("Check the technical contact phone extension in the transmitter information", File.ReadAllText(filing.CriticalFileName.Replace("\", "/")))
+            Assert.Contains("Critical: technical contact phone extension", File.ReadAllText(filing.WarningFileName.Replace("\", "/")))
+        Finally
+            BTObjects.objUser._MagTechExt = extension
+            BTObjects.objUser.UpdateRow_Commit()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Electronic Filing > T4 > Validate only, as the user clicks it: the XML that it validates (a
     ''' working file in XML Output/Temp, held open here while it exists, since the run removes it)
     ''' carries each slip's income, tax and insurable earnings, and the outcome is shown.
