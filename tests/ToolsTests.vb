@@ -365,6 +365,28 @@ Public Class ToolsTests
     End Sub
 
     ''' <summary>
+    ''' In French, an error of the summary that belongs to the company (a business number of
+    ''' another program account) links to the company information screen, as it does in English.
+    ''' </summary>
+    <Fact>
+    Public Sub CraXmlInFrenchLinksACompanyErrorOfTheSummaryToTheCompanyScreen()
+        Dim comp As Company = T4FilingCompany("123456782RC0001")
+        Dim messages As New List(Of String)
+        Dim language As String = Globals.UILanguage
+        Globals.UILanguage = "F"
+        Try
+            Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+            Dim critical As String = File.ReadAllText(filing.CriticalFileName.Replace("\", "/"))
+            Assert.Contains("'>Modifier les renseignements de l'entreprise</A>]", critical)
+            Assert.DoesNotContain("Modifier la sommaire", critical)
+            ' Its French text keeps its accents.
+            Assert.Contains("V" & ChrW(233) & "rifier ", critical)
+        Finally
+            Globals.UILanguage = language
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Electronic Filing > T4 > Validate only, as the user clicks it: the XML that it validates (a
     ''' working file in XML Output/Temp, held open here while it exists, since the run removes it)
     ''' carries each slip's income, tax and insurable earnings, and the outcome is shown.
