@@ -699,11 +699,11 @@ Partial Public Class ImportXml
         ' XmlReader has already decoded one level of entities, so these lines decode a second,
         ' escaped level. For example, source text "&amp;lt;" reaches here as "&lt;" and leaves as
         ' "<".
-        elementValue = Replace(elementValue, "&amp;", "&")
         elementValue = Replace(elementValue, "&lt;", "<")
         elementValue = Replace(elementValue, "&quot;", """")
         elementValue = Replace(elementValue, "&gt;", ">")
         elementValue = Replace(elementValue, "&apos;", "'")
+        elementValue = Replace(elementValue, "&amp;", "&")
 
         Tag2 = Tag1
         Tag1 = TagName
@@ -1161,11 +1161,11 @@ Partial Public Class ImportXml
         ' XmlReader has already decoded one level of entities, so these lines decode a second,
         ' escaped level. For example, source text "&amp;lt;" reaches here as "&lt;" and leaves as
         ' "<".
-        elementValue = Replace(elementValue, "&amp;", "&")
         elementValue = Replace(elementValue, "&lt;", "<")
         elementValue = Replace(elementValue, "&quot;", """")
         elementValue = Replace(elementValue, "&gt;", ">")
         elementValue = Replace(elementValue, "&apos;", "'")
+        elementValue = Replace(elementValue, "&amp;", "&")
 
         Tag2 = Tag1
         Tag1 = TagName
