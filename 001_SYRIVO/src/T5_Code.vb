@@ -544,11 +544,11 @@ Public Class T5_Code
             'S278
             .AddLine("S278", "T5", "Resource", False, "rsrc_alwnc_amt", "A", 11, slipRow("Resource"))
             'S280 - Eligibile
-            .AddLine("S280", "T5", "Actual", False, "actl_elg_dvamt", "A", 11, slipRow("Actual_E"))
+            .AddLine("S280", "T5", "Actual_E", False, "actl_elg_dvamt", "A", 11, slipRow("Actual_E"))
             'S281 - Eligibile
-            .AddLine("S281", "T5", "Taxable", False, "tx_elg_dvnd_pamt", "A", 11, slipRow("Taxable_E"))
+            .AddLine("S281", "T5", "Taxable_E", False, "tx_elg_dvnd_pamt", "A", 11, slipRow("Taxable_E"))
             'S282
-            .AddLine("S282", "T5", "Credit", False, "enhn_dvtc_amt", "A", 11, slipRow("Credit_E"))
+            .AddLine("S282", "T5", "Credit_E", False, "enhn_dvtc_amt", "A", 11, slipRow("Credit_E"))
 
             .AddLine("", "", "", True, "/T5_AMT", "", 0)
             ' T5Slip closes inside the section, and EndSection follows so the next slip starts its
@@ -717,11 +717,11 @@ Public Class T5_Code
             'S278
             .AddLine("S278", "T5", "Resource", False, "rsrc_alwnc_amt", "A", 11, slipRow("Resource"))
             'S280 - Eligibile
-            .AddLine("S280", "T5", "Actual", False, "actl_elg_dvamt", "A", 11, slipRow("Actual_E"))
+            .AddLine("S280", "T5", "Actual_E", False, "actl_elg_dvamt", "A", 11, slipRow("Actual_E"))
             'S281 - Eligibile
-            .AddLine("S281", "T5", "Taxable", False, "tx_elg_dvnd_pamt", "A", 11, slipRow("Taxable_E"))
+            .AddLine("S281", "T5", "Taxable_E", False, "tx_elg_dvnd_pamt", "A", 11, slipRow("Taxable_E"))
             'S282
-            .AddLine("S282", "T5", "Credit", False, "enhn_dvtc_amt", "A", 11, slipRow("Credit_E"))
+            .AddLine("S282", "T5", "Credit_E", False, "enhn_dvtc_amt", "A", 11, slipRow("Credit_E"))
 
             .AddLine("", "", "", True, "/T5_AMT", "", 0)
             .AddLine("", "", "", True, "/T5Slip", "", 0)
