@@ -2438,6 +2438,7 @@ Public Class T4Slip
         End If
 
         Dim R1 As R1Slip = Me.GetLinkedSlip(True)
+        If R1 Is Nothing Then Exit Sub
 
         Globals2.IgnoreNextACC = True
 
