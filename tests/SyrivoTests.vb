@@ -251,6 +251,28 @@ Public Class SyrivoTests
         Assert.Equal(0D, slip._Taxable_E)
         Assert.Equal(0D, slip._Credit_E)
     End Sub
+    ''' <summary>An RL-3 that does not link on values takes the T5's names but not its amounts, whatever the T5 has cached.</summary>
+    <Fact>
+    Public Sub T5AmountsStayOffAnRl3ThatDoesNotLinkOnValues()
+        Dim comp As Company = NewCompany("T5SUM", "T5", "R3SUM", "R3")
+        Dim t5 As New T5Slip(True)
+        t5.CompanyNumber = comp.CompanyNumber
+        t5.RefreshMasterDataSet(False)
+        t5.BeforeAdd()
+        t5.NewSlip()
+        t5._LastName1 = "Roy"
+        t5._Interest = 500D
+        Dim r3 As New R3Slip(True)
+        r3.CompanyNumber = comp.CompanyNumber
+        r3.RefreshMasterDataSet(False)
+        r3.BeforeAdd()
+        r3.NewSlip()
+        t5.LinkingMethod = "A"
+        r3.LinkingMethod = "P"
+        T5Slip.MoveData("T5_2_R3", t5, r3)
+        Assert.Equal("Roy", r3._LastName1)
+        Assert.Equal(0D, r3._InterestR3)
+    End Sub
     ''' <summary>RL-3 and RL-15 summaries: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
     <Fact>
     Public Sub R3AndR15SummariesFollowADeletedSlip()
