@@ -273,6 +273,21 @@ Public Class SyrivoTests
         Assert.Equal("Roy", r3._LastName1)
         Assert.Equal(0D, r3._InterestR3)
     End Sub
+    ''' <summary>The RL-3 button of a T5 whose RL-3 was deleted through the link (its GUID NIL) opens nothing and makes no new RL-3.</summary>
+    <Fact>
+    Public Sub TheRl3ButtonOfAT5WhoseRl3WasDeletedDoesNothing()
+        Dim comp As Company = NewCompany("T5SUM", "T5", "R3SUM", "R3")
+        Dim t5 As New T5Slip(True)
+        t5.CompanyNumber = comp.CompanyNumber
+        t5.RefreshMasterDataSet(False)
+        t5.BeforeAdd()
+        t5.NewSlip()
+        t5._LastName1 = "Roy"
+        t5._NeedR3 = True
+        t5._SlipGuid = "NIL"
+        t5.CodeBlock7(Nothing, EventArgs.Empty)
+        Assert.Equal(0, CInt(DataAccessInterface.DCount("*", "R3", "CompanyNumber='" & comp.CompanyNumber & "'", "MAIN")))
+    End Sub
     ''' <summary>RL-3 and RL-15 summaries: a slip deleted on the screen takes its amounts and its count off the summary.</summary>
     <Fact>
     Public Sub R3AndR15SummariesFollowADeletedSlip()
