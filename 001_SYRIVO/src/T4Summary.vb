@@ -184,9 +184,10 @@ Public Class T4Summary
                 'Fill the active T4 (in object) from the file-inactive T4
                 T4.LoadFromDataReader2(IDR, T4.OrigValues)
 
-                ' Only Quebec slips that are not yet linked get an R1. Add mode gives the T4 a
+                ' In add mode only Quebec slips that are not yet linked get an R1. Add mode gives the T4 a
                 ' SlipGuid below, and once that is saved the slip no longer passes this test.
-                If T4._ProvEmp = "QC" And T4._SlipGuid = "" Then
+                ' Update mode takes every Quebec slip.
+                If T4._ProvEmp = "QC" And (CreationMode = "UPD" Or T4._SlipGuid = "") Then
                     LoopCount = LoopCount + 1
                     'Add/Update an R1 slip 
                     If CreationMode = "UPD" Then
@@ -570,7 +571,7 @@ Public Class T4Summary
         UpdateAdj2(ID(6), "RL-1", "06", EF(2076, "Employer''s QPP", "Cotisations au RRQ de l''employeur"), R1Summary._R1QPPOrig, 0, R1Summary._R1EmprQPP)
         UpdateAdj2(ID(7), "RL-1", "07", EF(2077, "RL-25 Tax", "Impôt retenu sur les relevés 25"), R1Summary._R1TaxR25, 0, R1Summary._R1TaxR25)
         UpdateAdj2(ID(8), "RL-1", "08", EF(2078, "RL-2 Tax", "Impôt retenu sur les relevés 2"), R1Summary._R1TaxR2, 0, R1Summary._R1TaxR2)
-        UpdateAdj2(ID(9), "RL-1", "09", EF(2079, "Contribution to FSS", "Cotisation au FSS"), R1Summary._R1FSSSubject, 0, R1Summary._R1FSSSubject)
+        UpdateAdj2(ID(9), "RL-1", "09", EF(2079, "Contribution to FSS", "Cotisation au FSS"), R1Summary._R1FSSOwing, 0, R1Summary._R1FSSOwing)
         UpdateAdj2(ID(10), "RL-1", "10", EF(2080, "Compensation Tax", "Taxe compensatoire"), R1Summary._R1CompWagesSubjectCalculated, 0, R1Summary._R1CompWagesSubjectCalculated)
         UpdateAdj2(ID(11), "RL-1", "11", EF(2081, "Contribution to CNT", "Cotisation à la CNT"), R1Summary._R1CNTSubjectCalculated, 0, R1Summary._R1CNTSubjectCalculated)
         UpdateAdj2(ID(12), "RL-1", "12", EF(2082, "Contribution to WSDRF", "Cotisation au FDRCMO"), R1Summary._R1FNF, 0, R1Summary._R1FNF)
@@ -603,6 +604,7 @@ Public Class T4Summary
 
         UpdateAdj2(ID(23), "T4", "08", EF(2093, "Less: 2012 Remittances", "Moins : versements pour 2012"), _T4Remit, 0, _T4Remit)
         UpdateAdj2(ID(24), "T4", "09", EF(2094, "Balance Due (Overpayment)", "Solde dû (Paiement en trop)"), QPIPOrg - _T4Remit, _T4TaxXfr, QPIPCo - _T4Remit, 0, 1)
+        R1Summary.Dispose()
 
         DT.DataAccessInterface.DTMainP.CloseConnection()
 
