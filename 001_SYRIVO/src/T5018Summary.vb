@@ -334,7 +334,7 @@ UpdateRow(Me)
       If e = Common.Globals3.ActionType.Deleted Or e = Common.Globals3.ActionType.Updated Then
          ' Adds the change in this slip's payments. For example, an original 500 updated to 800
          ' adds 300, and deleting a slip whose original was 500 subtracts 500.
-         If Not IsOverridden("_T5018Income") Then _Payments = _Payments + IIf(e = Common.Globals3.ActionType.Deleted, 0, sl._Payments) - CDbl(GetOrigValue("_Payments", sl.OrigValues))
+         If Not IsOverridden("_Payments") Then _Payments = _Payments + IIf(e = Common.Globals3.ActionType.Deleted, 0, sl._Payments) - CDbl(GetOrigValue("_Payments", sl.OrigValues))
       End If
       DoCalculationsOnThisDataEntryForm(controlInFocus:="")
       UpdateRow(Me)
