@@ -19,6 +19,7 @@ Public Class T5013Summary
     Private Loading As Boolean
     Private UpdateGBFromSlipsToSummary As Boolean
     Private MissingInfo As New ArrayList
+    Private FieldToolTip As ToolTip
     Sub New(Optional isDirect As Boolean = False, Optional isDirectPersistent As Boolean = False)
         MyBase.New()
 
@@ -680,18 +681,18 @@ Public Class T5013Summary
         If deClassS1 Is Nothing Then
             deClassS1 = New T5013S1Schedule(True, False)
             deClassS1.CompanyNumber = CompanyNumber
-            deClassS1.DoCalculationsOnThisDataEntryForm("")
             deClassS1.RefreshMasterDataSet(False)
             deClassS1.MoveFirst(False)
+            deClassS1.DoCalculationsOnThisDataEntryForm("")
         End If
 
         Dim deClassS6 As T5013S6Schedule = GetAssociatedDeClass("T5013S6")
         If deClassS6 Is Nothing Then
             deClassS6 = New T5013S6Schedule(True, False)
             deClassS6.CompanyNumber = CompanyNumber
-            deClassS6.DoCalculationsOnThisDataEntryForm("")
             deClassS6.RefreshMasterDataSet(False)
             deClassS6.MoveFirst(False)
+            deClassS6.DoCalculationsOnThisDataEntryForm("")
         End If
         If Not deClassS6.IsOverridden("S10Election") Then deClassS6._S10Election = deClassS10._Excess
         If Not deClassS6.IsOverridden("DeductionS10") Then deClassS6._DeductionS10 = deClassS10._C_LesserAmount
@@ -1031,6 +1032,7 @@ Public Class T5013Summary
             ZeroTotals("SLIP")
 
             Dim T5013Slip1 = New T5013Slip(True)
+            Dim resetFields As New ArrayList
             Dim x As Integer
             Dim s1 As String
             Dim s2 As String
@@ -1039,15 +1041,16 @@ Public Class T5013Summary
             T5013Slip1.RefreshMasterDataSet(False)
             T5013Slip1.MoveFirst(False)
 
-            ' Before the loop, summary fields fed by slip-side overrides are reset: "A" fields to
+            ' Before the loop, summary fields fed by overrides on the first slip are reset: "A" fields to
             ' 0, "C" fields to 0, and TEXT1 to TEXT3 to "". The loop then adds or copies them
-            ' back. Fields overridden on the summary are left alone.
+            ' back, resetting an "A" field first met on a later slip. Fields overridden on the summary are left alone.
             For Each xx As T5013Slip.FieldMapping In T5013Slip1.SpecificFieldMappings
                 s1 = xx.Sum.ToUpper
                 s2 = IIf(xx.Slip = "", s1, xx.Slip.ToUpper)
                 If T5013Slip1.IsOverridden(s2) And Not IsOverridden(s1) Then
                     If xx.Method = "A" Then
                         SetValueByProperty(s1, 0)
+                        resetFields.Add(s1)
                     End If
                     If xx.Method = "C" Then
                         If s1.EndsWith("TEXT1") Or s1.EndsWith("TEXT2") Or s1.EndsWith("TEXT3") Then
@@ -1120,6 +1123,10 @@ Public Class T5013Summary
                         If xx.Method = "A" Then
                             ' "A" mappings add slip values. "C" mappings copy them, so the last
                             ' slip read wins.
+                            If Not resetFields.Contains(zz) Then
+                                SetValueByProperty(zz, 0)
+                                resetFields.Add(zz)
+                            End If
                             Dim t As Double = CDbl(GetValueByProperty(zz)) + CDbl(T5013Slip.GetValueByProperty(s1))
                             SetValueByProperty(zz, t)
                         ElseIf xx.Method = "C" Then
@@ -1397,6 +1404,8 @@ Public Class T5013Summary
 
         Suspended = True
         DisposeMe()
+        If FieldToolTip IsNot Nothing Then FieldToolTip.Dispose()
+        FieldToolTip = Nothing
 
     End Sub
     Public Sub BeforeCompanyNumberChanged2()
@@ -1469,7 +1478,8 @@ Public Class T5013Summary
                 Dim x As String = controlInFocus.ToUpper.Replace("TEXT2", "TEXT3")
                 Dim sourceText As String = Lists.ListLookup(GetValueByProperty(controlInFocus), CType(GControl(controlInFocus), Object).SelectionListName.ToString)
                 Dim gc = GControl(controlInFocus)
-                Dim toolTip1 = New ToolTip
+                If FieldToolTip Is Nothing Then FieldToolTip = New ToolTip
+                Dim toolTip1 = FieldToolTip
                 toolTip1.SetToolTip(GControl(x), sourceText)
                 toolTip1.Active = True
                 If sourceText.Length > pLen Then sourceText = sourceText.Substring(0, pLen)
@@ -1477,7 +1487,8 @@ Public Class T5013Summary
             End If
         End If
         If Right$(controlInFocus.ToUpper, 6) = "_TEXT3" Then
-            Dim toolTip1 = New ToolTip
+            If FieldToolTip Is Nothing Then FieldToolTip = New ToolTip
+            Dim toolTip1 = FieldToolTip
             toolTip1.SetToolTip(GControl(controlInFocus), GetValueByProperty(controlInFocus))
             toolTip1.Active = True
         End If
@@ -1657,7 +1668,6 @@ Public Class T5013Summary
             ' twice.
             Static UpdateDependStackCount As Int16
             If UpdateDependStackCount >= 1 Then
-                UpdateDependStackCount = 0
                 Exit Sub
             End If
             UpdateDependStackCount += 1
