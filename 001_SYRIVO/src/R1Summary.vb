@@ -213,8 +213,8 @@ Public Class R1Summary
 			Do While dr.Read
 				R1.LoadFromDataReader2(dr, R1.OrigValues)
 
-				' Only rows with no slip GUID are processed, so rows already linked are skipped.
-				If R1._SlipGuid = "" Then
+				' Only rows with no slip GUID are processed (every row in update mode), so linked rows are skipped on add.
+				If CreationMode = "UPD" Or R1._SlipGuid = "" Then
 					count += 1
 					' In "UPD" mode the existing T4 is located through the stored T4 GUID. If none
 					' matches, the row is skipped.

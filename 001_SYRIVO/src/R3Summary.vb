@@ -233,9 +233,9 @@ Public Class R3Summary
       End If
       While dr.Read
         R3.LoadFromDataReader2(dr, R3.OrigValues)
-        ' Only slips with no guid yet, meaning freshly imported ones, are synchronized. Slips that
-        ' already have a guid are left alone.
-        If R3._SlipGuid = "" Then
+        ' Only slips with no guid yet, meaning freshly imported ones, are synchronized (in update
+        ' mode every slip). Slips that already have a guid are otherwise left alone.
+        If CreationMode = "UPD" Or R3._SlipGuid = "" Then
           recCount += 1
           'Synchronize the T5 with the RL-3 list
           If CreationMode = "UPD" Then

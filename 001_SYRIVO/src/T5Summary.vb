@@ -117,10 +117,10 @@ Public Class T5Summary
 
             Do While deDRT5.Read
                 T5.LoadFromDataReader2(deDRT5, T5.OrigValues)
-                ' Only slips marked for R3 whose SlipGuid is still empty are converted. The guid
+                ' Only slips marked for R3 whose SlipGuid is still empty (any, in update mode) are converted. The guid
                 ' set below is saved by T5.UpdateRow, so a slip that has been converted once is
                 ' passed over on every later run.
-                If T5._NeedR3 And T5._SlipGuid = "" Then
+                If T5._NeedR3 And (CreationMode = "UPD" Or T5._SlipGuid = "") Then
                     nbrSlipsCreatedOrUpdated += 1
                     Dim position As Int64
                     If CreationMode = "UPD" Then
