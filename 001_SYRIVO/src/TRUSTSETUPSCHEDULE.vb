@@ -144,10 +144,13 @@ Public Class TRUSTSETUPSCHEDULE
                     ' doubled so a quote inside a number stays part of the string literal.
                     RDR = TS2.DTCrudx.GetDR("Select * from  TRUSTSETUP where companynumber = '" + C.Tables(0).Rows(i)("companynumber").ToString().Replace("'", "''") + "'")
 
-                    RDR.Read()
+                    Try
+                        RDR.Read()
 
-                    TS2.LoadFromDataReader(RDR)
-                    RDR.Close()
+                        TS2.LoadFromDataReader(RDR)
+                    Finally
+                        RDR.Close()
+                    End Try
                 End If
                 If t3InUse Then
                     Dim t3sch = New T3RETSchedule(True, False)
