@@ -227,4 +227,59 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(378.3D, CDec(mb._Line17))
     End Sub
 
+    <Fact>
+    Public Sub T5013SecondRecalculationKeepsTheTotalOfABoxOverriddenOnALaterSlip()
+        NewCompany("T5013SUM", "T5013", "EVENT")
+        Dim sum As T5013Summary = Add(New T5013Summary(True, False), Sub(s)
+                                                                        s._AllocationMethod = "U"
+                                                                        s._TotalIncomeToAllocate = 10000
+                                                                    End Sub)
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "A" : s._UnitsOwned = 100
+                                 End Sub)
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "B" : s._UnitsOwned = 300 : s._Interest = 50 : s._Overrides = ",_INTEREST,"
+                                 End Sub)
+
+        sum.TotalSummary(New T5013Slip(True), "true")
+        sum.TotalSummary(New T5013Slip(True), "true")
+
+        Assert.Equal(50D, CDec(sum._Interest))
+    End Sub
+
+    <Fact>
+    Public Sub T5018PaymentsOverriddenOnTheSummaryStayWhenASlipChanges()
+        NewCompany("T5018SUM", "T5018")
+        Dim sum As T5018Summary = Add(New T5018Summary(True, False), Sub(s)
+                                                                        s._Payments = 999 : s._OverRides = ",_PAYMENTS,"
+                                                                    End Sub)
+        Add(New T5018Slip(True), Sub(s) s._Payments = 100)
+        Dim shown As New T5018Slip(True)
+        shown.CompanyNumber = Globals.CurrentCompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(True)
+        shown._Payments = 300
+        sum.UpdateDependentData(shown, Globals3.ActionType.Updated)
+        Assert.Equal(999D, CDec(sum._Payments))
+    End Sub
+
+    <Fact>
+    Public Sub TfsaSlipMadeIdentityInactiveTakesOnlyItsOwnAmountsOffTheSummary()
+        NewCompany("TFSASUM", "TFSA")
+        Dim sum As TFSASummary = Add(New TFSASummary(True, False), Sub(s) s._TotalContributions = 300)
+        ' Two slips of one contract holder: the holder's total is on each.
+        For Each amount As Decimal In {100D, 200D}
+            Add(New TFSASlip(True), Sub(s)
+                                        s._ContractNumber = "C1" : s._ContributionAmount = amount : s._TotalHolderContributions = 300
+                                    End Sub)
+        Next
+        Dim shown As New TFSASlip(True)
+        shown.CompanyNumber = Globals.CurrentCompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(True)
+        shown._IdentInactive = True
+        sum.UpdateDependentData(shown, Globals3.ActionType.Changed)
+        Assert.Equal(300D - CDec(shown._ContributionAmount), CDec(sum._TotalContributions))
+    End Sub
+
 End Class
