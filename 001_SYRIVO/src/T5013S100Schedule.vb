@@ -369,10 +369,11 @@ Public Class T5013S100Schedule
             sqlCommand = "Select " + databaseCommand + " from T5013S100GB where companynumber='" + Me.CompanyNumber + "' and SectionCode ='" + section + "' order by linenumber"
             DTCrudx.CreateDataSet(dSet, "T5013S100GB", sqlCommand, Common.Globals.ConnectionAction.None)
             table = dSet.Tables(0)
-            ' If the query fails, the exception is swallowed and the grid is left without a data
-            ' source.
+            ' If the query fails, the exception is passed on to the caller and the grid is left
+            ' without a data source.
             dgv.DataSource = table
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -1096,11 +1097,11 @@ Public Class T5013S100Schedule
             Next
         End If
 
-        ' On the first pass Loading is still True at this point, so this call does not write
-        ' footer cells. It does fill the _Amt fields before UpdateRow.
+        ' Loading is cleared before this call, so on the first pass it also writes the footer
+        ' cells. It does fill the _Amt fields before UpdateRow.
+        Loading = False
         InternalCalculations()
         '
-        Loading = False
         LoadedOnce = True
         '
         If ToBeDisplayed Then RefreshDisplay(controlInFocus)
