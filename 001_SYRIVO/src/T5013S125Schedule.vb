@@ -361,6 +361,7 @@ Public Class T5013S125Schedule
 
             dgv.DataSource = DTable
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Private Sub RecreateAllDGVs()
@@ -650,6 +651,8 @@ Public Class T5013S125Schedule
     End Function
 
     Private Sub KeyUp(sender As Object, e As KeyEventArgs)
+        ' Delete in the editing TextBox erases text; Ctrl+D there still deletes the row.
+        If e.KeyCode = Keys.Delete AndAlso TypeOf sender Is TextBox Then Exit Sub
         ' VB gives And higher precedence than Or, so this reads as (Ctrl+D without Alt) or (Delete
         ' with neither Ctrl nor Alt). On Boolean operands And and Or act as logical operators.
         ' Both keys run the same delete path as the grid's own delete.
