@@ -164,8 +164,8 @@ Public Class T5013S8Schedule
             If Not DGV0.CurrentCell.ColumnIndex = Col12 Then DGV0.CurrentRow.Cells(Col12).Value = 0
             If Not DGV0.CurrentCell.ColumnIndex = Col13 Then DGV0.CurrentRow.Cells(Col13).Value = 0
             strSQL0 = "insert into T5013S8GB " + _
-                    "(CompanyNumber,SectionCode,LineNumber) " + _
-                    "values ('" + Replace(CompanyNumber, "'", "''") + "', " + "'" + SqlText(DGV0.CurrentRow.Cells(Col_SectionCode).Value) + "', " + SqlNumber(DGV0.CurrentRow.Cells(Col_LineNumber).Value) + ")"
+                    "(CompanyNumber,SectionCode,LineNumber,ClassNumber) " + _
+                    "values ('" + Replace(CompanyNumber, "'", "''") + "', " + "'" + SqlText(DGV0.CurrentRow.Cells(Col_SectionCode).Value) + "', " + SqlNumber(DGV0.CurrentRow.Cells(Col_LineNumber).Value) + ", '" + SqlText(DGV0.CurrentRow.Cells(Col1).Value) + "')"
             ResizeGridHeight()
             RepositionPanels(PageNumber)
             DTCrudx.ExecuteSQL(strSQL0, False)
