@@ -666,10 +666,11 @@ Public Class T5013S100Schedule
 
     ''' <summary>
     ''' Ctrl+D, or Delete without Ctrl or Alt, removes the current row. This handler is attached
-    ''' both to the grids and to the cell editor, so Delete pressed while editing a cell also
+    ''' both to the grids and to the cell editor; there Delete erases text and only Ctrl+D
     ''' removes the row.
     ''' </summary>
     Private Sub KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.Delete AndAlso TypeOf sender Is TextBox Then Exit Sub
         If ((e.Control = True And e.Alt = False) And e.KeyCode = Keys.D) _
        Or ((e.Control = False And e.Alt = False) And e.KeyCode = Keys.Delete) Then
             e.Handled = True
