@@ -36,97 +36,103 @@ Partial Public Class T5013S6Schedule
         ' back.
         If Loading Then Exit Sub
 
-        Dim Dgv As DataGridView = DirectCast(sender, DataGridView)
-        Dim SQLx As String = ""
+        Try
+            Dim Dgv As DataGridView = DirectCast(sender, DataGridView)
+            Dim SQLx As String = ""
 
-        ' An ID of 0 or null means the row has no database record yet; setting -1 below makes
-        ' later edits on this row skip the insert.
-        If IfNull(Dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
-            'Add A record to the database and to the current row  -  if one of the main fields are being changed
-            AddingLineToDGV = True
-            Dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
-            Dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
-            Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = Dgv.Tag
-            ' Line number is the highest in the grid plus one, so rows 1, 2 and 5 give 6, and an
-            ' empty grid gives 1.
-            Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(Dgv, TypeX_Col_LineNumber)
+            ' An ID of 0 or null means the row has no database record yet; setting -1 below makes
+            ' later edits on this row skip the insert.
+            If IfNull(Dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
+                'Add A record to the database and to the current row  -  if one of the main fields are being changed
+                AddingLineToDGV = True
+                Dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
+                Dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
+                Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = Dgv.Tag
+                ' Line number is the highest in the grid plus one, so rows 1, 2 and 5 give 6, and an
+                ' empty grid gives 1.
+                Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(Dgv, TypeX_Col_LineNumber)
 
-            ' Other columns get empty text or zero, but the column being edited keeps the value
-            ' the user just typed.
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col1 Then Dgv.CurrentRow.Cells(Type5_Col1).Value = ""  '                      F-160,       Reference
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col2 Then Dgv.CurrentRow.Cells(Type5_Col2).Value = ""  '                      F-161,       Name of Operation
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col5 Then Dgv.CurrentRow.Cells(Type5_Col5).Value = 0  '                      F-164,       Share Quantity - Participation T2054 (5013S8)
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col6 Then Dgv.CurrentRow.Cells(Type5_Col6).Value = 0  '                      F-165,       Share Quantity - Income Interest T2054 (5013S8)
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col7 Then Dgv.CurrentRow.Cells(Type5_Col7).Value = 0  '                      F-166,       Cumulative CCA - "Energy" Class
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col8 Then Dgv.CurrentRow.Cells(Type5_Col8).Value = 0  '                      F-167,       Cumulative CCA - "Non-Energy" Class
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col9 Then Dgv.CurrentRow.Cells(Type5_Col9).Value = 0  '                      F-168,       Amount -   Canadian Exploration Expense        
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col10 Then Dgv.CurrentRow.Cells(Type5_Col10).Value = 0
-            If Dgv.CurrentCell.ColumnIndex <> Type5_Col11 Then Dgv.CurrentRow.Cells(Type5_Col11).Value = 0
-            ' Only the key columns are inserted; the edited value is written by the update further
-            ' down, so the insert must run first.
-            SQLx = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber +
-                   "', " + "'" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
+                ' Other columns get empty text or zero, but the column being edited keeps the value
+                ' the user just typed.
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col1 Then Dgv.CurrentRow.Cells(Type5_Col1).Value = ""  '                      F-160,       Reference
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col2 Then Dgv.CurrentRow.Cells(Type5_Col2).Value = ""  '                      F-161,       Name of Operation
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col5 Then Dgv.CurrentRow.Cells(Type5_Col5).Value = 0  '                      F-164,       Share Quantity - Participation T2054 (5013S8)
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col6 Then Dgv.CurrentRow.Cells(Type5_Col6).Value = 0  '                      F-165,       Share Quantity - Income Interest T2054 (5013S8)
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col7 Then Dgv.CurrentRow.Cells(Type5_Col7).Value = 0  '                      F-166,       Cumulative CCA - "Energy" Class
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col8 Then Dgv.CurrentRow.Cells(Type5_Col8).Value = 0  '                      F-167,       Cumulative CCA - "Non-Energy" Class
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col9 Then Dgv.CurrentRow.Cells(Type5_Col9).Value = 0  '                      F-168,       Amount -   Canadian Exploration Expense        
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col10 Then Dgv.CurrentRow.Cells(Type5_Col10).Value = 0
+                If Dgv.CurrentCell.ColumnIndex <> Type5_Col11 Then Dgv.CurrentRow.Cells(Type5_Col11).Value = 0
+                ' Only the key columns are inserted; the edited value is written by the update further
+                ' down, so the insert must run first.
+                SQLx = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber +
+                       "', " + "'" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
 
-            ResizeGridHeight(Dgv)
-            RepositionPanels(PageNumber)
-            Dgv.FirstDisplayedCell = Dgv.Rows(0).Cells(4)
-            ' The insert runs after the grid has grown and the panels have moved, and the flag is
-            ' cleared only after it, so nested events stay ignored until then.
+                ResizeGridHeight(Dgv)
+                RepositionPanels(PageNumber)
+                Dgv.FirstDisplayedCell = Dgv.Rows(0).Cells(4)
+                ' The insert runs after the grid has grown and the panels have moved, and the flag is
+                ' cleared only after it, so nested events stay ignored until then.
+                DTCrudx.ExecuteSQL(SQLx, False)
+                DTCrudx.CloseConnection()
+                AddingLineToDGV = False
+            End If
+
+            Dim cell As DataGridViewCell = Dgv.CurrentCell
+            Dim row As DataGridViewRow = Dgv.CurrentRow
+            Dim col As DataGridViewColumn = Dgv.Columns(0)
+            Dim ColNum As Integer = cell.ColumnIndex
+            ' The field name is looked up by grid column index, so ColumnList_Type5 must list fields
+            ' in the same order as the grid's columns.
+            Dim FieldName As String = CStr(ColumnList_Type5.Item(ColNum))
+            Dim newvalue As Object = cell.Value
+            Dim newvalueasstring As String = ""
+
+            ' IsDate and CDate below read text by the current culture, so dates are parsed in US order
+            ' until the user culture is restored.
+            SetCultureToEnglishUS()
+
+            Select Case cell.ColumnIndex
+
+                Case Type5_Col5, Type5_Col6, Type5_Col7, Type5_Col8, Type5_Col9, Type5_Col10, Type5_Col11
+                    newvalue = IfNull(newvalue, 0)
+                    ' Empty numbers are saved as 0, and invariant formatting always writes a period as
+                    ' the decimal point, so 1234.5 becomes "1234.5".
+                    newvalueasstring = CDec(newvalue).ToString(CultureInfo.InvariantCulture)
+                Case Type5_Col1, Type5_Col2, Type5_Col3
+                    newvalue = IfNull(newvalue, "")
+                    ' Single quotes are doubled for the SQL literal, so it's becomes 'it''s'.
+                    newvalueasstring = "'" + newvalue.Replace("'", "''") + "'"
+                Case Type5_Col4
+                    If Not IsDate(newvalue) Then
+                        ' Text that is not a date clears the column to null instead of failing.
+                        newvalueasstring = "null"
+                    Else
+                        ' Written as a #-delimited literal, month first with 24-hour time, independent
+                        ' of the user's culture.
+                        newvalueasstring = "#" + CDate(newvalue).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) + "#"
+                    End If
+            End Select
+
+            SetCultureToUser()
+
+            ' Company number, section code and line number together find the row, so a line number
+            ' must be unique within a section.
+            SQLx = "update t5013S6GB set " & FieldName & "= " & newvalueasstring _
+                   & " where companynumber = '" & CompanyNumber _
+                   & "' and sectioncode = '" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value _
+                   + "' and linenumber = " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
+
             DTCrudx.ExecuteSQL(SQLx, False)
-            DTCrudx.CloseConnection()
+
+            ' Skipped while a recalculation is running, so cells it changes do not start another
+            ' recalculation.
+            If Not Calculating Then DoCalculationsOnThisDataEntryForm("")
+        Catch ex As Exception
             AddingLineToDGV = False
-        End If
-
-        Dim cell As DataGridViewCell = Dgv.CurrentCell
-        Dim row As DataGridViewRow = Dgv.CurrentRow
-        Dim col As DataGridViewColumn = Dgv.Columns(0)
-        Dim ColNum As Integer = cell.ColumnIndex
-        ' The field name is looked up by grid column index, so ColumnList_Type5 must list fields
-        ' in the same order as the grid's columns.
-        Dim FieldName As String = CStr(ColumnList_Type5.Item(ColNum))
-        Dim newvalue As Object = cell.Value
-        Dim newvalueasstring As String = ""
-
-        ' IsDate and CDate below read text by the current culture, so dates are parsed in US order
-        ' until the user culture is restored.
-        SetCultureToEnglishUS()
-
-        Select Case cell.ColumnIndex
-
-            Case Type5_Col5, Type5_Col6, Type5_Col7, Type5_Col8, Type5_Col9, Type5_Col10, Type5_Col11
-                newvalue = IfNull(newvalue, 0)
-                ' Empty numbers are saved as 0, and invariant formatting always writes a period as
-                ' the decimal point, so 1234.5 becomes "1234.5".
-                newvalueasstring = CDec(newvalue).ToString(CultureInfo.InvariantCulture)
-            Case Type5_Col1, Type5_Col2, Type5_Col3
-                newvalue = IfNull(newvalue, "")
-                ' Single quotes are doubled for the SQL literal, so it's becomes 'it''s'.
-                newvalueasstring = "'" + newvalue.Replace("'", "''") + "'"
-            Case Type5_Col4
-                If Not IsDate(newvalue) Then
-                    ' Text that is not a date clears the column to null instead of failing.
-                    newvalueasstring = "null"
-                Else
-                    ' Written as a #-delimited literal, month first with 24-hour time, independent
-                    ' of the user's culture.
-                    newvalueasstring = "#" + CDate(newvalue).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) + "#"
-                End If
-        End Select
-
-        SetCultureToUser()
-
-        ' Company number, section code and line number together find the row, so a line number
-        ' must be unique within a section.
-        SQLx = "update t5013S6GB set " & FieldName & "= " & newvalueasstring _
-               & " where companynumber = '" & CompanyNumber _
-               & "' and sectioncode = '" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value _
-               + "' and linenumber = " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
-
-        DTCrudx.ExecuteSQL(SQLx, False)
-
-        ' Skipped while a recalculation is running, so cells it changes do not start another
-        ' recalculation.
-        If Not Calculating Then DoCalculationsOnThisDataEntryForm("")
+            SetCultureToUser()
+            ShowMessageBox(ex.Message, "Cellchanged_Type5")
+        End Try
 
     End Sub
 
@@ -238,72 +244,78 @@ Partial Public Class T5013S6Schedule
         If AddingLineToDGV Then Exit Sub
         If Loading Then Exit Sub
 
-        Dim Dgv As DataGridView = DirectCast(sender, DataGridView)
-        Dim SQLx As String = ""
+        Try
+            Dim Dgv As DataGridView = DirectCast(sender, DataGridView)
+            Dim SQLx As String = ""
 
-        If IfNull(Dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
-            'Add A record to the database and to the current row  -  if one of the main fields are being changed
-            AddingLineToDGV = True
-            Dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
-            Dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
-            Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = Dgv.Tag
-            Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(Dgv, TypeX_Col_LineNumber)
+            If IfNull(Dgv.CurrentRow.Cells(TypeX_Col_ID).Value, 0) = 0 Then
+                'Add A record to the database and to the current row  -  if one of the main fields are being changed
+                AddingLineToDGV = True
+                Dgv.CurrentRow.Cells(TypeX_Col_ID).Value = -1
+                Dgv.CurrentRow.Cells(TypeX_Col_CompanyNumber).Value = CompanyNumber
+                Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value = Dgv.Tag
+                Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value = GetNewLineNumber(Dgv, TypeX_Col_LineNumber)
 
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col3 Then Dgv.CurrentRow.Cells(Type6_Col3).Value = 0  '                      F-173,       Corporate Share Quantity
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col4 Then Dgv.CurrentRow.Cells(Type6_Col4).Value = 0  '                      F-174,       Limited Partnership Units Quantity
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col5 Then Dgv.CurrentRow.Cells(Type6_Col5).Value = 0  '                      F-175,       Interest in Trust Units Quantity
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col6 Then Dgv.CurrentRow.Cells(Type6_Col6).Value = 0  '                      F-176,       Share Quantity - Participation T2054 (5013S8)
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col7 Then Dgv.CurrentRow.Cells(Type6_Col7).Value = 0  '                      F-177,       Share Quantity - Income Interest T2054 (5013S8)
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col8 Then Dgv.CurrentRow.Cells(Type6_Col8).Value = 0  '                      F-178,       Amount - Cumulative Net Investment Loss (CNIL)
-            If Dgv.CurrentCell.ColumnIndex <> Type6_Col9 Then Dgv.CurrentRow.Cells(Type6_Col9).Value = 0  '                      F-179,       Amount - Other Items
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col3 Then Dgv.CurrentRow.Cells(Type6_Col3).Value = 0  '                      F-173,       Corporate Share Quantity
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col4 Then Dgv.CurrentRow.Cells(Type6_Col4).Value = 0  '                      F-174,       Limited Partnership Units Quantity
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col5 Then Dgv.CurrentRow.Cells(Type6_Col5).Value = 0  '                      F-175,       Interest in Trust Units Quantity
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col6 Then Dgv.CurrentRow.Cells(Type6_Col6).Value = 0  '                      F-176,       Share Quantity - Participation T2054 (5013S8)
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col7 Then Dgv.CurrentRow.Cells(Type6_Col7).Value = 0  '                      F-177,       Share Quantity - Income Interest T2054 (5013S8)
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col8 Then Dgv.CurrentRow.Cells(Type6_Col8).Value = 0  '                      F-178,       Amount - Cumulative Net Investment Loss (CNIL)
+                If Dgv.CurrentCell.ColumnIndex <> Type6_Col9 Then Dgv.CurrentRow.Cells(Type6_Col9).Value = 0  '                      F-179,       Amount - Other Items
 
-            SQLx = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber +
-                   "', " + "'" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
+                SQLx = "insert into t5013S6GB (CompanyNumber,SectionCode,LineNumber) values ('" + CompanyNumber +
+                       "', " + "'" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value + "', " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString + ")"
 
-            ResizeGridHeight(Dgv)
-            RepositionPanels(PageNumber)
-            Dgv.FirstDisplayedCell = Dgv.Rows(0).Cells(4)
+                ResizeGridHeight(Dgv)
+                RepositionPanels(PageNumber)
+                Dgv.FirstDisplayedCell = Dgv.Rows(0).Cells(4)
+                DTCrudx.ExecuteSQL(SQLx, False)
+                DTCrudx.CloseConnection()
+                AddingLineToDGV = False
+            End If
+
+            Dim cell As DataGridViewCell = Dgv.CurrentCell
+            Dim row As DataGridViewRow = Dgv.CurrentRow
+            Dim col As DataGridViewColumn = Dgv.Columns(0)
+            Dim ColNum As Integer = cell.ColumnIndex
+            Dim FieldName As String = CStr(ColumnList_Type6.Item(ColNum))
+            Dim newvalue As Object = cell.Value
+            Dim newvalueasstring As String = ""
+
+            SetCultureToEnglishUS()
+
+            Select Case cell.ColumnIndex
+
+                Case Type6_Col3, Type6_Col4, Type6_Col5, Type6_Col6, Type6_Col7, Type6_Col8, Type6_Col9
+                    newvalue = IfNull(newvalue, 0)
+                    newvalueasstring = CDec(newvalue).ToString(CultureInfo.InvariantCulture)
+                Case Type6_Col1
+                    newvalue = IfNull(newvalue, "")
+                    newvalueasstring = "'" + newvalue.Replace("'", "''") + "'"
+                Case Type6_Col2
+                    If Not IsDate(newvalue) Then
+                        newvalueasstring = "null"
+                    Else
+                        newvalueasstring = "#" + CDate(newvalue).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) + "#"
+                    End If
+            End Select
+
+            SetCultureToUser()
+
+            SQLx = "update t5013S6GB set " & FieldName & "= " & newvalueasstring _
+                   & " where companynumber = '" & CompanyNumber _
+                   & "' and sectioncode = '" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value _
+                   + "' and linenumber = " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
+
             DTCrudx.ExecuteSQL(SQLx, False)
-            DTCrudx.CloseConnection()
+
+            If Not Calculating Then DoCalculationsOnThisDataEntryForm("")
+        Catch ex As Exception
             AddingLineToDGV = False
-        End If
-
-        Dim cell As DataGridViewCell = Dgv.CurrentCell
-        Dim row As DataGridViewRow = Dgv.CurrentRow
-        Dim col As DataGridViewColumn = Dgv.Columns(0)
-        Dim ColNum As Integer = cell.ColumnIndex
-        Dim FieldName As String = CStr(ColumnList_Type6.Item(ColNum))
-        Dim newvalue As Object = cell.Value
-        Dim newvalueasstring As String = ""
-
-        SetCultureToEnglishUS()
-
-        Select Case cell.ColumnIndex
-
-            Case Type6_Col3, Type6_Col4, Type6_Col5, Type6_Col6, Type6_Col7, Type6_Col8, Type6_Col9
-                newvalue = IfNull(newvalue, 0)
-                newvalueasstring = CDec(newvalue).ToString(CultureInfo.InvariantCulture)
-            Case Type6_Col1
-                newvalue = IfNull(newvalue, "")
-                newvalueasstring = "'" + newvalue.Replace("'", "''") + "'"
-            Case Type6_Col2
-                If Not IsDate(newvalue) Then
-                    newvalueasstring = "null"
-                Else
-                    newvalueasstring = "#" + CDate(newvalue).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) + "#"
-                End If
-        End Select
-
-        SetCultureToUser()
-
-        SQLx = "update t5013S6GB set " & FieldName & "= " & newvalueasstring _
-               & " where companynumber = '" & CompanyNumber _
-               & "' and sectioncode = '" + Dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value _
-               + "' and linenumber = " + Dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString
-
-        DTCrudx.ExecuteSQL(SQLx, False)
-
-        If Not Calculating Then DoCalculationsOnThisDataEntryForm("")
+            SetCultureToUser()
+            ShowMessageBox(ex.Message, "Cellchanged_Type6")
+        End Try
 
     End Sub
 
