@@ -767,6 +767,7 @@ Public Class OURSPARESCH001SCHEDULE
       dt = ds.Tables(0)
       dgv.DataSource = dt
     Catch ex As Exception
+      Throw
     End Try
 
   End Sub

@@ -337,7 +337,7 @@ Public Class R15SBSchedule
             DTCrudx.CreateDataSet(myDs, "R15SBGB", sql, Globals.ConnectionAction.None)
             DGV_A.DataSource = myDs.Tables(0)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub RecreateAllDGVs()

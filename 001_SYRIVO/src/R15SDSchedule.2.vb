@@ -281,7 +281,7 @@ Partial Public Class R15SDSchedule
             dgv.DataSource = dt
 
         Catch exception As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -320,7 +320,7 @@ Partial Public Class R15SDSchedule
             dgv.DataSource = dt
 
         Catch exception As Exception
-
+            Throw
         End Try
 
 

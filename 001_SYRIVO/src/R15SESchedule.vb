@@ -375,7 +375,7 @@ Public Class R15SESchedule
             dt = ds.Tables(0)
             dgv.DataSource = dt
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -410,7 +410,7 @@ Public Class R15SESchedule
             dt = ds.Tables(0)
             dgv.DataSource = dt
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -445,7 +445,7 @@ Public Class R15SESchedule
             dt = ds.Tables(0)
             dgv.DataSource = dt
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

@@ -801,6 +801,7 @@ Public Class T3S1Schedule
             Dim table As DataTable = ds.Tables(0)
             dgv.DataSource = table
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region
@@ -986,7 +987,7 @@ Public Class T3S1Schedule
             Dim table As DataTable = ds.Tables(0)
             dgv.DataSource = table
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -1215,7 +1216,7 @@ Public Class T3S1Schedule
             Dim table As DataTable = ds.Tables(0)
             dgv.DataSource = table
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 

@@ -354,7 +354,7 @@ Public Class T5013S2Schedule
             Dim dtT5013S2GB As DataTable = dsT5013S2GB.Tables(0)
             dgv.DataSource = dtT5013S2GB
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -388,7 +388,7 @@ Public Class T5013S2Schedule
             Dim dtT5013S2GB As DataTable = dsT5013S2GB.Tables(0)
             dgv.DataSource = dtT5013S2GB
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 

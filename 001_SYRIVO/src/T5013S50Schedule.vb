@@ -622,6 +622,7 @@ Public Class T5013S50Schedule
             Dim dataT As DataTable = ds.Tables(0)
             dgv.DataSource = dataT
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub

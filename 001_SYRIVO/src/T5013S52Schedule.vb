@@ -422,6 +422,7 @@ Public Class T5013S52Schedule
             dgv.DataSource = tbl
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region 'Populate Type1
@@ -461,6 +462,7 @@ Public Class T5013S52Schedule
             Dim tbl As DataTable = Ds.Tables(0)
             dgv.DataSource = tbl
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region 'Populate Type2
@@ -497,6 +499,7 @@ Public Class T5013S52Schedule
             Dim tbl As DataTable = Ds.Tables(0)
             dgv.DataSource = tbl
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region 'Populate Type3

@@ -331,6 +331,7 @@ Public Class T5013S8Schedule
             DTCrudx.CreateDataSet(resultsList, "T5013S8GB", strSQL0)
             DGV_A.DataSource = resultsList.Tables(0)
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
