@@ -621,7 +621,7 @@ Public Class T3S1Schedule
                 ' The new line number is one above the highest in the grid. It is part of the key
                 ' that the update and delete statements use to find this row.
                 dgv.CurrentRow.Cells(Type1_Col_LineNumber).Value = GetNewLineNumber(dgv, Type1_Col_LineNumber)
-                If dgv.CurrentCell.ColumnIndex <> Type1_Col0 Then dgv.CurrentRow.Cells(Type1_Col0).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type1_Col0 Then dgv.CurrentRow.Cells(Type1_Col0).Value = DBNull.Value
                 If dgv.CurrentCell.ColumnIndex <> Type1_Col1 Then dgv.CurrentRow.Cells(Type1_Col1).Value = 0
                 sql = "insert into T3S1GB (CompanyNumber,SectionCode,LineNumber) values ('" & Replace(CompanyNumber, "'", "''") & "', " & "'" & dgv.CurrentRow.Cells(Type1_Col_SectionCode).Value & "', " & dgv.CurrentRow.Cells(Type1_Col_LineNumber).Value.ToString() & ")"
                 DTCrudx.ExecuteSQL(sql, False)
@@ -870,7 +870,7 @@ Public Class T3S1Schedule
                 dgv.CurrentRow.Cells(Type2_Col_SectionCode).Value = dgv.Tag
                 dgv.CurrentRow.Cells(Type2_Col_LineNumber).Value = GetNewLineNumber(dgv, Type2_Col_LineNumber)
                 If dgv.CurrentCell.ColumnIndex <> Type2_Col0 Then dgv.CurrentRow.Cells(Type2_Col0).Value = 0
-                If dgv.CurrentCell.ColumnIndex <> Type2_Col1 Then dgv.CurrentRow.Cells(Type2_Col1).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type2_Col1 Then dgv.CurrentRow.Cells(Type2_Col1).Value = DBNull.Value
                 sql = "insert into T3S1GB (CompanyNumber,SectionCode,LineNumber) values ('" & Replace(CompanyNumber, "'", "''") & "', " & "'" & dgv.CurrentRow.Cells(Type2_Col_SectionCode).Value & "', " & dgv.CurrentRow.Cells(Type2_Col_LineNumber).Value.ToString() & ")"
                 DTCrudx.ExecuteSQL(sql, False)
                 DTCrudx.CloseConnection()
@@ -1113,7 +1113,7 @@ Public Class T3S1Schedule
                 dgv.CurrentRow.Cells(Type3_Col_SectionCode).Value = dgv.Tag
                 dgv.CurrentRow.Cells(Type3_Col_LineNumber).Value = GetNewLineNumber(dgv, Type3_Col_LineNumber)
                 If dgv.CurrentCell.ColumnIndex <> Type3_Col0 Then dgv.CurrentRow.Cells(Type3_Col0).Value = 0
-                If dgv.CurrentCell.ColumnIndex <> Type3_Col1 Then dgv.CurrentRow.Cells(Type3_Col1).Value = 0
+                If dgv.CurrentCell.ColumnIndex <> Type3_Col1 Then dgv.CurrentRow.Cells(Type3_Col1).Value = DBNull.Value
                 sql = "insert into T3S1GB (CompanyNumber,SectionCode,LineNumber) values ('" & Replace(CompanyNumber, "'", "''") & "', " & "'" & dgv.CurrentRow.Cells(Type3_Col_SectionCode).Value & "', " & dgv.CurrentRow.Cells(Type3_Col_LineNumber).Value.ToString() & ")"
                 DTCrudx.ExecuteSQL(sql, False)
                 DTCrudx.CloseConnection()
