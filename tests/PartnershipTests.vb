@@ -127,4 +127,52 @@ Public Class PartnershipTests
         Assert.Equal(New String() {"Pine/USA", "Oak/CAN", "/"}, kept.ToArray())
     End Sub
 
+    ''' <summary>Types an amount into the new row of a schedule's grid (a private field of the schedule) and commits it with Enter.</summary>
+    Private Shared Function TypeNewLine(ByVal schedule As Object, ByVal gridField As String, ByVal column As Integer, ByVal text As String) As DataGridViewRow
+        Dim grid As DataGridView = CType(schedule.GetType.GetField(gridField, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(schedule), DataGridView)
+        grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(column)
+        ' Under Mono, entering the new row of a bound grid adds a row and moves to its first visible column.
+        grid.CurrentCell = grid.Rows(grid.CurrentCell.RowIndex).Cells(column)
+        Dim row As DataGridViewRow = grid.CurrentRow
+        grid.BeginEdit(True)
+        CType(grid.EditingControl, TextBox).SelectedText = text
+        DataEntryKeysTests.Call0(grid, "ProcessEnterKey", Keys.Enter)
+        Application.DoEvents()
+        Return row
+    End Function
+
+    ''' <summary>Schedule 6's grids beyond the first (section B) keep their lines in line order: no column sorts on a header click.</summary>
+    <Fact>
+    Public Sub T5013Schedule6SectionBGridDoesNotSort()
+        Dim errs As New List(Of String)
+        Dim sortable As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim s6 As Object = DataEntryFamiliesTests.Open(main, "T5013S6")
+                Dim grid As DataGridView = CType(s6.GetType.GetField("dgv_B", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(s6), DataGridView)
+                sortable.AddRange(grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.SortMode <> DataGridViewColumnSortMode.NotSortable).Select(Function(c) c.Name))
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+        Assert.Empty(sortable)
+    End Sub
+
+    ''' <summary>A Schedule 8 line started in an amount column keeps the class number 1 that the grid shows.</summary>
+    <Fact>
+    Public Sub T5013Schedule8KeepsTheClassOfALineStartedInAnAmount()
+        Dim errs As New List(Of String)
+        Dim kept As Object = Nothing
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim s8 As Object = DataEntryFamiliesTests.Open(main, "T5013S8")
+                Dim line As DataGridViewRow = TypeNewLine(s8, "DGV_A", 2, "1000")
+                Assert.Equal("1", CStr(line.Cells(1).Value))
+                DT.DataAccessInterface.CloseAllConnections(False)
+                kept = DT.DataAccessInterface.DLookup("ClassNumber", "T5013S8GB", "SectionCode='A' and CompanyNumber='" & Globals.CurrentCompanyNumber & "'", "MAIN")
+                errs.AddRange(errors)
+            End Sub)
+        Assert.Empty(errs)
+        Assert.Equal("1", CStr(IfNull(kept, "")))
+    End Sub
+
 End Class
