@@ -137,7 +137,7 @@ Public Class T3NUMJSCHEDULE
         ' bracket _Line1 fell into.
         Select Case GetTrustType(getT3ReturnClass())
             Case TrustType.Testamentary
-                _Line10 = _Line8c1 + _Line8c2 + _Line8c3
+                _Line10 = _Line8c1 + _Line8c2 + _Line8c3 + _Line8c4
             Case TrustType.InterVivos
                 _Line10 = _Line9
             Case TrustType.unknown
@@ -175,7 +175,7 @@ Public Class T3NUMJSCHEDULE
         '=======
         If _Line28 <= 100 Then
             ' Up to 100 is added back in full. Between 100 and 900 the excess counts at half.
-            ' Example: 500 gives 100 + 400 * 0.5 = 300. Above 900 the value is fixed at 900.
+            ' Example: 500 gives 100 + 400 * 0.5 = 300. Above 900 the value is fixed at 500.
             _Line29c1 = _Line28
             _Line31c1 = _Line29c1 - (0)
             _Line33c1 = RoundCur(_Line31c1 * 1)
@@ -188,7 +188,7 @@ Public Class T3NUMJSCHEDULE
             _Line35c2 = _Line33c2 + (100)
             _Line24 = _Line35c2
         Else
-            _Line24 = (900)
+            _Line24 = (500)
         End If
         _Line26 = _Line23 + _Line24 + _Line25  'other to line 24!!!!!! (addback amounts)
         ' Like _Line18, _Line27 is floored at zero.
