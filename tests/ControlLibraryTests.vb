@@ -11,6 +11,7 @@ Public Class ControlLibraryTests
         Public Property Amount As Decimal
         Public Property BirthDate As Date
         Public Property SIN As String
+        Public Property Count As Integer
         Public registeredcontrollist As New ArrayList
         Public registeredcontrollist2 As New ArrayList
         Public helpernote As Object
@@ -132,6 +133,15 @@ Public Class ControlLibraryTests
         AddHandler pick.SlipSelectedEvent, Sub(id) selected = id
         pick.ListBox.SelectedIndex = 1
         Assert.Equal(7.0, selected)
+    End Sub
+
+    <Fact>
+    Public Sub IntegerBoxKeepsItsValueWhenTheNumberIsTooLarge()
+        Dim host As New ScreenHost
+        Dim box = Boxes(BuildPanel(host, Line(1, host, "Count", Globals.BoxType.integerEntryBox)))(0)
+        box.Text = "12"
+        box.Text = "3000000000"
+        Assert.Equal(12, host.Count)
     End Sub
 
 End Class

@@ -282,4 +282,44 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(300D - CDec(shown._ContributionAmount), CDec(sum._TotalContributions))
     End Sub
 
+    ''' <summary>A testamentary trust's return (T3RET's "other" testamentary box), stored for the current company.</summary>
+    Private Shared Sub TestamentaryTrust()
+        NewCompany("T3RET")
+        Add(New T3RETSchedule(True), Sub(r) r._TOther = True)
+    End Sub
+
+    <Fact>
+    Public Sub T3ManitobaMultiJurisdictionAddsTheLowerBracketsTax()
+        TestamentaryTrust()
+        Dim mbmj As New T3MBMJSCHEDULE(True) : mbmj.CompanyNumber = Globals.CurrentCompanyNumber
+        mbmj._Line1 = 40000
+        mbmj.InternalCalcuations()
+        ' Second bracket: 9000 at 12.75% plus the 3348 of the first bracket.
+        Assert.Equal(4495.5D, CDec(mbmj._Line10))
+    End Sub
+
+    <Fact>
+    Public Sub T3YukonMultiJurisdictionJoinsItsBracketsAndTakesThisRunsLine30()
+        TestamentaryTrust()
+        Dim ytmj As New T3YTMJSCHEDULE(True) : ytmj.CompanyNumber = Globals.CurrentCompanyNumber
+        ytmj._Line1 = 60000
+        ytmj._Line33 = 300
+        ytmj.InternalCalcuations()
+        ' Second bracket: 19274 at 9.68% plus 2867; Line30 is 75 + 200 at 50%.
+        Assert.Equal(4732.72D, CDec(ytmj._Line10))
+        Assert.Equal(175D, CDec(ytmj._Line31))
+    End Sub
+
+    <Fact>
+    Public Sub T3NunavutMultiJurisdictionTaxesTheTopBracketAndCapsTheAddBack()
+        TestamentaryTrust()
+        Dim numj As New T3NUMJSCHEDULE(True) : numj.CompanyNumber = Globals.CurrentCompanyNumber
+        numj._Line1 = 130000
+        numj._Line28 = 1000
+        numj.InternalCalcuations()
+        ' Top bracket: 3736 at 11.5% plus 8646; the add-back stops at the 500 it reaches at 900.
+        Assert.Equal(9075.64D, CDec(numj._Line10))
+        Assert.Equal(500D, CDec(numj._Line24))
+    End Sub
+
 End Class
