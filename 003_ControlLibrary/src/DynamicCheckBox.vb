@@ -51,10 +51,9 @@ Public Class DynamicCheckBox
         If m_DataEntryClass Is Nothing Then Return
         Dim PropertiesList() As System.Reflection.PropertyInfo
         PropertiesList = m_DataEntryClass.GetType().GetProperties()
-        ' DataField and ElmName must both be set before the user can change the box, since both
-        ' are upper-cased here.
-        Dim FieldName As Object = m_DataField.ToUpper()
-        Dim localElmName = m_ElmName.ToUpper
+        ' An unset DataField or ElmName counts as empty.
+        Dim FieldName As Object = If(m_DataField, "").ToUpper()
+        Dim localElmName = If(m_ElmName, "").ToUpper
         ' Element names starting with _INT_ are only reported, under their upper-cased name;
         ' nothing is written to the bound object.
         If localElmName.StartsWith("_INT_") Then

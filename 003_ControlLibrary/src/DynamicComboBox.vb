@@ -57,7 +57,7 @@ Public Class DynamicComboBox
         If m_DataEntryClass Is Nothing Then Return
         Dim PropertiesList() As System.Reflection.PropertyInfo
         PropertiesList = m_DataEntryClass.GetType().GetProperties()
-        Dim FieldName As String = m_DataField.ToUpper
+        Dim FieldName As String = If(m_DataField, "").ToUpper
         ' loop through all my properties until I find the value I "can" know
         ' what kind of value to load I am trying to match on
         For Each PropertyItem As System.Reflection.PropertyInfo In PropertiesList
