@@ -534,11 +534,13 @@ Public Class Globals
 
                     ' Keep any eye on a possible endless loop
                     count += CShort(1)
-                    Continue Do
+                    If count <= 2 Then Continue Do
                 End If
+                Throw
 
             Catch exp As Exception
-                ' Don't know the potential exceptions - do nothing
+                ' Don't know the potential exceptions - pass them on
+                Throw
             End Try
             Exit Do
         Loop
