@@ -79,4 +79,12 @@ Public Class CommonTests
         Assert.NotEqual(Globals3.ActionType.Adding, Globals3.ActionType.Delete)
         Assert.NotEqual(Globals3.ActionType.Changing, Globals3.ActionType.Delete)
     End Sub
+    <Fact>
+    Public Sub CurrencyStringCarriesTheRoundingAndKeepsTheSign()
+        Assert.Equal("12.35", FormatCurrencyString(12.346))
+        ' A fraction of .999 rounds up into the dollars.
+        Assert.Equal("13.00", FormatCurrencyString(12.999))
+        Assert.Equal("-1.25", FormatCurrencyString(-1.25))
+    End Sub
+
 End Class

@@ -190,4 +190,57 @@ Public Class JetTests
         IO.File.Delete(file)
     End Sub
 
+    <Fact>
+    Public Sub TableExistsWhenAskedByFileNameAlone()
+        Dim file As String = NewDataFile("Control")
+        Assert.True(Globals.DoesTableExist2("Control", file))
+        Assert.False(Globals.DoesTableExist2("NoSuchTable", file))
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub AFileLockedHereCountsAsLockedByMe()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "lock" & Guid.NewGuid.ToString("N") & ".mdb")
+        Dim current As String = Globals.CurrentDataFile
+        Try
+            ' The data file in use, named in lower case.
+            Globals.CurrentDataFile = file
+            Assert.True(FileLocking.AlreadyLockedByMe(file))
+            ' A file locked for this process alone.
+            Globals.CurrentDataFile = ""
+            Assert.True(FileLocking.LockFileExclusive(file))
+            Assert.True(FileLocking.AlreadyLockedByMe(file))
+        Finally
+            FileLocking.UnLockFile()
+            Globals.CurrentDataFile = current
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LookupInPrintMetadataReadsTheFileOfTheOpenFamily()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "metar" & Guid.NewGuid.ToString("N")) & "/"
+        Directory.CreateDirectory(folder)
+        Dim shipped As String = Globals.MetadataDir
+        DataAccessInterface.DisposeMetadataRConnection()
+        Try
+            For Each tag As String In {"", "Trust"}
+                Dim file As String = folder & "MetaDataR" & tag & ".mdb"
+                AccessDatabaseSetup.CreateNewAccessDB(file)
+                Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)
+                da.ExecuteSQL("Create Table XMLMessageIndex (MessageNumber Text(10), English Text(50))", False)
+                da.ExecuteSQL("Insert Into XMLMessageIndex Values ('1', 'from " & tag & "')", False)
+                da.CloseConnection()
+            Next
+            GetType(Globals).GetField("MetadataDir").SetValue(Nothing, folder)
+            ' A T3 form opens its family's file; the lookup then reads that file.
+            DataAccessInterface.CreateMetadataRConnection("T3", DataAccess.ConnectionStateType.Normal)
+            Assert.Equal("from Trust", CStr(DataAccessInterface.DLookup("English", "XMLMessageIndex", "MessageNumber='1'", "METADATAR")))
+            Assert.Equal("from Trust", CStr(DataAccessInterface.DLookupDR("English", "XMLMessageIndex", "MessageNumber='1'", "METADATAR")))
+        Finally
+            DataAccessInterface.DisposeMetadataRConnection()
+            GetType(Globals).GetField("MetadataDir").SetValue(Nothing, shipped)
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
 End Class
