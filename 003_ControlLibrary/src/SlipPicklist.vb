@@ -215,6 +215,7 @@ Err_Renamed:
                 If Navigationstring.Length > 0 Then
                     Navigationstring = Navigationstring.Substring(0, Navigationstring.Length - 1)
                 End If
+            ElseIf s = Microsoft.VisualBasic.vbCr Then
             ElseIf s = " " Then
                 Navigationstring = ""
             ElseIf s = "_" Then
