@@ -98,7 +98,7 @@ Public Class T3S1GridB
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf KeyUp_
         CreateDGV_Populate(dgv, Section)
         Dim c As Color = Color.White
 
