@@ -104,7 +104,7 @@ Public Class T3S1GridB
 
         Me.Controls.Add(dgv)
         DGVProperties(dgv, c, Section)
-        DGVColumnProperties(dgv, Section)
+        If dgv.ColumnCount > 0 Then DGVColumnProperties(dgv, Section)
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
 
@@ -266,6 +266,7 @@ Public Class T3S1GridB
             dgv.DataSource = table
 
         Catch ex As Exception
+            RemoteClass.ShowMessageBox(ex.Message, "")
         End Try
 
     End Sub
