@@ -93,6 +93,16 @@ Public Class T1055Grid
         ResizeGridWidth(dgv)
     End Sub
 
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
+    End Sub
+
     Private Sub internalCalculations(ByVal dgv As DataGridView)
         ' CType to Int16 throws an OverflowException beyond 32767 rows.
         Dim rowCount As Int16 = CType(dgv.Rows.Count, Int16)
@@ -190,7 +200,8 @@ Public Class T1055Grid
         DataAccessInterface.DTMainP.ExecuteSQL(sqlstmt, False)
         ResizeGridHeight(dgv)
         ' A negative recapture is saved first, then overwritten with 0, which saves again.
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
     End Sub
 
     Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)

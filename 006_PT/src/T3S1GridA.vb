@@ -148,6 +148,16 @@ Public Class T3S1GridA
 
     End Sub
 
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
+    End Sub
+
     Private Sub internalCalculations(ByVal dgv As System.Windows.Forms.DataGridView)
 
         Dim rowcount As Int16 = dgv.Rows.Count
@@ -305,7 +315,8 @@ Public Class T3S1GridA
         DT.DataAccessInterface.DTMainP.ExecuteSQL(ColumnName, False)
 
         ResizeGridHeight(dgv)
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
 
     End Sub
 

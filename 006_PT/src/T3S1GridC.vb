@@ -99,6 +99,16 @@ Public Class T3S1GridC
         Return value.ToString.Replace("'", "''")
     End Function
 
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
+    End Sub
+
     ''' <summary>
     ''' Recomputes Gain for every data row. Example: proceeds 1,000, cost base 600, expenses 50 give
     ''' 350. For T3S1055 the third subtraction is skipped.
@@ -208,7 +218,8 @@ Public Class T3S1GridC
 
         DTMainP.ExecuteSQL(SQLString)
         ResizeGridHeight(dgv)
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
     End Sub
 
     Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
