@@ -117,7 +117,7 @@ Public Class PrintT5013FormsDialog
                     System.IO.File.Delete(FileName)
                     If IsDeveloper() Then
                         Dim tmpTimer As DateTime = Now
-                        Dim milliseconds As Integer = tmpTimer.Subtract(timer).Milliseconds
+                        Dim milliseconds As Integer = CInt(tmpTimer.Subtract(timer).TotalMilliseconds)
                         RemoteClass.ShowStatusMessage(milliseconds.ToString & " milliseconds elapsed to delete temp pdf files")
                     End If
                     ' Only files that were deleted leave the list. Files that failed stay in it
