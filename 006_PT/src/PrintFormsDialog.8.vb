@@ -235,6 +235,7 @@ Partial Public Class PrintFormsDialog
             If Not CompanySelection1.HandleCompanyLocking(startCreating) Then Exit Sub
             Cursor.Current = Cursors.WaitCursor
 
+            MyPrintForms.ReportAborted = False
             HandleSummaries()
             If CompanySelection1.ctlAllCompanies.CheckedItems.Count = 0 Then Exit Sub
             Dim selected As String = "'" & CompanySelection1.SelectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'"
