@@ -421,4 +421,65 @@ Public Class PrintTests
                 reader.Close()
             End Sub)
     End Sub
+
+    ''' <summary>A cancelled run leaves the dialog's abort flag set: the next summary preview still totals the slips.</summary>
+    <Fact>
+    Public Sub SummaryPreviewAfterACancelledRunTotalsTheSlips()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Ltd")
+                main.ChangeCurrentCompany(alpha)
+                Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, SIN, Income, Tax, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', '046454286', 52000, 9100.25, True, 2024)")
+                Dim dialog As New PT.PrintFormsDialog
+                Assert.True(dialog.Startup("T4", "SUM", 0, ""))
+                main.ShowContent(dialog)
+                Application.DoEvents()
+                ' As the Cancel button leaves it after the run it stopped.
+                GetType(PT.PrintFormsDialog).GetField("MyPrintForms", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog).ReportAborted = True
+                CType(Member(dialog, "btnPreview"), Button).PerformClick()
+                Assert.True(File.Exists(dialog.LastPdf), "no PDF made")
+                Assert.Contains("9,100.25", PdfText(dialog.LastPdf))
+                dialog.Close()
+            End Sub)
+    End Sub
+
+    ''' <summary>Backspace as the first key in the print dialog's slip list, then a letter: the type-ahead finds the slip.</summary>
+    <Fact>
+    Public Sub SlipListTakesBackspaceAsTheFirstKey()
+        OnMainWindow(
+            Sub(main)
+                Dim alpha As String = AddCompany(main, "Alpha Ltd")
+                main.ChangeCurrentCompany(alpha)
+                Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, Name1ToPrint, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'SMITH', 'JOHN', 'SMITH, JOHN', '046454286', 52000, True, 2024)")
+                Sql("Insert Into T4 (CompanyNumber, LastName, FirstName, Name1ToPrint, SIN, Income, IsActive, TaxYear) Values ('" & alpha & "', 'JONES', 'MARY', 'JONES, MARY', '046454286', 48500.5, True, 2024)")
+                Dim dialog As New PT.PrintFormsDialog
+                Assert.True(dialog.Startup("T4", "SLIP", 0, ""))
+                main.ShowContent(dialog)
+                Application.DoEvents()
+                Dim slips As CheckedListBox = CType(Member(dialog, "ctlAllSlips"), CheckedListBox)
+                CType(Member(dialog, "cboSlipFilter"), ComboBox).SelectedIndex = 0
+                Assert.Equal(2, slips.Items.Count)
+                Dim press As MethodInfo = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+                press.Invoke(slips, {New KeyPressEventArgs(ChrW(8))})
+                press.Invoke(slips, {New KeyPressEventArgs("J"c)})
+                Assert.StartsWith("JONES", slips.SelectedItem.ToString)
+                dialog.Close()
+            End Sub)
+    End Sub
+
+    ''' <summary>Advanced settings: the maximum page count can be cleared and typed anew.</summary>
+    <Fact>
+    Public Sub MaxPagesBoxCanBeClearedToTypeANewCount()
+        OnMainWindow(
+            Sub(main)
+                Dim advanced As New PT.PrintFormsDialogAdvanced With {.ReportName = "T4SLIP", .ReportTitle = "T4"}
+                Dim box As TextBox = CType(Member(advanced, "txtMaxPages"), TextBox)
+                box.Text = "1000"
+                box.Text = ""
+                ' Typed at the caret.
+                box.SelectedText = "5"
+                Assert.Equal("5", box.Text)
+                advanced.Dispose()
+            End Sub)
+    End Sub
 End Class
