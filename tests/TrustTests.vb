@@ -151,4 +151,45 @@ Public Class TrustTests
         Assert.Equal({"506.00"}, seen)
     End Sub
 
+    ''' <summary>T3 Schedule 1's bond grid (section D): Delete on a row chosen by its header, answered yes, deletes that row alone, in the grid and in the file.</summary>
+    <Fact>
+    Public Sub T3S1GridDeleteOnASelectedRowDeletesThatRowAlone()
+        Dim seen As New List(Of String)
+        ' The question goes to this main window alone, not to those of earlier tests.
+        PrintTests.DropHandlersOfClosedWindows()
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim c As String = CurrentCompanyNumber
+                ' The grid's table, which the file holds when T3 schedules are on.
+                Dim setup As New DT.AccessDatabaseSetup
+                setup.Setup(CurrentDataFile)
+                setup.TableSetup("T3S1GB")
+                setup.DisposeConnection()
+                For line As Integer = 1 To 3
+                    DT.DataAccessInterface.DTMain.ExecuteSQLNoErrorHandling("Insert Into T3S1GB (CompanyNumber, SectionCode, LineNumber, NameOfIssuer) Values ('" & c & "', 'D', " & line & ", 'Issuer " & line & "')")
+                Next
+                Dim grid As New PT.T3S1GridC
+                grid.setup(c, "T3S1", "D")
+                grid.Show()
+                Application.DoEvents()
+                ' The grid is built when the window is first activated, which Xvfb with no window manager does not do.
+                GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+                Dim dgv As DataGridView = CType(GetType(PT.T3S1GridC).GetField("dgv", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(grid), DataGridView)
+                dgv.CurrentCell = dgv.Rows(0).Cells(3)
+                dgv.ClearSelection()
+                dgv.Rows(0).Selected = True
+                ' The Delete key as the grid gets it, down then up.
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New KeyEventArgs(Keys.Delete)})
+                GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New KeyEventArgs(Keys.Delete)})
+                Application.DoEvents()
+                seen.Add(dgv.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow) & " rows")
+                Dim ds As New DataSet
+                DT.DataAccessInterface.DTMain.CreateDataSet(ds, "T3S1GB", "Select NameOfIssuer From T3S1GB Where CompanyNumber='" & c & "' And SectionCode='D' Order By LineNumber", ConnectionAction.CloseAfterExec)
+                seen.Add(String.Join(",", ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))))
+                grid.Close()
+                seen.AddRange(errors)
+            End Sub)
+        Assert.Equal({"2 rows", "Issuer 2,Issuer 3"}, seen)
+    End Sub
+
 End Class
