@@ -60,10 +60,17 @@ Partial Public Class DataEntryDriver
                         If CType(cie.Control.backcolor, Color) = ProgrammersModeVariables.selectedColour Then
                             ' With an edge of 200, a field 50 wide gets left 150, so right edges
                             ' line up.
+                            Dim elementCode As String = CType(cie.Control, DynamicTextBox).FromElementCode
+                            Dim previousLeft As Object = cie.Control.left
                             cie.Control.left = MaxLeftPosition - cie.Control.width
-                            ' Left is set before the save; if the cast or save throws, the
-                            ' exception is swallowed and the loop moves on.
-                            SavePropertiesOnSelectedControls(CType(cie.Control, DynamicTextBox).FromElementCode, cie.Control, cie)
+                            ' If the save throws, the field goes back to where it was, and the outer
+                            ' Catch moves on to the next field.
+                            Try
+                                SavePropertiesOnSelectedControls(elementCode, cie.Control, cie)
+                            Catch
+                                cie.Control.left = previousLeft
+                                Throw
+                            End Try
                         End If
                     Catch ex As Exception
                     End Try
