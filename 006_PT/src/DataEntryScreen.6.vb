@@ -22,7 +22,7 @@ Partial Public Class DataEntryScreen
 
         DEClass.movelast()
 
-        If PickListPanel.Visible Then
+        If Not PickListPanel Is Nothing AndAlso PickListPanel.Visible Then
             MaintainPicklist("L", DEClass.GetValueByProperty(DEClass.IdentityField), "")
         End If
 
@@ -46,7 +46,7 @@ Partial Public Class DataEntryScreen
         End If
 
         DEClass.moveprevious()
-        If PickListPanel.Visible Then
+        If Not PickListPanel Is Nothing AndAlso PickListPanel.Visible Then
             MaintainPicklist("L", DEClass.GetValueByProperty(DEClass.IdentityField), "")
         End If
 
@@ -81,7 +81,7 @@ Partial Public Class DataEntryScreen
         End If
 
         DEClass.movefirst()
-        If PickListPanel.Visible Then
+        If Not PickListPanel Is Nothing AndAlso PickListPanel.Visible Then
             MaintainPicklist("L", DEClass.GetValueByProperty(DEClass.IdentityField), "")
         End If
 
