@@ -672,4 +672,30 @@ Public Class ToolsTests
         Assert.Equal(1234.5D, CDec(Stored("Income1Total", "NR4SUM", "CompanyNumber='" & number & "'")))
     End Sub
 
+    <Fact>
+    Public Sub EditListFilterWritesAnAmountTypedInFrenchWithAPoint()
+        NewDataFile("T4", "T4SUM")
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-CA", False)
+        Dim frm As New PT.EditListFilterModify
+        Dim clause As String = Nothing
+        Dim fill As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler fill.Tick, Sub()
+                                  If Not frm.Visible Then Return
+                                  fill.Stop()
+                                  Dim field As ComboBox = FindControl(Of ComboBox)(frm, "cboField")
+                                  field.SelectedIndex = field.FindStringExact("Employment income")
+                                  FindControl(Of ComboBox)(frm, "cboCondition").SelectedItem = "equals"
+                                  FindControl(Of TextBox)(frm, "txtValue").Text = "1234,5"
+                                  clause = FindControl(Of TextBox)(frm, "txtSQL").Text
+                                  frm.Close()
+                              End Sub
+        fill.Start()
+        Try
+            frm.Startup("T4")
+        Finally
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+        End Try
+        Assert.Equal("Income = 1234.50", clause)
+    End Sub
+
 End Class
