@@ -126,4 +126,32 @@ Public Class DataEntryTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub GoingToPage2LeavesAFieldThatFloatsOnlyToPage12()
+        OnMainWindow(
+            Sub(main)
+                main.NewDataFile(Path.Combine(Path.GetTempPath(), "de" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
+                Assert.True(main.ChangeCurrentCompany(main.AddCompany("Test Co")))
+                main.DataEntryScreens.OpenForm("R18", 1, -1)
+                Dim de As PT.DataEntryDriver.DataEntryScreenInformation = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Single(Function(d) d.TaxSlipClass.ToBeDisplayed AndAlso CStr(d.TaxSlipClass.TableName) = "R18")
+                Dim list As ArrayList = de.TaxSlipClass.RegisteredControlList
+                ' A field of page 1 set to float to page 12, another to page 2.
+                Dim floatTo As Func(Of String, String, Object) =
+                    Function(name, pages)
+                        Dim box As Object = de.TaxSlipClass.GControl(name)
+                        Dim i As Integer = list.Cast(Of CommonSpace.ControlInfoElement).ToList.FindIndex(Function(c) c.Control Is box)
+                        Dim cie As CommonSpace.ControlInfoElement = CType(list(i), CommonSpace.ControlInfoElement)
+                        Assert.Equal(1, cie.PageNumber)
+                        cie.FloatToPages = pages
+                        list(i) = cie
+                        Return box
+                    End Function
+                Dim toPage12 As Control = floatTo("_EmailAddress", "12,")
+                Dim toPage2 As Control = floatTo("_PdfFilename", "2,")
+                de.DataEntryScreen.GoToPage(2)
+                Assert.Equal("BF_MASTER2", toPage2.Parent.Parent.Name)
+                Assert.Equal("BF_MASTER1", toPage12.Parent.Parent.Name)
+            End Sub)
+    End Sub
+
 End Class
