@@ -227,4 +227,99 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(378.3D, CDec(mb._Line17))
     End Sub
 
+    <Fact>
+    Public Sub T5013SecondRecalculationKeepsTheTotalOfABoxOverriddenOnALaterSlip()
+        NewCompany("T5013SUM", "T5013", "EVENT")
+        Dim sum As T5013Summary = Add(New T5013Summary(True, False), Sub(s)
+                                                                        s._AllocationMethod = "U"
+                                                                        s._TotalIncomeToAllocate = 10000
+                                                                    End Sub)
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "A" : s._UnitsOwned = 100
+                                 End Sub)
+        Add(New T5013Slip(True), Sub(s)
+                                     s._Name1 = "B" : s._UnitsOwned = 300 : s._Interest = 50 : s._Overrides = ",_INTEREST,"
+                                 End Sub)
+
+        sum.TotalSummary(New T5013Slip(True), "true")
+        sum.TotalSummary(New T5013Slip(True), "true")
+
+        Assert.Equal(50D, CDec(sum._Interest))
+    End Sub
+
+    <Fact>
+    Public Sub T5018PaymentsOverriddenOnTheSummaryStayWhenASlipChanges()
+        NewCompany("T5018SUM", "T5018")
+        Dim sum As T5018Summary = Add(New T5018Summary(True, False), Sub(s)
+                                                                        s._Payments = 999 : s._OverRides = ",_PAYMENTS,"
+                                                                    End Sub)
+        Add(New T5018Slip(True), Sub(s) s._Payments = 100)
+        Dim shown As New T5018Slip(True)
+        shown.CompanyNumber = Globals.CurrentCompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(True)
+        shown._Payments = 300
+        sum.UpdateDependentData(shown, Globals3.ActionType.Updated)
+        Assert.Equal(999D, CDec(sum._Payments))
+    End Sub
+
+    <Fact>
+    Public Sub TfsaSlipMadeIdentityInactiveTakesOnlyItsOwnAmountsOffTheSummary()
+        NewCompany("TFSASUM", "TFSA")
+        Dim sum As TFSASummary = Add(New TFSASummary(True, False), Sub(s) s._TotalContributions = 300)
+        ' Two slips of one contract holder: the holder's total is on each.
+        For Each amount As Decimal In {100D, 200D}
+            Add(New TFSASlip(True), Sub(s)
+                                        s._ContractNumber = "C1" : s._ContributionAmount = amount : s._TotalHolderContributions = 300
+                                    End Sub)
+        Next
+        Dim shown As New TFSASlip(True)
+        shown.CompanyNumber = Globals.CurrentCompanyNumber
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(True)
+        shown._IdentInactive = True
+        sum.UpdateDependentData(shown, Globals3.ActionType.Changed)
+        Assert.Equal(300D - CDec(shown._ContributionAmount), CDec(sum._TotalContributions))
+    End Sub
+
+    ''' <summary>A testamentary trust's return (T3RET's "other" testamentary box), stored for the current company.</summary>
+    Private Shared Sub TestamentaryTrust()
+        NewCompany("T3RET")
+        Add(New T3RETSchedule(True), Sub(r) r._TOther = True)
+    End Sub
+
+    <Fact>
+    Public Sub T3ManitobaMultiJurisdictionAddsTheLowerBracketsTax()
+        TestamentaryTrust()
+        Dim mbmj As New T3MBMJSCHEDULE(True) : mbmj.CompanyNumber = Globals.CurrentCompanyNumber
+        mbmj._Line1 = 40000
+        mbmj.InternalCalcuations()
+        ' Second bracket: 9000 at 12.75% plus the 3348 of the first bracket.
+        Assert.Equal(4495.5D, CDec(mbmj._Line10))
+    End Sub
+
+    <Fact>
+    Public Sub T3YukonMultiJurisdictionJoinsItsBracketsAndTakesThisRunsLine30()
+        TestamentaryTrust()
+        Dim ytmj As New T3YTMJSCHEDULE(True) : ytmj.CompanyNumber = Globals.CurrentCompanyNumber
+        ytmj._Line1 = 60000
+        ytmj._Line33 = 300
+        ytmj.InternalCalcuations()
+        ' Second bracket: 19274 at 9.68% plus 2867; Line30 is 75 + 200 at 50%.
+        Assert.Equal(4732.72D, CDec(ytmj._Line10))
+        Assert.Equal(175D, CDec(ytmj._Line31))
+    End Sub
+
+    <Fact>
+    Public Sub T3NunavutMultiJurisdictionTaxesTheTopBracketAndCapsTheAddBack()
+        TestamentaryTrust()
+        Dim numj As New T3NUMJSCHEDULE(True) : numj.CompanyNumber = Globals.CurrentCompanyNumber
+        numj._Line1 = 130000
+        numj._Line28 = 1000
+        numj.InternalCalcuations()
+        ' Top bracket: 3736 at 11.5% plus 8646; the add-back stops at the 500 it reaches at 900.
+        Assert.Equal(9075.64D, CDec(numj._Line10))
+        Assert.Equal(500D, CDec(numj._Line24))
+    End Sub
+
 End Class

@@ -343,6 +343,50 @@ Public Class ToolsTests
     End Sub
 
     ''' <summary>
+    ''' A transmitter phone extension typed with its letter ("x204") fails the schema, a critical
+    ''' error of the transmitter: the warnings report lists it among the transmitter information as
+    ''' critical.
+    ''' </summary>
+    <Fact>
+    Public Sub CraXmlWithALetterInTheTransmitterExtensionListsItAsCriticalInTheWarnings()
+        Dim comp As Company = T4FilingCompany("123456782RP0001")
+        Dim messages As New List(Of String)
+        ' The run saves the transmitter settings, which the other tests share: put back after.
+        Dim extension As String = BTObjects.objUser._MagTechExt
+        BTObjects.objUser._MagTechExt = "x204"
+        Try
+            Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+            Assert.Contains("Check the technical contact phone extension in the transmitter information", File.ReadAllText(filing.CriticalFileName.Replace("\", "/")))
+            Assert.Contains("Critical: technical contact phone extension", File.ReadAllText(filing.WarningFileName.Replace("\", "/")))
+        Finally
+            BTObjects.objUser._MagTechExt = extension
+            BTObjects.objUser.UpdateRow_Commit()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' In French, an error of the summary that belongs to the company (a business number of
+    ''' another program account) links to the company information screen, as it does in English.
+    ''' </summary>
+    <Fact>
+    Public Sub CraXmlInFrenchLinksACompanyErrorOfTheSummaryToTheCompanyScreen()
+        Dim comp As Company = T4FilingCompany("123456782RC0001")
+        Dim messages As New List(Of String)
+        Dim language As String = Globals.UILanguage
+        Globals.UILanguage = "F"
+        Try
+            Dim filing As SYRIVO.XmlFiling = FileXml(comp, messages)
+            Dim critical As String = File.ReadAllText(filing.CriticalFileName.Replace("\", "/"))
+            Assert.Contains("'>Modifier les renseignements de l'entreprise</A>]", critical)
+            Assert.DoesNotContain("Modifier la sommaire", critical)
+            ' Its French text keeps its accents.
+            Assert.Contains("V" & ChrW(233) & "rifier ", critical)
+        Finally
+            Globals.UILanguage = language
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Electronic Filing > T4 > Validate only, as the user clicks it: the XML that it validates (a
     ''' working file in XML Output/Temp, held open here while it exists, since the run removes it)
     ''' carries each slip's income, tax and insurable earnings, and the outcome is shown.
@@ -626,6 +670,32 @@ Public Class ToolsTests
                   End Sub, messages)
         Dim number As String = CStr(Stored("CompanyNumber", "Company", "Name1='Payer Co'"))
         Assert.Equal(1234.5D, CDec(Stored("Income1Total", "NR4SUM", "CompanyNumber='" & number & "'")))
+    End Sub
+
+    <Fact>
+    Public Sub EditListFilterWritesAnAmountTypedInFrenchWithAPoint()
+        NewDataFile("T4", "T4SUM")
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-CA", False)
+        Dim frm As New PT.EditListFilterModify
+        Dim clause As String = Nothing
+        Dim fill As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler fill.Tick, Sub()
+                                  If Not frm.Visible Then Return
+                                  fill.Stop()
+                                  Dim field As ComboBox = FindControl(Of ComboBox)(frm, "cboField")
+                                  field.SelectedIndex = field.FindStringExact("Employment income")
+                                  FindControl(Of ComboBox)(frm, "cboCondition").SelectedItem = "equals"
+                                  FindControl(Of TextBox)(frm, "txtValue").Text = "1234,5"
+                                  clause = FindControl(Of TextBox)(frm, "txtSQL").Text
+                                  frm.Close()
+                              End Sub
+        fill.Start()
+        Try
+            frm.Startup("T4")
+        Finally
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US", False)
+        End Try
+        Assert.Equal("Income = 1234.50", clause)
     End Sub
 
 End Class

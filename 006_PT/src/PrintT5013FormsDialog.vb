@@ -117,7 +117,7 @@ Public Class PrintT5013FormsDialog
                     System.IO.File.Delete(FileName)
                     If IsDeveloper() Then
                         Dim tmpTimer As DateTime = Now
-                        Dim milliseconds As Integer = tmpTimer.Subtract(timer).Milliseconds
+                        Dim milliseconds As Integer = CInt(tmpTimer.Subtract(timer).TotalMilliseconds)
                         RemoteClass.ShowStatusMessage(milliseconds.ToString & " milliseconds elapsed to delete temp pdf files")
                     End If
                     ' Only files that were deleted leave the list. Files that failed stay in it
@@ -549,6 +549,7 @@ Public Class PrintT5013FormsDialog
             If Not CompanySelection1.HandleCompanyLocking(StartCreating) Then Exit Sub
 
             'Make sure any shared calculations are done before printing
+            MyPrintForms.ReportAborted = False
             RecalculateReturn()
 
             MyPrintForms.PrintTestPattern = chkPrintTestPattern.Checked
@@ -563,7 +564,7 @@ Public Class PrintT5013FormsDialog
             MyPrintForms.DocumentsSent = 0
             ' The combined file is added to the delete list before it exists. It is therefore
             ' removed at the next run or when the dialog closes.
-            Dim bigFilename As String = PDFOutputDir & "T5013 Forms - " & Date.Now.ToString("yyyyMMdd-hhmmss") & ".pdf"
+            Dim bigFilename As String = PDFOutputDir & "T5013 Forms - " & Date.Now.ToString("yyyyMMdd-HHmmss") & ".pdf"
             PDFsToDelete.Add(bigFilename)
             ' This turns "A,B" into "'A','B'" for the IN clause. Single quotes inside company
             ' numbers are doubled first.
@@ -583,19 +584,19 @@ Public Class PrintT5013FormsDialog
                 Dim PDFFolderForCompany As String = IIf(chkSavePDFs.Checked, PDFOutputDir, System.IO.Path.GetTempPath)
                 ' Characters that are invalid in file names, such as "/" in a company name, become
                 ' "_". For example, "A/B Ltd" becomes "A_B Ltd".
-                fnbase = "T5013 - " & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-hhmmss")
+                fnbase = "T5013 - " & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-HHmmss")
                 For Each c As Char In charsToReplace
                     fnbase = fnbase.Replace(c, "_")
                 Next
                 filename = PDFFolderForCompany & fnbase
 
                 Dim suffixCount As Short = 1
-                While MyPrintForms.OutputFileNames.Contains(filename & ".pdf")
+                While PDFFiles.Contains(filename & ".pdf")
                     filename &= suffixCount.ToString
                     suffixCount += 1S
                 End While
                 For Each FormToPrint As FormToPrint In ctlFormsToPrint.CheckedItems
-                    fnbase = FormToPrint.FormName & "-" & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-hhmmss")
+                    fnbase = FormToPrint.FormName & "-" & drTransmitter.Item("Name1").ToString & "-" & Date.Now.ToString("yyyyMMdd-HHmmss")
                     For Each c As Char In charsToReplace
                         fnbase = fnbase.Replace(c, "_")
                     Next

@@ -80,7 +80,7 @@ Public Class T1055Grid
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf KeyUp_
 
         CreateDGV_Populate(dgv, Section)
         Dim colr As Color = Color.White
@@ -88,9 +88,19 @@ Public Class T1055Grid
         DGVProperties(dgv, colr, Section)
         ' Columns are addressed by position, so this runs after the grid is bound and placed on
         ' the form.
-        DGVColumnProperties(dgv, Section)
+        If dgv.ColumnCount > 0 Then DGVColumnProperties(dgv, Section)
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
+    End Sub
+
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
     End Sub
 
     Private Sub internalCalculations(ByVal dgv As DataGridView)
@@ -190,7 +200,8 @@ Public Class T1055Grid
         DataAccessInterface.DTMainP.ExecuteSQL(sqlstmt, False)
         ResizeGridHeight(dgv)
         ' A negative recapture is saved first, then overwritten with 0, which saves again.
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
     End Sub
 
     Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
@@ -238,10 +249,10 @@ Public Class T1055Grid
             DT.DataAccessInterface.CreateTaxslipConnectionP("")
             DataAccessInterface.DTMainP.CreateDataSet(ds, "T3S1GB", SQLstmt, ConnectionAction.None)
             tbl = ds.Tables(0)
-            ' Any error is swallowed and the grid stays unbound.
+            ' On any error a message is shown and the grid stays unbound.
             dgv.DataSource = tbl
         Catch ex As Exception
-
+            RemoteClass.ShowMessageBox(ex.Message, "")
         End Try
     End Sub
 

@@ -137,13 +137,25 @@ Public Class T3S1GridA
         DGVProperties(dgv, customBackColor, Section)
 
         ' Needs the columns generated from the bound DataTable, so it runs after population.
-        DGVColumnProperties(dgv, Section)
+        If dgv.ColumnCount > 0 Then
+            DGVColumnProperties(dgv, Section)
+        End If
 
 
         ResizeGridHeight(dgv)
         ResizeGridWidth(dgv)
 
 
+    End Sub
+
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
     End Sub
 
     Private Sub internalCalculations(ByVal dgv As System.Windows.Forms.DataGridView)
@@ -303,7 +315,8 @@ Public Class T3S1GridA
         DT.DataAccessInterface.DTMainP.ExecuteSQL(ColumnName, False)
 
         ResizeGridHeight(dgv)
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
 
     End Sub
 
@@ -374,6 +387,7 @@ Public Class T3S1GridA
             dgv.DataSource = table
 
         Catch ex As Exception
+            RemoteClass.ShowMessageBox(ex.Message, "")
         End Try
 
     End Sub
@@ -503,7 +517,7 @@ Public Class T3S1GridA
         dgv.BringToFront()
 
         dgv.AllowUserToAddRows = True
-        dgv.AllowUserToDeleteRows = True
+        dgv.AllowUserToDeleteRows = False
         dgv.AllowUserToOrderColumns = False
         dgv.AllowUserToResizeColumns = Me.AllowUserToResizeColumns
         dgv.AllowUserToResizeRows = True

@@ -82,9 +82,10 @@ Public Class T3S1GridC
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf KeyUp_
 
         CreateDGV_Populate(dgv, Section)
+        If dgv.DataSource Is Nothing Then Exit Sub
         Dim BackgroundColor As Color = Color.White
         Me.Controls.Add(dgv)
         DGVProperties(dgv, BackgroundColor, Section)
@@ -97,6 +98,16 @@ Public Class T3S1GridC
         If value Is Nothing Then Return ""
         Return value.ToString.Replace("'", "''")
     End Function
+
+    Dim pendingCalculation As Boolean = False
+
+    ''' <summary>
+    ''' Runs the recalculation that Cellchanged deferred, once: from the message queue, or as the
+    ''' window closes, which would drop the queued call.
+    ''' </summary>
+    Private Sub RunPendingCalculation() Handles Me.FormClosing
+        If pendingCalculation Then pendingCalculation = False : internalCalculations(dgv)
+    End Sub
 
     ''' <summary>
     ''' Recomputes Gain for every data row. Example: proceeds 1,000, cost base 600, expenses 50 give
@@ -207,7 +218,8 @@ Public Class T3S1GridC
 
         DTMainP.ExecuteSQL(SQLString)
         ResizeGridHeight(dgv)
-        internalCalculations(dgv)
+        ' Deferred so the current cell is not moved while the grid is still changing it.
+        If Not calculating Then pendingCalculation = True : Me.BeginInvoke(New Action(AddressOf RunPendingCalculation))
     End Sub
 
     Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
@@ -268,7 +280,7 @@ Public Class T3S1GridC
             Dim dt As DataTable = ds.Tables(0)
             dgv.DataSource = dt
         Catch ex As Exception
-
+            ShowMessageBox(ex.Message)
         End Try
     End Sub
 
@@ -378,7 +390,8 @@ Public Class T3S1GridC
     End Sub
 
     Private Sub KeyUp_(ByVal sender As Object, ByVal e As KeyEventArgs)
-        ' Ctrl+D or a plain Delete removes the current row through DeletingRow2.
+        ' Ctrl+D or a plain Delete removes the current row through DeletingRow2. Handled on key
+        ' down, so the grid's own Delete of a selected row does not run as well.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) _
             Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
             e.Handled = True
