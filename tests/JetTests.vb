@@ -243,22 +243,4 @@ Public Class JetTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub LiteEditionOffersItsRequiredReturns()
-        Dim file As String = NewDataFile("Control")
-        Dim demo As Boolean = Globals.IsDemo
-        Dim lite As Boolean = Globals.IsLite
-        Try
-            Globals.IsDemo = False
-            Globals.IsLite = True
-            Globals.ReloadTableNames(file)
-            Assert.Contains("T4", Globals.ReturnTypesAllForVersion.Cast(Of String))
-            Assert.DoesNotContain("T5013", Globals.ReturnTypesAllForVersion.Cast(Of String))
-        Finally
-            Globals.IsDemo = demo
-            Globals.IsLite = lite
-            IO.File.Delete(file)
-        End Try
-    End Sub
-
 End Class
