@@ -3,7 +3,7 @@ Imports System.Text
 Imports Xunit
 
 ''' <summary>
-''' The I/O jobs through the program's own classes (001_SYRIVO): backup and restore (ZIP), filling
+''' The I/O jobs through the program's own classes (SYRIVO): backup and restore (ZIP), filling
 ''' and merging PDF forms (PrintForms), reading an Excel workbook (Import), building a report's
 ''' pages (PrintReportsDX).
 ''' </summary>

@@ -5,7 +5,7 @@ Imports Xunit
 Imports Common
 Imports DT
 
-' The data files (002_DT over the Jet stand-in): a new file set up from the schema, a company row
+' The data files (DT over the Jet stand-in): a new file set up from the schema, a company row
 ' written, read, changed and deleted, the lookups, the error path, and compacting.
 Public Class JetTests
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports T4Launcher
 
-' The launcher T4NetNode.exe (005_T4Launcher). The runs start it as a user would, from a folder
+' The launcher T4NetNode.exe (T4Launcher). The runs start it as a user would, from a folder
 ' that holds NetworkPath.ini, with LocalApplicationData moved into a temporary folder. Only the
 ' cases that ask no question are run: a message box would wait for a person.
 Public Class LauncherTests

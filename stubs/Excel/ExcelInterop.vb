@@ -1,6 +1,6 @@
 ' Stand-in for the Excel interop assembly My.Excel8.Interop (Excel automation through COM), which
 ' can't be had here. Its types sit in namespace SYRIVO.My.Excel8.Interop, where the program's
-' code (001_SYRIVO Import.vb) finds them. Only the members that code calls are here: open a
+' code (SYRIVO Import.vb) finds them. Only the members that code calls are here: open a
 ' workbook read-only, list its worksheets, read cells, rows, columns and the last cell, close and
 ' quit. Reading .xls, .xlsx and .csv files is handed to ExcelDataReader.
 Imports System.IO

@@ -1,5 +1,5 @@
 ' Stand-in for O2S PDF4NET, the PDF-writing library, which is not served. Only the types and
-' members that the program calls (001_SYRIVO PrintForms.vb) are here: load a PDF template, add and
+' members that the program calls (SYRIVO PrintForms.vb) are here: load a PDF template, add and
 ' copy pages, draw text, text boxes, lines and rectangles with fonts and colours, measure text,
 ' layers, imported page content, merge files, a user password, save. The work is handed to
 ' PDFsharp. Coordinates are points from the page's top-left corner. Layers draw onto the page

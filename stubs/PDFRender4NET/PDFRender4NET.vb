@@ -2,7 +2,7 @@
 ' is not rebuilt here: this plain stand-in reads the file's pages and their sizes (with PDFsharp)
 ' and sends one page per PDF page to System.Drawing.Printing, with the paper size, paper source
 ' and printer asked for, each page showing the file's name and page number. Only the members
-' that the program calls (001_SYRIVO PrintForms.vb DirectPrint) are here. The serial number is
+' that the program calls (SYRIVO PrintForms.vb DirectPrint) are here. The serial number is
 ' taken and ignored.
 Imports System.Drawing
 Imports System.Drawing.Printing

@@ -1,5 +1,5 @@
 ' Stand-in for Xceed Zip for .NET (Xceed.Zip, Xceed.FileSystem, Xceed.Compression), which is
-' not served. Only the types and members that the program calls (001_SYRIVO ZIP.vb) are here.
+' not served. Only the types and members that the program calls (SYRIVO ZIP.vb) are here.
 ' The archive work is handed to SharpZipLib: create, update with a compression method and an
 ' optional password, list, extract and remove entries. The licence key is taken and ignored.
 Imports System.IO

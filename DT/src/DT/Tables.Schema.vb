@@ -1,7 +1,7 @@
 Imports Common.CommonSpace
 Imports DT.Tables
 
-' Generated from the *_Fields classes of 001_SYRIVO (a table's columns are its _ properties, its
+' Generated from the *_Fields classes of SYRIVO (a table's columns are its _ properties, its
 ' keys and identity those of the class that names the table) and, for the tables that have no
 ' such class, from the SQL that reads and writes them.
 
