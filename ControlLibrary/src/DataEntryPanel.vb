@@ -2083,7 +2083,7 @@ Public Class DataEntryPanel
         button.TabStop = newline.Tabstop
         button.TabIndex = newline.TabIndex
 
-        button.BackColor = Color.FromKnownColor(CType(5, KnownColor))
+        button.BackColor = Color.FromKnownColor(KnownColor.Control)
 
         AddTooltip(button, newline.Tooltip)
         button.Tag = newline.LookupDataField
