@@ -1039,8 +1039,8 @@ Public Class MDIParent
     End Sub
 
     Public Sub HelpMenuSendErrorLog_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpMenuSendErrorLog.Click
-        Dim sender2 As New Ftp
-        If sender2.SendErrorLog() Then RemoteShowStatusMessage(EF("Error log sent.", "Journal des erreurs envoyé."))
+        Dim errorLogFtp As New Ftp
+        If errorLogFtp.SendErrorLog() Then RemoteShowStatusMessage(EF("Error log sent.", "Journal des erreurs envoyé."))
     End Sub
 #End Region
 
