@@ -39,7 +39,7 @@ Partial Public Class XmlFiling
     ''' <returns></returns>
     ''' <remarks>
     ''' History
-    ''' 6/26/08 4:31PM 'Fixed the assignment of of the last return to the first Return type in the summary. Bug # 43!
+    ''' 6/26/08 4:31PM 'Fixed the assignment of of the last return to the first Return type in the summary.
     ''' 5/18/07 5:21 PM
     '''   Adjusted for UnityPlus changes.
     ''' 08/17/2006:    Fixed problem of updating only one slip.
@@ -212,7 +212,7 @@ Partial Public Class XmlFiling
     ''' <returns></returns>
     ''' <remarks>
     ''' History
-    ''' 3/19/2009  issue #217 added sort by CompanyNumber to ensure that last company is processed
+    ''' 3/19/2009  added sort by CompanyNumber to ensure that last company is processed
     ''' </remarks>
     Public Function CreateCompanyDS() As DataSet
         Dim DS As New DataSet
@@ -334,7 +334,7 @@ Partial Public Class XmlFiling
     ''' <summary>
     ''' Count number of times called and reset DoEvents to allow SDM status bar to update.
     ''' </summary>
-    ''' <remarks>10/30/2008	issue #205 reduce the amount that DoEvents is called</remarks>
+    ''' <remarks>10/30/2008	reduce the amount that DoEvents is called</remarks>
     Private Sub DoEventsCount()
         ' Static keeps the count between calls, so DoEvents runs once every 10001 calls. Pending
         ' UI events can run during that call.
@@ -446,7 +446,7 @@ Partial Public Class XmlFiling
     ''' <summary>
     ''' Parse CRA XML file and save information.
     ''' </summary>
-    ''' <remarks>6/18/2008 issue #114 added Webcode.</remarks>
+    ''' <remarks>6/18/2008 added Webcode.</remarks>
     Public Sub PrintXMLFilingReportCRA(ByVal xmlFileName As String)
 
         If Aborted Then
@@ -518,7 +518,7 @@ Partial Public Class XmlFiling
     ''' <summary>
     ''' Print TXN delivery report... searies TXN delivery data records and print report
     ''' </summary>
-    ''' <remarks>6/18/2008 issue #114 added Webcode.</remarks>
+    ''' <remarks>6/18/2008 added Webcode.</remarks>
     Public Sub PrintXMLFilingReportMRQ(ByVal xmlFileName As String)
 
         If Aborted Then
