@@ -29,10 +29,10 @@ Partial Public Class XmlFiling
                 Case "02" : RL_AuthNo = RL2_AUTHNO
                 Case "03" : RL_AuthNo = RL3_AUTHNO
                 Case "08" : RL_AuthNo = RL8_AUTHNO
-                Case "15" : RL_AuthNo = "001"
+                Case "15" : RL_AuthNo = RL15_AUTHNO
                 Case "16" : RL_AuthNo = RL16_AUTHNO
                 Case "18" : RL_AuthNo = RL18_AUTHNO
-                Case "25" : RL_AuthNo = "001"
+                Case "25" : RL_AuthNo = RL25_AUTHNO
                 Case Else : RL_AuthNo = "??"
             End Select
 
