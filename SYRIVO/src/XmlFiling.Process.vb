@@ -33,7 +33,7 @@ Partial Public Class XmlFiling
             GoTo AbortCheck
         End If
 
-        ' INC0036360 (Select a different Filer ID if necessary)
+        ' Select a different Filer ID if necessary
         If IsRLMagMedia And Not ValidationOnly And IsRLSubmissionMode Then
             ' Serial numbers are assigned before anything is written. A failure exits with no file
             ' created.
