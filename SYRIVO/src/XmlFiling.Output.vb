@@ -127,7 +127,7 @@ JustCleanupTempFiles:
 
     Private Function VerifyBatchNoOutput(ByVal companyList As ListBox, ByVal slipTypeList As ListBox, ByVal statusType As String) As Boolean
         Dim arrRL7_01 As DataRow
-        Dim CompaniesIncluded, StatusTypeDescription, SlipTypeN As String
+        Dim CompaniesIncluded, StatusTypeDescription As String
         Dim CompanyChecked As Boolean
         Dim ds As DataSet
         Dim sdt, sumdt As DataTable
@@ -245,9 +245,8 @@ JustCleanupTempFiles:
                     ' run the message pump routine to allow cancel button to respond in here.
                     Application.DoEvents()
                     StrSlipType = slipTypeList.Items(st)
-                    SlipTypeN = StrSlipType
                     ds = SelectData(StrSlipType, CompanyNumber)
-                    sdt = ds.Tables(SlipTypeN)
+                    sdt = ds.Tables(StrSlipType)
                     sumdt = ds.Tables(StrSlipType + "Sum")
                     ' A company with no slips of this type is skipped entirely, including its
                     ' company record check.

@@ -14,7 +14,6 @@ Partial Public Class XmlFiling
         Dim companyName As String
         Dim companyNumber As String
         Dim slipType As String
-        Dim slipTypeX As String
 
         ' These fields live on the instance, so they are reset on each run or the counts from an
         ' earlier run would carry over.
@@ -81,10 +80,9 @@ Partial Public Class XmlFiling
             ProgressControl.Text = EF(589, "Processing ", "En traitement ") & companyName
 
             For Each slipType In ReturnTypeList
-                slipTypeX = slipType
 
                 mydataset = SelectData(slipType, companyNumber)
-                MyDataTable = mydataset.Tables(slipTypeX) ' the respective slip is contained in MyDataTable
+                MyDataTable = mydataset.Tables(slipType) ' the respective slip is contained in MyDataTable
                 sumTable = mydataset.Tables(slipType & "Sum") ' the respective sum table is contained here
 
                 ' A slip type with no rows writes nothing, even if its sum table has data.
@@ -209,9 +207,7 @@ AbortCheck:
 
         Dim SQLArray As String()
         Dim tbls As String()
-        Dim tableXX As String
 
-        tableXX = tableX ' this table holds the data
         tableXSum = tableX & "Sum" ' this table holds the totals
         DataForXml = New DataSet
 
@@ -235,10 +231,10 @@ AbortCheck:
         Dim safeCompanyNumber As String = Replace(companyNumber, "'", "''")
 
         'select details
-        sql = "SELECT * FROM " & tableXX & " WHERE CompanyNumber = '" & safeCompanyNumber & "'" & wherex
+        sql = "SELECT * FROM " & tableX & " WHERE CompanyNumber = '" & safeCompanyNumber & "'" & wherex
         sqlSum = "SELECT * FROM " & tableXSum & " WHERE CompanyNumber = '" & safeCompanyNumber & "'"
 
-        tbls = New String() {tableXX, tableXSum}
+        tbls = New String() {tableX, tableXSum}
         SQLArray = New String() {sql, sqlSum}
 
         DT.DataAccessInterface.DTMain.CreateDataSet(DataForXml, tbls, SQLArray, Common.Globals.ConnectionAction.OpenConnection)

@@ -107,7 +107,7 @@ Partial Public Class XmlFiling
 				SQL2 = "Update " & ReturnType & "Sum Set " &                                'table name
 					 " SerialFirst = " & S1.FirstSerialNumber.ToString & "," & _
 					 " SerialLast = " & CStr(S1.NextSerial - 1) & "," & _
-					 ReturnType & "SlipsMM = " & CStr(T1.Rows.Count.ToString & " Where CompanyNumber = '" & Replace(CompanyRow.Item("CompanyNumber").ToString, "'", "''") & "'")
+					 ReturnType & "SlipsMM = " & T1.Rows.Count.ToString & " Where CompanyNumber = '" & Replace(CompanyRow.Item("CompanyNumber").ToString, "'", "''") & "'"
 
 				DataAccessInterface.DTMainP.ExecuteUpdate(SQL2, 0)
 			Next
