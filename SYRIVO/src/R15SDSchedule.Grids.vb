@@ -992,25 +992,25 @@ Partial Public Class R15SDSchedule
             Case "C" ' currency field handler
                 ' accepted character set:  "," (ascii 44), "." (ascii 46), "-" (ascii 45), and "0"-"9" (ascii "48" to "57")
                 Const BACK_SPACE As Char = ChrW(8)
-                Const CURRENCY_COMMA As Char = CType(",", Char)
-                Const CURRENCY_PERIOD As Char = CType(".", Char)
-                Const CURRENCY_MINUS As Char = CType("-", Char)
-                Const CURRENCY_0 As Char = CType("0", Char)
-                Const CURRENCY_1 As Char = CType("1", Char)
+                Const CURRENCY_COMMA As Char = ","c
+                Const CURRENCY_PERIOD As Char = "."c
+                Const CURRENCY_MINUS As Char = "-"c
+                Const CURRENCY_0 As Char = "0"c
+                Const CURRENCY_1 As Char = "1"c
                 Select Case e.KeyChar
                     Case CURRENCY_COMMA, _
                          CURRENCY_PERIOD, _
                          CURRENCY_MINUS, _
                          CURRENCY_0, _
                          CURRENCY_1, _
-                         CType("2", Char), _
-                         CType("3", Char), _
-                         CType("4", Char), _
-                         CType("5", Char), _
-                         CType("6", Char), _
-                         CType("7", Char), _
-                         CType("8", Char), _
-                         CType("9", Char), _
+                         "2"c, _
+                         "3"c, _
+                         "4"c, _
+                         "5"c, _
+                         "6"c, _
+                         "7"c, _
+                         "8"c, _
+                         "9"c, _
                          BACK_SPACE
                         ' Do nothing...value is allowed.
                     Case Else
@@ -1023,11 +1023,10 @@ Partial Public Class R15SDSchedule
         ' Handle Text Length
         Const BACK_SPACE2 As Char = ChrW(8)
         If e.KeyChar <> BACK_SPACE2 Then
-            Dim editBox As New DataGridViewTextBoxEditingControl
-            editBox = CType(sender, DataGridViewTextBoxEditingControl)
+            Dim editBox As DataGridViewTextBoxEditingControl = CType(sender, DataGridViewTextBoxEditingControl)
 
             If editBox.SelectionLength >= 1 Then ' text is highlighted...replacement code is selected
-                textLength = CType((CType(textLength, Double) + CType(1, Double)), String)
+                textLength = CType((CType(textLength, Double) + 1), String)
             End If
             If editBox.Text.Length > CType(textLength, Integer) - 1 Then
                 e.Handled = True
@@ -1426,7 +1425,7 @@ Partial Public Class R15SDSchedule
         Dim Tempsummary As New R15Summary(True, False)
         Tempsummary = CType(GetAssociatedSummaryObject(Tempsummary), R15Summary)
 
-        Dim assocPageNumber As Integer = CType(Tempsummary.PageNumber, Integer)
+        Dim assocPageNumber As Integer = Tempsummary.PageNumber
         OpenFormRequest("R15SUM", assocPageNumber)
 
     End Sub
