@@ -447,7 +447,7 @@ Partial Public Class R15SDSchedule
             sql = "insert into R15SDGB (CompanyNumber,SectionCode,LineNumber) values ('" & SqlText(CompanyNumber) & "', " & "'" & SqlText(dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value) & "', " & dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString & ")"
             ResizeGridHeight(dgv)
             RepositionPanels(PageNumber)
-            dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
+            dgv.FirstDisplayedCell = dgv.Rows(0).Cells(Type1_Col1)
             DTCrudx.ExecuteSQL(sql)
             DTCrudx.CloseConnection()
             AddingLineToDGV = False
@@ -610,7 +610,7 @@ Partial Public Class R15SDSchedule
             sql = "insert into R15SDGB (CompanyNumber,SectionCode,LineNumber) values ('" & SqlText(CompanyNumber) & "', " & "'" & SqlText(dgv.CurrentRow.Cells(TypeX_Col_SectionCode).Value) & "', " & dgv.CurrentRow.Cells(TypeX_Col_LineNumber).Value.ToString & ")"
             ResizeGridHeight(dgv)
             RepositionPanels(PageNumber)
-            dgv.FirstDisplayedCell = dgv.Rows(0).Cells(4)
+            dgv.FirstDisplayedCell = dgv.Rows(0).Cells(Type2_Col1)
             DTCrudx.ExecuteSQL(sql)
             DTCrudx.CloseConnection()
             AddingLineToDGV = False
