@@ -566,9 +566,9 @@ Partial Public Class Crud
 
             If pi.Name.ToString().ToUpper() = searchName Then
 
-                Dim jnk As String = pi.PropertyType.ToString()
+                Dim propertyTypeName As String = pi.PropertyType.ToString()
 
-                Select Case jnk.ToUpper()
+                Select Case propertyTypeName.ToUpper()
                     Case "SYSTEM.DOUBLE"
                         pi.SetValue(Me, CType(value, Double), Nothing)
 

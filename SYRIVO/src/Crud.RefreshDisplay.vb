@@ -142,10 +142,10 @@ Partial Public Class Crud
 
                                     Select Case CurrentRegisteredControlItem.ControlType
                                         Case "DYNLBL"
-                                            Dim TempSting As String
-                                            TempSting = Common.ValidationAndFormatting.FormatMaster(pi.GetValue(Me, Nothing).ToString, .Control.dynamicType, "DE")
-                                            If .Control.text <> TempSting Then
-                                                .Control.text = TempSting
+                                            Dim formattedText As String
+                                            formattedText = Common.ValidationAndFormatting.FormatMaster(pi.GetValue(Me, Nothing).ToString, .Control.dynamicType, "DE")
+                                            If .Control.text <> formattedText Then
+                                                .Control.text = formattedText
                                             End If
 
                                         Case "DYNTXT"

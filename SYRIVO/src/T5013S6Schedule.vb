@@ -178,10 +178,10 @@ Partial Public Class T5013S6Schedule
     Public Sub Setup2(ByVal deDriver As Object, ByVal str As String)
         If str = "T5013SUM" Then
             ' The summary is added to the driver before its event handlers are attached.
-            Dim Dbl As New T5013Summary(True, False)
-            Dbl.AssociatedForms.Add("T5013")
-            deDriver.Add(Dbl)
-            deDriver.AddEventHandlersForHiddenClasses(Dbl)
+            Dim summaryForm As New T5013Summary(True, False)
+            summaryForm.AssociatedForms.Add("T5013")
+            deDriver.Add(summaryForm)
+            deDriver.AddEventHandlersForHiddenClasses(summaryForm)
         End If
     End Sub
     Public Sub Setup3()
