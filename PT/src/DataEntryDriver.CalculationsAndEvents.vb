@@ -20,7 +20,6 @@ Partial Public Class DataEntryDriver
         Dim finalString As String
         Dim cb As Common.Globals.BoxType
         Dim targetFieldName As String = calculationMapping.FieldName
-        Dim boxToCalculateOn As ControlLibrary.DynamicTextBox = CType(dynText, ControlLibrary.DynamicTextBox)
         Dim sql As String
         ds = New DataSet
         ' Field names wrapped in underscores are markers, not columns, and are compared without
@@ -33,7 +32,7 @@ Partial Public Class DataEntryDriver
         ElseIf targetFieldName.ToUpper = "_INTERNAL_" Then
             ' _INTERNAL_ reads the box's own text, unformatted for its type, and does not touch
             ' the database.
-            Return ValidationAndFormatting.UnFormatMaster(CType(dynText, TextBox).Text, dynText.FormatType, "DE")
+            Return ValidationAndFormatting.UnFormatMaster(dynText.Text, dynText.FormatType, "DE")
         ElseIf targetFieldName.ToUpper = "_TOTALSUMMARY_" Then
             Return 0
         ElseIf targetFieldName.ToUpper = "_RECALC_" Then
@@ -62,7 +61,7 @@ Partial Public Class DataEntryDriver
                 Case Else
                     ' "[RECALC]" is 8 characters, so the marker is returned only when the box can
                     ' hold it; shorter boxes get an empty string.
-                    If boxToCalculateOn.MaxLength >= 8 Then
+                    If dynText.MaxLength >= 8 Then
                         Return "[RECALC]"
                     Else
                         Return ""
@@ -173,17 +172,17 @@ Partial Public Class DataEntryDriver
                 End If
             End If
             If TypeOf thisControlInfoElement.Control Is ControlLibrary.DynamicPictureBox Then
-                If CType(thisControlInfoElement.Control, Object).SelectOnDoubleClick Then
+                If thisControlInfoElement.Control.SelectOnDoubleClick Then
                     thisPicture = thisControlInfoElement.Control
                     AddHandler thisPicture.DoubleClick, AddressOf Item_DoubleClicked
                 End If
                 ' A picture box with both SelectOnDoubleClick and OverrideIndicator gets both
                 ' double-click handlers, and both run.
-                If CType(thisControlInfoElement.Control, Object).OverrideIndicator Then
+                If thisControlInfoElement.Control.OverrideIndicator Then
                     thisPictureF4 = thisControlInfoElement.Control
                     AddHandler thisPictureF4.DoubleClick, AddressOf Item_F4Clicked
                 End If
-                If Not CType(thisControlInfoElement.Control, Object).HelperNote.ToString.Length = 0 Then
+                If Not thisControlInfoElement.Control.HelperNote.ToString.Length = 0 Then
                     thisPictureHelpMe = thisControlInfoElement.Control
                     AddHandler thisPictureHelpMe.Click, AddressOf HelpMe_Clicked
                 End If
@@ -204,7 +203,7 @@ Partial Public Class DataEntryDriver
                 thisTextBox = thisControlInfoElement.Control
                 AddHandler thisTextBox.PreviewKeyDown, AddressOf KeyHandler
                 AddHandler thisTextBox.KeyDown, AddressOf KeyHandler2
-                If CType(thisControlInfoElement.Control, Object).SelectOnDoubleClick Then
+                If thisControlInfoElement.Control.SelectOnDoubleClick Then
                     AddHandler thisTextBox.DoubleClick, AddressOf Item_DoubleClicked
                 End If
 
@@ -273,9 +272,7 @@ Partial Public Class DataEntryDriver
                     Select Case thisControlInfoElement.Control.GetType.ToString
                         Case "ControlLibrary.DynamicTextBox"
 
-                            onlyTbx = New ControlLibrary.DynamicTextBox
                             onlyTbx = CType(thisControlInfoElement.Control, ControlLibrary.DynamicTextBox)
-                            panelTbx = New ControlLibrary.DataEntryPanel
                             panelTbx = onlyTbx.Parent
                             ' Under Mono the closed form is already disposed here, and its boxes have no parent.
                             If panelTbx IsNot Nothing Then
@@ -285,7 +282,6 @@ Partial Public Class DataEntryDriver
 
                         Case "ControlLibrary.DynamicPictureBox"
 
-                            onlyPicLineIndicator = New ControlLibrary.DynamicPictureBox
                             onlyPicLineIndicator = CType(thisControlInfoElement.Control, ControlLibrary.DynamicPictureBox)
                             onlyPicLineIndicator.AssociatedControl = Nothing
                             If onlyPicLineIndicator.SelectOnDoubleClick Then
@@ -295,7 +291,6 @@ Partial Public Class DataEntryDriver
                                 RemoveHandler onlyPicLineIndicator.DoubleClick, AddressOf Item_F4Clicked
                             End If
 
-                            textBoxWithDCE = New ControlLibrary.DataEntryPanel
                             textBoxWithDCE = onlyPicLineIndicator.Parent
                             If textBoxWithDCE IsNot Nothing Then textBoxWithDCE.removeToolTips()
                         Case Else

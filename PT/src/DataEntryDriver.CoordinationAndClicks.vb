@@ -221,11 +221,10 @@ ProcessedAlready:
         If TypeOf sender Is ControlLibrary.DynamicPictureBox Then
 
             If TypeOf sender.associatedcontrol Is ControlLibrary.DynamicComboBox Then
-                Dim associatedcombobox As New ControlLibrary.DynamicComboBox
-                associatedcombobox = sender.associatedcontrol
+                Dim associatedcombobox As ControlLibrary.DynamicComboBox = sender.associatedcontrol
 
                 Dim getBoxActionItem As New PickList
-                getBoxActionItem.Setup(CType(associatedcombobox, ControlLibrary.DynamicComboBox))
+                getBoxActionItem.Setup(associatedcombobox)
                 getBoxActionItem.ShowDialog()
                 Dim selv As String = getBoxActionItem.GetResult
                 ' The picked value is matched to an item by itemcode. If no item matches, the
@@ -241,8 +240,7 @@ ProcessedAlready:
 
             If TypeOf sender.associatedcontrol Is ControlLibrary.DynamicTextBox Then
 
-                Dim associatedcombobox As New ControlLibrary.DynamicTextBox
-                associatedcombobox = sender.associatedcontrol
+                Dim associatedcombobox As ControlLibrary.DynamicTextBox = sender.associatedcontrol
 
                 Dim p As New PickList
                 Try

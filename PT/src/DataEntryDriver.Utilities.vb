@@ -120,8 +120,7 @@ Partial Public Class DataEntryDriver
         Dim g As Graphics
         Dim textSize As Size
         Dim theWidth As Integer
-        Dim this = New DynamicTextBox
-        this = sender
+        Dim this As DynamicTextBox = sender
         g = this.CreateGraphics
         g.Dispose()
         g = this.CreateGraphics
