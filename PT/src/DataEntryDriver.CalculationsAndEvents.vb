@@ -15,8 +15,8 @@ Partial Public Class DataEntryDriver
         Dim ds As DataSet
 
 
-        Dim temp3() As String
-        Dim temp4 As String
+        Dim fieldPieces() As String
+        Dim fieldPiece As String
         Dim finalString As String
         Dim cb As Common.Globals.BoxType
         Dim targetFieldName As String = calculationMapping.FieldName
@@ -80,17 +80,17 @@ Partial Public Class DataEntryDriver
                 ' A field name such as "First| |Last" becomes two lookups with a literal space
                 ' between them. Pieces equal to one space are kept as they are, and the outer Trim
                 ' drops spaces at the ends.
-                temp3 = targetFieldName.Split("|"c)
-                For Each temp4 In temp3
-                    Select Case temp4
+                fieldPieces = targetFieldName.Split("|"c)
+                For Each fieldPiece In fieldPieces
+                    Select Case fieldPiece
                         Case " "
-                            finalString = finalString & temp4
+                            finalString = finalString & fieldPiece
                         Case Else
                             'take care of DLookup to the database
-                            finalString = finalString + DT.DataAccessInterface.DLookup(temp4, myTableName, "CompanyNumber='" & targetCompanyNumber & "'", "MAINP")
+                            finalString = finalString + DT.DataAccessInterface.DLookup(fieldPiece, myTableName, "CompanyNumber='" & targetCompanyNumber & "'", "MAINP")
                     End Select
 
-                Next temp4
+                Next fieldPiece
                 Return Trim(finalString)
             Else
                 'take care of DLookup to the database
@@ -215,13 +215,13 @@ Partial Public Class DataEntryDriver
 
     End Sub
     Private Sub resizeForm(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim thisFormToReize As Form = DirectCast(sender, Form)
+        Dim thisFormToResize As Form = DirectCast(sender, Form)
         Dim thisScreenInformation As DataEntryScreenInformation
         For Each thisScreenInformation In DECollection
 
             ' Each screen is found by matching its Guid against the form's Tag, so the Tag must
             ' hold that Guid or the screen is never resized or cleaned up.
-            If thisScreenInformation.DataEntryScreen.Guid = thisFormToReize.Tag Then
+            If thisScreenInformation.DataEntryScreen.Guid = thisFormToResize.Tag Then
                 thisScreenInformation.DataEntryScreen.ResizeMe()
 
             End If

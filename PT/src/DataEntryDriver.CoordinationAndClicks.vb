@@ -1,6 +1,6 @@
 Partial Public Class DataEntryDriver
     Private KillKey As Boolean
-    Private kh As Object
+    Private f4ClickedItem As Object
 
     Public Sub CoordinateScreens(ByVal sourceTableName As String, ByVal e As Common.Globals3.ActionType)
         'see if the source screen has any additional screens that needs open/close coordination
@@ -89,19 +89,19 @@ ProcessedAlready:
     End Sub
 
     Private Sub Item_F4Clicked(sender As Object, e As EventArgs)
-        kh = sender
+        f4ClickedItem = sender
         Dim timer2 As New Timer
         timer2.Enabled = False
         timer2.Interval = 40
-        AddHandler timer2.Tick, AddressOf KHH
+        AddHandler timer2.Tick, AddressOf F4Timer_Tick
         ' The F4 handling is deferred by 40 ms so that KeyHandler runs after the current event has
-        ' finished. A second F4 before the tick replaces kh, so both ticks act on the later
+        ' finished. A second F4 before the tick replaces f4ClickedItem, so both ticks act on the later
         ' control.
         timer2.Enabled = True
 
     End Sub
 
-    Private Sub KHH(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub F4Timer_Tick(ByVal sender As Object, ByVal e As EventArgs)
         ' The sender is the one-off timer. Disabling it makes each F4 click run KeyHandler exactly
         ' once.
         sender.enabled = False
@@ -109,7 +109,7 @@ ProcessedAlready:
         Dim kk As New PreviewKeyDownEventArgs(Keys.F4)
         ' A synthetic F4 key press is sent for the control linked to the clicked item, as if the
         ' user had pressed F4 there.
-        Me.KeyHandler(kh.AssociatedControl, kk)
+        Me.KeyHandler(f4ClickedItem.AssociatedControl, kk)
         KillKey = False
     End Sub
 
@@ -240,42 +240,42 @@ ProcessedAlready:
 
             If TypeOf sender.associatedcontrol Is ControlLibrary.DynamicTextBox Then
 
-                Dim associatedcombobox As ControlLibrary.DynamicTextBox = sender.associatedcontrol
+                Dim associatedtextbox As ControlLibrary.DynamicTextBox = sender.associatedcontrol
 
                 Dim p As New PickList
                 Try
                     ' The same gatekeeping as the double-click path applies. This path has no
                     ' separate exit for an empty selection list.
-                    If associatedcombobox.SelectionListName <> "" Then
+                    If associatedtextbox.SelectionListName <> "" Then
 
-                        If associatedcombobox.DataField = "" Then
+                        If associatedtextbox.DataField = "" Then
                             Exit Sub
                         End If
 
-                        If Not oneitem.isoverridden(associatedcombobox.DataField) And oneitem.isoverridable(associatedcombobox.DataField) Then
+                        If Not oneitem.isoverridden(associatedtextbox.DataField) And oneitem.isoverridable(associatedtextbox.DataField) Then
                             Exit Sub
                         End If
 
-                        If associatedcombobox.ReadOnly Then Exit Sub
+                        If associatedtextbox.ReadOnly Then Exit Sub
 
                     End If
                 Catch ex As Exception
 
                 End Try
 
-                p.Setup(associatedcombobox)
+                p.Setup(associatedtextbox)
 
                 p.ShowDialog()
 
                 If Not p.GetResult Is Nothing Then
 
-                    associatedcombobox.Text = p.GetResult
+                    associatedtextbox.Text = p.GetResult
 
                     Dim myobjectname As String = ""
                     ' Unlike the direct double-click path, only AT_ and _TAXSHELTERCODE fields are
                     ' named here.
-                    If associatedcombobox.DataField.ToString.ToUpper.StartsWith("AT_") Or associatedcombobox.DataField.ToString.ToUpper = "_TAXSHELTERCODE" Then
-                        myobjectname = associatedcombobox.DataField.ToString
+                    If associatedtextbox.DataField.ToString.ToUpper.StartsWith("AT_") Or associatedtextbox.DataField.ToString.ToUpper = "_TAXSHELTERCODE" Then
+                        myobjectname = associatedtextbox.DataField.ToString
                     End If
                     oneitem.docalculationsonthisdataentryForm(myobjectname)
 
