@@ -33,7 +33,7 @@ Partial Public Class DataEntryDriver
                 If theClass.NextTabCounter = -1 Then
                     theClass.NextTabCounter = sender.tabindex
                 End If
-                DT.DataAccessInterface.CreateMetadataDConnection(theClass.tablename.toupper, 0)
+                DT.DataAccessInterface.CreateMetadataDConnection(theClass.tablename.toupper, DT.DataAccess.ConnectionStateType.Automatic)
                 DT.DataAccessInterface.OpenMetadataDConnection()
                 DT.DataAccessInterface.DTMetadataD.ExecuteUpdate("update deelements set [tabindex] = " & theClass.NextTabCounter.ToString & " where [deelements_id] = " & theControl.id.ToString, 0)
                 sender.tabindex = theClass.NextTabCounter
@@ -142,7 +142,7 @@ Partial Public Class DataEntryDriver
         For Each theControl In DEClass.registeredcontrollist
             If theControl.Control Is sender Then
                 Dim s As String
-                DT.DataAccessInterface.CreateMetadataDConnection(DEClass.tablename.toupper, 0)
+                DT.DataAccessInterface.CreateMetadataDConnection(DEClass.tablename.toupper, DT.DataAccess.ConnectionStateType.Automatic)
                 Select Case sender.name.ToString.ToUpper
                     Case "A_L1_TITLELABEL", "B_L1_TITLELABEL", "H_L1_TITLELABEL"
                         ' The value "E" writes titlelabel_E, and any other value writes
