@@ -114,7 +114,7 @@ Partial Public Class PrintFormsDialog
             If ReportFormat = "AMENDED" Then
                 Select Case FixSV(cboSlipFilter.SelectedValue)
                     Case eSlipFilterType.sfAllActive, eSlipFilterType.sfByText, eSlipFilterType.sfByStatus
-                        cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfBySelect))
+                        cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfBySelect)
                 End Select
             End If
             ' When picking by hand, the inactive option has no effect because the user checks each
@@ -166,9 +166,9 @@ Partial Public Class PrintFormsDialog
                         ' With several companies there is no list to pick from, so switch to the
                         ' default filter for the format. This re-enters the handler.
                         If ReportFormat = "AMENDED" Then
-                            cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfByCopy))
+                            cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfByCopy)
                         Else
-                            cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfAllActive))
+                            cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfAllActive)
                         End If
                     End If
 
@@ -244,7 +244,7 @@ Partial Public Class PrintFormsDialog
         End If
         ' Any key or click in the list switches to picking by hand, so later filter runs do not
         ' overwrite the user's checks.
-        cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfBySelect))
+        cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfBySelect)
         ' Only Shift on its own extends from the anchor. Shift with Ctrl or Alt moves the anchor
         ' instead.
         If ModifierKeys = Keys.Shift Then
@@ -257,7 +257,7 @@ Partial Public Class PrintFormsDialog
     End Sub
 
     Private Sub ctlAllSlips_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ctlAllSlips.MouseUp
-        cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfBySelect))
+        cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfBySelect)
         If ModifierKeys = Keys.Shift Then
             ShiftClickIndex = ctlAllSlips.SelectedIndex
             HandleShiftClick()
@@ -359,7 +359,7 @@ Partial Public Class PrintFormsDialog
                 ' Picking by hand needs one company because the list is disabled otherwise, so
                 ' fall back to all active.
                 If FixSV(cboSlipFilter.SelectedValue) = eSlipFilterType.sfBySelect Then
-                    cboSlipFilter.SelectedIndex = TranslateSelectedValue(CInt(eSlipFilterType.sfAllActive))
+                    cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfAllActive)
                 End If
             End If
             Cursor.Current = Cursors.Default
