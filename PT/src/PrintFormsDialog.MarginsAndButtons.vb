@@ -177,7 +177,7 @@ Partial Public Class PrintFormsDialog
         For i = 0 To ctlAllSlips.Items.Count - 1
             ctlAllSlips.SetItemChecked(i, False)
         Next
-        cboSlipFilter.SelectedIndex = TranslateSelectedValue(4)
+        cboSlipFilter.SelectedIndex = TranslateSelectedValue(eSlipFilterType.sfBySelect)
         ' -1 means no shift-click selection is in progress.
         ShiftClickIndex = -1
         ShowSelectedSlips()

@@ -196,9 +196,9 @@ Partial Public Class PrintFormsDialog
                         compInc += 1
 
                         Dim slpfilter As String = ""
-                        ' Slip filter 6 limits totals to a slip tag. Single quotes are stripped so
+                        ' The slip-tag filter limits totals to a slip tag. Single quotes are stripped so
                         ' the typed tag cannot end the SQL string literal early.
-                        If FixSV(cboSlipFilter.SelectedValue) = 6 Then
+                        If FixSV(cboSlipFilter.SelectedValue) = eSlipFilterType.sfByTag Then
                             slpfilter = "ucase(sliptag) = '" & txtSlipTag.Text.ToUpper.Replace("'", "") & "'"
                         End If
                         SYRIVO.BTObjects.TotalSlipsToSummary(rt, compnum, slp, Nothing, False, slpfilter)
