@@ -124,9 +124,9 @@ Partial Public Class PrintFormsDialog
             Dim i As Integer
             Dim ctlSlipStatus As String
             Dim SingleCompanyOnly As Boolean
-            Dim iii As Integer
-            Dim jjj As Integer
-            Dim kkk As Integer
+            Dim statusIndex As Integer
+            Dim consentIndex As Integer
+            Dim tagIndex As Integer
             lblSlipTag.Enabled = False
             txtSlipTag.Enabled = False
             Select Case FixSV(cboSlipFilter.SelectedValue)
@@ -145,13 +145,13 @@ Partial Public Class PrintFormsDialog
                 ' GetSelectedSlipStatusCode.
                 Case eSlipFilterType.sfByText, eSlipFilterType.sfByCopy, eSlipFilterType.sfByStatus
                     ctlSlipStatus = GetSelectedSlipStatusCode()
-                    For iii = 0 To ctlAllSlips.Items.Count - 1
-                        If ctlAllSlips.Items.Item(iii).SlipStatus = ctlSlipStatus _
+                    For statusIndex = 0 To ctlAllSlips.Items.Count - 1
+                        If ctlAllSlips.Items.Item(statusIndex).SlipStatus = ctlSlipStatus _
                         And (chkPrintInactive.Checked _
-                        Or ctlAllSlips.Items.Item(iii).IsActive) Then
-                            ctlAllSlips.SetItemChecked(iii, True)
+                        Or ctlAllSlips.Items.Item(statusIndex).IsActive) Then
+                            ctlAllSlips.SetItemChecked(statusIndex, True)
                         Else
-                            ctlAllSlips.SetItemChecked(iii, False)
+                            ctlAllSlips.SetItemChecked(statusIndex, False)
                         End If
                     Next
 
@@ -174,26 +174,26 @@ Partial Public Class PrintFormsDialog
 
                 Case eSlipFilterType.sfNoEmailConsent
 
-                    For jjj = 0 To ctlAllSlips.Items.Count - 1
-                        If ctlAllSlips.Items.Item(jjj).NoEmailConsent _
+                    For consentIndex = 0 To ctlAllSlips.Items.Count - 1
+                        If ctlAllSlips.Items.Item(consentIndex).NoEmailConsent _
                         And (chkPrintInactive.Checked _
-                        Or ctlAllSlips.Items.Item(jjj).IsActive) Then
-                            ctlAllSlips.SetItemChecked(jjj, True)
+                        Or ctlAllSlips.Items.Item(consentIndex).IsActive) Then
+                            ctlAllSlips.SetItemChecked(consentIndex, True)
                         Else
-                            ctlAllSlips.SetItemChecked(jjj, False)
+                            ctlAllSlips.SetItemChecked(consentIndex, False)
                         End If
                     Next
 
                 Case eSlipFilterType.sfByTag
 
-                    For kkk = 0 To ctlAllSlips.Items.Count - 1
+                    For tagIndex = 0 To ctlAllSlips.Items.Count - 1
                         ' Tags are compared case-insensitively. An empty tag box matches slips
                         ' whose tag is empty.
-                        If ctlAllSlips.Items.Item(kkk).SlipTag.ToUpper = txtSlipTag.Text.ToUpper _
-                        And (chkPrintInactive.Checked Or ctlAllSlips.Items.Item(kkk).IsActive) Then
-                            ctlAllSlips.SetItemChecked(kkk, True)
+                        If ctlAllSlips.Items.Item(tagIndex).SlipTag.ToUpper = txtSlipTag.Text.ToUpper _
+                        And (chkPrintInactive.Checked Or ctlAllSlips.Items.Item(tagIndex).IsActive) Then
+                            ctlAllSlips.SetItemChecked(tagIndex, True)
                         Else
-                            ctlAllSlips.SetItemChecked(kkk, False)
+                            ctlAllSlips.SetItemChecked(tagIndex, False)
                         End If
                     Next
                     lblSlipTag.Enabled = True

@@ -60,7 +60,7 @@ Partial Public Class PrintFormsDialog
 
     Private Sub btnAdjustMargins_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdjustMargins.Click
         Dim i As Int16
-        Dim iImax As Int16
+        Dim maxHundredths As Int16
         Dim s As String
         Dim fY As Single
         Dim fX As Single
@@ -80,8 +80,8 @@ Partial Public Class PrintFormsDialog
 
         ' Builds 199 entries in 0.01 steps, formatted under en-US so the decimal separator is
         ' always a period.
-        iImax = 99
-        For i = iImax To -iImax Step -1
+        maxHundredths = 99
+        For i = maxHundredths To -maxHundredths Step -1
             s = String.Format("{0:0.00}", i / 100)
             AdjustY.Items.Add(s)
             AdjustX.Items.Add(s)

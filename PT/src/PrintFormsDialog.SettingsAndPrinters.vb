@@ -95,7 +95,7 @@ Partial Public Class PrintFormsDialog
         ' printing with no serial work.
         If Not IsRLReturn(ReportName) Or Not ReportName.Contains("SLIP") Then Return True
 
-        Dim snzTyp As New SerialNumbers("P", ReturnType)
+        Dim serials As New SerialNumbers("P", ReturnType)
         Dim ReassignSerialNumbers As Boolean
         UseT4TAssignedSerialNumber = False
 
@@ -140,7 +140,7 @@ Partial Public Class PrintFormsDialog
             End If
 
             'Exits process if not all the company's tax years are able to generate serial numbers
-            If Not snzTyp.StartProcessPaper Then Return False
+            If Not serials.StartProcessPaper Then Return False
 
             ' A slip gets a new number when its Serial is null or 0, or when reassignment was
             ' chosen. NextSerialMod7 is called once per updated row, so slips left as they are use
@@ -148,14 +148,14 @@ Partial Public Class PrintFormsDialog
             Dim ds = MyPrintForms.SetDataToPrint
             For Each row As DataRow In ds.Tables(MainTable).Rows
                 If IfNull(row("Serial"), 0) = 0 Or ReassignSerialNumbers Then
-                    sql = "Update " & MainTable & " Set Serial = " & snzTyp.NextSerialMod7.ToString & " Where " & MainTable & "_ID=" & row(MainTable & "_ID").ToString
+                    sql = "Update " & MainTable & " Set Serial = " & serials.NextSerialMod7.ToString & " Where " & MainTable & "_ID=" & row(MainTable & "_ID").ToString
                     DT.DataAccessInterface.DTMainP.ExecuteUpdate(sql, 0)
                 End If
             Next
             ' Connections are closed before EndProcess so the serial sequence is finished only
             ' after all slip updates have been issued.
             DT.DataAccessInterface.CloseAllConnections(False)
-            snzTyp.EndProcess()
+            serials.EndProcess()
         End If
 
         Return True

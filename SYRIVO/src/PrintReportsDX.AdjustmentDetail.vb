@@ -47,7 +47,7 @@ Partial Public Class PrintReportsDX
       Report.Bands.Add(Band1)
 
       ' Label control for the detail band
-      Dim FamilyTotallabel As XRLabel
+      Dim RowLabel As XRLabel
 
       'Detail D1
       'EMPLOYMENT INCOME (BOX 14)
@@ -87,31 +87,31 @@ Partial Public Class PrintReportsDX
 
          VertLocation = CShort(2 * LineL)
          'EMPLOYMENT INCOME (Box A)
-         FamilyTotallabel = Adj_AddTextLabel(Band1, EF(493, "Employment income (Box A):", "Revenus d'emploi (case A) :"), LeftIncomeColumn, VertLocation, DetailFont, 400, "Left", False)
+         RowLabel = Adj_AddTextLabel(Band1, EF(493, "Employment income (Box A):", "Revenus d'emploi (case A) :"), LeftIncomeColumn, VertLocation, DetailFont, 400, "Left", False)
          ' The caption and its value share one BeforePrint handler, so the row can be treated as a
          ' unit for each record.
-         FamilyTotallabel.Name = "BoxA_RowLabel" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintQuebecEventHandler
-         FamilyTotallabel = Adj_AddDataLabel(Band1, "IncomeR1", IncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
-         FamilyTotallabel.Name = "IncomeR1" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintQuebecEventHandler
+         RowLabel.Name = "BoxA_RowLabel" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintQuebecEventHandler
+         RowLabel = Adj_AddDataLabel(Band1, "IncomeR1", IncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
+         RowLabel.Name = "IncomeR1" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintQuebecEventHandler
 
          VertLocation = CShort(3 * LineL)
          'EI INSURABLE EARNINGS (BOX 24)
-         FamilyTotallabel = Adj_AddTextLabel(Band1, EF(494, "EI insurable earnings (Box 24):", "Gains assurables d'AE (case 24) :"), LeftIncomeColumn, VertLocation, DetailFont, 400, "Left", False)
-         FamilyTotallabel.Name = "EIEarn_RowLabel" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
-         FamilyTotallabel = Adj_AddDataLabel(Band1, "EIEarn", IncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
-         FamilyTotallabel.Name = "EIEarn" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
+         RowLabel = Adj_AddTextLabel(Band1, EF(494, "EI insurable earnings (Box 24):", "Gains assurables d'AE (case 24) :"), LeftIncomeColumn, VertLocation, DetailFont, 400, "Left", False)
+         RowLabel.Name = "EIEarn_RowLabel" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
+         RowLabel = Adj_AddDataLabel(Band1, "EIEarn", IncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
+         RowLabel.Name = "EIEarn" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
 
 
          'PENSIONABLE EARNINGS (BOX 26)
-         FamilyTotallabel = Adj_AddTextLabel(Band1, EF(495, "Pensionable earnings (Box 26):", "Gains ouvrant droit à pension du RPC (case 26) :"), RemarkColumn, VertLocation, DetailFont, 400, "Left", False)
-         FamilyTotallabel.Name = "CPPEarn_RowLabel" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
-         FamilyTotallabel = Adj_AddDataLabel(Band1, "CPPEarn", RightIncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
-         FamilyTotallabel.Name = "CPPEarn" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
+         RowLabel = Adj_AddTextLabel(Band1, EF(495, "Pensionable earnings (Box 26):", "Gains ouvrant droit à pension du RPC (case 26) :"), RemarkColumn, VertLocation, DetailFont, 400, "Left", False)
+         RowLabel.Name = "CPPEarn_RowLabel" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
+         RowLabel = Adj_AddDataLabel(Band1, "CPPEarn", RightIncomeColumn, VertLocation, DetailFont, 400, CurrencyFormat, "Left", False)
+         RowLabel.Name = "CPPEarn" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
 
          VertLocation = CShort(4 * LineL)
          'EI EARNINGS BASED ON EI DEDUCTED
-         FamilyTotallabel = Adj_AddTextLabel(Band1, EF(496, "EI earnings based on EI deducted: ", "Gains assurables d'AE ajusté :"), LeftIncomeColumn, VertLocation, DetailFont, 600, "Left", False)
-         FamilyTotallabel.Name = "EIEarn_Adjusted" : AddHandler FamilyTotallabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
+         RowLabel = Adj_AddTextLabel(Band1, EF(496, "EI earnings based on EI deducted: ", "Gains assurables d'AE ajusté :"), LeftIncomeColumn, VertLocation, DetailFont, 600, "Left", False)
+         RowLabel.Name = "EIEarn_Adjusted" : AddHandler RowLabel.BeforePrint, AddressOf BeforePrintEarningsEventHandler
 
          ' The columns are narrowed here for the five-column deduction table. Controls placed
          ' above keep their positions because their locations were already passed in. From here

@@ -537,7 +537,7 @@ Partial Public Class PrintReportsDX
         Dim ContactsStart As Integer = GroupFooter.Height + (y2AdjustmentForNewLine * 2)
 
         'Changed for the text layout
-        Dim AMARG2 As Integer = CInt(UseablePageWidth * 0.6)  'left margin to first line
+        Dim ContactsLeft As Integer = CInt(UseablePageWidth * 0.6)  'left margin to first line
 
         Dim companyInfoName As New XRLabel
         companyInfoName.Text = EF(481, "Company information:", "Renseignements sur l'entreprise : ")
@@ -570,12 +570,12 @@ Partial Public Class PrintReportsDX
         contactName.Font = New Font("Arial", DetailFont.Size)
         ' The contact block starts at 60% of the page width, on the same line as the company
         ' information block.
-        contactName.Location = New Point(CInt(AMARG2), CInt(ContactsStart))
-        contactName.Size = New Size(CInt(UseablePageWidth - AMARG2), CInt(y2AdjustmentForNewLine))
+        contactName.Location = New Point(CInt(ContactsLeft), CInt(ContactsStart))
+        contactName.Size = New Size(CInt(UseablePageWidth - ContactsLeft), CInt(y2AdjustmentForNewLine))
 
         GroupFooter.Controls.Add(contactName)
-        AddCompanyAddressLabel(GroupFooter, "CompanyContactNameToPrint", CShort(AMARG2 + 20), CShort(ContactsStart + (y2AdjustmentForNewLine * 1)), DetailFont.Size)
-        AddCompanyAddressLabel(GroupFooter, "CompanyCategory", CShort(AMARG2 + 20), CShort(ContactsStart + (y2AdjustmentForNewLine * 2)), DetailFont.Size)
+        AddCompanyAddressLabel(GroupFooter, "CompanyContactNameToPrint", CShort(ContactsLeft + 20), CShort(ContactsStart + (y2AdjustmentForNewLine * 1)), DetailFont.Size)
+        AddCompanyAddressLabel(GroupFooter, "CompanyCategory", CShort(ContactsLeft + 20), CShort(ContactsStart + (y2AdjustmentForNewLine * 2)), DetailFont.Size)
 
         If MainTable = "T4" And T4OtherInfo.Count > 0 Then
 

@@ -46,14 +46,14 @@ Partial Public Class PrintReportsDX
 
     Private Sub BeforePrintTotalLineEventHandler(sender As Object, e As Drawing.Printing.PrintEventArgs)
         Dim Label As XRLabel = CType(sender, XRLabel)
-        Dim DRWT12NumbersUnchecked As Boolean
+        Dim IsSubtotal As Boolean
         ' Totals get top and bottom borders and subtotals get a top border. Every other row is set
         ' to None explicitly because the same label is reused for each row.
         If CBool(IfNull(Label.Report.GetCurrentColumnValue("IsTotal"), False)) Then
             Label.Borders = (DevExpress.XtraPrinting.BorderSide.Top Or DevExpress.XtraPrinting.BorderSide.Bottom)
         Else
-            DRWT12NumbersUnchecked = CBool(IfNull(Label.Report.GetCurrentColumnValue("IsSubtotal"), False))
-            If DRWT12NumbersUnchecked Then
+            IsSubtotal = CBool(IfNull(Label.Report.GetCurrentColumnValue("IsSubtotal"), False))
+            If IsSubtotal Then
                 Label.Borders = (DevExpress.XtraPrinting.BorderSide.Top)
             Else
                 Label.Borders = (DevExpress.XtraPrinting.BorderSide.None)

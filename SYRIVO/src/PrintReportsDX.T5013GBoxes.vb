@@ -36,9 +36,9 @@ Partial Public Class PrintReportsDX
                 End Using
                 ' The memo value fills the column share left after room for the caption sample, so
                 ' it can sit flush against the column's right edge.
-                Dim lineWidtth As Single = ((UseablePageWidth / slipDetail.MultiColumn.ColumnCount) - 15 - measured.Width)
-                BoxLbl.Size = New Size(CInt(lineWidtth), CInt(LineHeight))
-                BoxLbl.Location = New Point(CInt(columnWidth - lineWidtth), CInt(CurrY))
+                Dim memoValueWidth As Single = ((UseablePageWidth / slipDetail.MultiColumn.ColumnCount) - 15 - measured.Width)
+                BoxLbl.Size = New Size(CInt(memoValueWidth), CInt(LineHeight))
+                BoxLbl.Location = New Point(CInt(columnWidth - memoValueWidth), CInt(CurrY))
                 BoxLbl.TextAlignment = TextAlignment.TopRight
             End If
             AddHandler BoxLbl.BeforePrint, AddressOf BeforePrintT5013GBoxesEventHandler
