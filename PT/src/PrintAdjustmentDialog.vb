@@ -253,7 +253,7 @@ Public Class PrintAdjustmentDialog
                     Next
                 End If
             Else
-                msg = CStr(blockingCosCount) & EF(1390, " companies", " entreprises")
+                msg = blockingCosCount & EF(1390, " companies", " entreprises")
             End If
             If blockingCosCount = 1 Then
                 msg &= EF(1391, " has been unchecked because adjustments are disabled for this company.", " a été décochée parce qu'il n'est pas possible de faire des ajustements pour cette entreprise.")

@@ -234,7 +234,7 @@ Partial Public Class PrintReportsDX
       SlipCountLabel.Summary.FormatString = EF(507, "{0:Total slips in report: #,##0}", "{0:Feuillets dans le rapport: #,##0}")
       ' The label sits at VertLocation, below a blank line. The 2.5-line band height leaves room
       ' for it.
-      SlipCountLabel.Location = New Point(CInt(LabelColumn), CInt(VertLocation))
+      SlipCountLabel.Location = New Point(LabelColumn, VertLocation)
       Band2.Controls.Add(SlipCountLabel)
 
 

@@ -492,11 +492,11 @@ Partial Public Class PrintReportsDX
         If Layout = RatesConstants.TextLayoutTable Then
             SlipCount.Summary.FormatString = EF(478, "{0:Totals for #,##0 slips}", "{0:Totaux de #,##0 feuillets}")
             ' With no NAME field the count drops one more line, to the third footer line.
-            SlipCount.Location = New Point(CInt(0), CInt(0 + LineHeight + IIf(blnName = False, LineHeight, 0)))
+            SlipCount.Location = New Point(0, CInt(0 + LineHeight + IIf(blnName = False, LineHeight, 0)))
             SlipCount.TextAlignment = TextAlignment.BottomLeft
         Else
             SlipCount.Summary.FormatString = EF(479, "{0:Slips for this company: #,##0}", "{0:Feuillets pour cette entreprise: #,##0}")
-            SlipCount.Location = New Point(CInt(0), CInt(ColumnHeaderY + LineHeight))
+            SlipCount.Location = New Point(0, CInt(ColumnHeaderY + LineHeight))
         End If
         GroupFooter.Controls.Add(SlipCount)
 
@@ -511,7 +511,7 @@ Partial Public Class PrintReportsDX
             AdjSlipCount.Font = BoldItalicFont
             ' The adjusted slip count goes on the third footer line, level with the adjusted
             ' totals.
-            AdjSlipCount.Location = New Point(CInt(0), CInt(0 + 2 * LineHeight))
+            AdjSlipCount.Location = New Point(0, CInt(0 + 2 * LineHeight))
             AdjSlipCount.TextAlignment = TextAlignment.BottomLeft
 
             AddHandler AdjSlipCount.BeforePrint, New System.Drawing.Printing.PrintEventHandler(AddressOf Me.BeforePrintT4AdjustedEventHandler)
@@ -525,7 +525,7 @@ Partial Public Class PrintReportsDX
             Dim Other As New XRLabel
             Other.Text = EF(480, "COMPANY TOTALS", "TOTAUX POUR L'ENTREPRISE")
             Other.Font = DetailFontBold
-            Other.Location = New Point(CInt(0), CInt(LineHeight))
+            Other.Location = New Point(0, CInt(LineHeight))
             Other.Size = New Size(CInt(300), MaxT4OtherInfo)
             GroupFooter.Controls.Add(Other)
 
@@ -542,8 +542,8 @@ Partial Public Class PrintReportsDX
         Dim companyInfoName As New XRLabel
         companyInfoName.Text = EF(481, "Company information:", "Renseignements sur l'entreprise : ")
         companyInfoName.Font = New Font("Arial", DetailFont.Size)
-        companyInfoName.Location = New Point(CInt(0), CInt(ContactsStart))
-        companyInfoName.Size = New Size(CInt(UseablePageWidth - 0), CInt(y2AdjustmentForNewLine))
+        companyInfoName.Location = New Point(0, ContactsStart)
+        companyInfoName.Size = New Size(CInt(UseablePageWidth - 0), y2AdjustmentForNewLine)
 
         GroupFooter.Controls.Add(companyInfoName)
         AddCompanyAddressLabel(GroupFooter, "CompanyName", 20, CShort(ContactsStart + (y2AdjustmentForNewLine * 1)), DetailFont.Size)
@@ -556,8 +556,8 @@ Partial Public Class PrintReportsDX
         Dim accountNum As New XRLabel
         accountNum.Text = EF(2132, "Account Number:", "Numéro de compte :")
         accountNum.Font = New Font("Arial", DetailFont.Size)
-        accountNum.Location = New Point(CInt(20), CInt(ContactsStart + (y2AdjustmentForNewLine * 8)))
-        accountNum.Size = New Size(CInt(UseablePageWidth - 20), CInt(y2AdjustmentForNewLine))
+        accountNum.Location = New Point(20, ContactsStart + (y2AdjustmentForNewLine * 8))
+        accountNum.Size = New Size(CInt(UseablePageWidth - 20), y2AdjustmentForNewLine)
 
         GroupFooter.Controls.Add(accountNum)
         ' The account number value starts right after the measured label text, with the same
@@ -570,8 +570,8 @@ Partial Public Class PrintReportsDX
         contactName.Font = New Font("Arial", DetailFont.Size)
         ' The contact block starts at 60% of the page width, on the same line as the company
         ' information block.
-        contactName.Location = New Point(CInt(ContactsLeft), CInt(ContactsStart))
-        contactName.Size = New Size(CInt(UseablePageWidth - ContactsLeft), CInt(y2AdjustmentForNewLine))
+        contactName.Location = New Point(ContactsLeft, ContactsStart)
+        contactName.Size = New Size(CInt(UseablePageWidth - ContactsLeft), y2AdjustmentForNewLine)
 
         GroupFooter.Controls.Add(contactName)
         AddCompanyAddressLabel(GroupFooter, "CompanyContactNameToPrint", CShort(ContactsLeft + 20), CShort(ContactsStart + (y2AdjustmentForNewLine * 1)), DetailFont.Size)
@@ -583,8 +583,8 @@ Partial Public Class PrintReportsDX
             Dim TotalsByBoxLabel As New XRLabel
             TotalsByBoxLabel.Text = ""
             TotalsByBoxLabel.Font = DetailFont
-            TotalsByBoxLabel.Location = New Point(CInt(0), CInt(ContactsStart + (y2AdjustmentForNewLine * 10)))
-            TotalsByBoxLabel.Size = New Size(CInt(UseablePageWidth - 0), CInt(y2AdjustmentForNewLine))
+            TotalsByBoxLabel.Location = New Point(0, ContactsStart + (y2AdjustmentForNewLine * 10))
+            TotalsByBoxLabel.Size = New Size(CInt(UseablePageWidth - 0), y2AdjustmentForNewLine)
             TotalsByBoxLabel.Name = "T4OtherInfoTotals"
             AddHandler TotalsByBoxLabel.BeforePrint, New System.Drawing.Printing.PrintEventHandler(AddressOf Me.BeforePrintT4OtherInfoEventHandler)
             GroupFooter.Controls.Add(TotalsByBoxLabel)
