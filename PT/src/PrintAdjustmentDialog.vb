@@ -174,8 +174,7 @@ Public Class PrintAdjustmentDialog
     End Sub
     Private Function GetOrderByField() As String
         ' This relies on Startup having selected an item. With no selection the DirectCast fails.
-        Dim o As OrderByItem = DirectCast(cboOrderBy.SelectedItem, OrderByItem)
-        Return o.Field
+        Return DirectCast(cboOrderBy.SelectedItem, OrderByItem).Field
     End Function
     ''' <summary>
     ''' Returns False only when the user declines to continue past companies marked 'In Use'. Basic
