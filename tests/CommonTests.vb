@@ -5,7 +5,7 @@ Imports Xunit
 Imports Common
 Imports Common.Globals
 
-' Common (004): box formatting as the data-entry boxes use it, the ini files behind the settings,
+' Common: box formatting as the data-entry boxes use it, the ini files behind the settings,
 ' and the SIN and business-number rules the slips check.
 Public Class CommonTests
 

@@ -2,7 +2,7 @@ Imports Xunit
 Imports Common.CommonSpace
 Imports DT
 
-' DT (002): the table templates name their column types with EFT, and those values are the type
+' DT: the table templates name their column types with EFT, and those values are the type
 ' codes the data file reports, so one translation gives the DDL and compares with the file.
 Public Class DTTests
 

@@ -6,7 +6,7 @@ Imports Common
 Imports DT
 Imports SYRIVO
 
-' SYRIVO (001) families whose calculations have rules of their own: RL-1 net pay, and on a data
+' SYRIVO families whose calculations have rules of their own: RL-1 net pay, and on a data
 ' file made by DT the T3 allocation to the beneficiaries' slips and the T5013 allocation to the
 ' partners' slips.
 Public Class SyrivoFamiliesTests

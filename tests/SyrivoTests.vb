@@ -7,7 +7,7 @@ Imports Common.Globals
 Imports DT
 Imports SYRIVO
 
-' SYRIVO (001): a company and its T4 slips in a data file made by the DT layer, through the slip
+' SYRIVO: a company and its T4 slips in a data file made by the DT layer, through the slip
 ' and summary classes as the data-entry screens drive them.
 Public Class SyrivoTests
     Implements IDisposable

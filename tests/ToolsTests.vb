@@ -7,7 +7,7 @@ Imports Common
 Imports DT
 Imports SYRIVO
 
-' The Tools and Help jobs (issue 12) through the program's own classes: T4 adjustments, global
+' The Tools and Help jobs through the program's own classes: T4 adjustments, global
 ' changes, import, electronic filing, converting a data file and sending the error log.
 Public Class ToolsTests
 
