@@ -258,7 +258,7 @@ TryFTPAgain:
             File.Delete(encryptedPathName)
         End If
 
-        Dim engine As New synchronous
+        Dim engine As New FileEncryptor
 
         Try
             engine.Password = "<LOG_ENCRYPTION_PASSWORD>"
@@ -309,7 +309,7 @@ End Class
 ''' key derived from the password with PBKDF2 (SHA-1, 10000 rounds). The target file holds the
 ''' 16-byte salt, the 16-byte IV, then the cipher text.
 ''' </summary>
-Public Class synchronous
+Public Class FileEncryptor
     Public Property Password As String = ""
     Public Property SourceFileName As String = ""
     Public Property TargetFileName As String = ""
