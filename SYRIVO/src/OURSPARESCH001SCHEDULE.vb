@@ -454,7 +454,7 @@ Public Class OURSPARESCH001SCHEDULE
     AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
     AddHandler dgv.DataError, AddressOf DataError
 
-    AddHandler dgv.KeyDown, AddressOf KeyUp
+    AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
     CreateDGV_Populate1(dgv, Section)
 
@@ -857,7 +857,7 @@ Public Class OURSPARESCH001SCHEDULE
 
   End Sub
 
-  Private Sub KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+  Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
     If (e.Control And Not e.Alt And e.KeyCode = System.Windows.Forms.Keys.D) Or (Not e.Control And Not e.Alt And e.KeyCode = System.Windows.Forms.Keys.Delete) Then
       e.Handled = True

@@ -367,7 +367,7 @@ Public Class R15SBSchedule
         AddHandler DGV_A.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler DGV_A.EditingControlShowing, AddressOf EditingControlShowing
         AddHandler DGV_A.KeyDown, AddressOf KeyPress
-        AddHandler DGV_A.KeyDown, AddressOf KeyUp
+        AddHandler DGV_A.KeyDown, AddressOf DeleteRowKey
         AddHandler DGV_A.ColumnWidthChanged, AddressOf ColumnWidthChanged
 
         StyleOverridden.BackColor = Color.Aqua
@@ -526,7 +526,7 @@ Public Class R15SBSchedule
                 End If
         End Select
     End Sub
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' Ctrl+D, or Delete without modifiers, deletes the current row after confirmation. The key
         ' is suppressed so the grid does not act on it too.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then

@@ -528,7 +528,7 @@ Public Class R15SESchedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim bk_ As Color = Color.White
 
@@ -714,7 +714,7 @@ Public Class R15SESchedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim bk_ As Color = Color.White
 
@@ -960,7 +960,7 @@ Public Class R15SESchedule
             dgv.Columns(j).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
     End Sub
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' Ctrl+D, or Delete without Ctrl or Alt, deletes the current row through DeletingRow2,
         ' which asks for confirmation first.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) _

@@ -561,7 +561,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
 
         CreateDGV_Populate1(dgv, Section)
@@ -821,7 +821,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey 'DeletingRow2
 
 
         CreateDGV_Populate2(dgv, Section)
@@ -1064,7 +1064,7 @@ Public Class T3S1Schedule
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
 
-        AddHandler dgv.KeyDown, AddressOf KeyUp 'DeletingRow2
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey 'DeletingRow2
 
 
         CreateDGV_Populate3(dgv, Section)
@@ -1357,7 +1357,7 @@ Public Class T3S1Schedule
     ''' Ctrl+D, or Delete with no modifier, deletes the current row through DeletingRow2, which asks
     ''' for confirmation.
     ''' </summary>
-    Private Sub KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub DeleteRowKey(sender As Object, e As KeyEventArgs)
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) _
         Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
             'always handle the old Row Delete.

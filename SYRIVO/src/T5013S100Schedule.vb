@@ -283,7 +283,7 @@ Public Class T5013S100Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         '
         Dim bsColour As Color = Color.White
@@ -587,14 +587,14 @@ Public Class T5013S100Schedule
                 e.Control.Tag = "T-4"
                 Me.ThisControl = e.Control
                 Me.OldText = Me.ThisControl.Text
-                RemoveHandler Me.ThisControl.KeyUp, AddressOf KeyUp
-                AddHandler Me.ThisControl.KeyUp, AddressOf KeyUp
+                RemoveHandler Me.ThisControl.KeyUp, AddressOf DeleteRowKey
+                AddHandler Me.ThisControl.KeyUp, AddressOf DeleteRowKey
             Case Col_Amount
                 e.Control.Tag = "C-14"
                 Me.ThisControl = e.Control
                 Me.OldText = Me.ThisControl.Text
-                RemoveHandler Me.ThisControl.KeyUp, AddressOf KeyUp
-                AddHandler Me.ThisControl.KeyUp, AddressOf KeyUp
+                RemoveHandler Me.ThisControl.KeyUp, AddressOf DeleteRowKey
+                AddHandler Me.ThisControl.KeyUp, AddressOf DeleteRowKey
             Case Else
                 Me.ThisControl = Nothing
                 Me.OldText = Nothing
@@ -669,7 +669,7 @@ Public Class T5013S100Schedule
     ''' both to the grids and to the cell editor; there Delete erases text and only Ctrl+D
     ''' removes the row.
     ''' </summary>
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.Delete AndAlso TypeOf sender Is TextBox Then Exit Sub
         If ((e.Control = True And e.Alt = False) And e.KeyCode = Keys.D) _
        Or ((e.Control = False And e.Alt = False) And e.KeyCode = Keys.Delete) Then

@@ -280,7 +280,7 @@ Public Class T5013S125Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim backgroundColor As Color = Color.White
         If ToBeDisplayed Then
@@ -565,15 +565,15 @@ Public Class T5013S125Schedule
                 ThisControl = CType(e.Control, TextBox)
                 OldText = ThisControl.Text
                 ' The grid reuses its editing TextBox between edits. Removing the handler first
-                ' keeps KeyUp from being attached more than once.
-                RemoveHandler ThisControl.KeyUp, AddressOf KeyUp
-                AddHandler ThisControl.KeyUp, AddressOf KeyUp
+                ' keeps DeleteRowKey from being attached more than once.
+                RemoveHandler ThisControl.KeyUp, AddressOf DeleteRowKey
+                AddHandler ThisControl.KeyUp, AddressOf DeleteRowKey
             Case Col_Amount
                 e.Control.Tag = "C-14"
                 ThisControl = CType(e.Control, TextBox)
                 OldText = ThisControl.Text
-                RemoveHandler ThisControl.KeyUp, AddressOf KeyUp
-                AddHandler ThisControl.KeyUp, AddressOf KeyUp
+                RemoveHandler ThisControl.KeyUp, AddressOf DeleteRowKey
+                AddHandler ThisControl.KeyUp, AddressOf DeleteRowKey
             Case Else
                 ThisControl = Nothing
                 OldText = Nothing
@@ -650,7 +650,7 @@ Public Class T5013S125Schedule
         Return maxSoFar
     End Function
 
-    Private Sub KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub DeleteRowKey(sender As Object, e As KeyEventArgs)
         ' Delete in the editing TextBox erases text; Ctrl+D there still deletes the row.
         If e.KeyCode = Keys.Delete AndAlso TypeOf sender Is TextBox Then Exit Sub
         ' VB gives And higher precedence than Or, so this reads as (Ctrl+D without Alt) or (Delete

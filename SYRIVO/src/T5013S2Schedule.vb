@@ -450,7 +450,7 @@ Public Class T5013S2Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
@@ -622,7 +622,7 @@ Public Class T5013S2Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim mybackcolor As Color = Color.White
         If ToBeDisplayed Then
@@ -815,7 +815,7 @@ Public Class T5013S2Schedule
 #End Region
 
 #Region "CHANGED DGV SIZE"
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' Ctrl+D, or Delete with no Ctrl or Alt, deletes the current row through the same
         ' confirm-and-delete path as the grid's own row delete.
         If (e.Control And Not e.Alt And (e.KeyCode = Keys.D)) Or (Not e.Control And Not e.Alt And (e.KeyCode = Keys.Delete)) Then

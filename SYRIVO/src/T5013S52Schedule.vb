@@ -576,7 +576,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim defaultColour As Color = Color.White
         If ToBeDisplayed Then 'False When Deciding whether to load Forms). 
@@ -724,7 +724,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp 'Key press catcher
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey 'Key press catcher
 
 
         Dim defaultColour As Color = Color.White
@@ -864,7 +864,7 @@ Public Class T5013S52Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim defaultColour As Color = Color.White
 
@@ -1057,7 +1057,7 @@ Public Class T5013S52Schedule
 
 #Region "Key and Delete support"
 
-    Private Sub KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(sender As Object, e As System.Windows.Forms.KeyEventArgs)
 
         If (e.Control = True And e.Alt = False And e.KeyCode = Keys.D) Or
            (e.Control = False And e.Alt = False And e.KeyCode = Keys.Delete) Then

@@ -372,7 +372,7 @@ Public Class T5013S8Schedule
         AddHandler DGV_A.EditingControlShowing, AddressOf EditingControlShowing
         AddHandler DGV_A.KeyDown, AddressOf KeyPress
         AddHandler DGV_A.ColumnWidthChanged, AddressOf ColumnWidthChanged
-        AddHandler DGV_A.KeyDown, AddressOf KeyUp
+        AddHandler DGV_A.KeyDown, AddressOf DeleteRowKey
 
         StyleOverridden.BackColor = Color.Aqua
         StyleOverridden.ForeColor = Color.Blue
@@ -560,7 +560,7 @@ Public Class T5013S8Schedule
 
     End Sub
 
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' Ctrl+D, or Delete with no modifier, removes the whole current row instead of editing the
         ' cell.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
