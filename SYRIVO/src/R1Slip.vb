@@ -403,7 +403,7 @@ Public Class R1Slip
 
     Dim tabStop As Boolean
     If FieldsPageT4.Length < 52 Then
-      FieldsPageT4 = New String("Y"c, 52) ' tab page prior to 2010 - all fields were enabled
+      FieldsPageT4 = New String("Y"c, MaxTabStops) ' tab page prior to 2010 - all fields were enabled
       FieldsPageR1 = New String("Y"c, 37)
     End If
       Select Case propertyNameToUpper

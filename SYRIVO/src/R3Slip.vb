@@ -321,7 +321,7 @@ Public Class R3Slip : Inherits R3_Slip_Fields
         'now Given the name of an element, return its tabstop setting
         '  for this table from the User Class
         If TabStopCodeT5.Length < 52 Then
-            TabStopCodeT5 = New String("Y"c, 52)
+            TabStopCodeT5 = New String("Y"c, MaxTabStops)
             TabStopCodeR3 = New String("Y"c, 21)
         End If
             Select Case propertyNameToUpper

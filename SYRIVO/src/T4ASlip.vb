@@ -249,7 +249,7 @@ Public Class T4ASlip
         Dim isTabStop As Boolean
         s = objUser._T4ATabStops
         If s.Length < 52 Then
-            s = New String("Y"c, 52)
+            s = New String("Y"c, MaxTabStops)
         End If
             Select Case propertyNameToUpper
                 ' The three name fields share position 0 and both corporate names share 29, so

@@ -1339,7 +1339,7 @@ Public Class T4Slip
         Dim tabStop As Boolean
 
         If tabSeq.Length < 52 Then
-            tabSeq = New String("Y"c, 52)
+            tabSeq = New String("Y"c, MaxTabStops)
         End If
             Select Case propertyNameToUpper
                 Case "_FIRSTNAME"

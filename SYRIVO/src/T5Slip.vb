@@ -484,7 +484,7 @@ Public Class T5Slip
     ' A string shorter than 52 characters counts as unset: every listed field then gets a tab
     ' stop, and unknown names still return "X".
     If tabStopsSettings.Length < 52 Then  ' bad value 
-      tabStopsSettings = New String("Y"c, 52)
+      tabStopsSettings = New String("Y"c, MaxTabStops)
     End If
       Select Case propertyNameToUpper
 
