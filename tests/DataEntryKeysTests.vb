@@ -36,7 +36,7 @@ Public Class DataEntryKeysTests
                             If TypeOf frm Is PT.PickList Then
                                 Dim list As ListBox = frm.Controls.OfType(Of ListBox).First
                                 list.SelectedItem = list.Items.Cast(Of Object).First(Function(i) i.ToString.StartsWith("QC"))
-                                Call0(list, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                CallNonPublic(list, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                             End If
                         Next
                     End Sub
@@ -62,7 +62,7 @@ Public Class DataEntryKeysTests
         Assert.Empty(errors)
     End Sub
 
-    Friend Shared Function Call0(ByVal target As Control, ByVal method As String, ParamArray args As Object()) As Object
+    Friend Shared Function CallNonPublic(ByVal target As Control, ByVal method As String, ParamArray args As Object()) As Object
         Return target.GetType.GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, Array.ConvertAll(args, Function(a) a.GetType), Nothing).Invoke(target, args)
     End Function
 
@@ -85,9 +85,9 @@ Public Class DataEntryKeysTests
     Friend Shared Sub Press(ByVal slip As Object, ByVal field As String, ByVal key As Keys)
         Dim box As Control = slip.GControl(field)
         box.Focus()
-        Call0(box, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(key))
+        CallNonPublic(box, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(key))
         Dim m As Message = Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero)
-        If Not CBool(box.GetType.GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {m, key})) Then Call0(box, "OnKeyDown", New KeyEventArgs(key))
+        If Not CBool(box.GetType.GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {m, key})) Then CallNonPublic(box, "OnKeyDown", New KeyEventArgs(key))
         Application.DoEvents()
     End Sub
 
@@ -263,7 +263,7 @@ Public Class DataEntryKeysTests
                 For Each row As Integer In {0, 1}
                     grid.Focus()
                     grid.CurrentCell = grid.Rows(row).Cells(2)
-                    Call0(grid, "OnDoubleClick", EventArgs.Empty)
+                    CallNonPublic(grid, "OnDoubleClick", EventArgs.Empty)
                     Application.DoEvents()
                 Next
                 slip = main.DataEntryScreens.DECollection.Cast(Of PT.DataEntryDriver.DataEntryScreenInformation).Single(Function(de) de.TaxSlipClass.ToBeDisplayed AndAlso CStr(de.TaxSlipClass.TableName) = "T5013").TaxSlipClass
@@ -336,7 +336,7 @@ Public Class DataEntryProgrammersModeTests
                     Dim id As Double = CType(t4.RegisteredControlList, ArrayList).Cast(Of CommonSpace.ControlInfoElement).First(Function(c) c.PropertyName = "_LastName").Id
                     Dim title As Control = CType(t4.RegisteredControlList, ArrayList).Cast(Of CommonSpace.ControlInfoElement).First(Function(c) c.Id = id AndAlso c.Control.Name = "A_L1_TITLELABEL").Control
                     title.Text = "Family name"
-                    DataEntryKeysTests.Call0(title, "OnValidating", New System.ComponentModel.CancelEventArgs)
+                    DataEntryKeysTests.CallNonPublic(title, "OnValidating", New System.ComponentModel.CancelEventArgs)
                     CType(t4.VBForm, Form).Close()
                     Application.DoEvents()
                     DataEntryKeysTests.Tool(Of ToolStripMenuItem)(main, "DeveloperMenu").DropDownItems("DeveloperMenuProgrammersMode").PerformClick()

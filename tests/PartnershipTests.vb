@@ -104,7 +104,7 @@ Public Class PartnershipTests
                                  End Sub
                         AddHandler Application.Idle, onIdle
                         grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "T5013S9").Cells(2)
-                        DataEntryKeysTests.Call0(grid, "OnDoubleClick", EventArgs.Empty)
+                        DataEntryKeysTests.CallNonPublic(grid, "OnDoubleClick", EventArgs.Empty)
                         If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
                     End Sub
                 Dim typeRow As Action(Of DataGridView, String, String) =
@@ -112,10 +112,10 @@ Public Class PartnershipTests
                         s9.CurrentCell = s9.Rows(s9.RowCount - 1).Cells(0)
                         s9.BeginEdit(True)
                         CType(s9.EditingControl, TextBox).SelectedText = name
-                        DataEntryKeysTests.Call0(s9, "ProcessTabKey", Keys.Tab)
+                        DataEntryKeysTests.CallNonPublic(s9, "ProcessTabKey", Keys.Tab)
                         s9.BeginEdit(True)
                         CType(s9.EditingControl, TextBox).SelectedText = country
-                        DataEntryKeysTests.Call0(s9, "ProcessEnterKey", Keys.Enter)
+                        DataEntryKeysTests.CallNonPublic(s9, "ProcessEnterKey", Keys.Enter)
                     End Sub
                 openSchedule9(
                     Sub(s9)
@@ -136,7 +136,7 @@ Public Class PartnershipTests
         Dim row As DataGridViewRow = grid.CurrentRow
         grid.BeginEdit(True)
         CType(grid.EditingControl, TextBox).SelectedText = text
-        DataEntryKeysTests.Call0(grid, "ProcessEnterKey", Keys.Enter)
+        DataEntryKeysTests.CallNonPublic(grid, "ProcessEnterKey", Keys.Enter)
         Application.DoEvents()
         Return row
     End Function
