@@ -80,7 +80,7 @@ Public Class T1055Grid
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         CreateDGV_Populate(dgv, Section)
         Dim colr As Color = Color.White
@@ -353,7 +353,7 @@ Public Class T1055Grid
 
     End Sub
 
-    Private Sub KeyUp_(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As KeyEventArgs)
 
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) Or _
         (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then

@@ -125,7 +125,7 @@ Public Class T3S1GridA
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyUp, AddressOf KeyUp_
+        AddHandler dgv.KeyUp, AddressOf DeleteRowKey
 
         CreateDGV_Populate(dgv, Section)
 
@@ -541,7 +541,7 @@ Public Class T3S1GridA
 
     End Sub
 
-    Private Sub KeyUp_(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As KeyEventArgs)
 
         ' And binds tighter than Or: either Ctrl+D without Alt, or Delete with neither Ctrl nor
         ' Alt.

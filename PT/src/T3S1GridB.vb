@@ -98,7 +98,7 @@ Public Class T3S1GridB
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         CreateDGV_Populate(dgv, Section)
         Dim c As Color = Color.White
 
@@ -404,7 +404,7 @@ Public Class T3S1GridB
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.TopCenter
 
     End Sub
-    Private Sub KeyUp_(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         ' Ctrl+D or Delete (with no Alt) deletes the current row after confirmation.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
             e.Handled = True

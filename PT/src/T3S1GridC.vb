@@ -82,7 +82,7 @@ Public Class T3S1GridC
         AddHandler dgv.UserDeletingRow, AddressOf UserDeletingRow
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp_
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         CreateDGV_Populate(dgv, Section)
         If dgv.DataSource Is Nothing Then Exit Sub
@@ -389,7 +389,7 @@ Public Class T3S1GridC
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.TopCenter
     End Sub
 
-    Private Sub KeyUp_(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As KeyEventArgs)
         ' Ctrl+D or a plain Delete removes the current row through DeletingRow2. Handled on key
         ' down, so the grid's own Delete of a selected row does not run as well.
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) _

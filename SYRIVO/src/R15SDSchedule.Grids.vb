@@ -385,7 +385,7 @@ Partial Public Class R15SDSchedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         If (ToBeDisplayed) Then
             For Each c In VBForm.controls
@@ -541,7 +541,7 @@ Partial Public Class R15SDSchedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         AddHandler dgv.KeyDown, AddressOf KeyPress
 
         StyleOverridden.BackColor = Color.Aqua
@@ -802,7 +802,7 @@ Partial Public Class R15SDSchedule
     ''' Ctrl+D or Delete, without Alt, deletes the whole current row after confirmation instead of
     ''' clearing the cell.
     ''' </summary>
-    Private Sub KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeleteRowKey(ByVal sender As Object, ByVal e As KeyEventArgs)
         If (e.Control And Not e.Alt And e.KeyCode = Keys.D) Or (Not e.Control And Not e.Alt And e.KeyCode = Keys.Delete) Then
             e.Handled = True
             e.SuppressKeyPress = True

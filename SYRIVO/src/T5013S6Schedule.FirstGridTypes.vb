@@ -215,7 +215,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls
@@ -256,7 +256,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         Dim dgvColour As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctl As Object In VBForm.Controls

@@ -196,7 +196,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
 
         Dim BackCol As Color
 
@@ -430,7 +430,7 @@ Partial Public Class T5013S6Schedule
 
     End Sub
 
-    Private Sub KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteRowKey(sender As Object, e As System.Windows.Forms.KeyEventArgs)
 
         ' Ctrl+D, or Delete without Ctrl or Alt, deletes the row. The key is suppressed so it does
         ' not also reach the cell.

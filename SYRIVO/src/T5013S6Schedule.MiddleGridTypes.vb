@@ -160,7 +160,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         Dim thisColor As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctrl As Object In VBForm.controls
@@ -308,7 +308,7 @@ Partial Public Class T5013S6Schedule
         AddHandler dgv.UserDeletedRow, AddressOf UserDeletedRow
         AddHandler dgv.ColumnWidthChanged, AddressOf ColumnWidthChanged
         AddHandler dgv.DataError, AddressOf DataError
-        AddHandler dgv.KeyDown, AddressOf KeyUp
+        AddHandler dgv.KeyDown, AddressOf DeleteRowKey
         Dim thisColor As Color = Color.White
         If ToBeDisplayed = True Then
             For Each ctrl As Object In VBForm.controls
