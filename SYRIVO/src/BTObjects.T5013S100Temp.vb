@@ -40,15 +40,15 @@ Partial Public Class BTObjects
         Dim SourceWhereClause As String
         Dim TargetWhereClause As String
         Dim SectionLines As Integer
-        Dim LineNumberArray As Array
+        Dim CompanyNumberArray As Array
 
         BoxNumber = 0
         ' This quotes each company number and doubles any embedded quotes. For example, 101,102
         ' becomes '101','102', and splitting that on commas gives one quoted number per company.
         SourceWhereClause = "'" & selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'"
 
-        LineNumberArray = SourceWhereClause.Split(CType(",", Char))
-        For Each Found In LineNumberArray
+        CompanyNumberArray = SourceWhereClause.Split(CType(",", Char))
+        For Each Found In CompanyNumberArray
             Dim CompanyNumber As String
             CompanyNumber = CType(Found, String)
             TargetWhereClause = "CompanyNumber = " & CompanyNumber

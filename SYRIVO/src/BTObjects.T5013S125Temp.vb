@@ -33,9 +33,9 @@ Partial Public Class BTObjects
         Dim UpdateStr1(), UpdateStr2(), UpdateStr3(), UpdateStr4() As String
         Dim UpdateFlag1(), UpdateFlag2(), UpdateFlag3(), UpdateFlag4() As Boolean
         Dim LoopRS As DataSet
-        Dim Table50139S125 As String = "T5013S125GB"
-        Const Table50139S125Temp1 As String = "T5013S125TEMP1"
-        Const Table50139S125Temp2 As String = "T5013S125TEMP2"
+        Dim TableT5013S125 As String = "T5013S125GB"
+        Const TableT5013S125Temp1 As String = "T5013S125TEMP1"
+        Const TableT5013S125Temp2 As String = "T5013S125TEMP2"
 
         NumCopies = 0
 
@@ -49,9 +49,9 @@ Partial Public Class BTObjects
             ConditionStr = "CompanyNumber = " & CompanyNumInStr
             ' Existing rows for the company are removed first, so a rerun does not leave extra
             ' copy rows behind.
-            strSQL0 = "Delete From " & Table50139S125Temp1 & " Where " & ConditionStr
+            strSQL0 = "Delete From " & TableT5013S125Temp1 & " Where " & ConditionStr
             DTMain.ExecuteDelete(strSQL0)
-            strSQL0 = "Delete From " & Table50139S125Temp2 & " Where " & ConditionStr
+            strSQL0 = "Delete From " & TableT5013S125Temp2 & " Where " & ConditionStr
             DTMain.ExecuteDelete(strSQL0)
 
             'determine the number of copies from the number of lines in each section
@@ -59,13 +59,13 @@ Partial Public Class BTObjects
             ' Each section needs ceiling(lines / capacity) copies, and the largest across
             ' sections wins. For example, 61 NI lines at 30 per copy need 3 copies. Only lines
             ' with LineNumber above 0 are counted.
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='NI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules1))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='NC' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules2))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='NO' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules3))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='FI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules4))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='FE' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules5))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='EX' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
-            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", Table50139S125, "SectionCode='OI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='NI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules1))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='NC' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules2))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='NO' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules3))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='FI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules4))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='FE' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules5))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='EX' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
+            NumCopies = Math.Max(NumCopies, Math.Ceiling(DCount("*", TableT5013S125, "SectionCode='OI' And LineNumber>0 And " & ConditionStr, "MAIN") / MaxNumSchedules6))
             ' Without printNil, a company with no lines gets 0 copies. The arrays below are
             ' then empty, the loops do not run, and the later updates match no rows.
             If printNil Then
@@ -74,12 +74,12 @@ Partial Public Class BTObjects
 
             'have enough rows for each company number
             For i = 1 To NumCopies
-                strSQL0 = "Insert Into " & Table50139S125Temp1 & " (CompanyNumber,CopyNumber) Values (" & CompanyNumInStr & "," & i.ToString & ")"
+                strSQL0 = "Insert Into " & TableT5013S125Temp1 & " (CompanyNumber,CopyNumber) Values (" & CompanyNumInStr & "," & i.ToString & ")"
                 'have two temp tables
                 DTMainP.ExecuteInsert(strSQL0)
                 ' The same copy rows go into both temp tables, so the updates to either table
                 ' find a row for every copy.
-                DTMainP.ExecuteInsert(strSQL0.Replace(Table50139S125Temp1, Table50139S125Temp2))
+                DTMainP.ExecuteInsert(strSQL0.Replace(TableT5013S125Temp1, TableT5013S125Temp2))
             Next
             CloseTaxslipConnectionP()
 
@@ -90,10 +90,10 @@ Partial Public Class BTObjects
             For i = 1 To NumCopies
                 ' NI and NC columns are written to TEMP1. NO and the FI/FE/EX/OI group are
                 ' written to TEMP2. Each gets one UPDATE per copy.
-                UpdateStr1(i - 1) = "Update " & Table50139S125Temp1 & " Set "
-                UpdateStr2(i - 1) = "Update " & Table50139S125Temp1 & " Set "
-                UpdateStr3(i - 1) = "Update " & Table50139S125Temp2 & " Set "
-                UpdateStr4(i - 1) = "Update " & Table50139S125Temp2 & " Set "
+                UpdateStr1(i - 1) = "Update " & TableT5013S125Temp1 & " Set "
+                UpdateStr2(i - 1) = "Update " & TableT5013S125Temp1 & " Set "
+                UpdateStr3(i - 1) = "Update " & TableT5013S125Temp2 & " Set "
+                UpdateStr4(i - 1) = "Update " & TableT5013S125Temp2 & " Set "
                 UpdateFlag1(i - 1) = False
                 UpdateFlag2(i - 1) = False
                 UpdateFlag3(i - 1) = False
@@ -101,8 +101,8 @@ Partial Public Class BTObjects
             Next
 
             LoopRS = New DataSet
-            strSQL1 = "Select * From " & Table50139S125 & " Where CompanyNumber=" & CompanyNumInStr & " Order By SectionCode,LineNumber"
-            DTMainP.CreateDataSet(LoopRS, Table50139S125, strSQL1, ConnectionAction.None)
+            strSQL1 = "Select * From " & TableT5013S125 & " Where CompanyNumber=" & CompanyNumInStr & " Order By SectionCode,LineNumber"
+            DTMainP.CreateDataSet(LoopRS, TableT5013S125, strSQL1, ConnectionAction.None)
 
             ' Rows with field code 9998 are never placed on a schedule line.
             Dim SkipCodes As New ArrayList From {"9998"}
@@ -196,16 +196,16 @@ Partial Public Class BTObjects
 
 
             'Mark every copy but the last one
-            strSQL1 = "Update " & Table50139S125Temp1 & " Set SeeLastForm = 'See last copy of schedule'"
+            strSQL1 = "Update " & TableT5013S125Temp1 & " Set SeeLastForm = 'See last copy of schedule'"
             ' Copies numbered below NumCopies get the note, so only the last copy goes without
             ' it.
             strSQL1 &= " Where CopyNumber<" & NumCopies.ToString & " And " & ConditionStr
 
             DTMainP.ExecuteSQL(strSQL1, False)
-            DTMainP.ExecuteSQL(strSQL1.Replace(Table50139S125Temp1, Table50139S125Temp2), False)
+            DTMainP.ExecuteSQL(strSQL1.Replace(TableT5013S125Temp1, TableT5013S125Temp2), False)
 
             'Update Control Information
-            strSQL1 = "Update " & Table50139S125Temp1 & " Set "
+            strSQL1 = "Update " & TableT5013S125Temp1 & " Set "
             ' Control amounts come from T5013S125, not the line table. Missing values become
             ' 0, and they are written only to the last copy in TEMP1.
             strSQL1 &= "Amt9998=" & IfNull(DLookup("Amt9998", "T5013S125", ConditionStr, "MAIN"), 0) & ","

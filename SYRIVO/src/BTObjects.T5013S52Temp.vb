@@ -12,7 +12,7 @@ Partial Public Class BTObjects
         Dim lookIn As String = "T5013S52GB"
         Dim table As String = "T5013S52TEMP"
         Dim recAdded As Integer
-        Dim lngS52Counter As Integer = 0
+        Dim copyCount As Integer = 0
 
         Dim testcompaniesArray As Array
         Dim testcondition, CompanyNumbers As String
@@ -27,24 +27,24 @@ Partial Public Class BTObjects
             '' reikia islieti visus ankstesnius irasus.
             DTMain.ExecuteDelete("Delete From " & table & " Where " & testcondition)
 
-            lngS52Counter = 0
+            copyCount = 0
 
             ' The number of copies is the largest section's line count divided by four, rounded
             ' up. For example, 9 A1 lines and 2 A2 lines give Max(3, 1) = 3 copies.
-            lngS52Counter = Math.Max(lngS52Counter, Math.Ceiling(DCount("*", lookIn, "SectionCode='A1' And LineNumber>0 And " & testcondition, "MAIN") / 4))
+            copyCount = Math.Max(copyCount, Math.Ceiling(DCount("*", lookIn, "SectionCode='A1' And LineNumber>0 And " & testcondition, "MAIN") / 4))
 
-            lngS52Counter = Math.Max(lngS52Counter, Math.Ceiling(DCount("*", lookIn, "SectionCode='A2' And LineNumber>0 And " & testcondition, "MAIN") / 4))
+            copyCount = Math.Max(copyCount, Math.Ceiling(DCount("*", lookIn, "SectionCode='A2' And LineNumber>0 And " & testcondition, "MAIN") / 4))
 
-            lngS52Counter = Math.Max(lngS52Counter, Math.Ceiling(DCount("*", lookIn, "SectionCode='A3' And LineNumber>0 And " & testcondition, "MAIN") / 4))
+            copyCount = Math.Max(copyCount, Math.Ceiling(DCount("*", lookIn, "SectionCode='A3' And LineNumber>0 And " & testcondition, "MAIN") / 4))
 
-            lngS52Counter = Math.Max(lngS52Counter, Math.Ceiling(DCount("*", lookIn, "SectionCode='A4' And LineNumber>0 And " & testcondition, "MAIN") / 4))
+            copyCount = Math.Max(copyCount, Math.Ceiling(DCount("*", lookIn, "SectionCode='A4' And LineNumber>0 And " & testcondition, "MAIN") / 4))
 
 
             'If zero needed then prints one form with zeroes
-            If printNil = True Then lngS52Counter = Math.Max(1, lngS52Counter)
+            If printNil = True Then copyCount = Math.Max(1, copyCount)
 
             '' irasom tiek, kiek reikia.
-            For recAdded = 1 To lngS52Counter
+            For recAdded = 1 To copyCount
                 ' Copy numbers run from 1 to the counter, and the CopyNumber filters in the
                 ' updates below rely on this.
                 DTMainP.ExecuteInsert("Insert Into " & table & " (CompanyNumber,CopyNumber) Values (" & selectedCompany_Nr & "," & recAdded.ToString & ")")
@@ -52,8 +52,8 @@ Partial Public Class BTObjects
             CloseTaxslipConnectionP()
 
 
-            Dim strSQL(lngS52Counter - 1) As String
-            For recAdded = 1 To lngS52Counter
+            Dim strSQL(copyCount - 1) As String
+            For recAdded = 1 To copyCount
                 strSQL(recAdded - 1) = "Update " & table & " Set "
             Next
 
@@ -143,7 +143,7 @@ Partial Public Class BTObjects
                 End If
             Next
 
-            For recAdded = 1 To lngS52Counter
+            For recAdded = 1 To copyCount
                 Dim cnt As Integer = recAdded - 1
                 ' Drops the trailing comma left by the last assignment so the SET list parses.
                 If strSQL(cnt).EndsWith(",") Then strSQL(cnt) = strSQL(cnt).Remove(strSQL(cnt).LastIndexOf(","), 1)
@@ -159,7 +159,7 @@ Partial Public Class BTObjects
             strInitSQL = "Update " & table & " Set SeeLastForm = 'See last copy'"
             ' Every copy except the last is marked to refer to the last copy, which alone gets the
             ' totals below.
-            strInitSQL &= " Where CopyNumber<" & lngS52Counter.ToString & " And " & testcondition
+            strInitSQL &= " Where CopyNumber<" & copyCount.ToString & " And " & testcondition
             DTMainP.ExecuteSQL(strInitSQL, False)
 
             strInitSQL = "Update " & table & " Set "
@@ -172,7 +172,7 @@ Partial Public Class BTObjects
             strInitSQL &= "Penalty_124_125=" & IfNull(DLookup("Penalty_124_125", "T5013S52", testcondition, "MAIN"), 0) & ","
             'TotalPenalty
             strInitSQL &= "TotalPenalty=" & IfNull(DLookup("TotalPenalty", "T5013S52", testcondition, "MAIN"), 0)
-            strInitSQL &= " Where CopyNumber=" & lngS52Counter.ToString & " And " & testcondition
+            strInitSQL &= " Where CopyNumber=" & copyCount.ToString & " And " & testcondition
             DTMainP.ExecuteSQL(strInitSQL, False)
         Next
         DTMainP.CloseConnection()

@@ -21,12 +21,12 @@ Partial Public Class BTObjects
         Dim tempTable As String = "T5013SUMTEMP"
         Dim tempTable2 As String = "T5013SUMTEMP2"
 
-        Dim GBTable As String
+        Dim quotedCompanyNumbers As String
         Dim companyNumbers As Array
         Dim companyNumber As String
 
         Dim Where As String
-        Dim d1 As Boolean()
+        Dim dSlotsTaken As Boolean()
         Dim GBDataSet As DataSet
         Dim SQLString As String
         Dim GBCode As String
@@ -34,15 +34,15 @@ Partial Public Class BTObjects
         Dim GBLeft As String
         Dim sCode As String
         Dim iCode As Integer
-        Dim DisClass As Integer
+        Dim statementIndex As Integer
         Dim Found As Integer
         Dim T4Row As DataRow
 
         ' Quotes each company number and doubles any apostrophe, so each piece after the split is
         ' a ready SQL literal. For example, "12,34" becomes "'12','34'", which splits into "'12'"
         ' and "'34'".
-        GBTable = "'" + selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") + "'"
-        companyNumbers = GBTable.Split(","c)
+        quotedCompanyNumbers = "'" + selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") + "'"
+        companyNumbers = quotedCompanyNumbers.Split(","c)
 
         For Each companyNumber In companyNumbers
             Where = "CompanyNumber = " & companyNumber
@@ -68,14 +68,14 @@ Partial Public Class BTObjects
 
             ' Marks which D slots (1 to 25) are taken. It is reset for each company so slots are
             ' never shared between companies.
-            ReDim d1(25)
+            ReDim dSlotsTaken(25)
 
             For Each GBRow In GBDataSet.Tables(0).Rows
                 GBCode = IfNull(GBRow("GBCode"), "")
                 GBLeft = Left(GBCode, 1)
                 ' Runs for every row, whatever its letter. So every GBCode must have at least
                 ' three characters with digits in places two and three, or CInt throws. For
-                ' example, "D07" gives 7. Any D code must stay within 0 to 25 to index d1.
+                ' example, "D07" gives 7. Any D code must stay within 0 to 25 to index dSlotsTaken.
                 iCode = CInt(GBCode.Substring(1, 2))
                 Select Case GBLeft
                     Case "A"
@@ -106,7 +106,7 @@ Partial Public Class BTObjects
                         ' A D row with a zero amount does not claim its slot, so that slot stays
                         ' free for moved entries.
                         If IfNull(GBRow("Amount"), 0) <> 0 Then
-                            d1(iCode) = True
+                            dSlotsTaken(iCode) = True
                             TransmitterStrings(1) &= GBCode & "Text1='" & IfNull(GBRow("Text1"), "").replace("'", "''") & "',"
                             TransmitterStrings(1) &= GBCode & "Text2='" & IfNull(GBRow("Text2"), "").replace("'", "''") & "',"
                             TransmitterStrings(1) &= GBCode & "Text3='" & IfNull(GBRow("Text3"), "").replace("'", "''") & "',"
@@ -140,7 +140,7 @@ Partial Public Class BTObjects
                 ' Found stays 0 when all 25 D slots are taken. The entry is then left out.
                 Found = 0
                 For iCode = 1 To 25
-                    If d1(iCode) = False Then Found = iCode : Exit For
+                    If dSlotsTaken(iCode) = False Then Found = iCode : Exit For
                 Next
                 If Found > 0 Then
                     sCode = "D" & Found.ToString.PadLeft(2, "0"c)
@@ -157,7 +157,7 @@ Partial Public Class BTObjects
                                     TransmitterJobs(1) = True
                                     ' Marks the slot as used so the next entry goes to the next
                                     ' free one.
-                                    d1(Found) = True
+                                    dSlotsTaken(Found) = True
                                 End If
                             End If
 
@@ -169,7 +169,7 @@ Partial Public Class BTObjects
                                     TransmitterStrings(1) &= sCode & "Text3='" & IfNull(T4Row("Text3"), "").replace("'", "''") & "',"
                                     TransmitterStrings(1) &= sCode & "Amount=" & IfNull(T4Row("Amount"), 0) & ","
                                     TransmitterJobs(1) = True
-                                    d1(Found) = True
+                                    dSlotsTaken(Found) = True
                                 End If
                             End If
 
@@ -183,25 +183,25 @@ Partial Public Class BTObjects
                                     TransmitterStrings(1) &= sCode & "Text3='" & IfNull(T4Row("Text3"), "").replace("'", "''") & "',"
                                     TransmitterStrings(1) &= sCode & "Amount=" & IfNull(T4Row("Amount"), 0) & ","
                                     TransmitterJobs(1) = True
-                                    d1(Found) = True
+                                    dSlotsTaken(Found) = True
                                 End If
                             End If
                     End Select
                 End If
             Next
 
-            For DisClass = 0 To 2
+            For statementIndex = 0 To 2
                 ' An UPDATE with nothing added after "Set" would be invalid SQL, so only flagged
                 ' statements run.
-                If TransmitterJobs(DisClass) = True Then
+                If TransmitterJobs(statementIndex) = True Then
                     ' Drops the trailing comma left by the last "column=value," pair, which would
                     ' otherwise make the SQL invalid.
-                    If TransmitterStrings(DisClass).EndsWith(",") Then
-                        TransmitterStrings(DisClass) = TransmitterStrings(DisClass).Remove(TransmitterStrings(DisClass).LastIndexOf(","), 1)
+                    If TransmitterStrings(statementIndex).EndsWith(",") Then
+                        TransmitterStrings(statementIndex) = TransmitterStrings(statementIndex).Remove(TransmitterStrings(statementIndex).LastIndexOf(","), 1)
                     End If
-                    TransmitterStrings(DisClass) += " Where " + Where
+                    TransmitterStrings(statementIndex) += " Where " + Where
 
-                    DataAccessInterface.DTMainP.ExecuteSQL(TransmitterStrings(DisClass), False)
+                    DataAccessInterface.DTMainP.ExecuteSQL(TransmitterStrings(statementIndex), False)
                 End If
             Next
         Next

@@ -141,11 +141,11 @@ Partial Public Class BTObjects
         Dim tblNm As String = "COMPANYSUMMARYTEMP"
 
         'quote each selected company number
-        Dim users2 As String = "'" & selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'"
+        Dim quotedCompanyNumbers As String = "'" & selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'"
 
         ' Each element is already quoted, so "A1,B'2" becomes "'A1'" and "'B''2'". Commas only
         ' separate company numbers and cannot appear inside one.
-        Dim arrKeyedField As Array = users2.Split(",")
+        Dim arrKeyedField As Array = quotedCompanyNumbers.Split(",")
         Dim myCompanyNumber As String
         Dim myCriteria As String
         Dim myReturnType As String
