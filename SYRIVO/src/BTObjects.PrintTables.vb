@@ -261,7 +261,7 @@ Partial Public Class BTObjects
                 Next
                 ' Each pair ends with a comma, so the last one is removed before the SET list is
                 ' used.
-                SQL = SQL.TrimEnd(CType(",", Char))
+                SQL = SQL.TrimEnd(","c)
                 SQL = "UPDATE T4A SET " & SQL & " WHERE T4A_ID=" & CStr(rowSlip("T4A_ID"))
                 DT.DataAccessInterface.DTMainP.ExecuteUpdate(SQL)
             Next

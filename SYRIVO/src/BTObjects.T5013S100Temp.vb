@@ -47,7 +47,7 @@ Partial Public Class BTObjects
         ' becomes '101','102', and splitting that on commas gives one quoted number per company.
         SourceWhereClause = "'" & selectedCompanyNumbers.Replace("'", "''").Replace(",", "','") & "'"
 
-        CompanyNumberArray = SourceWhereClause.Split(CType(",", Char))
+        CompanyNumberArray = SourceWhereClause.Split(","c)
         For Each Found In CompanyNumberArray
             Dim CompanyNumber As String
             CompanyNumber = CType(Found, String)

@@ -197,7 +197,7 @@ Partial Public Class BTObjects
                 myInactiveSlips = CInt(IfNull(DT.DataAccessInterface.DLookup(myReturnType & "SlipsInactive", "Company", myCriteria, "MAINP"), 0))
                 ' Company/return type pairs with no active and no inactive slips get no
                 ' summary row.
-                If CInt(myActiveSlips + myInactiveSlips) > 0 Then
+                If myActiveSlips + myInactiveSlips > 0 Then
                     ' Takes any row still marked '???'. Each one filled below gets a real
                     ' CompanyNumber, so the next lookup finds a different slot.
                     myCompanySummaryTempID = CLng(IfNull(DT.DataAccessInterface.DLookup("CompanySummaryTemp_ID", tblNm, "CompanyNumber='???'", "MAINP"), 0))

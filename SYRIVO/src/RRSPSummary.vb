@@ -113,7 +113,7 @@ Public Class RRSPSummary
 
         ' Single quotes are doubled so a company number holding an apostrophe stays inside the SQL
         ' string literal.
-        DR = Me.DTCrudx.GetDR("Select * from  Rrsp  where companynumber = '" & CStr(Me.CompanyNumber).Replace("'", "''") & "'" & filt)
+        DR = Me.DTCrudx.GetDR("Select * from  Rrsp  where companynumber = '" & Me.CompanyNumber.Replace("'", "''") & "'" & filt)
 
         ' A filtered pass leaves this flag set, so the next displayed calculation runs a full
         ' unfiltered total. The unfiltered pass clears it.
@@ -393,7 +393,7 @@ Public Shadows Sub DoCalculationsOnThisDataEntryForm(ByVal controlInFocus As Str
   Me.isValid(True)
 
 
-  With CType(Me, RRSPSummary)
+  With Me
 
 
     Me.CheckCompanyObject(True)
@@ -403,7 +403,7 @@ Public Shadows Sub DoCalculationsOnThisDataEntryForm(ByVal controlInFocus As Str
 
     ' A zero year is replaced by a fixed default.
     If Me._Year = 0 Then
-      Me._Year = CInt("2012")
+      Me._Year = 2012
     End If
 
     If Me.ToBeDisplayed Then Me.UControlByElmName("Company.AccountNoRZ", "text", Common.Globals.FormatBN(CompanyObject._AccountNoRZ), 1)    'display the formatted RZ bn
@@ -432,7 +432,7 @@ Public Shadows Sub DoCalculationsOnThisDataEntryForm(ByVal controlInFocus As Str
       ' each slip's active status.
       If (Me._RRSPPlanNumber <> Me.GetOrigValue("_RRSPPlanNumber", Me.OrigValues)) Then
         ' update  all the slips we can
-        Me.DTCrudx.ExecuteSQL("update RRSP set plannumber = '" & CStr(Me._RRSPPlanNumber).Replace("'", "''") & "' where companynumber = '" & CStr(Me.CompanyNumber).Replace("'", "''") & "'", True)
+        Me.DTCrudx.ExecuteSQL("update RRSP set plannumber = '" & Me._RRSPPlanNumber.Replace("'", "''") & "' where companynumber = '" & Me.CompanyNumber.Replace("'", "''") & "'", True)
       End If
 
     End If
