@@ -139,6 +139,24 @@ Public Class JetTests
     End Sub
 
     <Fact>
+    Public Sub PutRowWithoutOriginalValuesWritesEveryField()
+        Dim file As String = NewDataFile("Company")
+        Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)
+        da.ConnectionType = DataAccess.ConnectionStateType.Manual
+        Dim row As New CompanyRow With {.CompanyNumber = "C-1", ._Name1 = "Old", ._T4Slips = 1}
+        da.AddRow(row)
+        row._Name1 = "New"
+        row._T4Slips = 2
+        da.PutRow(row)
+        Dim back As New CompanyRow
+        da.GetRow(back, "Select * From Company Where Company_ID = " & row.Company_ID, New ArrayList)
+        Assert.Equal("New", back._Name1)
+        Assert.Equal(2, back._T4Slips)
+        da.CloseConnection()
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub BadStatementRaisesOleDbException()
         Dim file As String = NewDataFile("Control")
         Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)

@@ -914,7 +914,7 @@ L0:
         sql = "update " & objDataRow.tableName & " set "
         Dim fieldsSep As String = ""
         Dim actualFields As New ArrayList
-        Dim found As Boolean = False
+        Dim found As Boolean = origValues Is Nothing
         Dim propChanged As Boolean
         For Each prop In props
             propName = prop.Name.ToUpper
@@ -1082,7 +1082,7 @@ marker1:
 
 
         Dim actualFields As New ArrayList
-        Dim found As Boolean = False
+        Dim found As Boolean = origValues Is Nothing
         Dim propChanged As Boolean
         For Each prop In props
             propName = prop.Name.ToUpper
