@@ -157,6 +157,22 @@ Public Class JetTests
     End Sub
 
     <Fact>
+    Public Sub DeleteRowThatFailsReturnsFalseInsteadOfWaitingForever()
+        Dim file As String = NewDataFile("Company")
+        Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)
+        da.ConnectionType = DataAccess.ConnectionStateType.Manual
+        Dim row As New CompanyRow With {.CompanyNumber = "C-1"}
+        da.AddRow(row)
+        ' The delete is refused, as a lock or a constraint would refuse it.
+        da.ExecuteSQL("Create Trigger NoDelete Before Delete On Company Begin Select Raise(Abort, 'refused'); End", False)
+        Dim deleting As Tasks.Task(Of Boolean) = Tasks.Task.Run(Function() da.DeleteRow(row))
+        Assert.True(deleting.Wait(10000))
+        Assert.False(deleting.Result)
+        da.CloseConnection()
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub BadStatementRaisesOleDbException()
         Dim file As String = NewDataFile("Control")
         Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)

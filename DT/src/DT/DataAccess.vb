@@ -245,7 +245,7 @@ Public Class DataAccess
         End Try
     End Sub
 
-    Public Sub ExecuteDelete(ByVal sqlDelete As String)
+    Public Function ExecuteDelete(ByVal sqlDelete As String) As Boolean
         dlu()
         Dim cmd As Data.IDbCommand
 
@@ -265,11 +265,12 @@ Public Class DataAccess
             Common.ProgrammersModeVariables.myDebugLine("UPDATE", "** " & Me.Name & " " & sqlDelete & " ( " & t.ElapsedTimeAsString & ")")
         Catch ex As Exception
             RemoteClass.ShowErrorMessage(ex, "Command: " & sqlDelete)
+            Return False
         Finally
             If Me.ConnectionType = ConnectionStateType.Automatic Then CloseConnection()
         End Try
-
-    End Sub
+        Return True
+    End Function
 #End Region
 
 #Region "DataSet Methods"
@@ -1264,7 +1265,7 @@ marker1:
         mySQL = mySQL & " " & identitySQL
 
 
-        ExecuteDelete(mySQL)
+        If Not ExecuteDelete(mySQL) Then Return False
 
 
         Do
