@@ -342,7 +342,8 @@ Public Class T5007_Code
                 MyImportXml.SqlSummary &= fieldName & "=" & fieldValue
             Case "tx_yr"
                 fieldName = "[Year]"
-                fieldValue = MyImportXml.ConvertData("Year", Trim(elementValue)) & ","
+                fieldValue = MyImportXml.ConvertData("Year", Trim(elementValue)) & ", "
+                MyImportXml.SqlSummary &= fieldName & "=" & fieldValue
             Case "tot_cmpn_ben_amt"
                 fieldName = "[WCBenefits]"
                 fieldValue = MyImportXml.ConvertData("WCBenefits", ImportXml.StripLeadingZeroes(Trim(elementValue))) & ", "
