@@ -181,6 +181,22 @@ Public Class SyrivoTests
         Assert.Equal(RatesConstants.QPPMax, back._QPPAdj)
     End Sub
 
+    ''' <summary>A QC slip adjusted (and unadjusted) before its RL-1 exists: the RL-1 is created and takes the adjustment.</summary>
+    <Fact>
+    Public Sub AQuebecSlipAdjustsBeforeItsRl1Exists()
+        Dim comp As Company = NewCompany()
+        Dim slip As T4Slip = CompanySlips(comp)
+        AddSlip(slip, "QC", "046454286", 60000D, 2000D, 800D, 9000D)
+        Dim r1 As R1Slip = slip.AdjustSlip()
+        Assert.True(r1._Adjusted)
+        Assert.Equal(slip._EIAdj, r1._EIAdj)
+
+        AddSlip(slip, "QC", "046454286", 60000D, 2000D, 800D, 9000D)
+        slip._Adjusted = True
+        r1 = slip.UnAdjustSlip()
+        Assert.False(r1._Adjusted)
+    End Sub
+
     <Fact>
     Public Sub T4SummaryTotalsTheSlipsAndFollowsADelete()
         Dim comp As Company = NewCompany()

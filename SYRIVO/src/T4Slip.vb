@@ -263,11 +263,11 @@ Public Class T4Slip
         Dim PPIPDiffT4 As Decimal
         Dim EIDiffT4 As Decimal
 
-        ' QC slips need the linked RL-1 for provincial income and tax. It is looked up without
-        ' creating a new one.
+        ' QC slips need the linked RL-1 for provincial income and tax. It is created when the
+        ' slip has none yet.
         If _ProvEmp = "QC" Then
             If R1 Is Nothing Then
-                R1 = GetLinkedSlip(False)
+                R1 = GetLinkedSlip(True)
             End If
         End If
 
@@ -857,7 +857,7 @@ Public Class T4Slip
 
         If _ProvEmp = "QC" Then
             If R1 Is Nothing Then
-                R1 = GetLinkedSlip(False)
+                R1 = GetLinkedSlip(True)
             End If
 
             R1._Adjusted = False
