@@ -82,6 +82,22 @@ Public Class TrustTests
         Assert.Equal({"258.24 212.64 45.60"}, seen)
     End Sub
 
+    ''' <summary>T3BCMJ: Line16 is 33.7% of schedule 11's Line30, the same on every recalculation.</summary>
+    <Fact>
+    Public Sub T3BCMJTakesLine16FromSchedule11()
+        Dim seen As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim bcmj As New SYRIVO.T3BCMJSCHEDULE(True, False)
+                bcmj._Line30S11 = 100
+                bcmj.InternalCalcuations()
+                bcmj.InternalCalcuations()
+                seen.Add(bcmj._Line16.ToString("0.00") & " " & bcmj._Line17.ToString("0.00"))
+                seen.AddRange(errors)
+            End Sub)
+        Assert.Equal({"33.70 33.70"}, seen)
+    End Sub
+
     ''' <summary>T3AB page 2: an amount A above 2300 gives the capped credit of 1000 on Line17 and in Line20.</summary>
     <Fact>
     Public Sub T3ABCapsTheCreditAbove2300()

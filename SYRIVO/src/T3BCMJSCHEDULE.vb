@@ -181,7 +181,7 @@ Public Class T3BCMJSCHEDULE
         _Line13 = _Line11 + _Line12
         _Line14 = Common.Globals.RoundCur(_Line24S8 * 0.3544)
         _Line15 = Common.Globals.RoundCur(_Line31S8 * 0.21)
-        _Line16 = Common.Globals.RoundCur(_Line16 * 0.337)
+        _Line16 = Common.Globals.RoundCur(_Line30S11 * 0.337)
         _Line17 = _Line13 + _Line14 + _Line15 + _Line16
 
         ' Line18, Line26, Line28 and Line32 are floored at zero, so a larger deduction never gives
