@@ -98,6 +98,29 @@ Public Class TrustTests
         Assert.Equal({"33.70 33.70"}, seen)
     End Sub
 
+    ''' <summary>T3PEMJ: Lines 36 and 37 use the allowance that line 38 gives in the same run, and a bracket column left by an earlier amount is cleared.</summary>
+    <Fact>
+    Public Sub T3PEMJUsesTheAllowanceOfTheSameRun()
+        Dim seen As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim ret As New SYRIVO.T3RETSchedule(True, False)
+                main.DataEntryScreens.Add(ret)
+                Dim pemj As New SYRIVO.T3PEMJSCHEDULE(True, False)
+                pemj.DataEntryScreensPointer = main.DataEntryScreens
+                pemj._Line19 = 1000
+                pemj._Line21 = 1
+                pemj._Line38 = 300
+                pemj.InternalCalcuations()
+                seen.Add(pemj._Line36.ToString("0.00") & " " & pemj._Line37.ToString("0.00"))
+                pemj._Line38 = 50
+                pemj.InternalCalcuations()
+                seen.Add(pemj._Line36.ToString("0.00") & " " & pemj._Line37.ToString("0.00") & " " & pemj._Line45c2.ToString("0.00"))
+                seen.AddRange(errors)
+            End Sub)
+        Assert.Equal({"175.00 825.00", "37.50 962.50 0.00"}, seen)
+    End Sub
+
     ''' <summary>T3AB page 2: an amount A above 2300 gives the capped credit of 1000 on Line17 and in Line20.</summary>
     <Fact>
     Public Sub T3ABCapsTheCreditAbove2300()

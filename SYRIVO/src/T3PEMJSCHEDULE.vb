@@ -93,6 +93,18 @@ Public Class T3PEMJSCHEDULE
         _Line8c1 = 0.0@
         _Line8c2 = 0.0@
         _Line8c3 = 0.0@
+        _Line39c1 = 0.0@
+        _Line39c2 = 0.0@
+        _Line39c3 = 0.0@
+        _Line41c1 = 0.0@
+        _Line41c2 = 0.0@
+        _Line41c3 = 0.0@
+        _Line43c1 = 0.0@
+        _Line43c2 = 0.0@
+        _Line43c3 = 0.0@
+        _Line45c1 = 0.0@
+        _Line45c2 = 0.0@
+        _Line45c3 = 0.0@
 
         ' Only one of the three bracket columns is filled for a given _Line1. For example, 40000
         ' falls in the second: (40000 - 31984) = 8016 * 0.138 = 1106.208, passed through RoundCur,
@@ -177,19 +189,8 @@ Public Class T3PEMJSCHEDULE
         _Line32 = RoundCur(_Line31 * _Line21)
         _Line33 = _Line26 + _Line32
 
-        ' _Line35 is read here but only assigned further down from _Line38. _Line36 and _Line37
-        ' therefore use the _Line35 value held before this run, so reordering these blocks changes
-        ' the result.
-        _Line36 = _Line34 + _Line35
-        If _Line36 < _Line33 Then
-            _Line37 = _Line33 - _Line36
-        Else
-            _Line37 = 0.0@
-        End If
-
         ' The allowance is graduated and capped at 500. For example, 300 gives (300 - 100) * 0.5 =
-        ' 100, plus 75 = 175. The _Line39.._Line45 columns are not zeroed at the start, so a
-        ' column from an earlier bracket keeps its old value.
+        ' 100, plus 75 = 175.
         If _Line38 <= 100 Then
             _Line39c1 = _Line38
             _Line41c1 = _Line39c1 - 0
@@ -213,6 +214,13 @@ Public Class T3PEMJSCHEDULE
             _Line35 = _Line45c3
         Else
             _Line35 = 500.0@
+        End If
+
+        _Line36 = _Line34 + _Line35
+        If _Line36 < _Line33 Then
+            _Line37 = _Line33 - _Line36
+        Else
+            _Line37 = 0.0@
         End If
 
 
