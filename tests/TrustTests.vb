@@ -121,6 +121,23 @@ Public Class TrustTests
         Assert.Equal({"175.00 825.00", "37.50 962.50 0.00"}, seen)
     End Sub
 
+    ''' <summary>Trust setup with T3 schedules on: the gains election is kept to one choice on its own, and leaves the income election alone.</summary>
+    <Fact>
+    Public Sub TrustSetupKeepsTheGainsElectionToOneChoice()
+        Dim seen As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim setup As New SYRIVO.TRUSTSETUPSCHEDULE(True, False)
+                setup._IncomePercentageTaxedInTrust = True
+                setup._GainsAllTaxedInTrust = True
+                setup._GainsPercentageTaxedInTrust = True
+                setup.MakeSureOnlyOneElectionIsMade()
+                seen.Add(setup._IncomePercentageTaxedInTrust & " " & setup._IncomeNotTaxedInTrust & " " & setup._GainsAllTaxedInTrust & " " & setup._GainsPercentageTaxedInTrust & " " & setup._GainsNotTaxedInTrust)
+                seen.AddRange(errors)
+            End Sub)
+        Assert.Equal({"True False True False False"}, seen)
+    End Sub
+
     ''' <summary>T3AB page 2: an amount A above 2300 gives the capped credit of 1000 on Line17 and in Line20.</summary>
     <Fact>
     Public Sub T3ABCapsTheCreditAbove2300()

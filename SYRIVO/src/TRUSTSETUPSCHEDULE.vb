@@ -640,11 +640,11 @@ Public Class TRUSTSETUPSCHEDULE
     End Sub
 
     ''' <summary>
-    ''' Keeps the income election to a single choice. A flag counts as a new choice only when it is
-    ''' on now and was off in OrigValues, and a new choice clears the other four. For example, if
-    ''' the saved value was All and the user ticks Percentage, only Percentage stays on. If two
-    ''' flags were switched on since the last save, the one tested first wins, because it clears the
-    ''' later one before that one is tested.
+    ''' Keeps the income election, and likewise the gains election, to a single choice. A flag counts
+    ''' as a new choice only when it is on now and was off in OrigValues, and a new choice clears the
+    ''' other four of its group. For example, if the saved value was All and the user ticks
+    ''' Percentage, only Percentage stays on. If two flags of a group were switched on since the last
+    ''' save, the one tested first wins, because it clears the later one before that one is tested.
     ''' </summary>
     Public Sub MakeSureOnlyOneElectionIsMade()
         'AT least 1 should be made
@@ -686,39 +686,39 @@ Public Class TRUSTSETUPSCHEDULE
 
         End If
         'AT least 1 should be made
-        If _GainsAllTaxedInTrust And Not [GetOrigValue]("_IncomeAllTaxedInTrust", OrigValues) Then
-            _IncomeNotTaxedInTrust = False
-            _IncomeFixedAmountOnT3Slips = False
-            _IncomeFixedAmountTaxedInTrust = False
-            _IncomePercentageTaxedInTrust = False
+        If _GainsAllTaxedInTrust And Not [GetOrigValue]("_GainsAllTaxedInTrust", OrigValues) Then
+            _GainsNotTaxedInTrust = False
+            _GainsFixedAmountOnT3Slips = False
+            _GainsFixedAmountTaxedInTrust = False
+            _GainsPercentageTaxedInTrust = False
         End If
-        If _IncomeNotTaxedInTrust And Not [GetOrigValue]("_IncomeNotTaxedInTrust", OrigValues) Then
-            _IncomeAllTaxedInTrust = False
-            _IncomeFixedAmountOnT3Slips = False
-            _IncomeFixedAmountTaxedInTrust = False
-            _IncomePercentageTaxedInTrust = False
+        If _GainsNotTaxedInTrust And Not [GetOrigValue]("_GainsNotTaxedInTrust", OrigValues) Then
+            _GainsAllTaxedInTrust = False
+            _GainsFixedAmountOnT3Slips = False
+            _GainsFixedAmountTaxedInTrust = False
+            _GainsPercentageTaxedInTrust = False
         End If
-        If _IncomeFixedAmountOnT3Slips And Not [GetOrigValue]("_IncomeFixedAmountOnT3Slips", OrigValues) Then
-            _IncomeAllTaxedInTrust = False
-            _IncomeNotTaxedInTrust = False
-            _IncomeFixedAmountTaxedInTrust = False
-            _IncomePercentageTaxedInTrust = False
+        If _GainsFixedAmountOnT3Slips And Not [GetOrigValue]("_GainsFixedAmountOnT3Slips", OrigValues) Then
+            _GainsAllTaxedInTrust = False
+            _GainsNotTaxedInTrust = False
+            _GainsFixedAmountTaxedInTrust = False
+            _GainsPercentageTaxedInTrust = False
         End If
-        If _IncomeFixedAmountTaxedInTrust And Not [GetOrigValue]("_IncomeFixedAmountTaxedInTrust", OrigValues) Then
-            _IncomeAllTaxedInTrust = False
-            _IncomeNotTaxedInTrust = False
-            _IncomeFixedAmountOnT3Slips = False
-            _IncomePercentageTaxedInTrust = False
+        If _GainsFixedAmountTaxedInTrust And Not [GetOrigValue]("_GainsFixedAmountTaxedInTrust", OrigValues) Then
+            _GainsAllTaxedInTrust = False
+            _GainsNotTaxedInTrust = False
+            _GainsFixedAmountOnT3Slips = False
+            _GainsPercentageTaxedInTrust = False
         End If
-        If _IncomePercentageTaxedInTrust And Not [GetOrigValue]("_IncomePercentageTaxedInTrust", OrigValues) Then
-            _IncomeAllTaxedInTrust = False
-            _IncomeNotTaxedInTrust = False
-            _IncomeFixedAmountOnT3Slips = False
-            _IncomeFixedAmountTaxedInTrust = False
+        If _GainsPercentageTaxedInTrust And Not [GetOrigValue]("_GainsPercentageTaxedInTrust", OrigValues) Then
+            _GainsAllTaxedInTrust = False
+            _GainsNotTaxedInTrust = False
+            _GainsFixedAmountOnT3Slips = False
+            _GainsFixedAmountTaxedInTrust = False
         End If
 
-        If Not _IncomeAllTaxedInTrust And Not _IncomeNotTaxedInTrust And Not _IncomeFixedAmountOnT3Slips And Not _IncomeFixedAmountTaxedInTrust And Not _IncomePercentageTaxedInTrust Then
-            _IncomeNotTaxedInTrust = True
+        If Not _GainsAllTaxedInTrust And Not _GainsNotTaxedInTrust And Not _GainsFixedAmountOnT3Slips And Not _GainsFixedAmountTaxedInTrust And Not _GainsPercentageTaxedInTrust Then
+            _GainsNotTaxedInTrust = True
 
         End If
     End Sub
