@@ -262,4 +262,16 @@ Public Class IOTests
 
         Assert.Contains("Tremblay Payroll", PdfText(forms.OutputFilename))
     End Sub
+
+    ''' <summary>
+    ''' The T5007 summary's tax year read from a filing XML reaches the summary's Year column.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedT5007SummaryKeepsItsYear()
+        Dim summary As New SYRIVO.ImportXml
+        summary.DataTable = "T5007SUM"
+        summary.SqlSummary = ""
+        Assert.True(SYRIVO.T5007_Code.ImportSumXml(summary, "tx_yr", "2012"))
+        Assert.Equal("[Year]=2012, ", summary.SqlSummary)
+    End Sub
 End Class
