@@ -264,6 +264,26 @@ Public Class SyrivoFamiliesTests
     End Sub
 
     <Fact>
+    Public Sub T3OtherCodeChangedOnASlipReachesOnlyItsOwnCompanysSlips()
+        NewCompany("T3SUM", "T3")
+        Dim first As String = Globals.CurrentCompanyNumber
+        Dim sum As T3Summary = Add(New T3Summary(True, False), Sub(s) s._DistributeToSlips = False)
+        Add(New T3Slip(True), Sub(s) s._PercentShare = 100)
+        Globals.CurrentCompanyNumber = Add(New Company(True, False), Sub(c) c._Name1 = "Other Co").CompanyNumber
+        Add(New T3Summary(True, False), Sub(s) s._DistributeToSlips = False)
+        Add(New T3Slip(True), Sub(s) s._OtherCode1 = "25")
+        Globals.CurrentCompanyNumber = first
+        Dim shown As New T3Slip(True)
+        shown.CompanyNumber = first
+        shown.RefreshMasterDataSet(False)
+        shown.MoveFirst(False)
+        shown._OtherCode1 = "24"
+        sum.UpdateDependentData(shown, Globals3.ActionType.Updated)
+        Assert.Equal("24", CStr(Stored("OtherCode1", "T3", "PercentShare=100")))
+        Assert.Equal("25", CStr(DataAccessInterface.DLookup("OtherCode1", "T3", "CompanyNumber<>'" & first & "'", "MAIN")))
+    End Sub
+
+    <Fact>
     Public Sub TfsaSlipMadeIdentityInactiveTakesOnlyItsOwnAmountsOffTheSummary()
         NewCompany("TFSASUM", "TFSA")
         Dim sum As TFSASummary = Add(New TFSASummary(True, False), Sub(s) s._TotalContributions = 300)

@@ -820,6 +820,29 @@ FinishedSettingByPercentAndEqually:
     End Function
 
     ''' <summary>
+    ''' Sets one other-box code column on every T3 slip of the company, so all its beneficiaries'
+    ''' slips keep the same code in that slot.
+    ''' </summary>
+    Private Shared Sub SetOtherCodeOnSlips(ByVal db As DT.DataAccess, ByVal column As String, ByVal code As String, ByVal companyNumber As String)
+        Try
+            If Not db.IsConnectionOpen Then db.OpenConnection()
+            Using cmd As IDbCommand = db.DbConnection.CreateCommand()
+                cmd.CommandText = "Update T3 set " & column & " = ? where companynumber = ?"
+                For Each value As String In {code, companyNumber}
+                    Dim p As IDbDataParameter = cmd.CreateParameter()
+                    p.Value = If(value, "")
+                    cmd.Parameters.Add(p)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        Catch ex As Exception
+            Common.RemoteClass.ShowErrorMessage(ex, "Command: Update T3 set " & column)
+        Finally
+            If db.ConnectionType = DT.DataAccess.ConnectionStateType.Automatic Then db.CloseConnection()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Applies one slip or return change to the running totals without rescanning every slip. Each
     ''' amount moves by the difference between the slip's current and original values. For example,
     ''' a slip whose Actual goes from 100 to 140 raises _Actual by 40. When e is DEDELETED the
@@ -847,7 +870,7 @@ FinishedSettingByPercentAndEqually:
             If ToBeDisplayed Then SomeThingWasChangedInUDD = PopulateReadOnlyFields(SomeThingWasChangedInUDD, RetCrud, False)
         ElseIf s = "SYRIVO.T3SLIP".ToUpper Then
             Dim Crud2 As T3Slip
-            Dim OrigIsActive As Boolean, slip As String
+            Dim OrigIsActive As Boolean
             Crud2 = DirectCast(declass, T3Slip)
             ' The slip's active flag as it was before this change decides whether the count moves.
             OrigIsActive = Me.GetOrigValue("_ISACTIVE", declass.OrigValues)
@@ -881,8 +904,7 @@ FinishedSettingByPercentAndEqually:
                     ' don't recalculate OC1 OC2 - .... OC6 if we are redistributing
                 Else
                     If Crud2._OtherCode1 <> Crud2.GetOrigValue("_Othercode1", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode1 = '" & Replace(Crud2._OtherCode1, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode1", Crud2._OtherCode1, Crud2.CompanyNumber)
                         ' A non-empty original code means the amounts were already totalled under
                         ' the old code, so a full retotal is flagged instead of relying on the
                         ' difference below.
@@ -892,40 +914,35 @@ FinishedSettingByPercentAndEqually:
                         End If
                     End If
                     If Crud2._OtherCode2 <> Crud2.GetOrigValue("_Othercode2", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode2 = '" & Replace(Crud2._OtherCode2, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode2", Crud2._OtherCode2, Crud2.CompanyNumber)
                         If Crud2.GetOrigValue("_Othercode2", Crud2.OrigValues) <> "" Then
                             _NeedTotals = True
                             SomeThingWasChangedInUDD = True
                         End If
                     End If
                     If Crud2._OtherCode3 <> Crud2.GetOrigValue("_Othercode3", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode3 = '" & Replace(Crud2._OtherCode3, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode3", Crud2._OtherCode3, Crud2.CompanyNumber)
                         If Crud2.GetOrigValue("_Othercode3", Crud2.OrigValues) <> "" Then
                             _NeedTotals = True
                             SomeThingWasChangedInUDD = True
                         End If
                     End If
                     If Crud2._OtherCode4 <> Crud2.GetOrigValue("_Othercode4", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode4 = '" & Replace(Crud2._OtherCode4, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode4", Crud2._OtherCode4, Crud2.CompanyNumber)
                         If Crud2.GetOrigValue("_Othercode4", Crud2.OrigValues) <> "" Then
                             _NeedTotals = True
                             SomeThingWasChangedInUDD = True
                         End If
                     End If
                     If Crud2._OtherCode5 <> Crud2.GetOrigValue("_Othercode5", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode5 = '" & Replace(Crud2._OtherCode5, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode5", Crud2._OtherCode5, Crud2.CompanyNumber)
                         If Crud2.GetOrigValue("_Othercode5", Crud2.OrigValues) <> "" Then
                             _NeedTotals = True
                             SomeThingWasChangedInUDD = True
                         End If
                     End If
                     If Crud2._OtherCode6 <> Crud2.GetOrigValue("_Othercode6", Crud2.OrigValues) Then
-                        slip = "Update T3 set othercode6 = '" & Replace(Crud2._OtherCode6, "'", "''") & "'"
-                        Crud2.DTCrudx.ExecuteSQL(slip, False)
+                        SetOtherCodeOnSlips(Crud2.DTCrudx, "othercode6", Crud2._OtherCode6, Crud2.CompanyNumber)
                         If Crud2.GetOrigValue("_Othercode6", Crud2.OrigValues) <> "" Then
                             _NeedTotals = True
                             SomeThingWasChangedInUDD = True
