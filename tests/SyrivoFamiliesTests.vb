@@ -302,6 +302,21 @@ Public Class SyrivoFamiliesTests
         Assert.Equal(300D - CDec(shown._ContributionAmount), CDec(sum._TotalContributions))
     End Sub
 
+    <Fact>
+    Public Sub TfsaSlipWithOnlyAMarriageBreakdownTransferInIsActive()
+        NewCompany("TFSASUM", "TFSA")
+        Add(New TFSASummary(True, False), Sub(s) s._TotalContributions = 0)
+        Dim slip As TFSASlip = Add(New TFSASlip(True), Sub(s)
+                                                           s._ContractNumber = "C1" : s._MarriageBreakdownTransferIn = 500
+                                                       End Sub)
+        Assert.True(slip.IsActiveSlip())
+        DataAccessInterface.CreateTaxslipConnectionP()
+        For Each mode As String In {"ONE_1", "ONE_2"}
+            TFSASlip.SetIsActiveForAllSlips(Globals.CurrentCompanyNumber, False, mode)
+        Next
+        Assert.True(CBool(Stored("IsActive", "TFSA", "ContractNumber='C1'")))
+    End Sub
+
     ''' <summary>A testamentary trust's return (T3RET's "other" testamentary box), stored for the current company.</summary>
     Private Shared Sub TestamentaryTrust()
         NewCompany("T3RET")

@@ -190,13 +190,13 @@ Partial Public Class TFSASlip
     Public Function IsActiveSlip() As Boolean
         '***************
         '* Customize as needed.
-        Return (_ContributionAmount + _WithdrawalAmount + _MarriageBreakdownTransferOut + _MarriageBreakdownTransferOut + _AcquisitionOfNonQualified + _WithdrawalOfNonQualified + _FairMarketValueAtDeath + _CalendarYearEndFairMarketValue <> 0) Or _IdentInactive
+        Return (_ContributionAmount + _WithdrawalAmount + _MarriageBreakdownTransferOut + _MarriageBreakdownTransferIn + _AcquisitionOfNonQualified + _WithdrawalOfNonQualified + _FairMarketValueAtDeath + _CalendarYearEndFairMarketValue <> 0) Or _IdentInactive
     End Function
 
     Public Shared Sub SetIsActiveForAllSlips(ByVal companyNumber As String, Optional ByVal leaveConnectionOpen As Boolean = False, Optional ByVal initMode As String = "")
         ' This expression must stay in step with IsActiveSlip, so that the stored IsActive agrees
         ' with what the form computes.
-        Dim isActiveClause As String = "(ContributionAmount + WithdrawalAmount + MarriageBreakdownTransferOut + MarriageBreakdownTransferOut + AcquisitionOfNonQualified + WithdrawalOfNonQualified + FairMarketValueAtDeath + CalendarYearEndFairMarketValue) <> 0 Or IdentInactive"
+        Dim isActiveClause As String = "(ContributionAmount + WithdrawalAmount + MarriageBreakdownTransferOut + MarriageBreakdownTransferIn + AcquisitionOfNonQualified + WithdrawalOfNonQualified + FairMarketValueAtDeath + CalendarYearEndFairMarketValue) <> 0 Or IdentInactive"
         Crud.SetIsActiveForAllSlips_Code("TFSA", companyNumber, isActiveClause, initMode, "IsActive", "")
         ' Callers updating many companies can keep the connection open between calls.
         If Not leaveConnectionOpen Then DT.DataAccessInterface.CloseTaxslipConnectionP()
