@@ -325,6 +325,17 @@ Public Class ToolsTests
     End Function
 
     <Fact>
+    Public Sub XmlAmountLineThatCannotBeFormattedIsReportedNotDroppedSilently()
+        Dim filing As New SYRIVO.XmlFiling
+        Dim messages As New List(Of String)
+        Answering(Sub() filing.AddLine("", "", "", True, "Amt", "A", 9, 12.5D), messages)
+        Assert.Empty(messages)
+        ' An amount length below 3 leaves no room for "0.00": the line cannot be written.
+        Answering(Sub() filing.AddLine("", "", "", True, "Amt", "A", 2, 12.5D), messages)
+        Assert.Single(messages)
+    End Sub
+
+    <Fact>
     Public Sub CraXmlOfTwoT4sValidatesAgainstTheShippedSchema()
         Dim comp As Company = T4FilingCompany("123456782RP0001")
         Dim messages As New List(Of String)

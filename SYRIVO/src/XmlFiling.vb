@@ -271,7 +271,8 @@ Partial Public Class XmlFiling                            ' BUILD XML - TRANSMIT
     ''' <summary>
     ''' Appends one XML line for a field to MMRecord. The default data "xxxxx" means no value: for a
     ''' required field it writes a bare "&lt;tag&gt;", which is how structure tags and their "/tag"
-    ''' closers are written. Any exception drops the line silently and skips the line counter.
+    ''' closers are written. Any exception is shown as an error, drops the line and skips the line
+    ''' counter.
     ''' </summary>
     Public Sub AddLine(ByVal englishField As String, _
                        ByVal formName As String, _
@@ -351,7 +352,7 @@ Partial Public Class XmlFiling                            ' BUILD XML - TRANSMIT
                         ' length counts the "0.00" part. For example, length 9 gives the mask
                         ' "######0.00", and 1234.5 formats as "1234.50". The "#" characters do not
                         ' cap the width. A length below 3 makes StrDup throw, so no tag is
-                        ' written.
+                        ' written and the error is shown.
                         data = Format(data, StrDup(length - 3, "#") & "0.00")
                         MMRecord = MMRecord + "<" + tag + ">" & data & "</" & tag & ">" & vbCrLf
                     Case "A4"
@@ -367,7 +368,7 @@ Partial Public Class XmlFiling                            ' BUILD XML - TRANSMIT
             XMLSlipLine.IncrementLineCounter()
 
         Catch Ex As Exception
-
+            RemoteClass.ShowErrorMessage(Ex, "While AddLine " & tag)
         End Try
 
     End Sub
