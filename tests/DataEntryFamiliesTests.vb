@@ -17,34 +17,46 @@ Public Class DataEntryFamiliesTests
         Dim failure As Exception = Nothing
         Dim ui As New Threading.Thread(
             Sub()
-                PT.SetupClass.SetupApp()
-                RatesConstants.SetDefaultRates()
-                GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
-                Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-                Dim main As PT.MDIParent = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
-                Dim answer As New Timer With {.Interval = 200}
-                AddHandler answer.Tick,
-                    Sub()
-                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                            If Not frm.Modal Then Continue For
-                            If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)).Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Aggregate(Function(a, b) a & " | " & b)) : frm.Close()
-                            If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
-                        Next
-                    End Sub
-                AddHandler main.Shown,
-                    Sub()
-                        answer.Start()
+                Try
+                    PT.SetupClass.SetupApp()
+                    RatesConstants.SetDefaultRates()
+                    GetType(Globals).GetField("MetadataDir").SetValue(Nothing, Path.GetDirectoryName(GetType(PT.MDIParent).Assembly.Location) & "/DB/")
+                    Dim forms As Object = GetType(PT.MDIParent).Assembly.GetType("PT.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                    Dim main As PT.MDIParent = Nothing
+                    For attempt As Integer = 1 To 2 ' Mono's Form constructor now and then fails on a new thread after an earlier window's; a second try makes the window
                         Try
-                            main.NewDataFile(Path.Combine(Path.GetTempPath(), "def" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
-                            main.ChangeCurrentCompany(main.AddCompany("Test Co"))
-                            steps(main, errors)
-                        Catch ex As Exception
-                            failure = ex
+                            main = CType(forms.GetType.GetProperty("MDIParent").GetValue(forms), PT.MDIParent)
+                            Exit For
+                        Catch ex As Exception When attempt = 1
+                            Threading.Thread.Sleep(500)
                         End Try
-                        answer.Stop()
-                        main.Close()
-                    End Sub
-                Application.Run(main)
+                    Next
+                    Dim answer As New Timer With {.Interval = 200}
+                    AddHandler answer.Tick,
+                        Sub()
+                            For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                If Not frm.Modal Then Continue For
+                                If TypeOf frm Is PT.ErrorDialog Then errors.Add(String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)).Split(vbLf(0)).Where(Function(l) Not l.Trim.StartsWith("at Microsoft.VisualBasic") AndAlso Not l.Trim.StartsWith("at System.") AndAlso Not l.Trim.StartsWith("at (wrapper")).Aggregate(Function(a, b) a & " | " & b)) : frm.Close()
+                                If frm.GetType.Name.Contains("MessageBox") Then frm.DialogResult = DialogResult.Yes Else If Not TypeOf frm Is PT.ErrorDialog Then errors.Add("modal " & frm.GetType.Name) : frm.Close()
+                            Next
+                        End Sub
+                    AddHandler main.Shown,
+                        Sub()
+                            answer.Start()
+                            Try
+                                main.NewDataFile(Path.Combine(Path.GetTempPath(), "def" & Guid.NewGuid().ToString("N") & "." & RatesConstants.DBExt))
+                                main.ChangeCurrentCompany(main.AddCompany("Test Co"))
+                                steps(main, errors)
+                            Catch ex As Exception
+                                failure = ex
+                            End Try
+                            answer.Stop()
+                            main.Close()
+                        End Sub
+                    Application.Run(main)
+                Catch ex As Exception
+                    failure = ex
+                End Try
             End Sub)
         ui.SetApartmentState(Threading.ApartmentState.STA)
         ui.Start()
