@@ -157,6 +157,55 @@ Public Class JetTests
     End Sub
 
     <Fact>
+    Public Sub RowThatIsNotThereOrCannotBeConvertedIsNotReportedAsRead()
+        Dim file As String = NewDataFile("Company")
+        Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)
+        da.ConnectionType = DataAccess.ConnectionStateType.Manual
+        da.AddRow(New CompanyRow With {.CompanyNumber = "C-1", ._Name1 = "Kept"})
+        Dim back As New CompanyRow
+        Assert.False(da.GetRow(back, "Select * From Company Where Company_ID = 999", New ArrayList))
+        Try
+            ' Data-reader load mode reads through its own connection, which each read closes.
+            ProgrammersModeVariables.DataReaderLoadMode = True
+            Assert.False(da.GetRow(back, "Select * From Company Where Company_ID = 999", New ArrayList))
+            Assert.False(da.IsConnectionOpenDR)
+            Assert.True(da.GetRow(back, "Select * From Company Where CompanyNumber = 'C-1'", New ArrayList))
+            Assert.Equal("Kept", back._Name1)
+            Assert.False(da.IsConnectionOpenDR)
+        Finally
+            ProgrammersModeVariables.DataReaderLoadMode = False
+        End Try
+        ' A reader that lacks some of the row's fields fails mid-load.
+        Dim dr As IDataReader = da.GetDR("Select Company_ID, CompanyNumber, Name1 From Company")
+        dr.Read()
+        Assert.False(da.GetRowDR(New CompanyRow, dr, New ArrayList))
+        da.CloseDR(dr)
+        da.CloseConnection()
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub RowWithAnUnsetTextIsWrittenAsEmptyAlsoThroughATransactionsDataAccess()
+        Dim file As String = NewDataFile("Company")
+        Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)
+        da.ConnectionType = DataAccess.ConnectionStateType.Manual
+        Dim row As New CompanyRow With {.CompanyNumber = "C-1", ._Name1 = Nothing}
+        da.AddRow(row)
+        Assert.True(row.Company_ID > 0)
+        row._T4Slips = 5
+        da.PutRow(row)
+        Dim back As New CompanyRow
+        da.GetRow(back, "Select * From Company Where Company_ID = " & row.Company_ID, New ArrayList)
+        Assert.Equal("", back._Name1)
+        Assert.Equal(5, back._T4Slips)
+        Dim txn As IDbTransaction = da.BeginTransaction_Dead()
+        Assert.Same(txn, New DataAccess(txn, file, DataAccess.DatabaseType.Access).Txn)
+        txn.Connection.Close()
+        da.CloseConnection()
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Public Sub DeleteRowThatFailsReturnsFalseInsteadOfWaitingForever()
         Dim file As String = NewDataFile("Company")
         Dim da As New DataAccess(file, DataAccess.DatabaseType.Access)

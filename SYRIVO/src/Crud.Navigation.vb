@@ -144,7 +144,7 @@ Partial Public Class Crud
 
     Public Function LoadFromDataReader(ByVal dr As IDataReader) As Boolean
 
-        DTCrudx.GetRowDR(Me, dr, OrigValues)
+        Return DTCrudx.GetRowDR(Me, dr, OrigValues)
 
     End Function
 

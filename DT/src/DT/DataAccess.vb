@@ -56,7 +56,6 @@ Public Class DataAccess
             m_IsOwner = True
         Else
             m_IsOwner = False
-            Me.Txn = txn
         End If
         m_DbType = dbType
         Select Case m_DbType
@@ -66,6 +65,7 @@ Public Class DataAccess
                 Factory = SQLFactory.CreateSQLDT
         End Select
         Factory.FileName = fileName
+        If txn IsNot Nothing Then Me.Txn = txn
     End Sub
 #End Region
 
@@ -634,10 +634,14 @@ Public Class DataAccess
 
         If drOriginal Then
             DR = GetDR(sql)
-            DR.Read()
+            If Not DR.Read() Then
+                CloseDR(DR)
+                Return False
+            End If
 
         Else
             CreateDataSet(dSet, CType(myRow.tableName, String), sql)
+            If dSet.Tables(0).Rows.Count = 0 Then Return False
         End If
 
         props = myRow.GetType.GetProperties
@@ -668,7 +672,7 @@ Public Class DataAccess
                 End If
 
                 Dim DType As String
-                DType = prop.GetValue(myRow, Nothing).GetType.ToString
+                DType = prop.PropertyType.ToString
                 If DType = "System.Double" Then
                     If IsDBNull(propValue) Then propValue = 0
                     prop.SetValue(myRow, CDbl(propValue), Nothing)
@@ -704,6 +708,7 @@ Public Class DataAccess
 
             End If
         Next
+        If drOriginal Then CloseDR(DR)
 
         If Common.ProgrammersModeVariables.AdditionalTables Then
 
@@ -861,7 +866,7 @@ Public Class DataAccess
 
 
                 Dim DType As String
-                DType = prop.GetValue(myRow, Nothing).GetType.ToString
+                DType = prop.PropertyType.ToString
                 If DType = "System.Double" Then
                     prop.SetValue(myRow, CDbl(propValue), Nothing)
                     origValues.Add(New Common.CommonSpace.ArrayInfoElement(CDbl(propValue), prop.Name))
@@ -889,7 +894,7 @@ Public Class DataAccess
         Next
         Return True
 L0:
-        Return True
+        Return False
     End Function
 
     Public Function PutRow_ORIGINAL(ByVal objDataRow As Object, Optional ByVal origValues As ArrayList = Nothing) As Boolean
@@ -939,7 +944,7 @@ L0:
                         GoTo marker1
                     End If
                 End If
-                Dim DataType As String = prop.GetValue(objDataRow, Nothing).GetType.ToString
+                Dim DataType As String = prop.PropertyType.ToString
                 If DataType = "System.String" Then
                     If prop.GetValue(objDataRow, Nothing) Is Nothing = False Then
                         sql = sql & fieldsSep & " [" & GetFieldName(prop.Name.ToString) & "] = "
@@ -1107,7 +1112,7 @@ marker1:
                         GoTo marker1
                     End If
                 End If
-                Dim DataType As String = prop.GetValue(objDataRow, Nothing).GetType.ToString
+                Dim DataType As String = prop.PropertyType.ToString
                 If DataType = "System.String" Then
                     If prop.GetValue(objDataRow, Nothing) Is Nothing = False Then
                         sliceCounter = sliceCounter + 1
@@ -1317,7 +1322,7 @@ marker1:
 
                     propName = prop.Name.ToUpper
                     If prop.Name.StartsWith("_") Or propName = myKey1Name Or propName = myKey2Name Then
-                        Dim DataType As String = prop.GetValue(myRow, Nothing).GetType.ToString
+                        Dim DataType As String = prop.PropertyType.ToString
                         If DataType = "System.String" Then
                             If prop.GetValue(myRow, Nothing) Is Nothing = False Then
                                 oDataRow(GetFieldName(prop.Name)) = CType(prop.GetValue(myRow, Nothing).ToString, String)
@@ -1335,7 +1340,7 @@ marker1:
 
 
                         ElseIf DataType = "System.DateTime" Then
-                            oDataRow(GetFieldName(prop.Name)) = " #" & CType(prop.GetValue(myRow, Nothing), Date) & "# "
+                            oDataRow(GetFieldName(prop.Name)) = CType(prop.GetValue(myRow, Nothing), Date)
 
                         Else
                             MsgBox("Missing one: " & prop.Name & " " & prop.GetValue(myRow, Nothing).GetType.ToString)
