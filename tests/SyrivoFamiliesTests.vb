@@ -284,6 +284,22 @@ Public Class SyrivoFamiliesTests
     End Sub
 
     <Fact>
+    Public Sub T3OtherBoxTotalsTheUserOverrodeStayAsEnteredWhenRetotalled()
+        NewCompany("T3SUM", "T3")
+        Dim sum As T3Summary = Add(New T3Summary(True, False), Sub(s) s._DistributeToSlips = False)
+        Add(New T3Slip(True), Sub(s)
+                                  s._OtherCode1 = "22" : s._OtherAmount1 = 1000 : s._OtherCode2 = "33" : s._OtherAmount2 = 40
+                              End Sub)
+        sum.Override("ON", "LumpSumPension")
+        sum.Override("ON", "ForeignBusIncomeTaxPaid")
+        sum._LumpSumPension = 5000
+        sum._ForeignBusIncomeTaxPaid = 70
+        sum.TotalSummary(New T3Slip(True))
+        Assert.Equal(5000D, CDec(sum._LumpSumPension))
+        Assert.Equal(70D, CDec(sum._ForeignBusIncomeTaxPaid))
+    End Sub
+
+    <Fact>
     Public Sub TfsaSlipMadeIdentityInactiveTakesOnlyItsOwnAmountsOffTheSummary()
         NewCompany("TFSASUM", "TFSA")
         Dim sum As TFSASummary = Add(New TFSASummary(True, False), Sub(s) s._TotalContributions = 300)

@@ -102,8 +102,8 @@ Inherits T3_Summary_Fields
         If Not IsOverridden("ForeignBusIncome") Then Me._ForeignBusIncome = 0
         If Not IsOverridden("ForeignNonBusIncome") Then Me._ForeignNonBusIncome = 0
         If Not IsOverridden("Pension_E") Then Me._Pension_E = 0
-        If Not IsOverridden("ForeignBusIncomePaid") Then Me._ForeignBusIncomeTaxPaid = 0
-        If Not IsOverridden("ForeignNonBusIncomePaid") Then Me._ForeignNonBusIncomeTaxPaid = 0
+        If Not IsOverridden("ForeignBusIncomeTaxPaid") Then Me._ForeignBusIncomeTaxPaid = 0
+        If Not IsOverridden("ForeignNonBusIncomeTaxPaid") Then Me._ForeignNonBusIncomeTaxPaid = 0
         If Not IsOverridden("Death_E") Then Me._Death_E = 0
         If Not IsOverridden("Pension60_E") Then Me._Pension60_E = 0
         If Not IsOverridden("Retiring_E") Then Me._Retiring_E = 0
@@ -206,37 +206,37 @@ Inherits T3_Summary_Fields
                         ' The code is trimmed before matching, so padded codes still match.
                         str = (T3Slip.GetValueByProperty("_OtherCode" & Format(I, ""))).ToString.Trim
                         If str = "22" Then
-                            Me._LumpSumPension += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("LumpSumPension") Then Me._LumpSumPension += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "24" Then
-                            Me._ForeignBusIncome += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("ForeignBusIncome") Then Me._ForeignBusIncome += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "25" Then
-                            Me._ForeignNonBusIncome += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("ForeignNonBusIncome") Then Me._ForeignNonBusIncome += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "31" Then
-                            Me._Pension60_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Pension60_E") Then Me._Pension60_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "33" Then
-                            Me._ForeignBusIncomeTaxPaid += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("ForeignBusIncomeTaxPaid") Then Me._ForeignBusIncomeTaxPaid += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "34" Then
-                            Me._ForeignNonBusIncomeTaxPaid += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("ForeignNonBusIncomeTaxPaid") Then Me._ForeignNonBusIncomeTaxPaid += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "35" Then
-                            Me._Death_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Death_E") Then Me._Death_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "37" Then
-                            Me._Insurance += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Insurance") Then Me._Insurance += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "38" Then
-                            Me._XII += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("XII") Then Me._XII += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "40" Then
-                            Me._InvestmentCosts += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("InvestmentCosts") Then Me._InvestmentCosts += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "41" Then
-                            Me._InvestmentTaxCredit += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("InvestmentTaxCredit") Then Me._InvestmentTaxCredit += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "42" Then
-                            Me._CostBaseAdjustment += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("CostBaseAdjustment") Then Me._CostBaseAdjustment += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "45" Then
-                            Me._OtherCredit += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("OtherCredit") Then Me._OtherCredit += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "46" Then
-                            Me._Pension_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Pension_E") Then Me._Pension_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "47" Then
-                            Me._Retiring_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Retiring_E") Then Me._Retiring_E += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         ElseIf str = "48" Then
-                            Me._Donations += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
+                            If Not IsOverridden("Donations") Then Me._Donations += T3Slip.GetValueByProperty("_OtherAmount" & Format(I, ""))
                         End If
                     End If
                 Next
