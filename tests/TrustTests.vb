@@ -248,4 +248,33 @@ Public Class TrustTests
         Assert.Equal({"2 rows", "Issuer 2,Issuer 3"}, seen)
     End Sub
 
+    ''' <summary>T3 Schedule 1's property grid (section B): a cleared proceeds cell counts as 0, so the row's gain is worked out again and saved.</summary>
+    <Fact>
+    Public Sub T3S1GridRowWithClearedProceedsGetsItsGainAgain()
+        Dim seen As New List(Of String)
+        DataEntryFamiliesTests.OnMainWindow(
+            Sub(main, errors)
+                Dim c As String = CurrentCompanyNumber
+                Dim setup As New DT.AccessDatabaseSetup
+                setup.Setup(CurrentDataFile)
+                setup.TableSetup("T3S1GB")
+                setup.DisposeConnection()
+                DT.DataAccessInterface.DTMain.ExecuteSQLNoErrorHandling("Insert Into T3S1GB (CompanyNumber, SectionCode, LineNumber, Address, ProceedsOfDisposition, AdjustedCostBase, OutlaysAndExpenses, Gain) Values ('" & c & "', 'B', 1, 'Farm', 10000, 6000, 500, 3500)")
+                Dim grid As New PT.T3S1GridB
+                grid.setup(c, "T3S1", "B")
+                grid.Show()
+                Application.DoEvents()
+                GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+                Dim dgv As DataGridView = CType(GetType(PT.T3S1GridB).GetField("dgv", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(grid), DataGridView)
+                dgv.CurrentCell = dgv.Rows(0).Cells(3)
+                dgv.Rows(0).Cells(3).Value = DBNull.Value
+                Application.DoEvents()
+                seen.Add(CStr(dgv.Rows(0).Cells(6).Value))
+                seen.Add(CStr(DT.DataAccessInterface.DLookup("Gain", "T3S1GB", "CompanyNumber='" & c & "' And SectionCode='B'")))
+                grid.Close()
+                seen.AddRange(errors)
+            End Sub)
+        Assert.Equal({"-6500", "-6500"}, seen)
+    End Sub
+
 End Class
