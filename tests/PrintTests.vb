@@ -467,6 +467,14 @@ Public Class PrintTests
             End Sub)
     End Sub
 
+    ''' <summary>A layout field formatted MID,start,length prints its part of a text just long enough to hold it.</summary>
+    <Fact>
+    Public Sub MidFormatPrintsItsPartOfATextThatJustHoldsIt()
+        Dim spacing, width, height, size As Single
+        Dim wrap, shrink As Boolean
+        Assert.Equal("BCD", New SYRIVO.PrintForms().FormatTextToPrint("ABCD", "MID,2,3", spacing, wrap, width, height, shrink, size))
+    End Sub
+
     ''' <summary>Advanced settings: the maximum page count can be cleared and typed anew.</summary>
     <Fact>
     Public Sub MaxPagesBoxCanBeClearedToTypeANewCount()

@@ -1042,10 +1042,10 @@ Public Class PrintForms
             ' Format: MID,start,length[,spacing in inches]
             Dim splitString As String() = Split(formatString, ",", , CompareMethod.Binary)
             If IsNumeric(splitString(1)) And IsNumeric(splitString(2)) Then
-                ' start is 1-based. The substring is taken only when the text is longer than
-                ' start plus length; otherwise the whole text prints. Example: MID,2,3 gives
-                ' "BCD" from "ABCDEFG" but "ABCDE" from "ABCDE".
-                If objData.ToString.Length > CInt(splitString(1)) + CInt(splitString(2)) Then textToPrint = objData.ToString.Substring(CInt(splitString(1) - 1), CInt(splitString(2))) Else textToPrint = objData.ToString
+                ' start is 1-based. The substring is taken when the text reaches start plus
+                ' length minus 1; otherwise the whole text prints. Example: MID,2,3 gives
+                ' "BCD" from "ABCD" but "ABC" from "ABC".
+                If objData.ToString.Length >= CInt(splitString(1)) + CInt(splitString(2)) - 1 Then textToPrint = objData.ToString.Substring(CInt(splitString(1) - 1), CInt(splitString(2))) Else textToPrint = objData.ToString
             Else
                 textToPrint = objData.ToString
             End If
