@@ -136,7 +136,8 @@ Public Class T3S1GridB
             Try
                 ' Gain = proceeds - cost base - outlays. For example, 10,000 - 6,000 - 500 =
                 ' 3,500, or 4,000 for T3S1055, which has no outlays. A cleared (null) amount counts as
-                ' 0; a value CDbl cannot convert otherwise throws and is caught, so that row keeps its old gain.
+                ' 0. Any other value CDbl cannot convert throws and is caught, so that row keeps its
+                ' old gain.
                 row1.Cells(Type_Col6).Value = CDbl(IfNull(row1.Cells(Type_Col3).Value, 0)) - CDbl(IfNull(row1.Cells(Type_Col4).Value, 0))
                 If Not TableName = "T3S1055" Then
                     row1.Cells(Type_Col6).Value -= CDbl(IfNull(row1.Cells(Type_Col5).Value, 0))
